@@ -1,0 +1,2189 @@
+Imports Microsoft.VisualBasic.FileIO.FileSystem
+Imports AlriTo.Tekstbewerkingen
+Imports M2FRoutines
+Imports AlriTo.DSO21Properties
+Imports Outlook = Microsoft.Office.Interop.Outlook
+Imports System.IO
+Imports Microsoft.Office.Interop.Outlook
+Imports Microsoft.Office.Core
+Imports Microsoft.Office.Tools.Ribbon
+Imports System.Threading
+Imports System.ComponentModel
+Imports System.Text
+Imports Microsoft.Win32
+
+''' <summary>
+''' Startup, send handling, temp-folder processing, window tracking and shutdown of the add-in.
+''' </summary>
+Module AddInCode
+    ''' <summary>
+    ''' Holds the item created by x0301.
+    ''' </summary>
+    Public x0308 As Outlook.MailItem
+    ''' <summary>
+    ''' True only while x0261 runs.
+    ''' </summary>
+    Private m_ItemSendRunning As Boolean = False
+    Friend x0307 As Boolean = False
+
+    ''' <remarks>Formerly known as RegisterApp</remarks>
+    Friend Sub x0273()
+        Try
+            Dim Cnt As Int32 = 0
+
+            PublicValues.InitRegEnLan()
+            MailToFilePad.pSpecialLogDir = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LogFolder", "")
+            SetLanguageFromLCID()
+            CorrectSaveXmlSetting()
+            If LanReg.x0488() IsNot Nothing Then LanReg.x0488().DetermineLanguage()
+
+            x0741 = SignTo()
+            x0742 = SignFrom()
+
+            If x0741 = "?" Then
+                x0741 = "^"     'It could have destroyed Application.info function in Outlook !
+            End If
+            If x0742 = "?" Then
+                x0742 = "_"
+            End If
+
+            Dim noSaveKey As String = "NoSave"
+            If INIRegistryLib.M2FRegSetting(noSaveKey) = True Then x0743 = True
+
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_root, "InstallBitness", x0768)
+
+            Dim oldFolder As String = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MoveOldFolder")
+            Dim newFolder As String = "", baseFolder As String = ""
+            If oldFolder <> "" Then
+                oldFolder = x0040(oldFolder)
+                ' Only a MoveOldFolder path ending in temp\mailtofile.tmp is acted on. Any other
+                ' value stays in the registry untouched.
+                If oldFolder.ToLower.EndsWith("temp\mailtofile.tmp") Then
+                    newFolder = x0040(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True) & "MailToFile\mailtofile.old"
+                    Dim counter As Integer = 1
+                    baseFolder = newFolder
+                    ' Takes the first free name. If mailtofile.old and mailtofile.old_1 both
+                    ' exist, the folder goes to mailtofile.old_2.
+                    Do While Directory.Exists(newFolder)
+                        newFolder = baseFolder & "_" & counter.ToString : counter += 1
+                    Loop
+
+                    Try
+                        If Directory.Exists(oldFolder) Then
+                            Directory.Move(oldFolder, newFolder)
+                            x0189("Action from previous Outlook session: old temp folder moved to: " & newFolder)
+                        Else
+                            x0189("Action from previous Outlook session aborted: could not find folder: " & oldFolder & ". Move it manually to: " & newFolder)
+                        End If
+                        ' The request is cleared after a move and also when the source folder is
+                        ' missing, so it is tried only once. It stays set only when Directory.Move
+                        ' throws, and is then tried again at the next start.
+                        INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MoveOldFolder", "")
+                    Catch ex As Exception
+                        x0187(ex.Message, "Trying to move old folder to new location")
+                    End Try
+                End If
+            End If
+
+            M2FMain.LogAllStoresAndAccounts()
+            M2FMain.LogDefaultAccount()
+            M2FMain.DefaultAccountInfo()
+
+            x0190("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
+            x0275()
+            If INIRegistryLib.M2FRegHasValues(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO) Then
+                x0189("There ARE keys in EMAIL_INFO")
+            Else
+                x0189("There are NO keys in EMAIL_INFO")
+            End If
+
+            ' Only explorers with CommandBars are counted. Further down, Cnt = 0 means no main
+            ' window, which skips the update check, the interactor, auto-archive and explorer
+            ' registration in x0275.
+            For i As Integer = 1 To x0747.x0058.Explorers.Count
+                If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
+                    x0189("Found explorer no. " & i.ToString & " [" & x0747.x0058.Explorers(i).Caption & "]")
+                    Cnt += 1
+                End If
+            Next
+
+            x0190("x0309", Cnt.ToString)
+            Update.REGCheckUpdate()
+
+            ' When RDO_S is missing and the machine-wide InstallBitness equals x0768, a general
+            ' error is shown. Otherwise the message names SetTo<x0768>bit.bat in the add-in
+            ' folder. The value written at startup goes under the user's MailToFile root, not
+            ' under the LocalMachine key read here.
+            If RDO_S() Is Nothing Then
+                Dim installedBitness As String = modRegistryNew.GetRegistryValue(RegistryHive.LocalMachine, "Software\MailToFile", "InstallBitness")
+                Dim installLog As String = modRegistryNew.GetRegistryValue(RegistryHive.LocalMachine, "Software\MailToFile", "InstallLog")
+                If installLog = "" Then installLog = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_root, "InstallLog")
+
+                If installLog <> "" Then installLog = vbCrLf & vbCrLf & "(Error code:  " & installLog & ")"
+                If installedBitness = x0768 Then
+                    MsgBox(LanReg.x0488().ResString(43, ILang.ResStringType.RSErrors) & installLog, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "MailToFile")
+                Else
+                    Dim batchFile As String = x0040(System.AppDomain.CurrentDomain.BaseDirectory, True) & "SetTo" & x0768 & "bit.bat"
+                    ' Split on "%&^" builds the argument array for the resource text. The three
+                    ' arguments are two line breaks, one line break, and the batch file path.
+                    MsgBox(LanReg.x0488().ResString(55, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & batchFile, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
+                End If
+            End If
+
+            If Cnt > 0 Then
+                If Update.UpdateChecked = False Then
+                    Dim accountInfo As String = M2FMain.DefaultAccountInfo
+                    x0190("Statistics", "True")
+                    Try
+                        ' x0669 is True only while update info is fetched. Finally clears it even
+                        ' when the fetch throws, and that exception is dropped.
+                        x0669 = True
+                        Update.GetUpdateInfo(CurrentAppVersion(), accountInfo)
+                        If M2FLib.MailToFileLicense = 4 Or M2FLib.MailToFileLicense = 131072 Or M2FLib.MailToFileLicense = 2 Then
+                            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "CheckUpdate", Format(Now, "yyyy") & ((Now.Month + 2) / 3).ToString.Substring(0, 1))
+                        End If
+                    Catch ex As Exception
+                    Finally
+                        x0669 = False
+                    End Try
+                Else
+                    x0190("Statistics", "False-1")
+                End If
+            Else
+                x0190("Statistics", "False-2")
+            End If
+
+            Dim inspectorCount As Integer = 0
+            If x0747.GetOLInspectors(False) IsNot Nothing Then inspectorCount = x0747.GetOLInspectors(False).Count
+            x0300()
+            Dim captions As String = ""
+            For i As Integer = 1 To inspectorCount
+                captions += x0747.GetOLInspectors(False)(i).Caption & ";"
+            Next
+            x0190("Inspector Captions", captions)
+
+            If inspectorCount > 0 Then
+                If Cnt = 0 Then
+                    x0189("No Explorer and 1 or more Inspectors! Doubleclicked on msg file")
+                Else
+                    x0189("Inspector during startup, possibly recovering from Outlook crash")
+                End If
+                System.Windows.Forms.Application.DoEvents()
+                ' Without an explorer, only the active inspector is registered. Otherwise every
+                ' open inspector is registered, and a failure on one is logged without stopping
+                ' the others.
+                If Cnt = 0 Then
+                    x0799 = True
+                    ' Passing 0 as the third argument makes x0293 set x0462 to True. With
+                    ' explorers present, Cnt is passed below and x0462 becomes False.
+                    x0293(x0747.x0058.ActiveInspector, 0, 0, True)
+                Else
+                    Try
+                        With x0747.GetOLInspectors(False)
+                            For i As Integer = 1 To inspectorCount
+                                Try
+                                    x0189("x0145. " & i.ToString & " caption: " & .Item(i).Caption)
+                                    x0293(.Item(i), 0, Cnt, True)
+                                Catch ex As Exception
+                                    x0187(ex.Message, "Error in inspector " & i.ToString)
+                                End Try
+                            Next
+                        End With
+                    Catch ex As Exception
+                        x0187(ex.Message, "Get inspectors")
+                    End Try
+                End If
+            Else
+                x0189("Inspector was started from outside Outlook")
+            End If
+
+            If LanReg.REG.UseDB Then DatabaseController.DBE()
+            INIRegistryLib.SetM2FRegValue(CType(4, INIRegistryLib.M2FRegType), "ColDBRef", LanReg.REG.UseDB.ToString)
+
+            Dim startTimer As Boolean = False
+            If Cnt > 0 Then
+                If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AutoArchive", "").ToLower = "true" Then
+                    ' x0534 needs at least two characters. A first character of '1' starts the
+                    ' timer, and the second character sets x0656. A shorter value throws, and the
+                    ' outer handler skips the rest of x0273.
+                    If AutoArchive.x0534.Substring(0, 1) = "1" Then
+                        startTimer = True
+                    End If
+                    x0656 = (AutoArchive.x0534.Substring(1, 1) = "1")
+                End If
+            End If
+
+            M2FLib.SetResiliencyEtc()
+            x0189("Resiliency Etc set.")
+            Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, x0778.x0780)
+            If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False)
+            x0299()
+
+            For i As Integer = 1 To x0747.x0058.Explorers.Count
+                If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
+                    x0189("Adding explorer no. " & i.ToString)
+                    x0287(x0747.x0058.Explorers(i))
+                End If
+            Next
+
+            Dim olVersion As String = x0747.x0058.Version
+            ' Keeps the major number: "16.0.1234" stores "16". With no dot, or a dot at the start,
+            ' nothing is stored.
+            Dim dotPosition As Integer = olVersion.IndexOf(".")
+            If dotPosition > 0 Then
+                olVersion = olVersion.Substring(0, dotPosition)
+                INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.FileOpen_SETTINGS, "OLVersion", olVersion)
+            End If
+
+            If startTimer = True Then
+                ' The timer flag is set on the first registered explorer only, and only if one
+                ' exists.
+                If x0747.GetOLActiveIExplorers(False).Count > 0 Then
+                    x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
+                    x0658 = True
+                End If
+            End If
+            If x0761 Then
+                MsgBox(LanReg.x0488().ResString(52, ILang.ResStringType.RSConstants, Split(vbCrLf & "%&^" & vbCrLf & vbCrLf, "%&^")), MsgBoxStyle.Information, "MailToFile")
+            End If
+            x0190("x0805", x0805)
+
+            ' pINIFile is left empty when mailtofile.ini is not in the add-in folder, so an empty
+            ' value means there is no INI file.
+            pINIFile = x0040(System.AppDomain.CurrentDomain.BaseDirectory, True) & "mailtofile.ini"
+            Dim iniExists As Boolean = File.Exists(pINIFile)
+            If iniExists = False Then pINIFile = ""
+            x0189("mailtofile.ini " & IIf(iniExists, "IS", "is NOT") & " present")
+
+            SaveProcedures.MoveAllFromTempToDestination()
+            x0190("DirectSend", pDirectSend.ToString)
+        Catch ex As Exception
+            x0187(ex.Message, "x0273 (user message)")
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <remarks>Check start Explorer</remarks>
+    Friend Sub x0275()
+        'ONSTARTUP
+        Try
+            ' CInt throws on a non-numeric DaysTillExp. The outer handler then ends x0275 before
+            ' any event handlers are registered.
+            Dim daysTillExp As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "DaysTillExp", "7"))
+            If x0747.x0058.Class <> OlObjectClass.olApplication Then
+                x0187("x0275: Class is not Outlook", "")
+                MsgBox("Systemerror JU 1784: The add-in was started, but no reference to Outlook was supplied!")
+                Exit Sub
+            End If
+
+            x0188("x0275")
+            LanReg.x0488().DetermineLanguage()
+
+            'Tell the user the license is about to expire
+            If M2FLib.LicenseHasEndDate = True Then
+                Dim daysLeft As Long = DateAndTime.DateDiff(DateInterval.Day, Now, LicenseExpiryDate())
+                Dim expiryText As String = LicenseExpiryDate().ToString("d MMMM yyyy", New System.Globalization.CultureInfo(LanguageModule.LanguageUICode))
+                ' Example with DaysTillExp 7: daysLeft -3 shows the expired message (21). daysLeft
+                ' 0 to 7 shows the about-to-expire message (44). daysLeft -7 or lower, or 8 or
+                ' higher, shows nothing. DateDiff counts day boundaries from now to the expiry
+                ' date.
+                If daysLeft > daysTillExp * -1 And daysLeft < 0 Then
+                    MsgBox(LanReg.x0488().ResString(21, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
+                ElseIf daysLeft <= daysTillExp And daysLeft >= 0 Then
+                    MsgBox(LanReg.x0488().ResString(44, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
+                End If
+            End If
+
+            Dim configKey As String = LanReg.REG.ConfigKey
+            If configKey <> "" Then
+                ' Whether the stored ConfigKey survives depends on the licence value. With 131072
+                ' it is kept. With 4 it is deleted only when it equals LicenseString(131072). With
+                ' 2 it is deleted when it equals LicenseString(131072) or LicenseString(4). With
+                ' any other value it is always deleted.
+                Select Case M2FLib.MailToFileLicense
+                    Case 131072
+                    Case 4
+                        If configKey <> LanReg.REG.LicenseString(131072) Then
+                        Else
+                            INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ConfigKey")
+                        End If
+                    Case 2
+                        If configKey = LanReg.REG.LicenseString(131072) Then
+                            INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ConfigKey")
+                        End If
+                        If configKey <> LanReg.REG.LicenseString(4) Then
+                        Else
+                            INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ConfigKey")
+                        End If
+                    Case Else
+                        INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ConfigKey")
+                End Select
+            End If
+
+            Register_Event_Handlers()
+
+            ' Register_Event_Handlers registers only when the Outbox holds items, and this call
+            ' covers the empty-Outbox case. When registration already happened, Register_M2FTemp
+            ' returns at once, so a second call does no work.
+            If LanReg.REG.ActionOnSend And x0747.GetOLExplorers(False).Count > 0 Then
+                If Register_M2FTemp(False) Then
+                    Register_SentItems_Folder()
+                    RegisterM2F_SavedItems()
+                End If
+            End If
+
+            x0189("MailToFile is geladen")
+            x0296()
+            Try
+                Const settingKey = "x0340"
+                Dim reader As New ReadFolder
+                Dim oneDriveSetting As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, settingKey, "3"))
+                x0190(settingKey, oneDriveSetting.ToString)
+                x0751 = reader.getOneDriveFolderPath(oneDriveSetting)
+                x0190("OneDriveFolder", x0751)
+            Catch ex As Exception
+                x0187(ex.Message, "ReadFolder class error")
+            End Try
+            Try
+                x0753 = (INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexCentralDB", "").ToLower = "true")
+                x0190("FlexCentralDB", x0753.ToString)
+                x0754 = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexDBConfigFile", "")
+                x0190("FlexDBConfigFile", x0754)
+            Catch ex As Exception
+                x0187(ex.Message, "FlexCentralDB error")
+            End Try
+
+            Dim driveList As List(Of String) = LocalNetwork.DriveList(LanReg.REG.RootKlPr, LanReg.REG.RootCorr, LanReg.REG.RootFldr, LanReg.REG.ShortcutFolder)
+            LocalNetwork.CheckDrives(driveList)
+
+            If LanReg.REG IsNot Nothing Then
+                x0748 = SaveAsXml()
+                x0189("SaveAsXml = " & x0748.ToString)
+                If x0748 AndAlso GetOLVersionShort() <= 9 Then
+                    MsgBox(LanReg.x0488().ResString(93, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "MailToFile")
+                    x0748 = False
+                    x0189("SaveAsXml = " & x0748.ToString & " na usermessage")
+                End If
+            Else
+                x0187("REG Is Nothing", "")
+            End If
+
+            If pIxtetro Then
+                Dim saveUnreadKey As String = "SaveUnread"
+                If INIRegistryLib.M2FRegSetting(saveUnreadKey) = True Then
+                    EventTime = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "EventTime", "100"))
+                    x0190("EventTime", EventTime.ToString)
+                End If
+            End If
+
+            If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
+            M2FLib.x0245()
+            M2FLib.HideTryNewOutlook()
+
+            Dim tempFolder As MAPIFolder
+            x0765 = M2FMetaCollect.GetTmpSavedir
+            tempFolder = x0747.GetOLMailTempFolder(False, Nothing)
+            ' Items left in the temp folder by an earlier session are processed in a single pass
+            ' (x0349 False).
+            x0281(tempFolder, False, False)
+            ' The user is then told what remains. x0367 stays False, so nothing is deleted at
+            ' startup.
+            x0254(x0747.GetOLMailTempFolder(False, Nothing), True)
+            tempFolder = x0747.GetOLMailTempFolder(False, Nothing)
+            CheckReg_EmailInfo(tempFolder)
+
+        Catch ex As Exception
+            x0187("x0275 error: " & ex.Message, ex.HResult)
+        Finally
+            x0188("x0275", False)
+        End Try
+    End Sub
+
+    ''' <remarks>Close stuff</remarks>
+    Friend Sub x0276()
+        Try
+            If x0668 IsNot Nothing Then x0188("x0276", True)
+
+            'ONDISCONNECTION
+            x0284()
+
+            x0186("x0276")
+        Catch ex As Exception
+            'Pas wel op met de aanpassing om bij close te loggen.
+            'Als hierna gelogd (en geflusht) moet worden, moeten ook netwerkbestanden nog gesloten
+            'worden. Als netwerkverbinding in deze fase niet meer te gebruiken is, is er een
+            'probleem, wat niet gevonden kan/zal worden.
+        End Try
+    End Sub
+
+    ''' <remarks>Initialize the statusscreen</remarks>
+    Private Sub InitializeStatusScreen()
+        Try
+            StScr.Initialize()
+        Catch ex As Exception
+            x0187(ex.Message, "x0279 > StatusScreen.Initialize")
+        End Try
+    End Sub
+
+    ''' <remarks>Close the statusscreen</remarks>
+    Private Sub CloseStatusScreen()
+        DestroyStScr()
+    End Sub
+
+    ''' <summary>
+    ''' Registers the temp and sent folders at startup only when the Outbox still holds items.
+    ''' </summary>
+    Private Sub Register_Event_Handlers()
+        Try
+            x0188("Register_Event_Handlers")
+            If GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox) Is Nothing Then
+                x0187("GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox) Is Nothing !!", "")
+                Exit Sub
+            End If
+
+            If GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox).Items.Count > 0 Then
+                x0189("Outbox.Items.Count>0")
+                If LanReg.REG.ActionOnSend And x0747.GetOLExplorers(False).Count > 0 Then
+                    If Register_M2FTemp(False) Then
+                        Register_SentItems_Folder()
+                        RegisterM2F_SavedItems()
+                    End If
+                End If
+            Else
+                x0189("Outbox.Items.Count=0")
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            ' Runs on every exit path, including the early exit when there is no Outbox.
+            x0747.GetOLInspectors(False, True)
+            x0188("Register_Event_Handlers", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Returns True without creating anything in DirectSend mode, when the folder is already
+    ''' registered, or when no explorer is open. So True does not guarantee that a temp folder
+    ''' exists.
+    ''' </summary>
+    Friend Function Register_M2FTemp(ByVal x0345 As Boolean) As Boolean
+        'ONSTARTUP
+        Dim tempFolder As MAPIFolder
+
+        ' flow gets one letter per step reached and is written in the Finally log. Capital letters
+        ' mark failure branches.
+        Dim flow As String = "a"
+        Try
+            x0188("Register_M2FTemp")
+
+            If pDirectSend Then
+                Return True
+            Else
+                If pM2FTempRegistered Then Return True
+            End If
+
+            x0190("x0345", x0345.ToString)
+            If x0747.GetOLExplorers(False).Count = 0 Then Return True
+            flow += "b"
+
+            ' The temp folder is MailToFile_temp under the Drafts folder of pM2FDefaultStoreID.
+            tempFolder = AllocFolder2("MailToFile_temp", GetMAPIDefaultFolder(OlDefaultFolders.olFolderDrafts, pM2FDefaultStoreID))
+            flow += "c"
+
+            If tempFolder Is Nothing Then
+                flow += "D"
+                x0187("Folder MailToFile_temp not created", "Register_M2FTemp")
+                Return False
+            End If
+
+            x0747.GetOLMailTempFolder(False, tempFolder)
+            flow += "e"
+
+            ' The stored folder is read back to confirm it was kept. Only then is its Items
+            ' collection attached.
+            pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
+            x0190("pM2FTempRegistered", pM2FTempRegistered.ToString)
+
+            If pM2FTempRegistered = False Then Return False
+
+            flow += "f"
+            ' The Items collection handed over here is the source of the ItemRemove event that
+            ' x0291 logs.
+            x0747.GetOLMailToArchiveItems(, x0747.GetOLMailTempFolder.Items)
+            flow += "g"
+
+            x0190("x0747.GetOLMailTempFolder.FolderPath", x0747.GetOLMailTempFolder.FolderPath)
+            x0190("x0644.Count", x0747.GetOLMailToArchiveItems.Count)
+            For i As Integer = 1 To x0747.GetOLMailToArchiveItems.Count
+                Try
+                    flow += "1"
+                    x0190("OLMailToArchiveItem(" & i.ToString & ").Subject", x0747.GetOLMailToArchiveItems.Item(i).Subject)
+                Catch ex As Exception
+                    flow += "2"
+                End Try
+            Next
+            flow += "f"
+            Return True
+        Catch ex As Exception
+            flow += "G"
+            ' The user sees a message only when x0345 is True. Otherwise the failure is only
+            ' logged.
+            If x0345 Then
+                flow += "H"
+                MsgBox(LanReg.x0488().ResString(27, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile")
+                x0189("User message:  " & LanReg.x0488().ResString(27, ILang.ResStringType.RSCommon))
+            End If
+            x0187(ex.Message, "")
+            Return False
+        Finally
+            x0188("Register_M2FTemp (" & flow & ")", False)
+        End Try
+    End Function
+
+    Friend Function RegisterM2F_SavedItems() As Boolean  'Deze specifieke routine doet voor MailToFile niets !
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Only DirectSend mode uses Sent Items. With no store ID given, the store of the active
+    ''' explorer's current folder is used. Without an active explorer the call fails and the error
+    ''' is only logged.
+    ''' </summary>
+    Friend Sub Register_SentItems_Folder(Optional ByVal varStoreID As String = "")
+        Try
+            'ONSTARTUP
+            If pDirectSend = False Then Exit Sub
+            If varStoreID = "" Then varStoreID = x0747.x0058.ActiveExplorer.CurrentFolder.StoreID
+
+            Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail, varStoreID)
+            x0747.GetOLSentItems(, sentFolder.Items)
+            x0190("Registered SentItems folder", sentFolder.FolderPath)
+        Catch ex As Exception
+            x0187(ex.Message, "Register_SentItems_Folder")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Hands each item in x0348 to x0253, highest index first, and repeats passes while x0349 is
+    ''' True.
+    ''' </summary>
+    Friend Sub x0281(ByRef x0348 As MAPIFolder, Optional x0349 As Boolean = False, Optional x0350 As Boolean = True, Optional ByVal x0351 As Boolean = False)
+        Dim currentItem As Object = Nothing
+        Try
+            x0188("x0281")
+
+            If x0348 Is Nothing Then
+                x0189("No folder present to process", CLogger.LogCommandType.ValueTrace_Command)
+                Exit Sub
+            End If
+
+            Dim loopCount As Int32 = 1
+            Dim itemCount As Integer
+            Dim processedIDs As New List(Of String)
+            Dim entryID As String
+
+            Do
+                itemCount = x0348.Items.Count
+                x0190("Loop " & loopCount.ToString & " - x0281->x0348.Items.Count", itemCount.ToString)
+
+                ' Walks the items from last to first because x0253 may remove an item from the
+                ' folder, and that would shift the indexes of the items after it.
+                For i As Int32 = itemCount To 1 Step -1
+                    currentItem = x0348.Items(i)
+                    entryID = TryCast(currentItem, MailItem).EntryID
+
+                    ' processedIDs lasts across all passes, so each EntryID reaches x0253 at most
+                    ' once per call. When an item already seen is the only one left in the folder,
+                    ' another pass cannot change anything, so processing ends.
+                    If processedIDs.Contains(entryID) Then
+                        If itemCount <> 1 Then Continue For
+                        x0349 = False
+                        Exit For
+                    Else
+                        processedIDs.Add(entryID)
+                    End If
+
+                    x0253(currentItem, x0350, x0351, ArchiveID:=-1)
+                Next
+                If x0349 = False OrElse itemCount <= 0 Then Exit Do
+                loopCount += 1
+            Loop While loopCount <= CInt(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "MaxProcess", "10"))
+
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            If currentItem IsNot Nothing Then currentItem = Nothing
+            x0188("x0281", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Files one item from the temp folder when its ID is known in the registry. Returns False for
+    ''' a non-mail item, an unknown ID, a failed Make or a failed Phase4.
+    ''' </summary>
+    Friend Function x0253(ByRef x0357 As Object, Optional x0350 As Boolean = True, Optional x0351 As Boolean = False, Optional ByRef x0358 As Boolean = False, Optional ByVal ArchiveID As Int32 = -1) As Boolean
+        'ONMESSAGE
+        Dim result As Boolean
+        Dim mail As M2F_Mail
+
+        Try
+            x0188("x0253")
+
+            result = True
+            If IsEmail(x0357) = False Then
+                x0190("IsEmail(x0357)", "False")
+                Return False
+            End If
+            x0190("IsEmail(x0357)", "True")
+
+            If x0351 Then
+                System.Windows.Forms.Application.DoEvents()
+                ' Waits SlowdownTime milliseconds (default 1000) between two DoEvents calls, and
+                ' only when x0351 is set.
+                Threading.Thread.Sleep(CLng(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "SlowdownTime", "1000")))
+                System.Windows.Forms.Application.DoEvents()
+                x0189("After x0351")
+            End If
+
+            ' The ArchiveID passed in is always replaced by the item's own ID.
+            ArchiveID = OLMail_getID(x0357)
+
+            x0190("ArchiveID", ArchiveID.ToString)
+            x0190("OLMail_getID(x0357)", ArchiveID.ToString)
+
+            If InReg(ArchiveID) Then
+                x0190("InReg(OLMail_getID(x0357))", "True")
+                mail = New M2F_Mail
+                If mail.Make(x0357, False, True) = False Then
+                    x0189("Creating m2f-Item failed!")
+                    Return False
+                End If
+
+                ' When the item itself carries no ID, the registry is searched by subject and
+                ' receivers. -1 is stored when nothing matches, and existsID then decides.
+                If OLMail_existsID(x0357) = False Then
+                    x0189("OLMail_existsID(x0357) = False --> Search Registry")
+                    ArchiveID = FindArchiveIDInRegistry(mail)
+                    x0190("ArchiveID", ArchiveID.ToString)
+                    addID(mail, ArchiveID)
+                End If
+
+                If existsID(mail) Then
+                    x0190("OLMail_existsID(x0357)", "True")
+                    x0190("getID(x0362)", getID(mail).ToString)
+
+                    Dim itemToEnd As Boolean
+                    itemToEnd = False
+                    If FCBewaar.Phase4(mail, x0350, itemToEnd) Then
+                        If itemToEnd Then x0358 = True
+                    Else
+                        ' Even when Phase4 fails, the item is removed from Outlook before False is
+                        ' returned.
+                        x0358 = mail.RemoveFromOL
+                        mail = Nothing
+                        System.Windows.Forms.Application.DoEvents()
+                        Return False
+                    End If
+                    x0358 = mail.RemoveFromOL
+                    mail = Nothing
+                Else
+                    x0189("--> (OLMail_)existsID = FALSE!")
+                    Return False
+                End If
+            Else
+                x0190("InReg(OLMail_getID(x0357))", "False")
+                x0189("[Object not found in Registry. Made by other (Exchange) user using same account?]")
+                result = False
+            End If
+
+            Return result
+
+        Catch ex As Exception
+            x0187(ex.Message, "")
+            Return False
+        Finally
+            x0188("x0253", False)
+        End Try
+    End Function
+
+    ''' <remarks>Reports items left in the temp folder and deletes them when x0367 is set</remarks>
+    Friend Function x0254(ByVal x0348 As MAPIFolder, Optional Melding As Boolean = False, Optional x0367 As Boolean = False) As Boolean
+        'ONCLOSE
+        'ONQUITTING
+        Try
+            ' Returns True when the folder is Nothing or empty. Returns False only when an
+            ' exception escapes.
+            x0188("x0254")
+            If x0348 Is Nothing Then Return True
+
+            Dim itemCount As Integer = x0348.Items.Count
+            x0190("Number of items in M2F_Temp folder", itemCount.ToString)
+            If itemCount = 0 Then Return True
+
+            Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
+            ' Uses the singular text for one item. Otherwise the count is passed into the plural
+            ' text.
+            Dim MessageText As String = IIf(itemCount = 1, LanReg.x0488().ResString(38, ILang.ResStringType.RSMsgBoxes), LanReg.x0488().ResString(39, ILang.ResStringType.RSMsgBoxes, itemCount))
+            MessageText = MessageText & vbCrLf & LanReg.x0488().ResString(71, ILang.ResStringType.RSMsgBoxes, sentFolder.Name & "\" & x0348.Name)
+            sentFolder = Nothing
+            If Melding Then
+                MsgBox(MessageText, MsgBoxStyle.OkOnly, "MailToFile")
+                x0189("The user got a message about items in the temp folder!")
+            End If
+            If x0367 Then
+                ' Deletes from last to first so the remaining indexes stay valid. A delete that
+                ' fails is skipped.
+                For i As Int32 = itemCount To 1 Step -1
+                    Try
+                        x0348.Items(i).delete()
+                    Catch ex As Exception
+                    End Try
+                Next
+            End If
+            Return True
+        Catch ex As Exception
+            x0187(ex.Message, "")
+            Return False
+        Finally
+            x0188("x0254", False)
+        End Try
+    End Function
+
+    Private Sub CheckReg_EmailInfo(ByRef x0388 As MAPIFolder)
+        Try
+            x0188("CheckReg_EmailInfo")
+            If LanReg.REG.ActionOnSend Then
+                If x0388 IsNot Nothing Then
+                    If x0388.Items.Count > 0 Then
+                        x0189("Er staan mailitems in de Temp-folder!")
+                    Else
+                        x0189("Er staan GEEN mailitems in de Temp-folder!")
+                    End If
+                Else
+                    x0189("Me.x0388 Is Nothing")
+                End If
+            Else
+                x0189("ActionOnSend=False")
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            x0188("CheckReg_EmailInfo", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shutdown order: check pending saved messages, close open inspectors with save, release the
+    ''' inspector list, destroy add-in objects, release explorers, and unregister the main add-in
+    ''' object last. Most steps have their own handler, so one failure does not stop the others.
+    ''' </summary>
+    Friend Sub x0284()
+        'ONDISCONNECTION
+        Try
+            x0188("CloseOutlook")
+
+            SaveProcedures.CheckSavedMsgs()
+            Legacy.SetDirDateTime("2")
+            If x0666 Then
+                x0189("MailToFileBusy = True")
+                SetCheckDebugMode()
+                x0189("Ready")
+            End If
+
+            Try
+                CloseAllInspectors(OlInspectorClose.olSave)
+            Catch ex As Exception
+            End Try
+            Try
+                x0747.GetOLActiveIInspectors(True)
+            Catch ex As Exception
+            End Try
+            DestroyAddInObjects()
+            DestroyOVC()
+            Try
+                x0747.GetOLExplorers(True)
+            Catch ex As Exception
+            End Try
+
+            x0189("unregister mainaddinn.")
+            Try
+                Logged_Unregister_Object(x0747, "Main AddIn")
+                x0189("ready unregistering mainaddinn.")
+            Catch ex As Exception
+                x0187("error unregistering mainaddinn", "")
+            End Try
+
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            x0188("CloseOutlook", False)
+        End Try
+    End Sub
+
+    Private Sub CloseAllInspectors(closeMode As OlInspectorClose)
+        Try
+            x0188("x0285")
+            If x0747 Is Nothing Then Exit Sub
+            'ONQUITTING
+            For i As Int32 = x0747.x0058.Inspectors.Count To 1 Step -1
+                x0189("Closing inspector (nr " & i & ") " & x0747.x0058.Inspectors(i).Caption)
+                Try
+                    x0747.x0058.Inspectors(i).Close(closeMode)
+                Catch
+                End Try
+            Next
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            x0188("x0285", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The path must contain a backslash. Its first segment is matched with Like against inboxName
+    ''' or sentMailName, so both act as patterns. Example: "Inbox\Projects\Offers" starts at the
+    ''' default Inbox and then uses AllocFolder for Projects, then for Offers under it.
+    ''' </summary>
+    Private Function FindFolderByPath(ByVal folderPath As String, ByVal inboxName As String, sentMailName As String) As MAPIFolder
+        'folderPath = Pad, inboxName = Naam Inbox in default Outlook taal, sentMailName = Idem Sent Mail
+        Try
+            Dim folder As MAPIFolder = Nothing, separatorPosition As Int32
+
+            separatorPosition = InStr(folderPath, "\")
+            If separatorPosition = 0 Then Return Nothing
+            Dim folderName As String = Left(folderPath, separatorPosition - 1)
+
+            If folderName Like inboxName Then
+                folder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderInbox)
+            ElseIf folderName Like sentMailName Then
+                folder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
+            Else
+                Return Nothing
+            End If
+            If folder Is Nothing Then
+                x0187("Basis Outlook folder object '" & folderName & "' kon niet aangemaakt worden!", "")
+                Return Nothing
+            End If
+            Do While separatorPosition > 0
+                folderPath = Mid(folderPath, separatorPosition + 1)
+                separatorPosition = InStr(folderPath, "\")
+                ' A trailing backslash leaves an empty last segment, which is passed to
+                ' AllocFolder unchanged.
+                If separatorPosition = 0 Then
+                    folderName = folderPath
+                Else
+                    folderName = Left(folderPath, separatorPosition - 1)
+                End If
+                folder = AllocFolder(folderName, folder)
+            Loop
+
+            Return folder
+        Catch ex As Exception
+            x0187(ex.Message, "x0256")
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Depth first. The parent itself is checked first, then each child and its subtree in folder
+    ''' order. The first Like match wins, so folderName is a pattern.
+    ''' </summary>
+    Private Function FindSubFolder(ByVal folderName As String, ByVal parentFolder As MAPIFolder) As MAPIFolder
+        Dim subFolder As MAPIFolder = Nothing
+        Try
+            If parentFolder.Name Like folderName Then Return parentFolder
+            For i As Long = 1 To parentFolder.Folders.Count
+                subFolder = parentFolder.Folders(i)
+                If subFolder.Name Like folderName Then Return subFolder
+                subFolder = FindSubFolder(folderName, subFolder)
+                If subFolder IsNot Nothing Then Return subFolder
+            Next
+            Return Nothing
+        Catch ex As Exception
+            x0187(ex.Message, "x0257")
+            Return Nothing
+        Finally
+            subFolder = Nothing
+        End Try
+    End Function
+
+    Private Function FindArchiveIDInRegistry(ByRef mail As M2F_Mail) As Long
+        Try
+            x0188("x0258")
+            Dim senderAddress As String = mail.MySenderAddress()
+            Dim senderName As String = mail.MySenderName()
+
+            Dim saveInfo As M2F_Mail.SaveInformation
+            Dim subject As String = mail.MySubject()
+
+            Dim receivers As List(Of String) = OntvangersEMailWeergaveList(mail, EmailBewerkingen.EMailWeergave.Naam, True, False, False)
+            Dim setting As String
+            Dim subjectMatches As Boolean, receiversMatch As Boolean, fileText As String
+
+            x0190("REG.EmailCounter", LanReg.REG.EmailCounter)
+            x0190("x0411", subject)
+            ' Counters are walked from EmailCounter down to 0, so the newest matching entry wins.
+            ' Entries equal to StrRegDefReply are skipped.
+            For counter As Long = LanReg.REG.EmailCounter To 0 Step -1
+                setting = LanReg.REG.GetUserSetting(LanReg.REG.StrRegAppName, LanReg.REG.StrRegInfoSection, CStr(counter), StrRegDefReply())
+                If setting = StrRegDefReply() Then Continue For
+                saveInfo = Str2SaveInformation(setting)
+                fileText = saveInfo.Data.FileTitle & saveInfo.Data.FileRef
+                x0190("x0415", fileText)
+                x0190("x0408.Data.Receivers(0)", saveInfo.Data.Receivers(0))
+                ' subject is the Like pattern here, so any * ? # or [ in it matches loosely
+                ' against FileTitle & FileRef.
+                subjectMatches = fileText Like subject
+
+                receiversMatch = ReceiversMatch(saveInfo.Data.Receivers, receivers)
+                x0190("x0413", subjectMatches)
+                x0190("x0414", receiversMatch)
+                If subjectMatches And receiversMatch Then
+                    ' On a match, the counter and the current time are stored as user properties
+                    ' on the mail. -1 means no entry matched.
+                    mail.UserProperties.Add(UserPropsModule.UserProp_ArchNr, Outlook.OlUserPropertyType.olNumber)
+                    mail.UserProperties.Item(UserPropsModule.UserProp_ArchNr).Value = counter
+                    mail.UserProperties.Add(DateString, Outlook.OlUserPropertyType.olDateTime)
+                    mail.UserProperties.Item(DateString).Value = Now
+                    Return counter
+                End If
+            Next
+            Return -1
+        Catch ex As Exception
+            x0187(ex.Message, "")
+            Return -1
+        Finally
+            x0188("x0258", False)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Each release step has its own handler. flow records which steps were reached and is logged
+    ''' only when an exception escapes the outer block.
+    ''' </summary>
+    Private Sub DestroyAddInObjects()
+        Dim flow As String = "a"
+        Try
+            Try
+                x0747.GetOLInspectors(True)
+            Catch ex As Exception
+            End Try
+            flow += "b"
+
+            pM2FDefaultStoreSavedItemsFolder = Nothing
+
+            x0747.GetOLMailTempFolder(True)
+            flow += "c"
+
+            Try
+                ClearTheHandles()
+            Catch ex As Exception
+            End Try
+
+            flow += "e"
+            Try
+                DSO21Properties.PropReaderDestroy()
+                flow += "1"
+                DestroyRDO_S()
+            Catch ex As Exception
+                flow += "Y"
+            End Try
+            flow += "f"
+            Try
+                DestroySScr()
+                DestroyStScr()
+                flow += "g"
+                DestroyLanReg()
+            Catch ex As Exception
+                flow += "Z"
+            End Try
+            Try
+                DestroyExtLicense()
+            Catch ex As Exception
+                flow += "0"
+            End Try
+            Try
+                DestroyExtShell()
+            Catch ex As Exception
+                flow += "1"
+            End Try
+
+            flow += "h"
+
+            x0747.GetOLMailToArchiveItems(True)
+            x0747.GetOLSentItems(True)
+        Catch ex As Exception
+            x0187(ex.Message, "x0286 (" & flow & ")")
+        End Try
+    End Sub
+
+    Private Function ReceiversMatch(ByVal Recv1 As String(), ByVal receivers As String()) As Boolean
+        ' Both arrays must have the same length. The offset lines up different lower bounds: Recv1
+        ' 0..2 with receivers 1..3 gives offset 1. Comparison ignores case.
+        Select Case UBound(Recv1) - LBound(Recv1)
+            Case UBound(receivers) - LBound(receivers)
+                'Ga door
+            Case Else
+                Return False
+        End Select
+        On Error GoTo ErrorHandler
+        Dim offset As Integer = LBound(receivers) - LBound(Recv1)
+        For i As Integer = LBound(Recv1) To UBound(Recv1)
+            If StrComp(Recv1(i), receivers(i + offset), CompareMethod.Text) <> 0 Then Return False
+        Next
+        Return True
+' After an error the function logs it and returns the default False.
+ErrorHandler:
+        x0187("x0259: " & Err.Description, Err.Number)
+    End Function
+
+    Private Function ReceiversMatch(ByVal Recv1 As String(), ByVal receivers As List(Of String)) As Boolean
+        Try
+            If UBound(Recv1) - LBound(Recv1) <> receivers.Count Then Return False
+            Dim listIndex As Int32 = 0
+
+            For i As Integer = LBound(Recv1) To UBound(Recv1)
+                If i > receivers.Count - 1 Then Return False
+                If StrComp(Recv1(i), receivers(listIndex), CompareMethod.Text) <> 0 Then Return False
+                listIndex += 1
+            Next
+            Return True
+        Catch ex As Exception
+            x0187(ex.Message, "x0259")
+            Return False
+        End Try
+    End Function
+
+    Friend Sub x0287(NewExplorer As Outlook.Explorer)
+        Dim flow As String = "a"
+        Dim explorerInfo As x0647
+        Try
+            x0188("x0287")
+            If NewExplorer Is Nothing Then
+                x0187("x0287 > NewExplorer Is Nothing", 345345)
+                Exit Sub
+            End If
+
+            Dim freeIndex As Int32 = -1
+            explorerInfo = New x0647
+            explorerInfo.ThisExplorer = NewExplorer
+
+            ' Searches from the end for a slot marked RemoveThis and reuses the first one found.
+            ' Otherwise a new slot is appended.
+            For i As Int32 = x0747.GetOLActiveIExplorers(False).Count - 1 To 0 Step -1
+                flow += "f"
+                If x0747.GetOLActiveIExplorers(False)(i) IsNot Nothing Then
+                    flow += "g"
+                    If x0747.GetOLActiveIExplorers(False)(i).RemoveThis Then
+                        flow += "h"
+                        x0189("Explorer " & i.ToString & " will be replaced with new explorer")
+                        x0747.GetOLActiveIExplorers(False)(i) = Nothing
+                        freeIndex = i
+                        Exit For
+                    End If
+                End If
+            Next
+            If NewExplorer Is Nothing Then
+                flow += "x"
+            Else
+                Dim explorerHandle As Integer = InteropForms.GetSafeExplorerHandle(NewExplorer)
+                x0190("x0422 (Safe)", explorerHandle.ToString)
+
+                If freeIndex >= 0 Then
+                    flow += "i"
+                    x0747.GetOLActiveIExplorers(False)(freeIndex) = explorerInfo
+                    ' ExplorerID always equals the slot index.
+                    x0747.GetOLActiveIExplorers(False)(freeIndex).ExplorerID = freeIndex
+                    x0747.GetOLActiveIExplorers(False)(freeIndex).hWnd = explorerHandle
+                Else
+                    flow += "j"
+                    x0747.GetOLActiveIExplorers(False).Add(explorerInfo)
+                    x0747.GetOLActiveIExplorers(False)(x0747.GetOLActiveIExplorers(False).Count - 1).ExplorerID = x0747.GetOLActiveIExplorers(False).Count - 1
+                    x0747.GetOLActiveIExplorers(False)(x0747.GetOLActiveIExplorers(False).Count - 1).hWnd = explorerHandle
+                End If
+                flow += "l"
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            x0188("x0287 (" & flow & ")", False)
+        End Try
+    End Sub
+
+    ''' <remarks>Points the sent-message folder back to Sent Items when it is the temp folder</remarks>
+    Public Sub x0288(Optional ByRef EMail As M2F_Mail = Nothing, Optional ByRef x0426 As Object = Nothing)
+        ' Changes nothing unless SaveSentMessageFolder has the temp folder's EntryID.
+        ' sentFolderPath is only used for logging, and failing to read it is tolerated.
+        Dim flow As String = "a"
+        Try
+            x0188("x0288")
+            Dim sentFolderPath As String = ""
+            Try
+                sentFolderPath = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail).FolderPath
+                flow += "b"
+            Catch ex As Exception
+                flow += "C"
+            End Try
+            If EMail IsNot Nothing Then
+                flow += "d"
+                If EMail.SaveSentMessageFolder IsNot Nothing Then
+                    flow += "e"
+                    If MyCompareEntryIDs(EMail.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
+                        flow += "f"
+                        x0190("De nieuwe SaveSentMessageFolder (1)", sentFolderPath)
+                        EMail.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
+                        ' For an M2F_Mail, the item's default sent folder is set as well.
+                        EMail.ItemDefaultSaveSentMessageFolder = EMail.SaveSentMessageFolder
+                        flow += "g"
+                    End If
+                End If
+            Else
+                If x0426 IsNot Nothing Then
+                    flow += "h"
+                    If MyCompareEntryIDs(TryCast(x0426, M2F_Mail).SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
+                        flow += "i"
+                        x0190("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
+                        Try
+                            flow += "1"
+                            x0426.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
+                        Catch ex As Exception
+                            flow += "2"
+                        End Try
+                        flow += "j"
+                    End If
+                End If
+            End If
+            flow += "k"
+        Catch ex As Exception
+            x0187(ex.Message, "")
+        Finally
+            x0188("x0288 (" & flow & ")", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saves the Outlook item first unless x0429 is set. A failed save is logged and the wrapper is
+    ''' still built. Returns Nothing when Make fails.
+    ''' </summary>
+    Friend Function Make_M2F_Mail(ByVal x0428 As Object, Optional x0429 As Boolean = False) As M2F_Mail
+        Try
+            If x0429 = False Then
+                Try
+                    x0428.Save()
+                Catch ex As Exception
+                    x0187(ex.Message, "Save object before 'make new m2f_mail'")
+                End Try
+            End If
+
+            Dim mail As New M2F_Mail
+            If mail.Make(x0428, x0429, False) = True Then
+                Return mail
+            End If
+            Return Nothing
+        Catch ex As Exception
+            x0187(ex.Message, "Make_M2F_Mail")
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Handles a message being sent. The return value is the send's cancel flag: False lets the
+    ''' message go, and True holds it back.
+    ''' </summary>
+    Friend Function x0261(ByRef x0085 As Object) As Boolean
+        ' Static: once set, tosAccepted stays True for the rest of the session.
+        Static tosAccepted As Boolean
+        Dim inspectorIndex As Integer
+        Dim flow As String = "a", cancel As Boolean = False, hWnd As Int32 = 0, inspectorInfo As x0465 = Nothing
+        ' pSkipSave is cleared first, so the unsaved item below is always saved. In DirectSend
+        ' mode the end of this function sets pSkipSave again, and the setting holds until the next
+        ' send.
+        pSkipSave = False
+
+        Try
+            If Not x0085.Saved Then
+                If Not pSkipSave Then x0085.Save()
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "itemsend item save")
+        End Try
+
+        Try
+            x0188("x0261")
+            x0190("REG.ActionOnSend", LanReg.REG.ActionOnSend.ToString)
+            ' m_ItemSendRunning and x0666 are both cleared in Finally on every exit path.
+            m_ItemSendRunning = True
+            Dim subject As String = ""
+            If M2FLib.MailToFileLicense = 128 AndAlso GetOLVersionShort() > 12 Then Return False
+            flow += "0"
+            If LanReg.REG.ConfigKey = LanReg.REG.ConfigKeyValue2 Then Return False
+            flow += "b"
+            If x0085 Is Nothing Then Return False
+            flow += "c"
+            If x0653 Or x0659 Then Return False
+            Dim otherWindow As Boolean = False
+            x0666 = True
+
+            flow += "d"
+
+            x0668.TimerReset()
+            flow += "e"
+
+            hWnd = GetForegroundWindow()
+            flow += "f"
+            x0190("GetForegroundWindow", LogHandle(hWnd))
+            If hWnd <> 0 Then
+                flow += "g"
+                Dim foregroundTitle As String = WindowTitle(hWnd)
+                subject = x0085.subject
+                Dim foregroundHandle As Int32 = hWnd
+                x0190("WindowTitle(hWnd)", foregroundTitle)
+                x0190("x0085.subject", subject)
+
+                ' When reading-pane compose is off, or EnableCrash is "true", a foreground title
+                ' equal to the explorer caption is taken as sending from the reading pane. Such a
+                ' message is not filed.
+                If GetReadingPaneCompose() = False Or INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "EnableCrash", "").ToLower = "true" Then
+                    flow += "h"
+                    If StrComp(foregroundTitle, x0747.Application.ActiveExplorer.Caption, CompareMethod.Text) = 0 Then
+                        x0189("ReadingPaneCompose not enabled and also sending from inline mail > no mailtofile")
+                        Return False
+                    End If
+                End If
+                ' InStr returns 1 for an empty subject, so an empty subject always counts as found
+                ' in the title. When the subject is not in the foreground title, the inspector
+                ' window is looked up by its caption. otherWindow then records whether that handle
+                ' differs from the foreground one.
+                If InStr(1, foregroundTitle, subject) < 1 Then
+                    flow += "i"
+                    x0190("hWnd (voor)", LogHandle(hWnd))
+                    hWnd = GetWindowHandle(x0085.GetInspector.Caption, False)
+                    x0190("hWnd (na)", LogHandle(hWnd))
+                End If
+                flow += "j"
+                otherWindow = (hWnd <> foregroundHandle)
+            End If
+            flow += "k"
+            x0190("x0439", otherWindow.ToString)
+            If AutoArchive.x0539 = False Then Return True
+            If True = IsMeetingItem(x0085) Then
+                flow += "l" : Return False
+            End If
+            flow += "m"
+            inspectorInfo = x0265(hWnd, x0085, inspectorIndex)
+            x0190("x0435", inspectorIndex.ToString)
+
+            flow += "n"
+            If M2FLib.MailToFileLicense = 4096 Then
+                ' Stores the four-digit year followed by a quarter digit. The division is a
+                ' Double, and only its first character is kept. Month 5 gives 2.33, so "2". Month
+                ' 12 gives 4.67, so "4". Month 3 gives 1.67, so "1". It is written only for the
+                ' three licence values listed, and only after GetUpdateInfo returned without
+                ' throwing.
+                flow += "o"
+                ' With licence 4096, nothing is filed once the last month of the demo period has
+                ' started.
+                If M2FMain.LaatsteMaandIngegaan = True Then
+                    flow += "p"
+                    x0189("Entered last month of demo period")
+                    Return False
+                ElseIf LanReg.REG.TOSeen Then
+                    tosAccepted = True
+                End If
+            Else
+                flow += "q"
+                tosAccepted = True
+            End If
+            x0190("x0441", tosAccepted.ToString) : x0190("pM2FTempRegistered", pM2FTempRegistered.ToString)
+            If LanReg.REG.ActionOnSend = False Then
+                flow += "r" : Return cancel
+
+            ElseIf LanReg.REG.ActionOnSend = True Or tosAccepted = False Then
+                flow += "s"
+                ' Registers the temp folder now if startup did not. A failure here is only logged.
+                If pM2FTempRegistered = False Then
+                    Try
+                        flow += "t"
+                        x0747.GetOLMailTempFolder(False, AllocFolder2("MailToFile_temp",
+                                    GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail, pM2FDefaultStoreID, False)))
+                        flow += "u"
+                        pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
+                        x0190("pM2FTempRegistered (after registering)", pM2FTempRegistered.ToString)
+                    Catch ex As Exception
+                        x0187(ex.Message, "ItemSend > alsnog registreren")
+                    End Try
+                End If
+
+                If LanReg.REG.ActionOnSend = True And pM2FTempRegistered = False Then
+                    flow += "v" : x0189("User message: '" & LanReg.x0488().ResString(36, ILang.ResStringType.RSCommon) & "'")
+                    ' If the temp folder is still not registered, the user chooses. Cancel stops
+                    ' the send. OK sends the message without filing.
+                    cancel = MsgBox(LanReg.x0488().ResString(36, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "MailToFile") = MsgBoxResult.Cancel
+                ElseIf IsEmail(x0085) Then
+                    flow += "w"
+                    If M2FMain.EindDatumBereikt = False Then
+                        flow += "x"
+                        tosAccepted = True
+                        x0668.Value("x0435 (1)", inspectorIndex.ToString)
+                        If inspectorIndex >= 0 Then
+                            flow += "y"
+                            ' An inspector with no explorer is treated as a fax. The record is
+                            ' marked IsFax and nothing is filed.
+                            If x0747.x0058.Explorers.Count = 0 Then  'Event triggered by e.g. fax
+                                x0189("No Explorer found, is probably a fax")
+                                inspectorInfo.IsFax = True
+                                Return False
+                            End If
+
+                            Try
+                                If inspectorInfo.CV_Item IsNot Nothing Then
+                                    flow += "z"
+                                    If inspectorInfo.CV_Item.x0383.Saved = False Then
+                                        Try
+                                            flow += "a"
+                                            If Not pSkipSave Then inspectorInfo.CV_Item.x0383.Save()
+                                        Catch ex As Exception
+                                            x0187(ex.Message, "x0437.CV_Item.x0383.Save()")
+                                        End Try
+                                    End If
+                                End If
+                                flow += "b"
+                            Catch ex As Exception
+                                x0187(ex.Message, "Saving x0383")
+                            End Try
+                            flow += "c"
+                            ' The body is copied and the subject is synced before Mail2File runs,
+                            ' so filing works on the text being sent.
+                            inspectorInfo.CV_Item.LatestBody = inspectorInfo.CV_Item.Body
+                            If subject <> inspectorInfo.CV_Item.MySubject() Then inspectorInfo.CV_Item.MySubject() = subject
+                            If inspectorInfo.ParentEntryID <> "" Then
+                                flow += "d"
+                            End If
+                            x0190("x0435 (3)", inspectorIndex.ToString)
+
+                            If inspectorInfo.CV_Item Is Nothing Then
+                                x0187("x0437.CV_Item Is Nothing", "")
+                            Else
+                                flow += "e"
+                                delete_M2FInfo(inspectorInfo.CV_Item)
+                            End If
+                            inspectorInfo.CV_Item.NewMail = True
+                            Dim senderBefore As String = inspectorInfo.CV_Item.MySenderAddress()
+                            Dim senderAfter As String = inspectorInfo.CV_Item.MySenderAddress(True, True)
+                            If senderBefore <> senderAfter Then
+                                x0189("Sender address Changed from '" & senderBefore & "' to '" & senderAfter & "'")
+                            Else
+                                x0190("Sender Address", senderBefore)
+                            End If
+                            Try
+                                x0190("SentOnBehalfOfName", inspectorInfo.CV_Item.SentOnBehalfOfName)
+                                If inspectorInfo.CV_Item.x0383.SendUsingAccount Is Nothing Then
+                                    flow += "f"
+                                    x0190("SendUsingAccount", "Nothing")
+                                Else
+                                    flow += "g"
+                                    x0190("SendUsingAccount", inspectorInfo.CV_Item.x0383.SendUsingAccount.SmtpAddress)
+                                End If
+                            Catch ex As Exception
+                                x0187(ex.Message, "Account logging")
+                            End Try
+                            If pIxtetro Then
+                                Try
+                                    ItemSendStopwatch.StartTimer()
+                                Catch
+                                End Try
+                            End If
+                            If inspectorInfo.CV_Item.MyRecipients().Count = 0 Then
+                                x0189("No recipients found! [BEFORE]")
+                            Else
+                                x0190("x0437.CV_Item.MyRecipients.Item(0) [BEFORE]", inspectorInfo.CV_Item.MyRecipients().Item(0))
+                            End If
+
+                            Dim result As mcInterface.FCMeta = M2FMain.Mail2File(hWnd, Nothing, inspectorInfo.CV_Item, inspectorInfo.ParentEntryID, inspectorInfo.ParentStoreID, M2FMain.SendStatus.BackupSent)
+
+                            If inspectorInfo.CV_Item.MyRecipients().Count = 0 Then
+                                x0189("No recipients found! [AFTER]")
+                            Else
+                                x0190("x0437.CV_Item.MyRecipients.Item(0) [AFTER]", inspectorInfo.CV_Item.MyRecipients().Item(0))
+                            End If
+
+                            ' The filing dialog's Cancel result becomes the cancel value returned
+                            ' for the send.
+                            cancel = result.FCOutput.Cancel
+                            x0190("x0447.ItemSending", result.ItemSending.ToString)
+                            x0190("MailToFile interact Cancel", cancel)
+
+                            If cancel = True Then
+                                x0189("M2FResult=Cancel")
+                                flow += "h"
+                                ' After a cancelled filing, the sent copy is saved to Sent Items
+                                ' rather than to the temp folder.
+                                x0288(EMail:=inspectorInfo.CV_Item)
+                            Else
+                                flow += "i"
+                                If result.FCOutput.Save Then
+                                    x0189("M2FResult=Save")
+                                Else
+                                    x0189("M2FResult=x0429")
+                                    If inspectorInfo.CV_Item.x0383.Subject <> inspectorInfo.CV_Item.MySubject(True) Then
+                                        flow += "j"
+                                        ' When the result is not Save, the item's subject is set
+                                        ' back from MySubject(True).
+                                        inspectorInfo.CV_Item.x0383.Subject = inspectorInfo.CV_Item.MySubject(True)
+                                    End If
+                                End If
+                            End If
+                            x0303(inspectorInfo.CV_Item, "ISC1")
+                            Try
+                                If inspectorInfo.CV_Item.x0383.Saved = False Then
+                                    flow += "k"
+                                    If Not pSkipSave Then inspectorInfo.CV_Item.x0383.Save()
+                                End If
+                            Catch ex As Exception
+                                x0187(ex.Message, "Trying to save child mail object")
+                            End Try
+                            x0303(inspectorInfo.CV_Item, "ISC2")
+
+                            SaveProcedures.ProcessRecoveryList()
+                            SaveProcedures.CheckSavedMsgs()
+                            flow += "l"
+                        End If
+                    End If
+                Else
+                    flow += "m"
+                    Dim noMail As M2F_Mail = Nothing
+                    ' Items that are not mail only have their sent folder moved away from the temp
+                    ' folder.
+                    x0288(EMail:=noMail, x0426:=x0085)
+                End If
+            End If
+            If pDirectSend Then pSkipSave = True
+            Return cancel
+        Catch ex As Exception
+            x0187(ex.Message, "")
+            Return False
+        Finally
+            m_ItemSendRunning = False
+
+            x0666 = False
+            x0190("Cancel", cancel.ToString)
+            x0188("x0261 (" & flow & ")", False)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Returns the delivery store of the first account whose store ID matches, or Nothing when none
+    ''' matches or an error occurs.
+    ''' </summary>
+    Private Function GetStoreOfAccount(ByVal StoreID As String) As Outlook.Store
+        Try
+            For Each account As Outlook.Account In x0747.Application.Session.Accounts
+                If MyCompareEntryIDs(account.DeliveryStore.StoreID, StoreID) Then Return account.DeliveryStore
+            Next
+            Return Nothing
+        Catch ex As Exception
+            x0187(ex.Message, "x0262")
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <remarks>ONMESSAGE</remarks>
+    Friend Sub x0290(ByVal x0085 As Object)
+        ' Does nothing without an explorer or an item, or while x0653 or x0659 is set.
+        Try
+            x0188("x0290")
+            If x0747.GetOLExplorers(False) Is Nothing Then Exit Sub
+            If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
+            If x0085 Is Nothing Then Exit Sub
+            If x0653 Or x0659 Then Exit Sub
+
+            x0190("x0085 Is Nothing", x0085 Is Nothing)
+            x0190("Me.x0388.Items.Count", x0747.GetOLMailTempFolder(False).Items.Count)
+
+            ' Any SlowdownTime other than the "-1" default turns the slowdown on. x0253 then waits
+            ' for the SlowdownTime value itself.
+            Dim slowDown As Boolean = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SlowdownTime", "-1") <> "-1"
+            x0668.TimerReset()
+
+            Dim removed As Boolean = False
+
+            ' Once x0253 has handled the new item, the whole temp folder is swept with repeated
+            ' passes (x0349 True). Then x0254 deletes every item still in the folder (x0367 True)
+            ' and shows no message.
+            If x0253(x0085, True, slowDown, removed) = False Then Exit Sub
+            x0281(x0747.GetOLMailTempFolder(False), True, True, slowDown)
+            x0254(x0747.GetOLMailTempFolder(False), , True)
+        Catch ex As Exception
+            ' The user sees this message only while logging is on.
+            If x0668.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.x0488().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
+            x0187(ex.Message, "")
+        Finally
+            StScr.Verberg()
+            x0188("x0290", False)
+        End Try
+    End Sub
+
+    Friend Sub x0291()
+        x0189("OLMailToArchiveItems_ItemRemove event triggered from MailToFile_Temp folder")
+    End Sub
+
+    Friend Sub x0293(ByVal NewInspector As Outlook.Inspector, x0466 As Int32, x0467 As Int32, Optional x0056 As Boolean = False)
+        Dim inspectorIndex As Integer
+        Try
+            Dim itemClass As Integer = NewInspector.CurrentItem.Class
+            x0190("x0464", itemClass.ToString)
+            ' Only items whose Class is one of these values get a record. Any other item leaves no
+            ' trace.
+            If Not (itemClass = 43 Or itemClass = 46 Or itemClass = 53 Or itemClass = 54 Or itemClass = 181 Or itemClass = 55 Or itemClass = 56 Or itemClass = 57) Then Exit Sub
+            Dim inspectorHandle As Int32 = -1
+
+            inspectorHandle = InteropForms.GetSafeInspectorHandle(NewInspector, False)
+            ' x0472 True lets an empty record be reused instead of appending a new one.
+            Dim inspectorInfo As x0465 = x0265(inspectorHandle, Nothing, inspectorIndex, True)
+            ' An existing InspectorObject in a found record is kept.
+            If IsNothing(inspectorInfo.InspectorObject) Then inspectorInfo.InspectorObject = NewInspector
+            inspectorInfo.x0466 = x0466
+            inspectorInfo.x0462 = (x0467 = 0)
+            inspectorInfo.x0056 = x0056
+            inspectorInfo.InspectorHandle = inspectorHandle
+            If pIxtetro Then
+                Try
+                    InspectorStopwatch.StartTimer()
+                Catch ex As Exception
+                End Try
+            End If
+            inspectorInfo.ExtraActiesInsp_Add()
+        Catch ex As Exception
+            x0187(ex.Message, "x0293")
+        End Try
+    End Sub
+
+    ''' <remarks>Finds the registered inspector with this handle, reuses an empty one or adds a new one</remarks>
+    Public Function x0265(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As x0465
+        Dim flow As String = "a" : Dim found As x0465 = Nothing
+
+        Try
+            x0188("x0265")
+            ' The search by window handle covers every slot, including 0. A Nothing slot is logged
+            ' and skipped.
+            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+                flow += "b"
+                found = x0747.GetOLActiveIInspectors(False)(i)
+                If found IsNot Nothing Then
+                    flow += "c"
+                    If found.InspectorHandle <> x0470 Then Continue For
+                    x0189("Found matching, current inspector at place # " & CStr(i))
+                    x0471 = i : Return found
+                Else
+                    x0189("!! x0641[1](" & i.ToString & ") Is Nothing !!")
+                End If
+            Next
+            If x0472 Then
+                ' The reuse scan starts at index 1. Slot 0 can only be matched by handle and is
+                ' never handed out as an empty slot.
+                For i As Integer = 1 To x0747.GetOLActiveIInspectors(False).Count - 1
+                    flow += "d"
+                    found = x0747.GetOLActiveIInspectors(False)(i)
+                    If found IsNot Nothing Then
+                        flow += "e"
+                        If IsNothing(found.CV_Item) And IsNothing(found.InspectorObject) Then
+                            x0189("Found empty Inspector, will use this")
+                            x0471 = i : Return found
+                        End If
+                    End If
+                    flow += "f"
+                Next
+            End If
+            ' With no match and no reusable slot, a new record is appended and x0471 gets its
+            ' index, Count - 1.
+            found = New x0465
+            x0747.GetOLActiveIInspectors(False).Add(found)
+            x0471 = x0747.GetOLActiveIInspectors(False).Count - 1
+            Return found
+        Catch ex As Exception
+            x0187(ex.Message, "")
+            Return found
+        Finally
+            x0188("x0265 (" & flow & ") with x0471=" & x0471, False)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Blank subjects never match. Example: "Report" and "Report final" are both cut to "Report"
+    ''' and match. "Offer (2)" and "Offer (3)" have their last "(" at the same place, both become
+    ''' "Offer ", and match.
+    ''' </summary>
+    Private Function SubjectsMatch(ByVal firstSubject As String, ByVal secondSubject As String) As Boolean
+        Try
+            If firstSubject.Trim = "" Or secondSubject.Trim = "" Then Return False
+            'Compare both subjects over the length of the shortest one
+            Dim compareLength As Int32 = firstSubject.Length : If secondSubject.Length < compareLength Then compareLength = secondSubject.Length
+            If firstSubject.Length > compareLength Then firstSubject = firstSubject.Substring(0, compareLength)
+            If secondSubject.Length > compareLength Then secondSubject = secondSubject.Substring(0, compareLength)
+            'Ignore a suffix in brackets that starts at the same position in both subjects
+            Dim bracketPosition As Integer = firstSubject.LastIndexOf("(")
+            ' The check is greater than 0, so a "(" at the very start is never stripped.
+            If bracketPosition > 0 Then
+                If bracketPosition = secondSubject.LastIndexOf("(") Then
+                    firstSubject = firstSubject.Substring(0, bracketPosition)
+                    secondSubject = secondSubject.Substring(0, bracketPosition)
+                End If
+            End If
+            Return StrComp(firstSubject, secondSubject, CompareMethod.Text) = 0
+        Catch ex As Exception
+            x0187(ex.Message, "x0267")
+            Return False
+        End Try
+    End Function
+
+    ''' <remarks>Gets the open Inspector object matching the m2f_mail</remarks>
+    Friend Function x0268(ByVal x0085 As M2F_Mail) As Outlook.Inspector
+        Try
+            ' The first search needs the same object reference and the same SavedArchiveID, and
+            ' sets x0752. The fallback needs a SavedArchiveID of 0 or more and leaves x0752
+            ' unchanged.
+            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If x0747.GetOLActiveIInspectors(False)(i).CV_Item IsNot x0085 Then Continue For
+                If x0747.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID <> x0085.SavedArchiveID Then Continue For
+                x0752 = True
+                Return x0747.GetOLActiveIInspectors(False)(i).InspectorObject
+            Next
+            Dim archiveID As Int32 = x0085.SavedArchiveID
+            If archiveID < 0 Then Return Nothing
+            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If x0747.GetOLActiveIInspectors(False)(i).CV_Item Is Nothing Then Continue For
+                If x0747.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID = archiveID Then
+                    x0189("Op basis van de ArchivedID kon (met x0268) een inspector gevonden worden bij dit item")
+                    Return x0747.GetOLActiveIInspectors(False)(i).InspectorObject
+                End If
+            Next
+            x0189("Could not find inspector with this item (using x0268)")
+            Return Nothing
+        Catch ex As Exception
+            x0187(ex.Message, "x0268")
+            Return Nothing
+        End Try
+    End Function
+
+    Private Sub SetLanguageFromLCID()
+        Try
+            Dim language As String = ""
+            ' An LCID in the settings overrides Outlook's UI language.
+            Dim lcid As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LCID", "")
+            If lcid = "" Then lcid = x0747.x0058.LanguageSettings(MsoAppLanguageID.msoLanguageIDUI)
+            x0190("LCID", lcid)
+
+            Select Case lcid
+                Case "1043"
+                    language = "0"
+                Case "1031"
+                    language = "2"
+                Case "1036"
+                    language = "3"
+                Case "1045"
+                    language = "4"
+                ' Any LCID not listed maps to "1".
+                Case Else
+                    language = "1"
+            End Select
+            x0190("Lang", language)
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "Lang", language)
+        Catch ex As Exception
+            x0187(ex.Message, "x0294")
+        End Try
+    End Sub
+
+    Private Sub CorrectSaveXmlSetting()
+        Try
+            Dim defaultValue As String = LocalNetwork.GetRegKeyValue(".DEFAULT\Software\MailToFile\SETTINGS", "SaveXml", LocalNetwork.HKeys_Enum.Users, "-1")
+            ' "-1" marks a missing value in both reads. Once the value is copied, the user value
+            ' is no longer "-1", so this runs only once.
+            If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SaveXml", "-1") = "-1" Then
+                If defaultValue <> "-1" Then
+                    x0189("SaveXml registry value onetime correction!")
+                    INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SaveXml", defaultValue)
+                End If
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "x0295")
+        End Try
+    End Sub
+
+    Friend Sub x0296()
+        Try
+            Dim addIns As COMAddIns = x0747.x0058.COMAddIns
+            Dim addInLines As New List(Of String)
+            x0189("addIns:")
+            For i As Integer = 1 To addIns.Count
+                ' Each add-in's enabled state and ProgId are logged, sorted alphabetically and
+                ' numbered from 01.
+                addInLines.Add(addIns.Item(i).Description & IIf(addIns.Item(i).Connect, " [ENABLED", " [DISABLED") & "; PROGID = " & addIns.Item(i).ProgId & "]")
+            Next
+            addInLines.Sort()
+
+            For i As Int32 = 0 To addInLines.Count - 1
+                x0189(" " & (i + 1).ToString("00") & " " & addInLines(i))
+            Next
+        Catch ex As Exception
+            x0187(ex.Message, "x0296")
+        End Try
+    End Sub
+
+    ''' <remarks>Saves the items selected in the active explorer</remarks>
+    Public Sub x0271()
+        Dim flow As String = "a"
+        Dim mail As New M2F_Mail
+        Try
+            x0188("x0271")
+            If AutoArchive.x0539 = False Then Exit Sub
+            If M2FLib.MailToFileLicense = 128 And GetOLVersionShort() > 12 Then
+                x0189("[Evsadex met OL>2007!!]")
+                flow += "b" : Exit Sub
+            End If
+
+            If x0653 Then
+                x0189("(ManyToFile running)")
+                flow += "d" : Exit Sub
+            End If
+
+            x0668.TimerReset()
+
+            Dim notOutbox As Boolean, selectionCount As Integer
+            Dim outboxMessage As String = LanReg.x0488().ResString(8, ILang.ResStringType.RSMsgBoxes)
+            Dim activeExplorer As Explorer = x0747.x0058.ActiveExplorer
+            Dim currentFolder As MAPIFolder = activeExplorer.CurrentFolder
+            Dim selection As Object = activeExplorer.Selection
+            Dim storeId As String = currentFolder.StoreID
+            ' A store without an Outbox counts as not being the Outbox. Items selected in the
+            ' Outbox are not filed, and the user is told.
+            If Not MAPIDefaultFolderExists(storeId, OlDefaultFolders.olFolderOutbox) Then
+                notOutbox = True
+            Else
+                notOutbox = Not MyCompareEntryIDs(currentFolder.EntryID, GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox, storeId).EntryID)
+            End If
+            x0190("x0497", notOutbox.ToString)
+            If Not notOutbox Then
+                x0189("x0497=False, msg To user")
+                MsgBox(outboxMessage, MsgBoxStyle.OkOnly, "MailToFile")
+                flow += "g"
+                Exit Sub
+            End If
+            x0189("Voor 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            selectionCount = selection.count
+            x0189("Na 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            If selectionCount = 0 Then
+                flow += "h"
+                x0189("Na 'If x0419(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
+                MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+            End If
+            If selectionCount > 0 Then
+                If selectionCount = 1 Then
+                    If IsPostItem(selection.Item(1)) Then
+                        MsgBox(LanReg.x0488().ResString(92, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
+                        selectionCount = 0
+                    ElseIf IsEmail(selection.Item(1)) Or IsReport(selection.Item(1)) Or IsMeetingItem(selection.Item(1)) Then
+                    Else
+                        flow += "i"
+                        MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                        selectionCount = 0
+                    End If
+                End If
+            End If
+            If selectionCount = 0 Then Exit Sub
+
+            If selectionCount <> 1 Then
+                flow += "j"
+                x0190("ExpSelection.Count <> 1", "True") : Dim legacyKey As String = "LegacySaveAs"
+                Dim legacySaveAs As Boolean = M2FRegSetting(legacyKey)
+                ' And binds tighter than Or. This branch is true for licence 4096, or for licence
+                ' 2 without LegacySaveAs, and it allows at most 3 items. The next branch allows at
+                ' most 50.
+                If (M2FLib.MailToFileLicense = 4096 Or M2FLib.MailToFileLicense = 2 And Not legacySaveAs) And selectionCount > 3 Then
+                    MsgBox(LanReg.x0488().ResString(24, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
+                ElseIf (M2FLib.MailToFileLicense = 4 Or M2FLib.MailToFileLicense = 2 And legacySaveAs) And selectionCount > 50 Then
+                    MsgBox(LanReg.x0488().ResString(25, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
+                Else
+                    ' notOutbox is reused here to mean the selection holds at least one mail,
+                    ' report or meeting item.
+                    notOutbox = False
+                    For i As Int32 = 1 To selection.Count
+                        If IsEmail(selection.Item(i)) Then
+                            notOutbox = True
+                            Exit For
+                        ElseIf IsReport(selection.Item(i)) Then
+                            notOutbox = True
+                            Exit For
+                        ElseIf IsMeetingItem(selection.Item(i)) Then
+                            notOutbox = True
+                            Exit For
+                        End If
+                    Next
+
+                    If notOutbox = True Then
+                        x0666 = True
+                        M2FMain.Mail2File(0, selection, Nothing,
+                                          "",
+                                          "",
+                                          M2FMain.SendStatus.AlreadySent)
+                        x0666 = False
+                        SaveProcedures.ProcessRecoveryList()
+                        SaveProcedures.CheckSavedMsgs()
+                    Else
+                        MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                    End If
+                    flow += "k"
+                End If
+            Else
+                Try
+                    Dim makeFailed As Boolean = False
+                    Dim makeInfo As String = ""
+                    If mail.Make(selection.Item(1), False, False, makeInfo) = True Then
+                        ' An empty store ID falls back to the one read through RDO. If it is still
+                        ' empty, the user gets the failure message.
+                        If storeId = "" Then
+                            storeId = mail.StoreIDViaRDO
+                            LogHashCode(storeId, "StoreIDViaRDO of single item", False)
+                            makeInfo += " - S"
+                        End If
+                        If storeId = "" Then
+                            flow += "x"
+                            makeFailed = True
+                        Else
+                            flow += "y"
+                            x0666 = True
+                            flow += "m"
+                            M2FMain.Mail2File(0, Nothing, mail,
+                                              "",
+                                              "",
+                                              M2FMain.SendStatus.AlreadySent)
+                            x0666 = False
+                            x0190("Na Mail2File()", "True")
+                        End If
+                    Else
+                        makeFailed = True
+                    End If
+
+                    If makeFailed Then
+                        flow += "z"
+                        x0189("Make failed: Critical user message")
+                        MsgBox(LanReg.x0488().ResString(243, ILang.ResStringType.RSCaptions, Split(vbCrLf & vbCrLf & "%&^" & makeInfo, "%&^")), MsgBoxStyle.Critical, "MailToFile")
+                        Exit Sub
+                    End If
+
+                    If Not pIxtetro Then x0303(mail, "MC")
+
+                Catch ex As Exception
+                    x0187(ex.Message, "x0085.Make(x0494.Item(1))")
+                End Try
+                flow += "n"
+                SaveProcedures.ProcessRecoveryList()
+                SaveProcedures.CheckSavedMsgs()
+            End If
+
+            Try
+                flow += "o"
+                flow += "p"
+                ' This cleanup runs after both the single and the multiple selection paths, but
+                ' not after an early Exit Sub.
+                KillM2F_Mail(mail)
+                flow += "q"
+                mail = Nothing : flow += "r"
+                KillObject(selection, True)
+                flow += "s"
+                If selection IsNot Nothing Then selection = Nothing
+                flow += "t"
+                If currentFolder IsNot Nothing Then currentFolder = Nothing
+                flow += "u"
+                If activeExplorer IsNot Nothing Then activeExplorer = Nothing
+                flow += "v"
+            Catch ex As Exception
+                x0187(ex.Message, "Trying to set objects to Nothing, flow =" & flow)
+            End Try
+        Catch ex As Exception
+            MsgBox(LanReg.x0488().ResString(7, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Critical, LanReg.REG.StrRegAppName)
+            x0187(ex.Message, "")
+        Finally
+            ' The status screen is left visible while x0653 is set.
+            If Not x0653 Then StScr.Verberg()
+
+            x0666 = False
+            x0188("x0271 (" & flow & ")", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drops tracked inspector records that no longer hold an item.
+    ''' </summary>
+    Friend Sub x0297()
+        Try
+            ' Walks backward because RemoveAt shifts the later slots. It stops at 1, so slot 0 is
+            ' never cleaned. A record without CV_Item is released and its slot set to Nothing, and
+            ' the next run removes that Nothing slot.
+            For i As Int32 = x0747.GetOLActiveIInspectors(False).Count - 1 To 1 Step -1
+                If x0747.GetOLActiveIInspectors(False)(i) IsNot Nothing Then
+                    If IsNothing(x0747.GetOLActiveIInspectors(False)(i).CV_Item) Then
+                        x0747.GetOLActiveIInspectors(False)(i).KillIInspObjects()
+                        x0747.GetOLActiveIInspectors(False)(i) = Nothing
+                        x0189("Cleanup, iinp nothing gemaakt, position " & i)
+                    End If
+                Else
+                    x0747.GetOLActiveIInspectors(False).RemoveAt(i)
+                    x0189("Cleanup, iinp deleted, position " & i)
+                End If
+            Next
+        Catch ex As Exception
+            x0187(ex.Message, "' 21-2-22 niet meer doen, we moeten x0465 herbruiken x0297")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Removes the first tracked inspector record with this handle. Nothing happens when no record
+    ''' matches.
+    ''' </summary>
+    Friend Sub x0298(x0501 As Int32)
+        Try
+            Dim foundIndex As Int32 = -1
+            For i As Int32 = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If x0747.GetOLActiveIInspectors(False)(i).InspectorHandle = x0501 Then
+                    foundIndex = i
+                    Exit For
+                End If
+            Next
+            If foundIndex >= 0 Then
+                x0189("Removing from list of x0465 at " & foundIndex.ToString)
+                ' RemoveAt moves every later record down by one. Indexes that x0265 handed out
+                ' earlier for those records no longer point at them.
+                x0747.GetOLActiveIInspectors(False).RemoveAt(foundIndex)
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "x0298")
+        End Try
+    End Sub
+
+    Friend Sub x0299()
+        Dim flow As String = "a"
+        'ONSTARTUP
+        Static attempts As Integer = 0
+        ' The static counter lets the body run at most 11 times per session, because attempts 0 to
+        ' 10 all pass the test. Only calls where Explorers is not Nothing are counted.
+        If attempts <= 10 Then
+            Try
+                x0188("x0299")
+                If x0747.x0058.Explorers Is Nothing Then
+                    Exit Sub
+                Else
+                    flow += "b"
+                    attempts += 1
+                    x0189("Attempt nr. " & attempts.ToString)
+
+                    If x0747.x0058.Explorers.Count > 0 Then
+                        flow += "c"
+                        If x0059 IsNot Nothing Then
+                            flow += "d"
+                            x0189("Fixing Ribbon Menu Caption")
+                            flow += "e"
+                            Try
+                                x0059.ActivateTabMso("TabMail")
+                            Catch
+                            End Try
+                            flow += "f"
+                            Try
+                                x0059.InvalidateControl("M2F_More")
+                            Catch
+                            End Try
+                            flow += "g"
+                            x0059.InvalidateControl("M2F_Open")
+                            x0059.InvalidateControl("M2F_Drop")
+                            System.Windows.Forms.Application.DoEvents()
+                        Else : flow += "h"
+                            x0189("x0059 is still Nothing!")
+                        End If
+                    Else : flow += "i"
+                        x0189("No Explorers found!")
+                    End If
+                End If
+            Catch ex As Exception
+                x0187(ex.Message, "")
+            Finally
+                x0188("x0299 (" & flow & ")", False)
+            End Try
+        End If
+    End Sub
+
+    Friend Sub x0300()
+        Try
+            Dim inspectorCount As Int32 = 0
+            If x0747.GetOLInspectors(False) Is Nothing Then inspectorCount = 0 Else inspectorCount = x0747.GetOLInspectors(False).Count
+            x0190("Number of Inspectors", inspectorCount.ToString)
+        Catch ex As Exception
+            x0187(ex.Message, "x0300")
+        End Try
+    End Sub
+
+    Friend Sub x0301()
+        Try
+            'ONSTARTUP
+            Try
+                ' Creates a mail item with a random subject suffix, adds an inspector for it, and
+                ' keeps the item in x0308.
+                x0308 = x0747.x0058.CreateItem(OlItemType.olMailItem)
+                x0308.Subject = "system mailtofile invisible mailitem " & x0272()
+                x0747.x0058.Inspectors.Add(x0308)
+            Catch ex As Exception
+                x0187(ex.Message, "x0301")
+            End Try
+        Catch
+        End Try
+    End Sub
+
+    Public Function x0272() As Object
+        Dim characters As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789"
+        Try
+            Dim random As New Random()
+            Dim builder As New StringBuilder
+            Dim position As Int32
+
+            ' Random.Next(0, 61) excludes 61, so the suffix is 0 to 60 characters long and can be
+            ' empty. Each call makes a new clock-seeded Random, so calls made close together can
+            ' return the same text.
+            For i As Int32 = 1 To random.Next(0, 61)
+                position = random.Next(0, characters.Length)
+                builder.Append(characters.Substring(position, 1))
+            Next
+            Return builder.ToString
+        Catch ex As Exception
+            x0187(ex.Message, "x0272")
+            ' On error the whole character set is returned as the text.
+            Return characters
+        End Try
+    End Function
+
+    Friend Sub x0302(Optional x0510 As String = "")
+        Dim flow As String = "a"
+        Dim visibleCaptions As List(Of String)
+        Dim handle As Int32
+        Try
+            x0188(String.Concat("x0302 ", x0510).Trim)
+            x0189("Outlook Inspectors:")
+
+            visibleCaptions = New List(Of String)
+            For Each openWindow As x0511.SingleWindow In x0511.GetOpenWindows
+                visibleCaptions.Add(openWindow.sCaption)
+            Next
+
+            With x0747
+                Dim savedText As String = ""
+                Dim visibleText As String = ""
+                Dim caption As String = ""
+                flow += "b"
+                For i As Integer = 1 To .GetOLInspectors(False).Count
+                    Try
+                        savedText = .GetOLInspectors(False).Item(i).CurrentItem.Saved.ToString : flow += "c"
+                        ' "True" is padded to five characters so the log columns line up with
+                        ' "False".
+                        If savedText.Length = 4 Then savedText += " "
+                        caption = .GetOLInspectors(False).Item(i).Caption.Trim
+                        visibleText = visibleCaptions.Contains(caption).ToString
+                        If visibleText.Length = 4 Then visibleText += " "
+                        flow += "d"
+                    Catch ex As Exception
+                        flow += "E"
+                    End Try
+
+                    x0189(i.ToString & " Saved=" & savedText & " Visible=" & visibleText & " Caption=" & caption)
+                    flow += "f"
+
+                    Try
+                        ' Runs only when at least one open window caption was found. An inspector
+                        ' whose caption is not among them and whose item is unsaved is saved,
+                        ' unless pSkipSave is set.
+                        If visibleCaptions.Count > 0 Then
+                            flow += "g"
+                            If visibleCaptions.Contains(caption) Then
+                            Else : flow += "h"
+                                If Not .GetOLInspectors(False).Item(i).CurrentItem.Saved Then
+                                    Try
+                                        flow += "i"
+                                        x0189("Trying to save invisible inspector")
+                                        If pSkipSave = False Then .GetOLInspectors(False).Item(i).CurrentItem.Save()
+                                        flow += "j"
+                                    Catch ex As Exception
+                                        flow += "K"
+                                    End Try
+                                End If
+                            End If
+                        End If
+                    Catch ex As Exception
+                        flow += "L"
+                    End Try
+                    flow += "m"
+                Next
+
+                x0189("MailToFile IInspectors:")
+                flow += "n"
+                ' Outlook's inspector collection starts at 1 and the tracked list at 0. Both are
+                ' printed counting from 1.
+                For i As Int32 = 0 To .GetOLActiveIInspectors(False).Count - 1
+                    Try
+                        flow += "o"
+                        savedText = .GetOLActiveIInspectors(False).Item(i).InspectorObject.CurrentItem.Saved.ToString
+                        If savedText.Length = 4 Then savedText += " "
+                        caption = .GetOLActiveIInspectors(False).Item(i).InspectorObject.Caption.Trim
+                        handle = .GetOLActiveIInspectors(False).Item(i).InspectorHandle
+                        flow += "p"
+                    Catch ex As Exception
+                        flow += "Q"
+                    End Try
+
+                    flow += "r"
+                    x0189((i + 1).ToString & " Saved=" & savedText & "               Caption=" & caption & "  hWnd= " & handle)
+                Next
+            End With
+            flow += "s"
+
+        Catch ex As Exception
+            flow += "T"
+            x0187(ex.Message, "")
+        Finally
+            x0188("x0302 (" & flow & ")", False)
+        End Try
+    End Sub
+
+    Friend Sub x0303(ByRef x0460 As M2F_Mail, ByVal x0517 As String)
+        Try
+            If x0460.IsMsgFile = True Then Exit Sub
+            Select Case x0460.M2F_ObjectType
+                ' Only these three object types are logged. Anything else logs nothing.
+                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.x0383.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookReport : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLReport.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
+            End Select
+        Catch ex As Exception
+            x0187(ex.Message, "x0303 (" & x0517 & ")")
+        End Try
+    End Sub
+
+    ''' <remarks>Adds the handle to OLHandles</remarks>
+    Friend Sub x0304(ByVal hWnd As Int32)
+        Try
+            OLHandles.AddToHandles(hWnd)
+        Catch ex As Exception
+            x0187(ex.Message, "x0304")
+        End Try
+    End Sub
+
+    Friend Sub x0305()
+        Try
+            ' Only the Office 16.0 key paths under the current user are written, both as DWORD
+            ' values.
+            modRegistryNew.SetRegistryValue(RegistryHive.CurrentUser, "SOFTWARE\Microsoft\Office\16.0\Outlook\Preferences", "EnableSingleLineRibbon", 0, Microsoft.Win32.RegistryValueKind.DWord)
+            modRegistryNew.SetRegistryValue(RegistryHive.CurrentUser, "SOFTWARE\Microsoft\Office\16.0\Common\Toolbars\Outlook", "QuickAccessToolbarStyleExplorer", 16, Microsoft.Win32.RegistryValueKind.DWord)
+        Catch ex As Exception
+            x0187(ex.Message, "x0305")
+        End Try
+    End Sub
+End Module

@@ -1,0 +1,202 @@
+Option Strict Off
+Option Explicit On
+
+Imports Microsoft.Office.Interop.Access.Dao
+
+Friend Class CDatabase
+    'Class CDatabase, voor de Access databaseklasse. Velden van dit object.
+
+    'Een Database is idd anders dan de Database-klasse!
+    Dim DBObj As Microsoft.Office.Interop.Access.Dao.Database
+
+    Public DBPath As String
+    'Geef aan of de databasevariabele de beveiligde database is
+    Public x0788 As Boolean
+
+    Private Sub Class_Initialize()
+        DBPath = ""
+    End Sub
+
+    Private Sub Class_Terminate()
+        Try
+            CloseDB()
+            If x0788 Then
+                Unregister_Object(DBObj)
+            Else
+                Logged_Unregister_Object(DBObj, "CDatabase.DBObj")
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "CDatabase>Class_Terminate")
+        End Try
+    End Sub
+
+    Public Function GetERecord(TableName As String, IDColumn As String, ID As String) As Microsoft.Office.Interop.Access.Dao.Recordset
+        Dim rs As Recordset = Nothing
+        Dim strError As String
+
+        Try
+            x0188("GetERecord", True)
+            If IsOpen Then
+                Dim criteria As String = ID
+                If Not IsNumeric(ID) Then criteria = "'" & Replace(ID, "'", "''") & "'"
+                rs = DBObj.OpenRecordset("SELECT * FROM QryDocGeg WHERE " & IDColumn & "=" & criteria)
+                If rs.BOF And rs.EOF Then
+                    'Er is geen record gevonden
+                    GetERecord = Nothing
+                    Exit Function
+                End If
+                GetERecord = rs
+            Else
+                'Me.IsOpen = False, Foutafhandeling: Database openen?
+                x0190("Me.IsOpen", "False")
+                GetERecord = Nothing
+            End If
+        Catch ex As Exception
+            strError = ex.Message
+            x0187(strError, "")
+            GetERecord = Nothing
+        Finally
+            rs = Nothing
+            x0188("GetERecord", False)
+        End Try
+    End Function
+
+    Public Function UpdERecord(TableName As String, IDColumn As String, RecSet As Microsoft.Office.Interop.Access.Dao.Recordset) As Boolean
+        Dim rs As Microsoft.Office.Interop.Access.Dao.Recordset
+        Dim strError As String
+
+        Dim deb As String = "a"
+
+        Try
+            x0188("UpdERecord", True)
+            rs = GetERecord(TableName, IDColumn, RecSet.Fields(IDColumn).Value)
+            deb &= "b"
+            If rs Is Nothing Then
+                UpdERecord = False
+                Exit Function
+            End If
+            deb &= "c"
+
+            If rs.Fields.Count = RecSet.Fields.Count Then
+                deb &= "d"
+                rs.Edit()
+                deb &= "e"
+                Dim i As Long
+                For i = 0 To rs.Fields.Count - 1
+                    If StrComp(rs.Fields(i).Name, RecSet.Fields(i).Name) = 0 Then 'column names must be equal
+                        deb &= "f"
+                        If StrComp(rs.Fields(i).Name, IDColumn) <> 0 AndAlso (StrComp(rs.Fields(i).Name, "Archief") <> 0 And StrComp(rs.Fields(i).Name, "DatumDocument") <> 0) Then 'don't update ID
+                            deb &= "g"
+                            rs.Fields(i).Value = RecSet.Fields(i).Value
+                        End If
+                    End If
+                Next i
+                deb &= "h"
+                rs.Update()
+                deb &= "i"
+                rs.Close()
+            End If
+            deb &= "j"
+            rs = Nothing
+            UpdERecord = True
+        Catch ex As Exception
+            strError = ex.Message
+            x0187(strError, "")
+            UpdERecord = False
+        Finally
+            x0188("UpdERecord (" & deb & ")", False)
+        End Try
+    End Function
+
+    Public Sub CloseDB()
+        Try
+            If Not DBObj Is Nothing Then
+                DBObj.Close()
+            End If
+        Catch ex As Exception
+            x0187(ex.Message, "CloseDB")
+        End Try
+    End Sub
+
+    Public Property IsOpen() As Boolean
+        Get
+            Return DBObj IsNot Nothing
+        End Get
+
+        Set(NewValue As Boolean)
+            If Not NewValue Then
+                Try
+                    x0190("IsOpen>DBObj Is Nothing", (DBObj Is Nothing).ToString())
+                    If DBObj IsNot Nothing Then
+                        DBObj.Close()
+                        DBObj = Nothing
+                    End If
+                Catch ex As Exception
+                    x0187(ex.Message, "IsOpen [SET]")
+                End Try
+            End If
+            'There's no other option to set this attribute in other way
+        End Set
+    End Property
+
+    Public Sub OpenDB(Optional Force As Boolean = False)
+        Dim MsgTxt As String
+
+        Dim dr As String = "a"
+
+        Try
+            x0190("OpenDB>DBPath", DBPath)
+            If DBPath = "" Then
+                'Een waarde voor [DBPath] moet voordat de database geopend kan worden!
+                dr &= "b"
+                If Not x0654 Then 'Show messages
+                    dr &= "c"
+                    MsgTxt = LanReg.x0488().ResString(27, ILang.ResStringType.RSErrors, Nothing)
+                    x0189("Critical User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
+                    dr &= "d"
+                    MsgBox(MsgTxt, vbOKOnly + vbCritical, LanReg.x0488().ResString(11, ILang.ResStringType.RSErrors, Nothing))
+                End If
+                Exit Sub
+            End If
+            If DBObj Is Nothing Or Force Then
+                dr &= "e"
+                x0189("OpenDB 1", CLogger.LogCommandType.StandardLog_Command)
+                If DBObj IsNot Nothing Then
+                    x0189("OpenDB 2", CLogger.LogCommandType.StandardLog_Command)
+                    DBObj.Close()
+                End If
+                dr &= "f"
+                DBObj = Nothing
+                x0189("OpenDB 3", CLogger.LogCommandType.StandardLog_Command)
+                dr &= "g"
+                Try
+                    Dim findex = System.IO.File.Exists(DBPath)
+                    dr &= "1"
+                    x0190("Database exists", findex.ToString())
+                Catch ex As Exception
+                    dr &= "2"
+                    x0187(ex.Message, "Database exists")
+                End Try
+                x0189("OpenDB 4 (voor Open '" & DBPath & "'", CLogger.LogCommandType.StandardLog_Command)
+                dr &= "h"
+                DBObj = DatabaseController.DBE().OpenDatabase(DBPath)
+                x0189("OpenDB 5", CLogger.LogCommandType.StandardLog_Command)
+                dr &= "i"
+            End If
+        Catch ex As Exception
+            If Not x0654 Then 'Show messages
+                dr &= "J"
+                If Not x0663 And Not Force Then
+                    MsgTxt = LanReg.x0488().ResString(13, ILang.ResStringType.RSErrors, ex.HResult.ToString()) & vbNewLine & ex.Message & vbNewLine & vbNewLine & LanReg.x0488().ResString(186, ILang.ResStringType.RSCaptions, Nothing)
+                    x0189("Exclamation User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
+                    MsgBox(MsgTxt, vbOKOnly + vbExclamation, "AlleVik")
+                    x0663 = True
+                End If
+            End If
+            x0187(ex.Message, "OpenDB")
+        Finally
+            dr &= "k"
+            x0189("OpenDB (" & dr & ")", CLogger.LogCommandType.StandardLog_Command)
+        End Try
+    End Sub
+End Class
