@@ -89,7 +89,7 @@ namespace M2FRoutines {
                 TEMP = (TEMP + "c");
                 File.WriteAllBytes(ShortcutFile, new byte[0]);
                 TEMP = (TEMP + "d");
-                shell = ((Shell)(Activator.CreateInstance(Marshal.GetTypeFromCLSID(new System.Guid("13709620-C279-11CE-A49E-444553540000")))));
+                shell = new Shell();
                 Folder = shell.NameSpace(m_ShortcutPath);
                 TEMP = (TEMP + "e");
                 FolderItem = Folder.Items().Item(m_ShortcutName);
@@ -153,7 +153,7 @@ namespace M2FRoutines {
                 }
                 string ShortcutFolder = ShortcutName.Substring(0, ShortcutName.LastIndexOf("\\"));
                 string FileName = ShortcutName.Substring((ShortcutName.LastIndexOf("\\") + 1));
-                Shell shell = ((Shell)(Activator.CreateInstance(Marshal.GetTypeFromCLSID(new System.Guid("13709620-C279-11CE-A49E-444553540000")))));
+                Shell shell = new Shell();
                 Folder Folder = shell.NameSpace(ShortcutFolder);
                 FolderItem FolderItem = Folder.Items().Item(FileName);
                 ShellLinkObject ShortcutLink = ((ShellLinkObject)(FolderItem.GetLink));
