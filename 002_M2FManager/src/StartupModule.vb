@@ -29,8 +29,8 @@ Module StartupModule
             Catch ex As Exception
                 sSegnalazione &= vbCrLf & "error " & ex.Message
             End Try
-            Dim sKeyValueHKCU As Object = modRegistry.GetRegistryValue(RegistryHive.CurrentUser, "Software\Microsoft\Office\Outlook\Addins\MailToFile.Connect", "LoadBehavior", Nothing, RegistryValueKind.Unknown)
-            Dim sKeyValueHKLM As Object = modRegistry.GetRegistryValue(RegistryHive.LocalMachine, "Software\WOW6432Node\Microsoft\Office\Outlook\Addins\MailToFile.Connect", "LoadBehavior", Nothing, RegistryValueKind.Unknown)
+            Dim sKeyValueHKCU As Object = modRegistryNew.GetRegistryValue(RegistryHive.CurrentUser, "Software\Microsoft\Office\Outlook\Addins\MailToFile.Connect", "LoadBehavior", Nothing, RegistryValueKind.Unknown)
+            Dim sKeyValueHKLM As Object = modRegistryNew.GetRegistryValue(RegistryHive.LocalMachine, "Software\WOW6432Node\Microsoft\Office\Outlook\Addins\MailToFile.Connect", "LoadBehavior", Nothing, RegistryValueKind.Unknown)
             ' A missing value reads as Nothing and never equals 3, so the connect values are
             ' written. Either hive at 3 is enough to remove them instead. A non-numeric value
             ' throws and lands in the outer handler.
