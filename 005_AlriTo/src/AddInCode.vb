@@ -35,7 +35,7 @@ Module AddInCode
             MailToFilePad.pSpecialLogDir = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LogFolder", "")
             SetLanguageFromLCID()
             CorrectSaveXmlSetting()
-            If LanReg.x0488() IsNot Nothing Then LanReg.x0488().DetermineLanguage()
+            If LanReg.LAN() IsNot Nothing Then LanReg.LAN().DetermineLanguage()
 
             x0741 = SignTo()
             x0742 = SignFrom()
@@ -55,11 +55,11 @@ Module AddInCode
             Dim oldFolder As String = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MoveOldFolder")
             Dim newFolder As String = "", baseFolder As String = ""
             If oldFolder <> "" Then
-                oldFolder = x0040(oldFolder)
+                oldFolder = GoodPath(oldFolder)
                 ' Only a MoveOldFolder path ending in temp\mailtofile.tmp is acted on. Any other
                 ' value stays in the registry untouched.
                 If oldFolder.ToLower.EndsWith("temp\mailtofile.tmp") Then
-                    newFolder = x0040(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True) & "MailToFile\mailtofile.old"
+                    newFolder = GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True) & "MailToFile\mailtofile.old"
                     Dim counter As Integer = 1
                     baseFolder = newFolder
                     ' Takes the first free name. If mailtofile.old and mailtofile.old_1 both
@@ -121,12 +121,12 @@ Module AddInCode
 
                 If installLog <> "" Then installLog = vbCrLf & vbCrLf & "(Error code:  " & installLog & ")"
                 If installedBitness = x0768 Then
-                    MsgBox(LanReg.x0488().ResString(43, ILang.ResStringType.RSErrors) & installLog, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(43, ILang.ResStringType.RSErrors) & installLog, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "MailToFile")
                 Else
-                    Dim batchFile As String = x0040(System.AppDomain.CurrentDomain.BaseDirectory, True) & "SetTo" & x0768 & "bit.bat"
+                    Dim batchFile As String = GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True) & "SetTo" & x0768 & "bit.bat"
                     ' Split on "%&^" builds the argument array for the resource text. The three
                     ' arguments are two line breaks, one line break, and the batch file path.
-                    MsgBox(LanReg.x0488().ResString(55, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & batchFile, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(55, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & batchFile, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
                 End If
             End If
 
@@ -244,13 +244,13 @@ Module AddInCode
                 End If
             End If
             If x0761 Then
-                MsgBox(LanReg.x0488().ResString(52, ILang.ResStringType.RSConstants, Split(vbCrLf & "%&^" & vbCrLf & vbCrLf, "%&^")), MsgBoxStyle.Information, "MailToFile")
+                MsgBox(LanReg.LAN().ResString(52, ILang.ResStringType.RSConstants, Split(vbCrLf & "%&^" & vbCrLf & vbCrLf, "%&^")), MsgBoxStyle.Information, "MailToFile")
             End If
             x0190("x0805", x0805)
 
             ' pINIFile is left empty when mailtofile.ini is not in the add-in folder, so an empty
             ' value means there is no INI file.
-            pINIFile = x0040(System.AppDomain.CurrentDomain.BaseDirectory, True) & "mailtofile.ini"
+            pINIFile = GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True) & "mailtofile.ini"
             Dim iniExists As Boolean = File.Exists(pINIFile)
             If iniExists = False Then pINIFile = ""
             x0189("mailtofile.ini " & IIf(iniExists, "IS", "is NOT") & " present")
@@ -277,7 +277,7 @@ Module AddInCode
             End If
 
             x0188("x0275")
-            LanReg.x0488().DetermineLanguage()
+            LanReg.LAN().DetermineLanguage()
 
             'Tell the user the license is about to expire
             If M2FLib.LicenseHasEndDate = True Then
@@ -288,9 +288,9 @@ Module AddInCode
                 ' higher, shows nothing. DateDiff counts day boundaries from now to the expiry
                 ' date.
                 If daysLeft > daysTillExp * -1 And daysLeft < 0 Then
-                    MsgBox(LanReg.x0488().ResString(21, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(21, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
                 ElseIf daysLeft <= daysTillExp And daysLeft >= 0 Then
-                    MsgBox(LanReg.x0488().ResString(44, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(44, ILang.ResStringType.RSMsgBoxes, expiryText), MsgBoxStyle.Information, "MailToFile")
                 End If
             End If
 
@@ -360,7 +360,7 @@ Module AddInCode
                 x0748 = SaveAsXml()
                 x0189("SaveAsXml = " & x0748.ToString)
                 If x0748 AndAlso GetOLVersionShort() <= 9 Then
-                    MsgBox(LanReg.x0488().ResString(93, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(93, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "MailToFile")
                     x0748 = False
                     x0189("SaveAsXml = " & x0748.ToString & " na usermessage")
                 End If
@@ -530,8 +530,8 @@ Module AddInCode
             ' logged.
             If x0345 Then
                 flow += "H"
-                MsgBox(LanReg.x0488().ResString(27, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile")
-                x0189("User message:  " & LanReg.x0488().ResString(27, ILang.ResStringType.RSCommon))
+                MsgBox(LanReg.LAN().ResString(27, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile")
+                x0189("User message:  " & LanReg.LAN().ResString(27, ILang.ResStringType.RSCommon))
             End If
             x0187(ex.Message, "")
             Return False
@@ -723,8 +723,8 @@ Module AddInCode
             Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
             ' Uses the singular text for one item. Otherwise the count is passed into the plural
             ' text.
-            Dim MessageText As String = IIf(itemCount = 1, LanReg.x0488().ResString(38, ILang.ResStringType.RSMsgBoxes), LanReg.x0488().ResString(39, ILang.ResStringType.RSMsgBoxes, itemCount))
-            MessageText = MessageText & vbCrLf & LanReg.x0488().ResString(71, ILang.ResStringType.RSMsgBoxes, sentFolder.Name & "\" & x0348.Name)
+            Dim MessageText As String = IIf(itemCount = 1, LanReg.LAN().ResString(38, ILang.ResStringType.RSMsgBoxes), LanReg.LAN().ResString(39, ILang.ResStringType.RSMsgBoxes, itemCount))
+            MessageText = MessageText & vbCrLf & LanReg.LAN().ResString(71, ILang.ResStringType.RSMsgBoxes, sentFolder.Name & "\" & x0348.Name)
             sentFolder = Nothing
             If Melding Then
                 MsgBox(MessageText, MsgBoxStyle.OkOnly, "MailToFile")
@@ -1194,7 +1194,7 @@ ErrorHandler:
         ' Static: once set, tosAccepted stays True for the rest of the session.
         Static tosAccepted As Boolean
         Dim inspectorIndex As Integer
-        Dim flow As String = "a", cancel As Boolean = False, hWnd As Int32 = 0, inspectorInfo As x0465 = Nothing
+        Dim flow As String = "a", cancel As Boolean = False, hWnd As Int32 = 0, inspectorInfo As InspectorWrapper = Nothing
         ' pSkipSave is cleared first, so the unsaved item below is always saved. In DirectSend
         ' mode the end of this function sets pSkipSave again, and the setting holds until the next
         ' send.
@@ -1315,10 +1315,10 @@ ErrorHandler:
                 End If
 
                 If LanReg.REG.ActionOnSend = True And pM2FTempRegistered = False Then
-                    flow += "v" : x0189("User message: '" & LanReg.x0488().ResString(36, ILang.ResStringType.RSCommon) & "'")
+                    flow += "v" : x0189("User message: '" & LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon) & "'")
                     ' If the temp folder is still not registered, the user chooses. Cancel stops
                     ' the send. OK sends the message without filing.
-                    cancel = MsgBox(LanReg.x0488().ResString(36, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "MailToFile") = MsgBoxResult.Cancel
+                    cancel = MsgBox(LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "MailToFile") = MsgBoxResult.Cancel
                 ElseIf IsEmail(x0085) Then
                     flow += "w"
                     If M2FMain.EindDatumBereikt = False Then
@@ -1516,7 +1516,7 @@ ErrorHandler:
             x0254(x0747.GetOLMailTempFolder(False), , True)
         Catch ex As Exception
             ' The user sees this message only while logging is on.
-            If x0668.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.x0488().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
+            If x0668.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
             x0187(ex.Message, "")
         Finally
             StScr.Verberg()
@@ -1540,12 +1540,12 @@ ErrorHandler:
 
             inspectorHandle = InteropForms.GetSafeInspectorHandle(NewInspector, False)
             ' x0472 True lets an empty record be reused instead of appending a new one.
-            Dim inspectorInfo As x0465 = x0265(inspectorHandle, Nothing, inspectorIndex, True)
+            Dim inspectorInfo As InspectorWrapper = x0265(inspectorHandle, Nothing, inspectorIndex, True)
             ' An existing InspectorObject in a found record is kept.
             If IsNothing(inspectorInfo.InspectorObject) Then inspectorInfo.InspectorObject = NewInspector
-            inspectorInfo.x0466 = x0466
-            inspectorInfo.x0462 = (x0467 = 0)
-            inspectorInfo.x0056 = x0056
+            inspectorInfo.IIndex = x0466
+            inspectorInfo.NoActiveExplorer = (x0467 = 0)
+            inspectorInfo.SkipParentLookup = x0056
             inspectorInfo.InspectorHandle = inspectorHandle
             If pIxtetro Then
                 Try
@@ -1560,8 +1560,8 @@ ErrorHandler:
     End Sub
 
     ''' <remarks>Finds the registered inspector with this handle, reuses an empty one or adds a new one</remarks>
-    Public Function x0265(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As x0465
-        Dim flow As String = "a" : Dim found As x0465 = Nothing
+    Public Function x0265(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As InspectorWrapper
+        Dim flow As String = "a" : Dim found As InspectorWrapper = Nothing
 
         Try
             x0188("x0265")
@@ -1597,7 +1597,7 @@ ErrorHandler:
             End If
             ' With no match and no reusable slot, a new record is appended and x0471 gets its
             ' index, Count - 1.
-            found = New x0465
+            found = New InspectorWrapper
             x0747.GetOLActiveIInspectors(False).Add(found)
             x0471 = x0747.GetOLActiveIInspectors(False).Count - 1
             Return found
@@ -1752,7 +1752,7 @@ ErrorHandler:
             x0668.TimerReset()
 
             Dim notOutbox As Boolean, selectionCount As Integer
-            Dim outboxMessage As String = LanReg.x0488().ResString(8, ILang.ResStringType.RSMsgBoxes)
+            Dim outboxMessage As String = LanReg.LAN().ResString(8, ILang.ResStringType.RSMsgBoxes)
             Dim activeExplorer As Explorer = x0747.x0058.ActiveExplorer
             Dim currentFolder As MAPIFolder = activeExplorer.CurrentFolder
             Dim selection As Object = activeExplorer.Selection
@@ -1777,17 +1777,17 @@ ErrorHandler:
             If selectionCount = 0 Then
                 flow += "h"
                 x0189("Na 'If x0419(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
-                MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LanReg.LAN().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
             End If
             If selectionCount > 0 Then
                 If selectionCount = 1 Then
                     If IsPostItem(selection.Item(1)) Then
-                        MsgBox(LanReg.x0488().ResString(92, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(92, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & vbCrLf & "%&^" & vbCrLf & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
                         selectionCount = 0
                     ElseIf IsEmail(selection.Item(1)) Or IsReport(selection.Item(1)) Or IsMeetingItem(selection.Item(1)) Then
                     Else
                         flow += "i"
-                        MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
                         selectionCount = 0
                     End If
                 End If
@@ -1802,9 +1802,9 @@ ErrorHandler:
                 ' 2 without LegacySaveAs, and it allows at most 3 items. The next branch allows at
                 ' most 50.
                 If (M2FLib.MailToFileLicense = 4096 Or M2FLib.MailToFileLicense = 2 And Not legacySaveAs) And selectionCount > 3 Then
-                    MsgBox(LanReg.x0488().ResString(24, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(24, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
                 ElseIf (M2FLib.MailToFileLicense = 4 Or M2FLib.MailToFileLicense = 2 And legacySaveAs) And selectionCount > 50 Then
-                    MsgBox(LanReg.x0488().ResString(25, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(25, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
                 Else
                     ' notOutbox is reused here to mean the selection holds at least one mail,
                     ' report or meeting item.
@@ -1832,7 +1832,7 @@ ErrorHandler:
                         SaveProcedures.ProcessRecoveryList()
                         SaveProcedures.CheckSavedMsgs()
                     Else
-                        MsgBox(LanReg.x0488().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
                     End If
                     flow += "k"
                 End If
@@ -1869,7 +1869,7 @@ ErrorHandler:
                     If makeFailed Then
                         flow += "z"
                         x0189("Make failed: Critical user message")
-                        MsgBox(LanReg.x0488().ResString(243, ILang.ResStringType.RSCaptions, Split(vbCrLf & vbCrLf & "%&^" & makeInfo, "%&^")), MsgBoxStyle.Critical, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(243, ILang.ResStringType.RSCaptions, Split(vbCrLf & vbCrLf & "%&^" & makeInfo, "%&^")), MsgBoxStyle.Critical, "MailToFile")
                         Exit Sub
                     End If
 
@@ -1903,7 +1903,7 @@ ErrorHandler:
                 x0187(ex.Message, "Trying to set objects to Nothing, flow =" & flow)
             End Try
         Catch ex As Exception
-            MsgBox(LanReg.x0488().ResString(7, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Critical, LanReg.REG.StrRegAppName)
+            MsgBox(LanReg.LAN().ResString(7, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Critical, LanReg.REG.StrRegAppName)
             x0187(ex.Message, "")
         Finally
             ' The status screen is left visible while x0653 is set.
@@ -2071,7 +2071,7 @@ ErrorHandler:
             x0189("Outlook Inspectors:")
 
             visibleCaptions = New List(Of String)
-            For Each openWindow As x0511.SingleWindow In x0511.GetOpenWindows
+            For Each openWindow As ObvoTor.OpenWindowList.SingleWindow In ObvoTor.OpenWindowList.GetOpenWindows
                 visibleCaptions.Add(openWindow.sCaption)
             Next
 

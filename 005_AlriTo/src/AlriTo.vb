@@ -28,7 +28,7 @@ Module MailToFilePad
             ' This overwrites the cached user path, so later calls without ResetPath return the
             ' Documents path too.
             If ConfigDir = True Then
-                m_UserPath = x0040(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
+                m_UserPath = GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
                 Return m_UserPath
             End If
 
@@ -37,7 +37,7 @@ Module MailToFilePad
             If m_UserPath = "" Or ResetPath = True Then
                 m_LogDir = pSpecialLogDir
                 If m_LogDir <> "" Then
-                    m_LogDir = x0040(m_LogDir, True, "\")
+                    m_LogDir = GoodPath(m_LogDir, True, "\")
                     If My.Computer.FileSystem.DirectoryExists(m_LogDir) Then
                         m_UserPath = m_LogDir
                     End If
@@ -52,10 +52,10 @@ Module MailToFilePad
                         m_SpecFol = GetMyDocsPath()
                     End If
                     If m_SpecFol = "" Then
-                        m_UserPath = x0040(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
+                        m_UserPath = GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
                         Return m_UserPath
                     End If
-                    m_UserPath = x0040(m_SpecFol, True, "\") & "MailToFile_App"
+                    m_UserPath = GoodPath(m_SpecFol, True, "\") & "MailToFile_App"
 
                     If Not My.Computer.FileSystem.DirectoryExists(m_UserPath) Then
                         ' The app folder is only created on a reset. Otherwise Documents is cached
@@ -63,13 +63,13 @@ Module MailToFilePad
                         If ResetPath = True Then
                             My.Computer.FileSystem.CreateDirectory(m_UserPath)
                         Else
-                            m_UserPath = x0040(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
+                            m_UserPath = GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
                             Return m_UserPath
                         End If
                     End If
                 End If
             End If
-            Return x0040(m_UserPath, True, "\")
+            Return GoodPath(m_UserPath, True, "\")
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "x0192")
             ' This fallback path is not passed through x0040, unlike the other return values.
@@ -82,14 +82,14 @@ Module MailToFilePad
         Dim result As String = "n/a"
         Try
             If m_MyDocspath = "" Then
-                m_MyDocspath = x0040(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
+                m_MyDocspath = GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), True, "\")
             End If
             result = m_MyDocspath
         Catch ex As Exception
             PublicValues.x0187("x0191: " & ex.Message, CStr(ex.HResult))
             ' The current directory fallback is not cached, so the next call tries Documents
             ' again.
-            result = x0040(My.Computer.FileSystem.CurrentDirectory, True, "\")
+            result = GoodPath(My.Computer.FileSystem.CurrentDirectory, True, "\")
         End Try
         Return result
     End Function
@@ -103,7 +103,7 @@ Module MailToFilePad
             ' Once set, the log folder is never worked out again for the life of the process.
             If m_GetLogDir <> "" Then Return m_GetLogDir
             '-- V3: changed from Documents to LocalAppData
-            m_GetLogDir = x0040(System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\")
+            m_GetLogDir = GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\")
             If Not My.Computer.FileSystem.DirectoryExists(m_GetLogDir & "MailToFile") Then
                 My.Computer.FileSystem.CreateDirectory(m_GetLogDir & "MailToFile")
             End If
@@ -115,7 +115,7 @@ Module MailToFilePad
             Return m_GetLogDir
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "GetLogDir")
-            Return x0040(My.Computer.FileSystem.SpecialDirectories.MyDocuments, True, "\")
+            Return GoodPath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, True, "\")
         End Try
     End Function
     Dim m_GetLogDir As String = ""
@@ -262,7 +262,7 @@ Class MailSave
     End Function
 
     Friend Function WriteAllSubdirs(ByVal MyDirectory As String, Optional DirList As String = "") As Boolean
-        _Directory = x0040(MyDirectory, True, "\")
+        _Directory = GoodPath(MyDirectory, True, "\")
         ClearErrorMsg()
         Try
             If Not System.IO.Directory.Exists(_Directory) Then
@@ -321,7 +321,7 @@ Class MailSave
     End Function
 
     Friend Function WriteFolderDate(ByVal MyDirectory As String, MyDirDate As Date) As Boolean
-        _Directory = x0040(MyDirectory, True, "\")
+        _Directory = GoodPath(MyDirectory, True, "\")
         ClearErrorMsg()
         Try
             If Not System.IO.Directory.Exists(_Directory) Then

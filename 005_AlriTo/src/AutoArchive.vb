@@ -249,7 +249,7 @@ Module AutoArchive
                 Return False
             End If
 
-            PublicValues.x0190("Rule Document", M2FLib.x0040(rule.x0545, True, "\") & rule.x0546)
+            PublicValues.x0190("Rule Document", M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546)
 
             'Outlook Folder section parameters
             TargetOutlookFolder = GetOutlookFolder(TargetOutlookStore, rule.OutlookFolder)
@@ -258,7 +258,7 @@ Module AutoArchive
                 If showMessages Then MsgBox("Outlook folder not found" & vbCrLf & vbCrLf & rule.OutlookFolder, vbExclamation + vbOKOnly, x0540)
                 Return False
             End If
-            Dim RuleDoc As String = M2FLib.x0040(rule.x0545, True, "\") & rule.x0546
+            Dim RuleDoc As String = M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546
             If Not File.Exists(RuleDoc) Then
                 PublicValues.x0187("Rule document not found (" & RuleDoc & ")", "")
                 If showMessages Then MsgBox("Rule document not found" & vbCrLf & vbCrLf & RuleDoc, vbExclamation + vbOKOnly, x0540)

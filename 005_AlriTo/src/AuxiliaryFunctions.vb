@@ -57,7 +57,7 @@ Module AuxiliaryFunctions
     Public Sub x0616(ByVal FullPath As String) 'Adds or replaces a path to the Mru list
         Try
             x0188("x0616", True)
-            Dim path = M2FLib.x0040(FullPath, True, "\")
+            Dim path = M2FLib.GoodPath(FullPath, True, "\")
             x0190("Path", path)
             Dim MruList As List(Of String) = List.RegToList(INIRegistryLib.M2FRegType.AlleVik_USER_SETTINGS, "MRUFolderList", "|", "")
 

@@ -151,10 +151,10 @@ Friend Class CDatabase
                 dr &= "b"
                 If Not x0654 Then 'Show messages
                     dr &= "c"
-                    MsgTxt = LanReg.x0488().ResString(27, ILang.ResStringType.RSErrors, Nothing)
+                    MsgTxt = LanReg.LAN().ResString(27, ILang.ResStringType.RSErrors, Nothing)
                     x0189("Critical User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
                     dr &= "d"
-                    MsgBox(MsgTxt, vbOKOnly + vbCritical, LanReg.x0488().ResString(11, ILang.ResStringType.RSErrors, Nothing))
+                    MsgBox(MsgTxt, vbOKOnly + vbCritical, LanReg.LAN().ResString(11, ILang.ResStringType.RSErrors, Nothing))
                 End If
                 Exit Sub
             End If
@@ -187,7 +187,7 @@ Friend Class CDatabase
             If Not x0654 Then 'Show messages
                 dr &= "J"
                 If Not x0663 And Not Force Then
-                    MsgTxt = LanReg.x0488().ResString(13, ILang.ResStringType.RSErrors, ex.HResult.ToString()) & vbNewLine & ex.Message & vbNewLine & vbNewLine & LanReg.x0488().ResString(186, ILang.ResStringType.RSCaptions, Nothing)
+                    MsgTxt = LanReg.LAN().ResString(13, ILang.ResStringType.RSErrors, ex.HResult.ToString()) & vbNewLine & ex.Message & vbNewLine & vbNewLine & LanReg.LAN().ResString(186, ILang.ResStringType.RSCaptions, Nothing)
                     x0189("Exclamation User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
                     MsgBox(MsgTxt, vbOKOnly + vbExclamation, "AlleVik")
                     x0663 = True

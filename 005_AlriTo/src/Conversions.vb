@@ -233,7 +233,7 @@ Friend Module Conversions
             Return False
         End Try
     End Function
-    Public Function FileFilterToStr(ByRef Filter_Renamed() As TypFilter) As String
+    Public Function FileFilterToStr(ByRef Filter_Renamed() As x0777) As String
         Dim s As String
         Dim i As Integer
         FileFilterToStr = ""

@@ -1,6 +1,6 @@
 Imports AlriTo.IPMProcedures
 Imports AlriTo.PublicValues
-Imports mcInterface
+Imports AlriTo.mcInterface
 Imports Microsoft.Office.Interop.Access.Dao
 Imports Microsoft.WindowsAPICodePack.Shell.PropertySystem
 
@@ -199,7 +199,7 @@ Module DatabaseController
 			' x0663 is set once the message has been shown, so later failures are only logged.
 			If (x0654 = False AndAlso x0663 = False) Then
 				MsgBox(
-					LanReg.x0488.ResString((13), ILang.ResStringType.RSErrors, ex.HResult.ToString) & VBLF &
+					LanReg.LAN.ResString((13), ILang.ResStringType.RSErrors, ex.HResult.ToString) & VBLF &
 					ex.Message & VBLF & VBLF &
 					CM2FDB.DBPath,
 					MsgBoxStyle.Exclamation, "MailToFile"
@@ -450,7 +450,7 @@ Module DatabaseController
 								x += "5"
 								' Builds RefRootDir, then Project, then FlexDB. If the project
 								' file is not found, the central REG.DBPath is used instead.
-								DBFile = M2FLib.x0040(M2FLib.x0040(LanReg.REG().RefRootDir, True, "\") & Project, True, "\")
+								DBFile = M2FLib.GoodPath(M2FLib.GoodPath(LanReg.REG().RefRootDir, True, "\") & Project, True, "\")
 								' When FlexDB starts with "\", the last character of the built
 								' folder is dropped before appending, so the separator is not
 								' doubled.
@@ -471,7 +471,7 @@ Module DatabaseController
 									x += "g"
 									' Without RefRootDir, Project itself is the folder that FlexDB
 									' is appended to.
-									DBFile = M2FLib.x0040(Project, True, "\")
+									DBFile = M2FLib.GoodPath(Project, True, "\")
 									If (Left(LanReg.REG().FlexDB, 1) Like "\") Then
 										x += "h"
 										DBFile = Left(DBFile, Len(DBFile) - 1) & LanReg.REG().FlexDB

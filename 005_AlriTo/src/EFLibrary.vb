@@ -56,7 +56,7 @@ Module EFLibrary
     Friend Function FileFound(FullName As String, Optional ByRef Flow As String = "") As Boolean
         Dim flwout As String = ""
         Try
-            LogTrace("FileFound", True)
+            x0188("FileFound", True)
             Dim ff As String = FullName
             If FileFoundExists(ff) Then
                 flwout = flwout & "FFExists YES;"
@@ -84,14 +84,14 @@ Module EFLibrary
             ' The error is logged only when the caller passed an empty Flow; a caller that passes
             ' its own Flow text gets the message in Flow instead.
             If Flow = "" Then
-                LogError(ex.Message, "")
+                x0187(ex.Message, "")
             End If
             Return False
         Finally
             ' This runs on every return path, so Flow and the trace always show how far the checks
             ' got.
             Flow = flwout
-            LogTrace("FileFound (" & flwout & ")", False)
+            x0188("FileFound (" & flwout & ")", False)
         End Try
     End Function
     Friend Function FileFoundExists(FullName As String) As Boolean
@@ -272,7 +272,7 @@ Module EFLibrary
             GetUNC = CStr(GetRegistryValue(RegistryHive.CurrentUser, strHive, "RemotePath", strPath, RegistryValueKind.Unknown))
 
         Catch ex As Exception
-            LogError(ex.Message, "GetUNC [strPath=" & strPath & "]")
+            x0187(ex.Message, "GetUNC [strPath=" & strPath & "]")
             GetUNC = strPath
         End Try
 
@@ -304,13 +304,13 @@ Module EFLibrary
                     Dim DriveRootFolder As String = sb.ToString()
                     Return DriveRootFolder
                 Else
-                    LogError("Failed with error :" & [error] & ". Returning original path", "GetUNCPath")
+                    x0187("Failed with error :" & [error] & ". Returning original path", "GetUNCPath")
                     Return FullPathName
                 End If
             End If
             Return FullPathName
         Catch ex As Exception
-            LogError(ex.Message, "GetUNCPath")
+            x0187(ex.Message, "GetUNCPath")
             Return FullPathName
         End Try
 

@@ -87,7 +87,7 @@ Module EmailBewerkingen
             x0187(ex.Message, "EMailSave [M2F_Mail]")
             ' The message box appears only when MeldingAan is True.
             If MeldingAan = True Then
-                MsgBox(LanReg.x0488.ResString(12, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Information)
+                MsgBox(LanReg.LAN.ResString(12, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Information)
             End If
             Return False
         End Try
@@ -168,7 +168,7 @@ Module EmailBewerkingen
 
                 If Voorstel <> "" And StrComp(Voorstel, Gvoorstel, vbTextCompare) = 0 Then
                     'er bestaat een domein
-                    ToAdres = M2FLib.x0040(RootOf, True, "\") & Voorstel
+                    ToAdres = M2FLib.GoodPath(RootOf, True, "\") & Voorstel
                     If FileDirLib.isFolder(ToAdres) Then Exit For
                     Voorstel = ""
                 End If
@@ -590,7 +590,7 @@ Module EmailBewerkingen
                 Index = EmailFolderConnection.FindIndex(Function(element) element.ToLower.StartsWith(ToAdres.ToLower & SepInternal))
 
                 If Index >= 0 Then
-                    EmailFolderConnection.Item(Index) = ToAdres & SepInternal & M2FLib.x0040(FolderPath, True, "\")
+                    EmailFolderConnection.Item(Index) = ToAdres & SepInternal & M2FLib.GoodPath(FolderPath, True, "\")
                     ' The entry just written still matches, so LastIndex is never below Index, and
                     ' the loop ends when it reaches Index.
                     LastIndex = EmailFolderConnection.FindLastIndex(Function(element) element.ToLower.StartsWith(ToAdres.ToLower & SepInternal))
@@ -599,7 +599,7 @@ Module EmailBewerkingen
                         LastIndex = EmailFolderConnection.FindLastIndex(Function(element) element.ToLower.StartsWith(ToAdres.ToLower & SepInternal))
                     End While
                 Else
-                    EmailFolderConnection.Add(ToAdres & SepInternal & M2FLib.x0040(FolderPath, True, "\"))
+                    EmailFolderConnection.Add(ToAdres & SepInternal & M2FLib.GoodPath(FolderPath, True, "\"))
                 End If
             Next
 
@@ -1213,7 +1213,7 @@ L0:
 
             If LanReg.REG.BrievenboekINI = True Then
                 If ProjDir <> "" Then
-                    Dim IniFilePad As String = M2FLib.x0040(ProjDir, True, "\") & GetFlexDBPath() & "brievenboek.ini"
+                    Dim IniFilePad As String = M2FLib.GoodPath(ProjDir, True, "\") & GetFlexDBPath() & "brievenboek.ini"
                     If System.IO.File.Exists(IniFilePad) Then
                         If x0753 = True Then
                             Voorloop = FileSystemManipulation.FlexVoorloop()
@@ -1548,7 +1548,7 @@ Err_:
 
                     'Type 2 email part is followed by folder
                     If Stap1.MailPath = "" Then Continue For 'Skip as nonexistent
-                    Stap1.MailPath = M2FLib.x0040(Stap1.MailPath, True, "\")
+                    Stap1.MailPath = M2FLib.GoodPath(Stap1.MailPath, True, "\")
                     Stap2.Add(Stap1)
                 Next
 
@@ -1668,7 +1668,7 @@ Err_:
                     If OuterGroup = "" Then Continue For
                     ' Paths pass through x0040 before they are compared, so duplicates are judged
                     ' on that form.
-                    OuterGroup = M2FLib.x0040(OuterGroup, True, "\")
+                    OuterGroup = M2FLib.GoodPath(OuterGroup, True, "\")
                     ' PathIndex keeps each path's original position. This lets the list return to
                     ' its MRU order after the sort used for de-duplication.
                     Stap1 = New clsLargeRegVals(OuterGroup, PathIndex)

@@ -358,7 +358,7 @@ Public Class ExternalFunctions
             Return _WatchDirectory
         End Get
         Set(ByVal value As String)
-            _WatchDirectory = M2FLib.EnsureEndChar(value, True, "\")
+            _WatchDirectory = M2FLib.GoodPath(value, True, "\")
         End Set
     End Property
 
@@ -518,7 +518,7 @@ Public Class ExternalFunctions
         ResetErr()
         ResetMsg()
         Try
-            Dim theDirectoryName As String = M2FLib.EnsureEndChar(DirectoryName.Trim(), True, "\")
+            Dim theDirectoryName As String = M2FLib.GoodPath(DirectoryName.Trim(), True, "\")
             If theDirectoryName = "" Then
                 _ErrMsg = "BaseDir is empty"
                 Return False
@@ -683,7 +683,7 @@ Public Class ExternalFunctions
 
             Return True
         Catch ex As Exception
-            PublicValues.LogTextIgnore(ex.Message, "SetDateTime (Directory=" & DirectoryName & ")")
+            PublicValues.x0187(ex.Message, "SetDateTime (Directory=" & DirectoryName & ")")
             Return False
         Finally
 
@@ -701,19 +701,19 @@ Public Class ExternalFunctions
             End If
             _MailSave = New MailSave()
             ' DirectoryName may come with or without a trailing backslash.
-            _MailSave.LegacyFileName = M2FLib.EnsureEndChar(DirectoryName, True, "\") + "legacy.m2ftmp"
+            _MailSave.LegacyFileName = M2FLib.GoodPath(DirectoryName, True, "\") + "legacy.m2ftmp"
             fiTmp = New System.IO.FileInfo(_MailSave.LegacyFileName)
             ' A leftover legacy.m2ftmp from an earlier run is deleted so the new session
             ' starts from an empty file.
             If fiTmp.Exists Then
-                LogText("Legacy file '" & _MailSave.LegacyFileName & "' already exists. Trying to delete it...")
+                x0189("Legacy file '" & _MailSave.LegacyFileName & "' already exists. Trying to delete it...")
                 fiTmp.Delete()
-                LogText("Legacy file '" & _MailSave.LegacyFileName & "' deleted")
+                x0189("Legacy file '" & _MailSave.LegacyFileName & "' deleted")
             End If
             fiTmp = Nothing
             If _MailSave.CreateLegacyXml() Then
 
-                LogText("Legacy file '" & _MailSave.LegacyFileName & "' created")
+                x0189("Legacy file '" & _MailSave.LegacyFileName & "' created")
                 ' Setting Legacy makes LegacyRunning True, which stops SaveFileAsXml from
                 ' discarding _MailSave.
                 _MailSave.Legacy = True
@@ -747,13 +747,13 @@ Public Class ExternalFunctions
                 Return False
             End If
             fiTmp = New System.IO.FileInfo(_MailSave.LegacyFileName)
-            fiNew = New System.IO.FileInfo(M2FLib.EnsureEndChar(fiTmp.DirectoryName, True, "\") + "legacy.m2fxml")
+            fiNew = New System.IO.FileInfo(M2FLib.GoodPath(fiTmp.DirectoryName, True, "\") + "legacy.m2fxml")
             If fiNew.Exists Then fiNew.Delete()
             Try
                 ' A failed rename is only logged, and StopLegacy still returns True.
                 fiTmp.MoveTo(fiNew.FullName)
             Catch exMt As Exception
-                PublicValues.LogTextIgnore("fiTmp.MoveTo (index file probably not updated): " + exMt.Message, -3829)
+                PublicValues.x0187("fiTmp.MoveTo (index file probably not updated): " + exMt.Message, -3829)
             End Try
             Thread.Sleep(100)
             fiTmp = Nothing
@@ -779,7 +779,7 @@ Public Class ExternalFunctions
 
         Try
             If _MailSave Is Nothing Then
-                LogText("_MailSave Is Nothing so cannot closexmlwriter and delete legacyfilename (if they exist)")
+                x0189("_MailSave Is Nothing so cannot closexmlwriter and delete legacyfilename (if they exist)")
                 Return True
             End If
 
@@ -805,7 +805,7 @@ Public Class ExternalFunctions
 
     Public Function FindMail(ByVal DirectoryName As String, ByVal UserName As String, ByVal TimeOutInSecs As String, Optional ByVal RequestExtension As String = ".m2fdbr", Optional ByVal AnswerExtension As String = ".m2fdba") As Boolean
 
-        Dim theDirectoryName As String = M2FLib.EnsureEndChar(DirectoryName, True, "\")
+        Dim theDirectoryName As String = M2FLib.GoodPath(DirectoryName, True, "\")
         Dim dr As String = ""
         Dim uName As String = UserName
 
@@ -865,12 +865,12 @@ Public Class ExternalFunctions
             Dim lngTimeOut As Integer = CInt(TimeOutInSecs)
 
             _Flow = "Voor CreateDB;"
-            LogText("Creating DBXml")
+            x0189("Creating DBXml")
             If EFLibrary.CreateDBXml(TempFullName, _MailID, _Title, _InOut) Then
 
                 Dim blnFound As Boolean = False
 
-                LogText("DBXml created")
+                x0189("DBXml created")
                 _Flow += "na CreateDB;"
 
                 'Eerst RequestFullName opleveren, zodat legacy reader datetime van de eerstvorige file kan overnemen
@@ -879,12 +879,12 @@ Public Class ExternalFunctions
                 fiDbr.MoveTo(REquestFullName)
                 fiDbr.Refresh()
                 Dim SubDirName As String = fiDbr.DirectoryName
-                LogText("Before sleep")
+                x0189("Before sleep")
                 PublicValues.SetTmp("_Sleep", _Sleep.ToString)
                 ' The answer is first checked only after SleepInMs (default 10 ms), to give
                 ' the service time to respond before polling starts.
                 System.Threading.Thread.Sleep(_Sleep)
-                LogText("After sleep")
+                x0189("After sleep")
                 Dim StartTime As Date = Now
                 Dim sTmp As String = ""
                 Dim intI As Integer = 1
@@ -896,16 +896,16 @@ Public Class ExternalFunctions
                     blnFound = True
                 Else
                     If m_UseSearchFunctions Then
-                        LogText("Before FileFound")
+                        x0189("Before FileFound")
                         blnFound = EFLibrary.FileFound(ANswerFullName, sTmp)
-                        LogText("After FileFound")
+                        x0189("After FileFound")
                         _Flow += sTmp
                     End If
                 End If
                 _Flow += "Before loop (" & Now.ToString("hh.mm.ss") & ");$ "
 
                 While blnFound = False
-                    LogText("Do While " & intI.ToString)
+                    x0189("Do While " & intI.ToString)
 
                     ' The timeout is checked before each 100 ms poll. A timeout of 0 leaves
                     ' only the checks made before the loop.
@@ -925,23 +925,23 @@ Public Class ExternalFunctions
                     End If
                 End While
 
-                LogText("After Do While")
+                x0189("After Do While")
 
                 _Flow += " $After loop (" & Now.ToString("hh.mm.ss") & ");"
 
                 If blnFound = True Then
                     _Flow += "before Using (" & Now.ToString("hh.mm.ss") & ");"
-                    LogText("Before Sleep(10) and GetRdr")
+                    x0189("Before Sleep(10) and GetRdr")
                     System.Threading.Thread.Sleep(10)
                     ' Fills _DBRef and _MsgFile from the answer and returns "" when no
                     ' exception occurred.
                     _ErrMsg = GetXmlValuesXRdr(ANswerFullName)
-                    LogText("After Sleep(10) and GetRdr")
+                    x0189("After Sleep(10) and GetRdr")
 
                     _Flow += "after Using (" & Now.ToString("hh.mm.ss") & ");"
 
                     'End Using, dus Reader nu gesloten en kan answer file verwijderd worden
-                    LogText("TryDelete answer file")
+                    x0189("TryDelete answer file")
                     ' The answer file is deleted only after the reader has been disposed,
                     ' because an open reader would keep it locked.
                     TryDelete(ANswerFullName)
@@ -1167,7 +1167,7 @@ Public Class ExternalFunctions
             ResetErr()
             ResetMsg()
 
-            Dim IndexFullName As String = M2FLib.EnsureEndChar(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
+            Dim IndexFullName As String = M2FLib.GoodPath(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
             Dim msg As String = New String(String.Empty)
 
             fiTmp = New System.IO.FileInfo(IndexFullName)
@@ -1416,7 +1416,7 @@ Public Class ExternalFunctions
 
             Dim WorkDir As String = MsgFullName.Substring(0, MsgFullName.LastIndexOf("\"))
             ' NextFile keeps earlier pending deletion files from being overwritten.
-            fiTmp = New FileInfo(NextFile(M2FLib.EnsureEndChar(WorkDir, True, "\") + "deleted.m2ftmp"))
+            fiTmp = New FileInfo(NextFile(M2FLib.GoodPath(WorkDir, True, "\") + "deleted.m2ftmp"))
             Using fs As FileStream = fiTmp.OpenWrite()
                 ' Written as UTF-8 without a byte order mark, containing just the full path
                 ' and no line ending.
@@ -1486,7 +1486,7 @@ Public Class ExternalFunctions
             ResetErr()
             ResetMsg()
 
-            Dim IndexFullName As String = M2FLib.EnsureEndChar(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
+            Dim IndexFullName As String = M2FLib.GoodPath(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
             Dim msg As String = New String(String.Empty)
             Dim FieldValue As String = New String(String.Empty)
 
@@ -1546,7 +1546,7 @@ Public Class ExternalFunctions
             ResetErr()
             ResetMsg()
 
-            Dim IndexFullName As String = M2FLib.EnsureEndChar(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
+            Dim IndexFullName As String = M2FLib.GoodPath(DirectoryName, True, "\") + "mailtofileindex.xml.gz"
             Dim msg As String = New String(String.Empty)
             Dim FieldValue As String = New String(String.Empty)
             Dim ReturnValue As String = New String(String.Empty)

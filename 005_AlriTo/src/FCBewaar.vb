@@ -21,12 +21,12 @@ Module FCBewaar
     Public Sub BewaarKoppeling(ByRef Meta As mcInterface.FCMeta, ByRef EMail As M2F_Mail)
         Dim x As String = "a"
         Try
-            logger("SaveConnection", True)
+            x0188("SaveConnection", True)
 
             With Meta.FCCommon
                 If EMail Is Nothing Then
                     x &= "b"
-                    parameter_logger("EMail", "Nothing")
+                    x0190("EMail", "Nothing")
                     Exit Sub
                 End If
 
@@ -44,10 +44,10 @@ Module FCBewaar
                 ' An empty address is only logged; the folder updates below still run with it.
                 If MailAdres = "" Then
                     x &= "c"
-                    logger("Domain not updated. No address found. MailStatus=" & EMail.Status.ToString, CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Domain not updated. No address found. MailStatus=" & EMail.Status.ToString, CLogger.LogCommandType.StandardLog_Command)
                 End If
 
-                logger("Searching for " & MailAdres, CLogger.LogCommandType.StandardLog_Command)
+                x0189("Searching for " & MailAdres, CLogger.LogCommandType.StandardLog_Command)
 
                 ' A path lies under RootCorr when its first Len(RootCorr) characters match,
                 ' ignoring case. An empty RootCorr matches every path because Left(..., 0) is
@@ -56,7 +56,7 @@ Module FCBewaar
                 If StrComp(Left(Meta.FCOutput.Path, Len(.RootCorr)), .RootCorr, vbTextCompare) = 0 Then
                     x &= "i"
                     SubDir = GetSubDir(Meta.FCOutput.Path, .RootCorr)
-                    AppLog.Value("Subdir", SubDir)
+                    x0190("Subdir", SubDir)
 
                     If SubDir <> "" Then
                         x &= "l"
@@ -73,7 +73,7 @@ Module FCBewaar
                 If StrComp(Left(Meta.FCOutput.Path, Len(.RootKlPr)), .RootKlPr, vbTextCompare) = 0 Then
                     x &= "k"
                     SubDir = GetSubDir(Meta.FCOutput.Path, .RootKlPr)
-                    AppLog.Value("Subdir", SubDir)
+                    x0190("Subdir", SubDir)
 
                     If SubDir <> "" Then
                         x &= "l"
@@ -98,7 +98,7 @@ Module FCBewaar
         Catch ex As Exception
             ErrorR(ex.Message, "")
         Finally
-            logger("SaveConnection (" & x & ")", False)
+            x0188("SaveConnection (" & x & ")", False)
         End Try
     End Sub
 
@@ -130,33 +130,33 @@ Module FCBewaar
         ' Order: status screen, then the parent when shown and SaveParent is set, then either each
         ' selected item or the single mail. A selection takes precedence over m2f.
         Try
-            logger("Phase2", True)
+            x0188("Phase2", True)
 
             ' SkipLogging is turned back off in the Finally, also after an exception.
             If bSkipLog Then SkipLogging = True
 
             m_AbortSaving = False
 
-            parameter_logger("CheckStatusSchermZichbaarheid", CheckStatusSchermZichbaarheid.ToString)
+            x0190("CheckStatusSchermZichbaarheid", CheckStatusSchermZichbaarheid.ToString)
 
             If CheckStatusSchermZichbaarheid Then
-                parameter_logger("Meta.ItemSending", Meta.ItemSending.ToString)
+                x0190("Meta.ItemSending", Meta.ItemSending.ToString)
                 If (Not Meta.ItemSending OrElse Not m2fParent Is Nothing) Then 'When Meta.ItemSending is False, we're NOT dealing with item(s) in a Outlook-mail-form 
                     'hence, in that case we show the Status screen, but when Meta.ItemSending is True,
                     'we are dealing with Outlook-mail-form items, and in that case we do no show a status screen.
                     StScr.CancelSavingVisible = (Not Selectie Is Nothing) 'Alleen als we met meerdere tegelijk werken, geven we de gelegenheid op Cancel te klikken.
                     StScr.Initialize()
                     StScr.Show()
-                    StScr.UpdateStatus(LanReg.Language().ResString(11, ILang.ResStringType.RSCommon, Nothing))
+                    StScr.UpdateStatus(LanReg.LAN().ResString(11, ILang.ResStringType.RSCommon, Nothing))
                 End If
             End If
 
-            parameter_logger("parent Is Nothing", (m2fParent Is Nothing).ToString)
-            parameter_logger("Meta.FCCommon.OndwMail", Meta.FCCommon.OndwMail)
+            x0190("parent Is Nothing", (m2fParent Is Nothing).ToString)
+            x0190("Meta.FCCommon.OndwMail", Meta.FCCommon.OndwMail)
 
             If Not m2fParent Is Nothing Then
                 If Meta.FCInput.ShowReFw And Meta.FCCommon.SaveParent Then
-                    logger(">Entering Phase2Peritem (1)", CLogger.LogCommandType.StandardLog_Command)
+                    x0189(">Entering Phase2Peritem (1)", CLogger.LogCommandType.StandardLog_Command)
                     Phase2PerItem(Meta, True, m2fParent, False, Nothing, True, "", False)
                 End If
 
@@ -172,10 +172,10 @@ Module FCBewaar
                 Catch ex As Exception
                     ' The count failure is logged and shown, and i stays -1.
                     ErrorR(ex.Message, "Selectie.Count")
-                    MsgBox(LanReg.Language().ResString(15, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation)
+                    MsgBox(LanReg.LAN().ResString(15, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation)
                 End Try
 
-                logger(">Entering Phase2Peritem (2): Selection.Count=" & i.ToString, CLogger.LogCommandType.StandardLog_Command)
+                x0189(">Entering Phase2Peritem (2): Selection.Count=" & i.ToString, CLogger.LogCommandType.StandardLog_Command)
                 ' Outlook collections are 1-based, so the loop runs from Count down to 1. If Count
                 ' failed, i stays -1 and no item is processed.
                 For j As Integer = i To 1 Step -1
@@ -186,8 +186,8 @@ Module FCBewaar
                         ' Each item's own subject becomes OndwMail before saving. A non-empty
                         ' TitelMail still overrides it as file title for every item.
                         Meta.FCCommon.OndwMail = MyM2fMail.MySubject(False)
-                        parameter_logger("MyM2fMail.R_FolderName", MyM2fMail.R_FolderName)
-                        parameter_logger("MyM2fMail.R_FolderPath", MyM2fMail.R_FolderPath)
+                        x0190("MyM2fMail.R_FolderName", MyM2fMail.R_FolderName)
+                        x0190("MyM2fMail.R_FolderPath", MyM2fMail.R_FolderPath)
                         ' Phase2PerItem returns False on a failed save as well as on an abort, so
                         ' one failing item stops the rest of the selection.
                         bStop = Not (Phase2PerItem(Meta, False, MyM2fMail, False, Nothing, True, "", False, bWithPropertyUpdates))
@@ -202,7 +202,7 @@ Module FCBewaar
                 ' A single mail is only processed when SaveMailItem is set.
                 If Meta.FCCommon.SaveMailItem Then 'True if a mail is saved either an email
                     'is passed thru to this sub in the list Selectie
-                    logger(">Entering Phase2Peritem (3)", CLogger.LogCommandType.StandardLog_Command)
+                    x0189(">Entering Phase2Peritem (3)", CLogger.LogCommandType.StandardLog_Command)
                     Phase2PerItem(Meta, False, m2f, False, Nothing, True, "", False, bWithPropertyUpdates)
                 End If
             End If
@@ -221,7 +221,7 @@ Module FCBewaar
             Return False
         Finally
             If bSkipLog Then SkipLogging = False
-            logger("Phase2", False)
+            x0188("Phase2", False)
 
             ' The Finally also hides the status screen when an exception ends the run early.
             If CheckStatusSchermZichbaarheid Then StScr.Verberg()
@@ -237,10 +237,10 @@ Module FCBewaar
         Dim x As String = "" 'in geval van error hier de melding
         Dim bResult As Boolean = False
         Try
-            logger("Phase2PerItem", True)
+            x0188("Phase2PerItem", True)
 
             If m_AbortSaving Then
-                logger("x0495", CLogger.LogCommandType.StandardLog_Command)
+                x0189("x0495", CLogger.LogCommandType.StandardLog_Command)
                 Aborted = True
                 Return False
             End If
@@ -277,13 +277,13 @@ Module FCBewaar
 
             m2f.ProjectDir = ExtractProjectDir(Meta.FCOutput.Path, m2f.CentralDBRef, m2f.CentralDB).Trim
 
-            parameter_logger("Email.ProjectDir", m2f.ProjectDir)
+            x0190("Email.ProjectDir", m2f.ProjectDir)
 
             m2f.FilePath = AddSubDir(Meta.FCOutput.Path, isInMail(m2f), m2f.ProjectDir)
-            parameter_logger("Email.Path", m2f.FilePath)
+            x0190("Email.Path", m2f.FilePath)
 
-            parameter_logger("Get_Reference_Token_M2F", RefTokenM2F)
-            parameter_logger("m2f.MySender", m2f.MySender(True))
+            x0190("Get_Reference_Token_M2F", RefTokenM2F)
+            x0190("m2f.MySender", m2f.MySender(True))
 
             ' Reference source: the stored reference in resave mode; in database mode the XML
             ' lookup or the mail's own reference; in legacy mode it is parsed from the subject
@@ -294,7 +294,7 @@ Module FCBewaar
                 ' The XML lookup runs only when no reference was passed in, and never for an item
                 ' being sent unless it is the parent.
                 If NewRefStr = "" And UseXmlLookup And (Not Meta.ItemSending Or isParent) Then
-                    logger("Zoek DBRef in Xml", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Zoek DBRef in Xml", CLogger.LogCommandType.StandardLog_Command)
                     x = "a"
                     EF.pMailID = GetMailIDFormat(m2f)
                     EF.pTitle = Meta.FCCommon.OndwMail
@@ -310,14 +310,14 @@ Module FCBewaar
                         EF.pInOut = "In"
                     End If
 
-                    parameter_logger("EF.pMailID", EF.pMailID)
-                    parameter_logger("EF.pSubject", EF.pSubject)
-                    parameter_logger("EF.pTitle", EF.pTitle)
-                    parameter_logger("EF.pInOut", EF.pInOut)
+                    x0190("EF.pMailID", EF.pMailID)
+                    x0190("EF.pSubject", EF.pSubject)
+                    x0190("EF.pTitle", EF.pTitle)
+                    x0190("EF.pInOut", EF.pInOut)
 
                     Dim UNC As String = EFLibrary.GetUNC(Meta.FCOutput.Path)
-                    parameter_logger("Meta.FCOutput.Path", Meta.FCOutput.Path)
-                    parameter_logger("GetUNC(Meta.output.Path)", UNC)
+                    x0190("Meta.FCOutput.Path", Meta.FCOutput.Path)
+                    x0190("GetUNC(Meta.output.Path)", UNC)
                     EF.SleepInMs = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "Sleep", "10")
 
                     x &= "b"
@@ -328,7 +328,7 @@ Module FCBewaar
                     Dim MaxWait As String = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "TimeOut", "5")
 
                     EF.WatchDirectory = WatchDir
-                    parameter_logger("WatchDirectory", EF.WatchDirectory)
+                    x0190("WatchDirectory", EF.WatchDirectory)
 
                     Dim bEFResult As Boolean
 
@@ -348,27 +348,27 @@ Module FCBewaar
                     End If
 
                     If bEFResult Then
-                        parameter_logger("EF.LastMessage", EF.LastMessage)
+                        x0190("EF.LastMessage", EF.LastMessage)
                         x &= "c"
                         ' A DBRef of "false", in any case, is treated the same as no DBRef, so
                         ' NewRefStr stays empty.
                         If EF.pDBRef = "" Or EF.pDBRef.ToLower = "false" Then
                             x &= "d"
-                            logger("Wel gevonden in Xml maar geen DBRef bij deze mail! LastError=" & EF.LastError, CLogger.LogCommandType.StandardLog_Command)
+                            x0189("Wel gevonden in Xml maar geen DBRef bij deze mail! LastError=" & EF.LastError, CLogger.LogCommandType.StandardLog_Command)
                         Else
                             x &= "e"
                             NewRefStr = TPBIToStr(DBRefToTPBIm2f(EF.pDBRef, Meta.ItemSending))
-                            logger("EF.FindMail: Gevonden in Xml. Toegekende Ref: " & NewRefStr, CLogger.LogCommandType.StandardLog_Command)
+                            x0189("EF.FindMail: Gevonden in Xml. Toegekende Ref: " & NewRefStr, CLogger.LogCommandType.StandardLog_Command)
 
                             If EF.LastError <> "" Then
-                                AppLog.ErrorR("Goed gegaan maar wel error opgetreden: " & EF.LastError, -59)
+                                x0187("Goed gegaan maar wel error opgetreden: " & EF.LastError, -59)
                             End If
 
                             x &= "f"
                             ' A file with the name the lookup returned is renamed and then removed
                             ' so the save can write under that name. If the rename fails, the file
                             ' stays and this is only logged.
-                            Dim NewFile As String = M2FLib.AddTrailingSeparator(Meta.FCOutput.Path, True, "\") & EF.pMsgFile
+                            Dim NewFile As String = M2FLib.GoodPath(Meta.FCOutput.Path, True, "\") & EF.pMsgFile
                             If System.IO.File.Exists(NewFile) Then
                                 x &= "g"
                                 Dim j As Short = 1
@@ -383,20 +383,20 @@ Module FCBewaar
                                 x &= "h"
                                 If TryMoveFile(NewFile, BakFile) Then
                                     x &= "i1"
-                                    logger("msg hernoemd naar '" & BakFile, CLogger.LogCommandType.StandardLog_Command)
+                                    x0189("msg hernoemd naar '" & BakFile, CLogger.LogCommandType.StandardLog_Command)
                                     ' The literal True is a Boolean, so this binds to the
                                     ' single-attempt overload that takes Force, not to the one
                                     ' that takes an attempt count.
                                     If TryDeleteFile(BakFile, True) Then
                                         x &= "i2"
-                                        logger(BakFile & "' is nu verwijderd", CLogger.LogCommandType.StandardLog_Command)
+                                        x0189(BakFile & "' is nu verwijderd", CLogger.LogCommandType.StandardLog_Command)
                                     Else
                                         x &= "i3"
-                                        logger(BakFile & " kon niet verwijderd worden", CLogger.LogCommandType.StandardLog_Command)
+                                        x0189(BakFile & " kon niet verwijderd worden", CLogger.LogCommandType.StandardLog_Command)
                                     End If
                                 Else
                                     x &= "i4"
-                                    logger(NewFile & " kon niet hernoemd worden", CLogger.LogCommandType.StandardLog_Command)
+                                    x0189(NewFile & " kon niet hernoemd worden", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             End If
                             x &= "j"
@@ -406,20 +406,20 @@ Module FCBewaar
 
                         x &= "k"
 
-                        logger("EF.FindMail: Niet gevonden in Xml", CLogger.LogCommandType.StandardLog_Command)
+                        x0189("EF.FindMail: Niet gevonden in Xml", CLogger.LogCommandType.StandardLog_Command)
                         If EF.LastError <> "" Then
                             ErrorR("EF.FindMail: " & EF.LastError, -44)
 
                             If EF.LastMessage <> "" Then
-                                logger("EF.FindMail: LastMessage=" & EF.LastMessage, CLogger.LogCommandType.StandardLog_Command)
+                                x0189("EF.FindMail: LastMessage=" & EF.LastMessage, CLogger.LogCommandType.StandardLog_Command)
                             End If
-                            parameter_logger("EF.Flow", EF.Flow)
+                            x0190("EF.Flow", EF.Flow)
                         End If
                     End If
 
                 ElseIf Not CentralDBOnly OrElse m2f.CentralDB <> "" Then
                     NewRefStr = TPBIToStr(m2f.Reference(True, ""))
-                    parameter_logger("NewRefStr 1", NewRefStr)
+                    x0190("NewRefStr 1", NewRefStr)
                 End If
             End If
 
@@ -448,7 +448,7 @@ Module FCBewaar
                     Dim RefInfo As M2F_Mail.TypPostBoekInfo = m2f.Reference(True, NewRefStr)
                 End If
             End If
-            parameter_logger("NewRefStr 2", NewRefStr)
+            x0190("NewRefStr 2", NewRefStr)
 
             If LanReg.REG().BrievenboekINI Or LanReg.REG().AddProject2Subject Then
                 ' Token plus FlexVoorloop is removed in all cases, so appending again does not
@@ -468,7 +468,7 @@ Module FCBewaar
                 End If
             End If
 
-            parameter_logger("EMail.mySubject 1", (m2f.MySubject(False)))
+            x0190("EMail.mySubject 1", (m2f.MySubject(False)))
 
             If Not (LanReg.REG().BrievenboekINI Or LanReg.REG().AddProject2Subject) Then
                 If NewRefStr <> "" Then
@@ -482,10 +482,10 @@ Module FCBewaar
                     If StrComp(m2f.MySubject(False), OldAuthor, vbTextCompare) = 0 Then
                     Else
                         m2f.MySubject(False) = OldAuthor
-                        parameter_logger("EMail.mySubject 2 [Changed into]", (OldAuthor))
+                        x0190("EMail.mySubject 2 [Changed into]", (OldAuthor))
                         If StrComp(m2f.MySubject(False), OldAuthor, vbTextCompare) = 0 Then
                         Else
-                            logger("Subject NOT Changed!", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("Subject NOT Changed!", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     End If
 
@@ -514,14 +514,14 @@ Module FCBewaar
             Else
 
                 m2f.MySubject(False) = OldAuthor
-                parameter_logger("EMail.mySubject 3 [Changed into]", OldAuthor)
+                x0190("EMail.mySubject 3 [Changed into]", OldAuthor)
             End If
 
             ' FileRef is left untouched when no reference was found.
             If NewRefStr <> "" Then m2f.FileRef = RefTokenM2F & NewRefStr
 
             If x <> "" Then
-                parameter_logger("f(low)", x)
+                x0190("f(low)", x)
             End If
 
             ' Without a database, the project directory serves as the reference in both subject
@@ -537,8 +537,8 @@ Module FCBewaar
                     m2f.MySubject(False) = Shorten255(m2f.MySubject(False), RefTokenM2F & TempDir) & RefTokenM2F & TempDir
 
                     m2f.FileRef = RefTokenM2F & TempDir
-                    parameter_logger("x0408.Data.FileRef", m2f.FileRef)
-                    parameter_logger("EMail.mySubject 4 [Changed into]", m2f.MySubject(False))
+                    x0190("x0408.Data.FileRef", m2f.FileRef)
+                    x0190("EMail.mySubject 4 [Changed into]", m2f.MySubject(False))
                 End If
             End If
 
@@ -550,7 +550,7 @@ Module FCBewaar
             ' missing.
             If Not isUitMail(m2f, False) Then
                 If Not (existsID(m2f) And existsDate(m2f)) Then
-                    logger("Positie c", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Positie c", CLogger.LogCommandType.StandardLog_Command)
                     m2f.MakeArchiveID(False)
                 End If
             End If
@@ -595,12 +595,12 @@ Module FCBewaar
             End If
 
             If Meta.FCCommon.NameMailChange And Not isParent Then
-                logger("Meta.FCCommon.NameMailChange And (Not isParent)", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Meta.FCCommon.NameMailChange And (Not isParent)", CLogger.LogCommandType.StandardLog_Command)
 
                 m2f.ChangeName = True
                 m2f.NewName = Meta.FCCommon.NameMailNew
             ElseIf Meta.FCCommon.NameParentChange And isParent Then
-                logger("Meta.FCCommon.NameParentChange And isParent", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Meta.FCCommon.NameParentChange And isParent", CLogger.LogCommandType.StandardLog_Command)
 
                 m2f.ChangeName = True
                 m2f.NewName = Meta.FCCommon.NameParentNew
@@ -611,12 +611,12 @@ Module FCBewaar
 
 
             If m2f.IsMsgFile Then
-                parameter_logger("m2f.IsMsgFile", "True")
-                parameter_logger("m2f.MySender", m2f.MySender(False))
+                x0190("m2f.IsMsgFile", "True")
+                x0190("m2f.MySender", m2f.MySender(False))
                 If m2f.MyRecipients(False) Is Nothing Then
-                    parameter_logger("m2f.MyRecipients", "Nothing !!")
+                    x0190("m2f.MyRecipients", "Nothing !!")
                 Else
-                    parameter_logger("m2f.MyRecipients.Count", m2f.MyRecipients(False).Count.ToString)
+                    x0190("m2f.MyRecipients.Count", m2f.MyRecipients(False).Count.ToString)
                 End If
             Else
                 'Assign MySender
@@ -641,10 +641,10 @@ Module FCBewaar
             End If
             m2f.MyDateTime = SaveProcedures.EMailDate(m2f)
             Dim Buf_MyEmailDate As String = m2f.MyDateTime.ToString("yyyy-MM-ddThh:mm:ss")
-            parameter_logger("EmailDate", Buf_MyEmailDate)
+            x0190("EmailDate", Buf_MyEmailDate)
 
 
-            logger("So far so good", CLogger.LogCommandType.StandardLog_Command)
+            x0189("So far so good", CLogger.LogCommandType.StandardLog_Command)
 
             If isParent Then
                 m2f.MyAttachments = SaveProcedures.CalcAttachmentList(m2f, Meta.FCCommon.SaveAttParent, m2f.ItemSending)
@@ -686,13 +686,13 @@ Module FCBewaar
                     If Not LegacyMode Then
                         Dim bBuf As Boolean = DatabaseController.UpdateDBRecord(NewRefStr, m2f, Meta)
 
-                        parameter_logger("UpdateDBRecord", bBuf.ToString)
+                        x0190("UpdateDBRecord", bBuf.ToString)
                     End If
                 End If
             End If
 
             'schrijf email gegevens
-            parameter_logger("DontSaveMail", DontSaveMail.ToString)
+            x0190("DontSaveMail", DontSaveMail.ToString)
             ' In this case only the mail data is written; bResult stays False, so the function
             ' reports failure.
             If DontSaveMail Then
@@ -702,13 +702,13 @@ Module FCBewaar
                 bResult = SaveProcedures.M2FSave(Meta, m2f, bWithPropertyUpdates)
 
             End If
-            parameter_logger("stscr.CancelSaving (in Phase2PerItem)", StScr.CancelSaving.ToString)
+            x0190("stscr.CancelSaving (in Phase2PerItem)", StScr.CancelSaving.ToString)
 
             ' ResetCancelSaving runs before the question so the same click is not handled again on
             ' the next item. Yes continues; No sets the abort flag for all remaining items.
             If StScr.OnderbreekViaStatusScherm() AndAlso Not m_AbortSaving Then
                 StScr.ResetCancelSaving()
-                If MsgBox(LanReg.Language().ResString(53, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If MsgBox(LanReg.LAN().ResString(53, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     m_AbortSaving = True
                 End If
             End If
@@ -722,14 +722,14 @@ Module FCBewaar
             ' If the exception comes after M2FSave succeeded, bResult is already True and the item
             ' still counts as saved.
             ErrorR(ex.Message, "(" & x & ")")
-            parameter_logger("x0361", bResult.ToString)
+            x0190("x0361", bResult.ToString)
             If LegacyMode Then
                 Legacy.AddToLog("Serious file error in: " & OldFilename)
             End If
 
             Return bResult
         Finally
-            logger("Phase2PerItem", False)
+            x0188("Phase2PerItem", False)
         End Try
     End Function
 
@@ -780,9 +780,9 @@ Module FCBewaar
             Done = System.IO.File.Exists(File2Delete)
 
             If Done Then
-                logger("Legacy file '" & File2Delete & "' NOT deleted!", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Legacy file '" & File2Delete & "' NOT deleted!", CLogger.LogCommandType.StandardLog_Command)
             Else
-                logger("Legacy file '" & File2Delete & "' deleted", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Legacy file '" & File2Delete & "' deleted", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             Return Not Done
@@ -813,7 +813,7 @@ Module FCBewaar
             Dim Sender As String = EMail.MySenderAddress(False, False)
             x &= "b"
 
-            parameter_logger("x0085.SenderName", Sender)
+            x0190("x0085.SenderName", Sender)
             ' Fallback order: MySenderAddress, display name, sender address, on-behalf name, then
             ' the current user's address. Any exception returns "".
             If Sender Like "" Then
@@ -836,7 +836,7 @@ Module FCBewaar
 
                 Sender = GetSafeCurrentUser().Address 'Obtain the name of the current user in case there's no 'name' in the mailitem
             End If
-            parameter_logger("GetSender", Sender)
+            x0190("GetSender", Sender)
             Return Sender
 
         Catch ex As Exception
@@ -916,14 +916,14 @@ Module FCBewaar
         Exit Function
 
 Fouttest:
-        AppLog.ErrorR("IsHTMLImage: " & Err.Description, Err.Number)
+        x0187("IsHTMLImage: " & Err.Description, Err.Number)
 
     End Function
 
     Public Function Phase4(ByRef EMail As M2F_Mail, Optional ByVal bWithPropertyUpdates As Boolean = True, Optional ByRef RemoveMailFromOL As Boolean = False) As Boolean
         Dim x As String = "a"
         Try
-            logger("Phase4", True)
+            x0188("Phase4", True)
 
             Dim sSubj As String
             Dim MaakVariableLeeg As mcInterface.FCMeta
@@ -957,10 +957,10 @@ Fouttest:
             If Not m2f.FilePath.StartsWith("https") AndAlso Not System.IO.Directory.Exists(m2f.FilePath) Then
 
                 x &= "g"
-                logger("Trying to create path '" & m2f.FilePath & "' in Phase4!", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Trying to create path '" & m2f.FilePath & "' in Phase4!", CLogger.LogCommandType.StandardLog_Command)
                 If Not MakeDirectory(m2f.FilePath, "", "", False, False) Then
                     x &= "h"
-                    logger("Path '" & m2f.FilePath & "' no longer exists in Phase4!", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Path '" & m2f.FilePath & "' no longer exists in Phase4!", CLogger.LogCommandType.StandardLog_Command)
 
                     Return False
                 End If
@@ -979,7 +979,7 @@ Fouttest:
                 LanReg.REG().DeleteUserSetting(LanReg.REG().StrRegAppName, LanReg.REG().StrRegInfoSection, sSubj)
             ElseIf m2f.FilePath.StartsWith("https") Then
                 x &= "m"
-                logger("File not found using File.Exist but https, and so assuming it exists on Sharepoint", CLogger.LogCommandType.StandardLog_Command)
+                x0189("File not found using File.Exist but https, and so assuming it exists on Sharepoint", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             Else
                 x &= "k"
@@ -998,7 +998,7 @@ Fouttest:
             Return False
         Finally
             InPhase4 = False
-            logger("Phase4 (" & x & ")", False)
+            x0188("Phase4 (" & x & ")", False)
         End Try
     End Function
 
@@ -1100,11 +1100,11 @@ Fouttest:
 
             If i = UBound(Parts) Then
                 If InStr(Cleaned, "?") > 0 Then
-                    logger("REMOVING '?' FROM FILENAMEPART!!", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("REMOVING '?' FROM FILENAMEPART!!", CLogger.LogCommandType.StandardLog_Command)
                     Cleaned = MyReplace(Cleaned, "?", "", CompareMethod.Binary)
 
-                    parameter_logger("Parts(UBound(Parts))", (Parts(UBound(Parts))))
-                    parameter_logger("Cleaned", (Cleaned))
+                    x0190("Parts(UBound(Parts))", (Parts(UBound(Parts))))
+                    x0190("Cleaned", (Cleaned))
                 End If
             End If
 
@@ -1144,7 +1144,7 @@ Fouttest:
             FileName = FileName.Replace("  ", " ")
 
             Result = FileName
-            Result = M2FLib.AddTrailingSeparator(Path, True, "\") & Result
+            Result = M2FLib.GoodPath(Path, True, "\") & Result
 
             Return Result
         Catch ex As Exception
@@ -1163,7 +1163,7 @@ Fouttest:
                     m_GetUser = m_GetUser.Replace("  ", " ")
                 Loop
             End If
-            parameter_logger("UserName", m_GetUser)
+            x0190("UserName", m_GetUser)
             Return m_GetUser
         Catch ex As Exception
             ErrorR(ex.Message, "UserName")
@@ -1203,7 +1203,7 @@ Fouttest:
         ' Returns before the label, so the handler runs only on an error.
         Return Dummy
 Fouttest:
-        AppLog.ErrorR("ExtractBodyTag: " & Err.Description, Err.Number)
+        x0187("ExtractBodyTag: " & Err.Description, Err.Number)
         Return ""
     End Function
 

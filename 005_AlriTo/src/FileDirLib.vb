@@ -35,11 +35,11 @@ Module FileDirLib
             For i = Len(path) To 1 Step -1
                 If Mid(path, i, 1) Like "\" Then
                     root = Left(path, i)
-                    If isFolder(root) Then Return x0040(Left(path, i), True, "\")
+                    If isFolder(root) Then Return GoodPath(Left(path, i), True, "\")
                 End If
             Next
             ' No prefix exists as a folder, so only the drive letter is used.
-            Return x0040(GetDriveLetter(path), True, "\")
+            Return GoodPath(GetDriveLetter(path), True, "\")
         Catch ex As Exception
             x0187(ex.Message, "DriveRoot")
             Return ""

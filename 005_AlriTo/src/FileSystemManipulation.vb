@@ -369,7 +369,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             If msg Then
                 ' The message arguments are passed as an array made by splitting on "%&^". Here
                 ' that array is a line break followed by the path.
-                MsgBox(LanReg.x0488().get_ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & FullName, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & FullName, "%&^")), MsgBoxStyle.Exclamation, "MailToFile")
             End If
             Return False
         Else
@@ -393,7 +393,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             ' The incoming-mail subfolder is added before measuring, so the 195-character limit
             ' covers the deepest folder that will be used.
             If LanReg.REG().AutoEndSubdirUse Then
-                tPath = M2FLib.x0040(tPath, True, "\") & LanReg.REG().SubForPathIn
+                tPath = M2FLib.GoodPath(tPath, True, "\") & LanReg.REG().SubForPathIn
             End If
 
             x0190("x0223", tPath)
@@ -404,7 +404,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 If x0653 Or (Not x0653 And Not LanReg.REG().ContinueLegacy) Then
                     If x0653 Then       'Silent save
                         x0189("MSGBOX (veel2file): 'Naam te lang'", CLogger.LogCommandType.StandardLog_Command)
-                        tMessage = LanReg.x0488().get_ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & LTrim(tPath), "%&^"))
+                        tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & LTrim(tPath), "%&^"))
                         x0187("Folder name too long: " & tPath, -131) 'This name is too long to use as a folder name.
                         AddToManyToFileLog("Folder name too long: " & tPath)
                         ' In silent mode the problem is always logged. The dialog is skipped only
@@ -417,10 +417,10 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
 
                         If Proposed Then
-                            x0189("MSGBOX '" & LanReg.x0488().get_ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("MSGBOX '" & LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
                             If x0654 Then
                                 If x0756 Then
-                                    tMessage = LanReg.x0488().get_ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.x0488().get_ResString(50, ILang.ResStringType.RSConstants, Nothing)
+                                    tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
                                     x0190("x0345", tMessage)
                                     Select Case MsgBox(tMessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "MailToFile")
                                         Case MsgBoxResult.No
@@ -436,13 +436,13 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                                     End Select
                                 End If
                             Else
-                                MsgBox(LanReg.x0488().get_ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
+                                MsgBox(LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
                             End If
                         Else
-                            x0189("MSGBOX '" & LanReg.x0488().get_ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("MSGBOX '" & LanReg.LAN().ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
                             If x0654 Then
                                 If x0756 Then
-                                    tMessage = LanReg.x0488().get_ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.x0488().get_ResString(50, ILang.ResStringType.RSConstants, Nothing)
+                                    tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
                                     x0190("x0345", tMessage)
                                     Select Case MsgBox(tMessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "MailToFile")
                                         Case MsgBoxResult.No
@@ -452,7 +452,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                                     End Select
                                 End If
                             Else
-                                MsgBox(LanReg.x0488().get_ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
+                                MsgBox(LanReg.LAN().ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
                             End If
                         End If
                     End If
@@ -510,7 +510,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             ' A UNC path is converted first. The converted form is used for the drive check and
             ' the messages, while folder creation still works on myPath.
             If myPath.StartsWith("\\") Then
-                EnteredPath = LocalNetwork.x0220(myPath)
+                EnteredPath = LocalNetwork.GetNetworkShareBase(myPath)
             Else
                 EnteredPath = myPath
             End If
@@ -529,7 +529,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             If Not LocalNetwork.CheckDrives(DriveList) Then
                 tStep = tStep & "c"
                 If askQuestion Then
-                    MsgBox(LanReg.x0488().get_ResString(17, ILang.ResStringType.RSMsgBoxes, EnteredPath), MsgBoxStyle.Information, LanReg.x0488().get_ResString(18, ILang.ResStringType.RSMsgBoxes, Nothing))
+                    MsgBox(LanReg.LAN().ResString(17, ILang.ResStringType.RSMsgBoxes, EnteredPath), MsgBoxStyle.Information, LanReg.LAN().ResString(18, ILang.ResStringType.RSMsgBoxes, Nothing))
                 End If
                 Return False
             End If
@@ -543,7 +543,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 ' check returns False.
                 If EvaluatePathNET(myPath, ExistingDir, NonExistingDir) Then
                     tStep = tStep & "e"
-                    If MsgBox(LanReg.x0488().get_ResString(19, ILang.ResStringType.RSMsgBoxes, Split(NonExistingDir & "%&^" & vbCrLf & "%&^" & ExistingDir & "%&^" & vbCrLf & "%&^" & NonExistingDir, "%&^")), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+                    If MsgBox(LanReg.LAN().ResString(19, ILang.ResStringType.RSMsgBoxes, Split(NonExistingDir & "%&^" & vbCrLf & "%&^" & ExistingDir & "%&^" & vbCrLf & "%&^" & NonExistingDir, "%&^")), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                         tStep = tStep & "f"
                         MakeDirectory(myPath, ExistingDir, NonExistingDir)
                     End If
@@ -563,7 +563,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             Return FileDirLib.isFolder(myPath)
 
         Catch ex As System.Exception
-            MsgBox(LanReg.x0488().get_ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & myPath, "%&^")), MsgBoxStyle.Critical)
+            MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & myPath, "%&^")), MsgBoxStyle.Critical)
             x0187(ex.Message, "")
             Return FileDirLib.isFolder(myPath)
 
@@ -612,7 +612,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 Catch ex As System.Exception
                     tStep = tStep & "d"
                     If ShowMsg Then
-                        MsgBox(LanReg.x0488().get_ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
+                        MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
 
                     End If
                     x0187(ex.Message, "")
@@ -622,7 +622,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             End If
             tStep = tStep & "e"
 
-            tPath = M2FLib.x0040(ExistingDir, True, "\")
+            tPath = M2FLib.GoodPath(ExistingDir, True, "\")
             tParts = NonExistingDir.Split("\"c)
             tMsgShown = False
             For tIndex = LBound(tParts) To UBound(tParts)
@@ -630,7 +630,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 If Not tParts(tIndex) = "" Then
                     tStep = tStep & "f"
                     ' Double quotes are removed from each level name before it is added.
-                    tPath = tPath & M2FLib.x0040(tParts(tIndex), True, "\").Replace("""", "")
+                    tPath = tPath & M2FLib.GoodPath(tParts(tIndex), True, "\").Replace("""", "")
                     Try
                         If Not System.IO.Directory.Exists(tPath) Then System.IO.Directory.CreateDirectory(tPath)
                     Catch ex As System.Exception
@@ -638,7 +638,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                         tError = ex.Message
                         If ShowMsg Then
                             If tMsgShown = False Then
-                                MsgBox(LanReg.x0488().get_ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, tError)
+                                MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, tError)
                             End If
                         End If
                         x0187(ex.Message, "")
@@ -658,7 +658,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
         Catch ex As System.Exception
             If ShowMsg Then
                 tStep = tStep & "h"
-                MsgBox(LanReg.x0488().get_ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
+                MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
             End If
             x0187(ex.Message, "")
             MakeDirectory = False
@@ -681,7 +681,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 ' In project mode the subfolder is added only when the output path is the project
                 ' folder itself, compared ignoring case, and the project folder is not empty. A
                 ' folder below the project gets nothing.
-                If StrComp(M2FLib.x0040(MetaFCOutputPath, True, "\"), M2FLib.x0040(ProjectDir, True, "\"), CompareMethod.Text) = 0 And ProjectDir <> "" Then   'Alleen als Projectdir net zo lang is als OutputPath
+                If StrComp(M2FLib.GoodPath(MetaFCOutputPath, True, "\"), M2FLib.GoodPath(ProjectDir, True, "\"), CompareMethod.Text) = 0 And ProjectDir <> "" Then   'Alleen als Projectdir net zo lang is als OutputPath
                     If LanReg.REG().AutoEndSubdirUse Then
                         If InMail Then
                             SubFolder = LanReg.REG().SubForPathIn
@@ -785,17 +785,17 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             ' path is matched against the RefRootDir list.
             If x0753 And x0754 <> "" Then
                 tStep = tStep & "b"
-                tIniPath = M2FLib.x0040(FullPath, True, "\")
+                tIniPath = M2FLib.GoodPath(FullPath, True, "\")
                 ' Climbs one folder per pass until a folder containing the x0754 file is found.
                 ' Running out of separators leaves tIniPath empty, and the function returns an
                 ' empty string.
                 While tIniPath <> "" AndAlso Not System.IO.File.Exists(tIniPath & x0754)
                     tStep = tStep & "c"
-                    tPos = InStrRev(M2FLib.x0040(tIniPath, False, "\"), "\")
+                    tPos = InStrRev(M2FLib.GoodPath(tIniPath, False, "\"), "\")
                     If tPos = 0 Then
                         tIniPath = ""
                     Else
-                        tIniPath = M2FLib.x0040(tIniPath.Substring(0, tPos), True, "\")
+                        tIniPath = M2FLib.GoodPath(tIniPath.Substring(0, tPos), True, "\")
                     End If
                 End While
                 x0190("Path to brievenboek.ini", tIniPath)
@@ -812,7 +812,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 If System.IO.File.Exists(tIniFile) Then
                     tStep = tStep & "e"
                     CDBRef = INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "RefDB", "")
-                    CDBName = M2FLib.x0040(INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "FlexDBLocation", ""), True, "\") & INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "FlexDB", "")
+                    CDBName = M2FLib.GoodPath(INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "FlexDBLocation", ""), True, "\") & INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "FlexDB", "")
                     FLEXvoorloopDir = INIRegistryLib.GetINIFileValue(tIniFile, "SETTINGS", "FlexDBLocation", "")
                 Else
                     'No brievenboek.ini?
@@ -843,7 +843,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                     End If
 
                     tStep = tStep & "j"
-                    tPath = M2FLib.x0040(FullPath, True, "\")
+                    tPath = M2FLib.GoodPath(FullPath, True, "\")
                     tPos = InStrRev(tPath, "\")
                     ' Walks up from the deepest folder and returns the first folder that directly
                     ' contains the FlexDB file, without its trailing "\". Example: if "P:\Proj\"
@@ -870,14 +870,14 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
                 tValue = ""
 
-                FullPath = M2FLib.x0040(FullPath, True, "\")
+                FullPath = M2FLib.GoodPath(FullPath, True, "\")
                 x0190("FullPath", FullPath)
                 x0190("REG.RefRootDir", LanReg.REG().RefRootDir)
                 ' Every root in the list is tried, and a later match overwrites an earlier one.
                 ' With overlapping roots, the last one listed wins.
                 For Each RootDir As String In LanReg.REG().RefRootDir.Split(";"c)
                     If RootDir <> "" Then
-                        RootDir = M2FLib.x0040(RootDir, True, "\")
+                        RootDir = M2FLib.GoodPath(RootDir, True, "\")
                         tStep = tStep & "n"
                         x0190("RootDir", RootDir)
                         If Len(FullPath) > Len(RootDir) Then
@@ -1077,7 +1077,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
                     If Not Directory.Exists(tPath & "\" & tParts(LBound(tParts) + 3)) Then
                         tStep = tStep & "g"
-                        MsgBox(LanReg.x0488().get_ResString(99, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath & "\" & tParts(LBound(tParts) + 3), MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(99, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath & "\" & tParts(LBound(tParts) + 3), MsgBoxStyle.Exclamation, "MailToFile")
                         Return False
                     End If
                 End If
@@ -1090,7 +1090,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                     DriveList = LocalNetwork.DriveList(InputPath, "", "", "", "")
                     If Not LocalNetwork.CheckDrives(DriveList) Then
                         tStep = tStep & "i"
-                        MsgBox(LanReg.x0488().get_ResString(98, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(98, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
                         Return False
                     End If
                 End If
@@ -1138,7 +1138,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tStep = tStep & "p"
 
                 ' Drops the "\" left behind after the last level was prepended.
-                NonExistingDir = M2FLib.x0040(NonExistingDir.Substring(0, NonExistingDir.Length - 1), False, "\")
+                NonExistingDir = M2FLib.GoodPath(NonExistingDir.Substring(0, NonExistingDir.Length - 1), False, "\")
 
             End If
             tStep = tStep & "q"

@@ -21,7 +21,7 @@ Module FolderManipulation
                 Return Nothing
             End If
         Catch ex As Exception
-            LogError(ex.Message, "allocFolder")
+            x0187(ex.Message, "allocFolder")
             Return Nothing
         End Try
     End Function
@@ -33,7 +33,7 @@ Module FolderManipulation
                 ' value is returned.
                 oFolder = ParentFolder.Folders.Item(FolderName)
                 Dim folderAlreadyFound As Boolean = False
-                LogValue("ParentFolder.Folders.Count", ParentFolder.Folders.Count.ToString)
+                x0190("ParentFolder.Folders.Count", ParentFolder.Folders.Count.ToString)
 
                 ' Walks backwards so deleting an item never shifts the indices still to be
                 ' visited. The first match met from the end is kept and every other folder with
@@ -45,12 +45,12 @@ Module FolderManipulation
                             Try
 
                                 ParentFolder.Folders.Item(intFolder).Delete()
-                                LogText("MailToFile_Temp folder deleted..")
+                                x0189("MailToFile_Temp folder deleted..")
                                 ' A folder that fails to delete is only logged and stays in place,
                                 ' so duplicates can survive.
                                 Continue For
                             Catch ex As Exception
-                                LogError(ex.Message, "AllocFolder2>Trying to delete folder having same name")
+                                x0187(ex.Message, "AllocFolder2>Trying to delete folder having same name")
                             End Try
                         Else
                             folderAlreadyFound = True
@@ -67,7 +67,7 @@ Module FolderManipulation
             End If
             Return oFolder
         Catch ex As Exception
-            LogError(ex.Message, "AllocFolder2")
+            x0187(ex.Message, "AllocFolder2")
             Return Nothing
         End Try
     End Function
@@ -80,7 +80,7 @@ Module FolderManipulation
             Next
             Return ParentFolder.Folders.Add(FolderName)
         Catch ex As Exception
-            LogError(ex.Message, "AllocFolder3")
+            x0187(ex.Message, "AllocFolder3")
             Return Nothing
         End Try
     End Function
@@ -89,7 +89,7 @@ Module FolderManipulation
             Dim defaultFolder As Outlook.Folder = fStore.GetDefaultFolder(FolderID)
             Return defaultFolder
         Catch ex As Exception
-            LogText("Could not find default folder " & FolderID.ToString)
+            x0189("Could not find default folder " & FolderID.ToString)
             Return Nothing
         End Try
     End Function
@@ -112,7 +112,7 @@ Module FolderManipulation
                     Return getMAPI().GetDefaultFolder(FolderID)
                 Catch ex As Exception
                     stepTrace &= "D"
-                    LogText("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
+                    x0189("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
                     Return Nothing
                 End Try
 
@@ -122,7 +122,7 @@ Module FolderManipulation
             stepTrace &= "f"
             If rdoStore Is Nothing Then
                 stepTrace &= "g"
-                LogError("GetMAPIDefaultFolder > Store Is Nothing in spite of StoreID")
+                x0187("GetMAPIDefaultFolder > Store Is Nothing in spite of StoreID")
                 Return Nothing
 
             End If
@@ -132,7 +132,7 @@ Module FolderManipulation
                 rdoFolder = rdoStore.GetDefaultFolder(FolderID)
             Catch ex As Exception
                 stepTrace &= "I"
-                LogText("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
+                x0189("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
                 rdoFolder = Nothing
             End Try
 
@@ -145,7 +145,7 @@ Module FolderManipulation
             ' store EntryIDs, so callers always get an Outlook object.
             Return getMAPI.GetFolderFromID(rdoFolder.EntryID, rdoFolder.Store.EntryID)
         Catch ex As Exception
-            LogError(ex.Message, "GetMAPIDefaultFolder<default x0450 not found> (" & stepTrace & ")")
+            x0187(ex.Message, "GetMAPIDefaultFolder<default x0450 not found> (" & stepTrace & ")")
             Return Nothing
         Finally
             rdoFolder = Nothing
@@ -157,7 +157,7 @@ Module FolderManipulation
         Try
             Return thisAddIn.Application.GetNamespace("MAPI")
         Catch ex As Exception
-            LogError(ex.Message, "GetMAPI")
+            x0187(ex.Message, "GetMAPI")
             Return Nothing
         End Try
     End Function
@@ -169,10 +169,10 @@ Module FolderManipulation
             ' would do in GetMAPIDefaultFolder.
             If Store_ID = "" Then Return False
             Dim result As Boolean = GetMAPIDefaultFolder(FolderID, Store_ID) IsNot Nothing
-            LogValue("Return value", CStr(result))
+            x0190("Return value", CStr(result))
             Return result
         Catch ex As Exception
-            LogError(ex.Message, "MAPIDefaultFolderExists")
+            x0187(ex.Message, "MAPIDefaultFolderExists")
             Return False
         Finally
             LogEnable.MethodTrace("MAPIDefaultFolderExists", False)
@@ -202,9 +202,9 @@ Module FolderManipulation
             If Not bRDOSessionPosted AndAlso LogEnable IsNot Nothing Then
                 sk &= "f"
                 If m_RDOSess Is Nothing Then
-                    LogError("RDOSession NOT succeeded!")
+                    x0187("RDOSession NOT succeeded!")
                 Else
-                    LogText("RDOSession succeeded!")
+                    x0189("RDOSession succeeded!")
                 End If
                 bRDOSessionPosted = True
             End If
@@ -213,7 +213,7 @@ Module FolderManipulation
             Return m_RDOSess
         Catch ex As Exception
             sk &= "g"
-            LogError(ex.Message, "RDOSession (" & sk & ")")
+            x0187(ex.Message, "RDOSession (" & sk & ")")
             Return Nothing
         End Try
 
@@ -239,7 +239,7 @@ Module FolderManipulation
             If RDO_S.Stores().Count > 0 Then Return M2FMain.GetDefaultStore
             Return Nothing
         Catch ex As Exception
-            LogError(ex.Message, "RDO>OutlookStores")
+            x0187(ex.Message, "RDO>OutlookStores")
             Return Nothing
         End Try
     End Function

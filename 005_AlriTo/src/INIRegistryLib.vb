@@ -71,7 +71,7 @@ Module INIRegistryLib
 
             Return DefaultValue
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetM2FRegINIValue")
+            x0187(ex.Message, "GetM2FRegINIValue")
             Return DefaultValue
         End Try
     End Function
@@ -82,7 +82,7 @@ Module INIRegistryLib
             ' Reads only HKEY_CURRENT_USER\Software\Policies, never HKEY_LOCAL_MACHINE.
             Return ReadRegString(Registry.CurrentUser, SubKeyName, ValueName)
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetPolicyRegValue (2)")
+            x0187(ex.Message, "GetPolicyRegValue (2)")
             Return ""
         End Try
     End Function
@@ -92,7 +92,7 @@ Module INIRegistryLib
             Return GetPolicyRegValue(M2FRegType.MailToFile_SETTINGS, ValueName)
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetPolicyRegValue (1)")
+            x0187(ex.Message, "GetPolicyRegValue (1)")
             Return ""
         End Try
     End Function
@@ -102,7 +102,7 @@ Module INIRegistryLib
         Try
             DelRegValue(RegKey, ValueName)
         Catch ex As Exception
-            ShowExtError(ex.Message, "DeleteM2FRegValue")
+            x0187(ex.Message, "DeleteM2FRegValue")
         End Try
     End Sub
 
@@ -151,7 +151,7 @@ Module INIRegistryLib
             Return ValueString
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetM2FRegValue")
+            x0187(ex.Message, "GetM2FRegValue")
         Finally
             If KeyM2FRegKey IsNot Nothing Then
                 KeyM2FRegKey.Close()
@@ -180,7 +180,7 @@ Module INIRegistryLib
             Return RegValue.ToString
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "x0205")
+            x0187(ex.Message, "x0205")
         Finally
             If KeyM2FRegKey IsNot Nothing Then
                 KeyM2FRegKey.Close()
@@ -218,7 +218,7 @@ Module INIRegistryLib
             Return True
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "SetM2FRegValue")
+            x0187(ex.Message, "SetM2FRegValue")
             Return False
         Finally
             If (KeyM2FRegKey IsNot Nothing) Then
@@ -330,7 +330,7 @@ Module INIRegistryLib
             RegKey = M2FRegType.FileOpen_USER_SETTINGS Then
                 IniDir = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
                 IniFile = "FileOpen.ini"
-                If Not IO.File.Exists(x0040(IniDir, True, "\") & IniFile) Then IniDir = ""
+                If Not IO.File.Exists(GoodPath(IniDir, True, "\") & IniFile) Then IniDir = ""
 
                 If RegKey = M2FRegType.FileOpen_SETTINGS Then
                     IniSection = "SETTINGS"
@@ -342,7 +342,7 @@ Module INIRegistryLib
                RegKey = M2FRegType.MailToFile_USER_SETTINGS Or
                RegKey = M2FRegType.MailToFile_EMAIL_INFO Then
 
-                IniDir = x0040(AppDomain.CurrentDomain.BaseDirectory, True, "\")
+                IniDir = GoodPath(AppDomain.CurrentDomain.BaseDirectory, True, "\")
 
                 IniFile = M2F_IniFile
                 If Not IO.File.Exists(IniDir & IniFile) Then IniDir = ""
@@ -358,15 +358,15 @@ Module INIRegistryLib
             End If
             If IniDir = "" Or IniSection = "" Then Return DefaultValue
 
-            FileOpen_INI = New INIReader(x0040(IniDir, True, "\") & IniFile)
+            FileOpen_INI = New INIReader(GoodPath(IniDir, True, "\") & IniFile)
 
             Dim ReturnValue = DefaultValue
             If FileOpen_INI.Read() Then ReturnValue = FileOpen_INI.GetKeyValue(IniSection, ValueName, DefaultValue).ToString
             Return ReturnValue
 
         Catch ex As Exception
-            LogDebugValue("x0047", ValueName)
-            ShowExtError(ex.Message, "GetM2FINIValue")
+            x0190("x0047", ValueName)
+            x0187(ex.Message, "GetM2FINIValue")
             Return DefaultValue
 
         Finally
@@ -386,10 +386,10 @@ Module INIRegistryLib
             ' nothing, and the %NAME% part simply disappears.
             If ReturnValue.Contains("%") Then
                 '' Get environment variable from INI value
-                LogDebugValue("INIFileValue (1)", ReturnValue)
+                x0190("INIFileValue (1)", ReturnValue)
                 '' Check number of '%' characters
                 If (ReturnValue.Length - ReturnValue.Replace("%", "").Length) <> 2 Then
-                    ShowExtError("INI Value appears may only contain exactly 0 or 2 '%' characters (" & ReturnValue & ")", "")
+                    x0187("INI Value appears may only contain exactly 0 or 2 '%' characters (" & ReturnValue & ")", "")
                     Return ReturnValue
                 End If
                 '' Get substring
@@ -398,7 +398,7 @@ Module INIRegistryLib
                 Dim Env = ReturnValue.Substring(Start + 1)
                 Dim StopIndex = Env.IndexOf("%")
                 If StopIndex < 0 Then
-                    ShowExtError("INI Value appears to be invalid: '" & ReturnValue & "'", "")
+                    x0187("INI Value appears to be invalid: '" & ReturnValue & "'", "")
                     Return ReturnValue
                 End If
                 Env = Env.Substring(0, StopIndex)
@@ -408,13 +408,13 @@ Module INIRegistryLib
                 ' Collapses the doubled backslashes that are left where the expanded text meets
                 ' the literal tail.
                 ReturnValue = ReturnValue.Replace("\\", "\")
-                LogDebugValue("INIFileValue (2)", ReturnValue)
+                x0190("INIFileValue (2)", ReturnValue)
 
             End If
 
             Return ReturnValue
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetINIFileValue")
+            x0187(ex.Message, "GetINIFileValue")
             Return DefaultValue
         Finally
             Reader = Nothing
@@ -557,7 +557,7 @@ Module INIRegistryLib
             End If
             Return DefaultLanguage
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetLanguage")
+            x0187(ex.Message, "GetLanguage")
             Return DefaultLanguage
         End Try
 
@@ -569,11 +569,11 @@ Module INIRegistryLib
             Return GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, RegKey, CStr(IIf(DefaultValue, "True", "False"))).ToLower = "true"
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "M2FRegSetting")
+            x0187(ex.Message, "M2FRegSetting")
             Return False
         End Try
     End Function
-    Friend Function GetM2FSection(ByRef M2FSection As RegKey) As String
+    Friend Function GetM2FSection(ByRef M2FSection As IReg.RegKey) As String
         ' revision 17 januari 2011 6.20.136
 
         Try
@@ -587,7 +587,7 @@ Module INIRegistryLib
 
             Return SectionName
         Catch ex As Exception
-            ShowExtError(ex.Message, "GetM2FSection")
+            x0187(ex.Message, "GetM2FSection")
             Return ""
         End Try
 
@@ -606,7 +606,7 @@ Module INIRegistryLib
             Return CType(GetRegistryValue(RegistryHive.CurrentUser, Key, "DOC-PATH"), String)
 
         Catch ex As Exception
-            ShowExtError(ex.Message, "x0049")
+            x0187(ex.Message, "x0049")
             Return ""
         End Try
 
@@ -634,7 +634,7 @@ Module INIRegistryLib
                 Return sr.ReadToEnd()
             End Using
         Catch ex As Exception
-            ShowExtError(ex.Message, "ReadTextFile")
+            x0187(ex.Message, "ReadTextFile")
             Return ""
         End Try
     End Function
@@ -649,7 +649,7 @@ Module INIRegistryLib
             End Using
             Return True
         Catch ex As Exception
-            ShowExtError(ex.Message, "WriteTextFile")
+            x0187(ex.Message, "WriteTextFile")
             Return False
         End Try
     End Function

@@ -2154,7 +2154,7 @@ Public Class IReg
         Get
             ' The text comes from the language resources, so the default follows the resource
             ' language in effect when SubForPathIn is first read. That property caches the result.
-            Return LanReg.ResString(RSConstants(), 28)
+            Return LanReg.LAN.ResString(RSConstants(), 28)
         End Get
     End Property
     Public ReadOnly Property SubForPathOutIDString() As String
@@ -2164,7 +2164,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property SubForPathOutValueDefault() As String
         Get
-            Return LanReg.ResString(RSConstants(), 29)
+            Return LanReg.LAN.ResString(RSConstants(), 29)
         End Get
     End Property
 
@@ -2324,7 +2324,7 @@ Public Class IReg
         Get
             ' Label defaults come from the caption resources and follow the language in effect
             ' when first read.
-            Return LanReg.ResString(RSCaptions(), 100)
+            Return LanReg.LAN.ResString(RSCaptions(), 100)
         End Get
     End Property
     Public ReadOnly Property LblKlPrIDString() As String
@@ -2334,7 +2334,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property LblKlPrValueDefault() As String
         Get
-            Return LanReg.ResString(RSCaptions(), 99)
+            Return LanReg.LAN.ResString(RSCaptions(), 99)
         End Get
     End Property
     Public ReadOnly Property LblFldrIDString() As String
@@ -2344,7 +2344,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property LblFldrValueDefault() As String
         Get
-            Return LanReg.ResString(RSCaptions(), 101)
+            Return LanReg.LAN.ResString(RSCaptions(), 101)
         End Get
     End Property
 
@@ -3682,7 +3682,7 @@ Public Class IReg
             Finally
                 ' This also runs after each Return above, so every outcome is logged, including
                 ' the empty result of an error.
-                LogText("REG.Voorloop", strValue)
+                x0187("REG.Voorloop", strValue)
             End Try
 
         End Get
@@ -4360,7 +4360,7 @@ Public Class IReg
                 Return ClassVarRootFldrValueDefault
 
             Catch ex As Exception
-                errs.ErrorR("Property RootFldrValueDefault: " & ex.Message, ex.HResult)
+                x0187("Property RootFldrValueDefault: " & ex.Message, ex.HResult)
                 Return ClassVarRootKlPrValueDefault
 
             End Try
@@ -5044,7 +5044,7 @@ Public Class IReg
             Return Value
         Finally
             ' This runs on every path, including the early return for a policy value.
-            LogText("UpdateSetting" & " - IDString=" & IDString & " (" & RegDoc & ")", CLogger.LogCommandType.StandardLog_Command)
+            x0189("UpdateSetting" & " - IDString=" & IDString & " (" & RegDoc & ")", CLogger.LogCommandType.StandardLog_Command)
         End Try
 
     End Function
@@ -5316,8 +5316,8 @@ Public Class IReg
             End Select
 
             ' If we got here, it is an exception code error
-            LogText("GetRegType > AppName", AppName)
-            LogText("GetRegType > Section", Section)
+            x0187("GetRegType > AppName", AppName)
+            x0187("GetRegType > Section", Section)
             MessageDisplay("GetRegType > Section not found!", "")
 
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
@@ -5401,9 +5401,9 @@ Public Class IReg
             MaybeUpdated = False
 
             Select Case Lic
-                Case M2FLicense.TMailToFileLicense._Demo
+                Case M2FRoutines.M2FLicense.TMailToFileLicense._Demo
                     MaybeUpdated = False
-                Case M2FLicense.TMailToFileLicense._SaveAs
+                Case M2FRoutines.M2FLicense.TMailToFileLicense._SaveAs
                     If StrComp(KeyID, Me.ConfigKeyIDString) = 0 Then
                         MaybeUpdated = False
                     ElseIf StrComp(KeyID, Me.ActionOnSendIDString) = 0 Then
@@ -5415,17 +5415,17 @@ Public Class IReg
                 ' Example: a CEasy user who picks "Smart" has it stored. A CEasy user who picks
                 ' "MailToFile" keeps it only until the demo period ends, after which ConfigKey
                 ' reads its default "Easy" again.
-                Case M2FLicense.TMailToFileLicense.CEasy
+                Case M2FRoutines.M2FLicense.TMailToFileLicense.CEasy
                     If StrComp(KeyID, Me.ConfigKeyIDString) = 0 Then
                         MaybeUpdated = StrComp(Value, Me.ConfigKeyValue1) <> 0
                     Else
                         MaybeUpdated = True
                     End If
 
-                Case M2FLicense.TMailToFileLicense._Vriend, M2FLicense.TMailToFileLicense._Relatie, M2FLicense.TMailToFileLicense._Full
+                Case M2FRoutines.M2FLicense.TMailToFileLicense._Vriend, M2FRoutines.M2FLicense.TMailToFileLicense._Relatie, M2FRoutines.M2FLicense.TMailToFileLicense._Full
                     MaybeUpdated = True
 
-                Case M2FLicense.TMailToFileLicense._DocMan, M2FLicense.TMailToFileLicense._EasyWare
+                Case M2FRoutines.M2FLicense.TMailToFileLicense._DocMan, M2FRoutines.M2FLicense.TMailToFileLicense._EasyWare
                     MaybeUpdated = True
                 Case Else
 

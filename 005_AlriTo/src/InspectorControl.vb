@@ -19,7 +19,7 @@ Module InspectorControl
     ''' an explorer or inspector window. Every exception is logged and swallowed.
     ''' </summary>
     Public Sub GetM2FParent(ByRef Inspector_Curr_MyItem As M2F_Mail, ByVal PreviousWindowHandle As Integer,
-                                   ByRef ParentType As x0465.ParentTypes, ByRef ParentHandle As Integer,
+                                   ByRef ParentType As InspectorWrapper.ParentTypes, ByRef ParentHandle As Integer,
                                 Optional ByRef ParentEntryID As String = "", Optional ByRef ParentStoreID As String = "")
         ' strBreak records the path taken as letters and is logged on exit. Upper-case letters
         ' mark a caught exception.
@@ -212,7 +212,7 @@ Module InspectorControl
                             Exit Sub
                         End If
                         strBreak = strBreak & "p"
-                        ParentType = x0465.ParentTypes.ParentTypeExplorer
+                        ParentType = InspectorWrapper.ParentTypes.ParentTypeExplorer
                         ParentHandle = ExplorerHandle
                         Exit For
                     End If
@@ -220,7 +220,7 @@ Module InspectorControl
                 '
                 If Not blnParentFound Then
                     strBreak = strBreak & "q"
-                    Dim MyActiveInspector As x0465
+                    Dim MyActiveInspector As InspectorWrapper
                     Dim InspectorHandle As Integer = 0
                     For i As Integer = 0 To PublicValues.x0747.GetOLActiveIInspectors(False).Count - 1 Step 1
                         MyActiveInspector = PublicValues.x0747.GetOLActiveIInspectors(False)(i)
@@ -276,7 +276,7 @@ Module InspectorControl
                                 Exit For
                             End If
                             strBreak = strBreak & "w"
-                            ParentType = x0465.ParentTypes.ParentTypeInspector
+                            ParentType = InspectorWrapper.ParentTypes.ParentTypeInspector
                             ParentHandle = InspectorHandle
 
                             Exit For
@@ -533,7 +533,7 @@ Module InspectorControl
     ''' Returns False unless both topics are non-empty and oMail is a MailItem. Then the shorter
     ''' topic must be a prefix of the longer.
     ''' </summary>
-    Friend Function CompareConversationTopics(ByVal MyInsp As x0465, ByVal oMail As Object) As Boolean
+    Friend Function CompareConversationTopics(ByVal MyInsp As InspectorWrapper, ByVal oMail As Object) As Boolean
         ' CI strings can be different length for the same reply chain
         Dim strRoute As String = "a"
         Try

@@ -112,25 +112,25 @@ Friend Module InteropForms
          ' Strings
          x0189("Language")
          Frm.SimpleFolderBrowser = x0786
-         Frm.FormTitle = LanReg.x0488.ResString(57, ILang.ResStringType.RSCaptions)
-         Frm.OutlookFolderButton = LanReg.x0488.ResString(8, ILang.ResStringType.RSCaptions)
-         Frm.OKBtn = LanReg.x0488.ResString(58, ILang.ResStringType.RSCaptions)
-         Frm.CancelBtn = LanReg.x0488.ResString(47, ILang.ResStringType.RSCaptions)
-         Frm.OutlookFolderLabel = LanReg.x0488.ResString(60, ILang.ResStringType.RSCaptions)
-         Frm.OutlookSubfoldersCheckbox = LanReg.x0488.ResString(68, ILang.ResStringType.RSCaptions)
-         Frm.WindowsFolderLabel = LanReg.x0488.ResString(61, ILang.ResStringType.RSCaptions)
-         Frm.BrowseFolderCaption = LanReg.x0488.ResString(112, ILang.ResStringType.RSCaptions)
-         Frm.AttachmentsSaveCheckbox = LanReg.x0488.ResString(53, ILang.ResStringType.RSCaptions)
-         Frm.AttachmentsSaveTooltip = LanReg.x0488.ResString(150)
-         Frm.PeriodCheckbox = LanReg.x0488.ResString(180, ILang.ResStringType.RSCaptions)
-         Frm.PeriodFromLabel = LanReg.x0488.ResString(181, ILang.ResStringType.RSCaptions)
-         Frm.PeriodTillLabel = LanReg.x0488.ResString(182, ILang.ResStringType.RSCaptions)
-         Frm.ExternalErrorMsg = LanReg.x0488.ResString(7, ILang.ResStringType.RSMsgBoxes)
-         Frm.InvalidPathErrorMsg = LanReg.x0488.ResString(11, ILang.ResStringType.RSMsgBoxes)
-         Frm.PathTooLongErrorMsg = LanReg.x0488.ResString(87, ILang.ResStringType.RSMsgBoxes)
-         Frm.InvalidOutlookFolderMsg = LanReg.x0488.ResString(9, ILang.ResStringType.RSConstants, StringManipulations.MyReplace(LanReg.x0488.ResString(8, ILang.ResStringType.RSCaptions), "&", "", CompareMethod.Binary))
-         Frm.RangeFromLabel = LanReg.x0488.ResString(181, ILang.ResStringType.RSCaptions)
-         Frm.RangeTillLabel = LanReg.x0488.ResString(182, ILang.ResStringType.RSCaptions)
+         Frm.FormTitle = LanReg.LAN.ResString(57, ILang.ResStringType.RSCaptions)
+         Frm.OutlookFolderButton = LanReg.LAN.ResString(8, ILang.ResStringType.RSCaptions)
+         Frm.OKBtn = LanReg.LAN.ResString(58, ILang.ResStringType.RSCaptions)
+         Frm.CancelBtn = LanReg.LAN.ResString(47, ILang.ResStringType.RSCaptions)
+         Frm.OutlookFolderLabel = LanReg.LAN.ResString(60, ILang.ResStringType.RSCaptions)
+         Frm.OutlookSubfoldersCheckbox = LanReg.LAN.ResString(68, ILang.ResStringType.RSCaptions)
+         Frm.WindowsFolderLabel = LanReg.LAN.ResString(61, ILang.ResStringType.RSCaptions)
+         Frm.BrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
+         Frm.AttachmentsSaveCheckbox = LanReg.LAN.ResString(53, ILang.ResStringType.RSCaptions)
+         Frm.AttachmentsSaveTooltip = LanReg.LAN.ResString(150)
+         Frm.PeriodCheckbox = LanReg.LAN.ResString(180, ILang.ResStringType.RSCaptions)
+         Frm.PeriodFromLabel = LanReg.LAN.ResString(181, ILang.ResStringType.RSCaptions)
+         Frm.PeriodTillLabel = LanReg.LAN.ResString(182, ILang.ResStringType.RSCaptions)
+         Frm.ExternalErrorMsg = LanReg.LAN.ResString(7, ILang.ResStringType.RSMsgBoxes)
+         Frm.InvalidPathErrorMsg = LanReg.LAN.ResString(11, ILang.ResStringType.RSMsgBoxes)
+         Frm.PathTooLongErrorMsg = LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes)
+         Frm.InvalidOutlookFolderMsg = LanReg.LAN.ResString(9, ILang.ResStringType.RSConstants, StringManipulations.MyReplace(LanReg.LAN.ResString(8, ILang.ResStringType.RSCaptions), "&", "", CompareMethod.Binary))
+         Frm.RangeFromLabel = LanReg.LAN.ResString(181, ILang.ResStringType.RSCaptions)
+         Frm.RangeTillLabel = LanReg.LAN.ResString(182, ILang.ResStringType.RSCaptions)
          Frm.RangeLabel = "Range"
          Frm.RangeVisible = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ManyToFileRange", "False").ToLower() = "true"
          ' Values
@@ -209,19 +209,19 @@ Friend Module InteropForms
 
          With frmLegacy
             .SimpleFolderBrowser = x0786
-            .FormTitle = LanReg.x0488.ResString(67, ILang.ResStringType.RSCaptions)
-            .WindowsFolderLabel = LanReg.x0488.ResString(138, ILang.ResStringType.RSCaptions)
-            .BrowseFolderCaption = LanReg.x0488.ResString(112, ILang.ResStringType.RSCaptions)
-            .FastLabel = LanReg.x0488.ResString(231, ILang.ResStringType.RSCaptions)
-            .FilesLabel = LanReg.x0488.ResString(51, ILang.ResStringType.RSConstants)
-            .AttachmentsSaveLabel = LanReg.x0488.ResString(53, ILang.ResStringType.RSCaptions)
-            .AttachmentsSaveTooltip = LanReg.x0488.ResString(150)
-            .SubdirsLabel = LanReg.x0488.ResString(68, ILang.ResStringType.RSCaptions)
-            .OKBtn = LanReg.x0488.ResString(58, ILang.ResStringType.RSCaptions)
-            .CancelBtn = LanReg.x0488.ResString(47, ILang.ResStringType.RSCaptions)
-            .InvalidPathErrorMsg = LanReg.x0488.ResString(11, ILang.ResStringType.RSMsgBoxes)
-            .NotFoundErrorMsg = LanReg.x0488.ResString(10, ILang.ResStringType.RSMsgBoxes)
-            .ExternalErrorMsg = LanReg.x0488.ResString(7, ILang.ResStringType.RSMsgBoxes)
+            .FormTitle = LanReg.LAN.ResString(67, ILang.ResStringType.RSCaptions)
+            .WindowsFolderLabel = LanReg.LAN.ResString(138, ILang.ResStringType.RSCaptions)
+            .BrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
+            .FastLabel = LanReg.LAN.ResString(231, ILang.ResStringType.RSCaptions)
+            .FilesLabel = LanReg.LAN.ResString(51, ILang.ResStringType.RSConstants)
+            .AttachmentsSaveLabel = LanReg.LAN.ResString(53, ILang.ResStringType.RSCaptions)
+            .AttachmentsSaveTooltip = LanReg.LAN.ResString(150)
+            .SubdirsLabel = LanReg.LAN.ResString(68, ILang.ResStringType.RSCaptions)
+            .OKBtn = LanReg.LAN.ResString(58, ILang.ResStringType.RSCaptions)
+            .CancelBtn = LanReg.LAN.ResString(47, ILang.ResStringType.RSCaptions)
+            .InvalidPathErrorMsg = LanReg.LAN.ResString(11, ILang.ResStringType.RSMsgBoxes)
+            .NotFoundErrorMsg = LanReg.LAN.ResString(10, ILang.ResStringType.RSMsgBoxes)
+            .ExternalErrorMsg = LanReg.LAN.ResString(7, ILang.ResStringType.RSMsgBoxes)
 
             ' Values
             PublicValues.x0792 = False
@@ -271,8 +271,8 @@ Friend Module InteropForms
 
       With frmLicense
          ' Teksten
-         .FormTitle = LanReg.x0488.ResString(162, ILang.ResStringType.RSCaptions)
-         .ExitBtn = LanReg.x0488.ResString(163, ILang.ResStringType.RSCaptions)
+         .FormTitle = LanReg.LAN.ResString(162, ILang.ResStringType.RSCaptions)
+         .ExitBtn = LanReg.LAN.ResString(163, ILang.ResStringType.RSCaptions)
 
          ' Waarden
          .LicenseTextFile = LicenseFile
@@ -312,18 +312,18 @@ Err_Handler:
          ' restore them. Both conditions restore, and an error also makes the call return False.
          With frmRegistration
             ' Teksten
-            .FormTitle = LanReg.x0488.ResString(104, ILang.ResStringType.RSCaptions)
-            .NameLabelCaption = LanReg.x0488.ResString(105, ILang.ResStringType.RSCaptions)
-            .RegKeyLabelCaption = LanReg.x0488.ResString(106, ILang.ResStringType.RSCaptions)
-            .OKButtonLabel = LanReg.x0488.ResString(107, ILang.ResStringType.RSCaptions)
-            .CancelButtonLabel = LanReg.x0488.ResString(108, ILang.ResStringType.RSCaptions)
+            .FormTitle = LanReg.LAN.ResString(104, ILang.ResStringType.RSCaptions)
+            .NameLabelCaption = LanReg.LAN.ResString(105, ILang.ResStringType.RSCaptions)
+            .RegKeyLabelCaption = LanReg.LAN.ResString(106, ILang.ResStringType.RSCaptions)
+            .OKButtonLabel = LanReg.LAN.ResString(107, ILang.ResStringType.RSCaptions)
+            .CancelButtonLabel = LanReg.LAN.ResString(108, ILang.ResStringType.RSCaptions)
 
             ' Waarden
             .AccountInfo = DefaultAccountInfo()
             .MailToFileVersion = CurrentAppVersion()
             .txtName.Text = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RegINaamW", "")
-            .chkLicense.Text = LanReg.x0488.ResString(233, ILang.ResStringType.RSCaptions)
-            .lnkLicense.Text = LanReg.x0488.ResString(234, ILang.ResStringType.RSCaptions)
+            .chkLicense.Text = LanReg.LAN.ResString(233, ILang.ResStringType.RSCaptions)
+            .lnkLicense.Text = LanReg.LAN.ResString(234, ILang.ResStringType.RSCaptions)
 
             ' Form operation
             .Initialize()
@@ -392,44 +392,44 @@ Err_Handler:
 
             If Not SettingsLoadedOnce Then
                ' Teksten
-               .FormTitle = LanReg.x0488.ResString(213, ILang.ResStringType.RSCaptions).Replace("&", "")
+               .FormTitle = LanReg.LAN.ResString(213, ILang.ResStringType.RSCaptions).Replace("&", "")
                .SimpleFolderBrowser = x0786
                x0190("SetValues", "False")
-               .gbxOLSettingsCaption = LanReg.x0488.ResString(37, ILang.ResStringType.RSConstants)
-               .lblSaveScreenCaption = LanReg.x0488.ResString(95, ILang.ResStringType.RSCaptions)
-               .cboSaveScreenTooltip = LanReg.x0488.ResString(145, ILang.ResStringType.RSCaptions)
-               .lblActionOnSendCaption = LanReg.x0488.ResString(91, ILang.ResStringType.RSCaptions)
-               .cboActionOnSendTooltip = LanReg.x0488.ResString(146, ILang.ResStringType.RSCaptions)
-               .lblSaveInOLCaption = LanReg.x0488.ResString(93, ILang.ResStringType.RSCaptions)
-               .cboSaveInOLTooltip = LanReg.x0488.ResString(147, ILang.ResStringType.RSCaptions)
-               .lblInitialSelectionCaption = LanReg.x0488.ResString(45, ILang.ResStringType.RSConstants)
-               .gbxSaveSettingsCaption = LanReg.x0488.ResString(38, ILang.ResStringType.RSConstants)
-               .lblDateFirstCaption = LanReg.x0488.ResString(141, ILang.ResStringType.RSCaptions)
-               .cboDateFirstTooltip = LanReg.x0488.ResString(148, ILang.ResStringType.RSCaptions)
-               .lblDatePrefixCaption = LanReg.x0488.ResString(183, ILang.ResStringType.RSCaptions)
-               .txtDatePrefixTooltip = LanReg.x0488.ResString(184, ILang.ResStringType.RSCaptions)
-               .lblJolietStorageCaption = LanReg.x0488.ResString(89, ILang.ResStringType.RSCaptions)
-               .cboJolietStorageTooltip = LanReg.x0488.ResString(149, ILang.ResStringType.RSCaptions)
-               .lblAttachSeparateCaption = LanReg.x0488.ResString(92, ILang.ResStringType.RSCaptions)
-               .cboAttachSeparateTooltip = LanReg.x0488.ResString(150, ILang.ResStringType.RSCaptions)
-               .lblRenameAttachmentsCaption = LanReg.x0488.ResString(90, ILang.ResStringType.RSCaptions)
-               .cboRenameAttachmentsTooltip = LanReg.x0488.ResString(151, ILang.ResStringType.RSCaptions)
-               .gbxSaveLocationsCaption = LanReg.x0488.ResString(39, ILang.ResStringType.RSConstants)
-               .lblSaveLocationCaption = LanReg.x0488.ResString(193, ILang.ResStringType.RSCaptions)
-               .SaveDir1Label = LanReg.x0488.ResString(99, ILang.ResStringType.RSCaptions)
-               .SaveDir2Label = LanReg.x0488.ResString(100, ILang.ResStringType.RSCaptions)
-               .SaveDirShortcutsLabel = LanReg.x0488.ResString(63, ILang.ResStringType.RSCaptions)
-               .SaveDir3Label = LanReg.x0488.ResString(101, ILang.ResStringType.RSCaptions)
-               .btnOKCaption = LanReg.x0488.ResString(58, ILang.ResStringType.RSCaptions)
-               .btnCancelCaption = LanReg.x0488.ResString(72, ILang.ResStringType.RSCaptions)
-               .ShortcutTooltip = LanReg.x0488.ResString(47, ILang.ResStringType.RSConstants)
-               .BrowseFolderCaption = LanReg.x0488.ResString(112, ILang.ResStringType.RSCaptions)
-               .saveDir1ErrorMsg = LanReg.x0488.ResString(34, ILang.ResStringType.RSErrors, LanReg.x0488.ResString(99, ILang.ResStringType.RSCaptions))
-               .saveDir2ErrorMsg = LanReg.x0488.ResString(34, ILang.ResStringType.RSErrors, LanReg.x0488.ResString(100, ILang.ResStringType.RSCaptions))
-               .saveDirShortcutsErrorMsg = LanReg.x0488.ResString(34, ILang.ResStringType.RSErrors, LanReg.x0488.ResString(188, ILang.ResStringType.RSCaptions))
-               .saveDir3ErrorMsg = LanReg.x0488.ResString(34, ILang.ResStringType.RSErrors, LanReg.x0488.ResString(101, ILang.ResStringType.RSCaptions))
-               .PrefixErrMsg = LanReg.x0488.ResString(44, ILang.ResStringType.RSErrors, LanReg.x0488.ResString(183, ILang.ResStringType.RSCaptions)) & vbCrLf & " " & LanReg.x0488.ResString(69, ILang.ResStringType.RSMsgBoxes) & vbCrLf & " " & Options.ValidDateChars & vbCrLf & vbCrLf & LanReg.x0488.ResString(201, ILang.ResStringType.RSMsgBoxes)
-               .SharepointErrMsg = LanReg.x0488.ResString(205, ILang.ResStringType.RSMsgBoxes) & LanReg.x0488.ResString(101, ILang.ResStringType.RSCaptions)
+               .gbxOLSettingsCaption = LanReg.LAN.ResString(37, ILang.ResStringType.RSConstants)
+               .lblSaveScreenCaption = LanReg.LAN.ResString(95, ILang.ResStringType.RSCaptions)
+               .cboSaveScreenTooltip = LanReg.LAN.ResString(145, ILang.ResStringType.RSCaptions)
+               .lblActionOnSendCaption = LanReg.LAN.ResString(91, ILang.ResStringType.RSCaptions)
+               .cboActionOnSendTooltip = LanReg.LAN.ResString(146, ILang.ResStringType.RSCaptions)
+               .lblSaveInOLCaption = LanReg.LAN.ResString(93, ILang.ResStringType.RSCaptions)
+               .cboSaveInOLTooltip = LanReg.LAN.ResString(147, ILang.ResStringType.RSCaptions)
+               .lblInitialSelectionCaption = LanReg.LAN.ResString(45, ILang.ResStringType.RSConstants)
+               .gbxSaveSettingsCaption = LanReg.LAN.ResString(38, ILang.ResStringType.RSConstants)
+               .lblDateFirstCaption = LanReg.LAN.ResString(141, ILang.ResStringType.RSCaptions)
+               .cboDateFirstTooltip = LanReg.LAN.ResString(148, ILang.ResStringType.RSCaptions)
+               .lblDatePrefixCaption = LanReg.LAN.ResString(183, ILang.ResStringType.RSCaptions)
+               .txtDatePrefixTooltip = LanReg.LAN.ResString(184, ILang.ResStringType.RSCaptions)
+               .lblJolietStorageCaption = LanReg.LAN.ResString(89, ILang.ResStringType.RSCaptions)
+               .cboJolietStorageTooltip = LanReg.LAN.ResString(149, ILang.ResStringType.RSCaptions)
+               .lblAttachSeparateCaption = LanReg.LAN.ResString(92, ILang.ResStringType.RSCaptions)
+               .cboAttachSeparateTooltip = LanReg.LAN.ResString(150, ILang.ResStringType.RSCaptions)
+               .lblRenameAttachmentsCaption = LanReg.LAN.ResString(90, ILang.ResStringType.RSCaptions)
+               .cboRenameAttachmentsTooltip = LanReg.LAN.ResString(151, ILang.ResStringType.RSCaptions)
+               .gbxSaveLocationsCaption = LanReg.LAN.ResString(39, ILang.ResStringType.RSConstants)
+               .lblSaveLocationCaption = LanReg.LAN.ResString(193, ILang.ResStringType.RSCaptions)
+               .SaveDir1Label = LanReg.LAN.ResString(99, ILang.ResStringType.RSCaptions)
+               .SaveDir2Label = LanReg.LAN.ResString(100, ILang.ResStringType.RSCaptions)
+               .SaveDirShortcutsLabel = LanReg.LAN.ResString(63, ILang.ResStringType.RSCaptions)
+               .SaveDir3Label = LanReg.LAN.ResString(101, ILang.ResStringType.RSCaptions)
+               .btnOKCaption = LanReg.LAN.ResString(58, ILang.ResStringType.RSCaptions)
+               .btnCancelCaption = LanReg.LAN.ResString(72, ILang.ResStringType.RSCaptions)
+               .ShortcutTooltip = LanReg.LAN.ResString(47, ILang.ResStringType.RSConstants)
+               .BrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
+               .saveDir1ErrorMsg = LanReg.LAN.ResString(34, ILang.ResStringType.RSErrors, LanReg.LAN.ResString(99, ILang.ResStringType.RSCaptions))
+               .saveDir2ErrorMsg = LanReg.LAN.ResString(34, ILang.ResStringType.RSErrors, LanReg.LAN.ResString(100, ILang.ResStringType.RSCaptions))
+               .saveDirShortcutsErrorMsg = LanReg.LAN.ResString(34, ILang.ResStringType.RSErrors, LanReg.LAN.ResString(188, ILang.ResStringType.RSCaptions))
+               .saveDir3ErrorMsg = LanReg.LAN.ResString(34, ILang.ResStringType.RSErrors, LanReg.LAN.ResString(101, ILang.ResStringType.RSCaptions))
+               .PrefixErrMsg = LanReg.LAN.ResString(44, ILang.ResStringType.RSErrors, LanReg.LAN.ResString(183, ILang.ResStringType.RSCaptions)) & vbCrLf & " " & LanReg.LAN.ResString(69, ILang.ResStringType.RSMsgBoxes) & vbCrLf & " " & Options.ValidDateChars & vbCrLf & vbCrLf & LanReg.LAN.ResString(201, ILang.ResStringType.RSMsgBoxes)
+               .SharepointErrMsg = LanReg.LAN.ResString(205, ILang.ResStringType.RSMsgBoxes) & LanReg.LAN.ResString(101, ILang.ResStringType.RSCaptions)
 
                ' Messages are suppressed while the form is filled and allowed again just before it
                ' is shown.
@@ -454,31 +454,31 @@ Err_Handler:
                ' The list order must follow the numeric Language values, because the index is
                ' taken straight from LanReg.x0488.Language.
                .cboLanguageValues = "NL;EN;DE;FR;PL"
-               .cboLanguageIndex = LanReg.x0488.Language
+               .cboLanguageIndex = LanReg.LAN.Language
             End If
             ' Combo lists are passed as ";"-separated strings, so a localized entry containing ";"
             ' would split into two entries.
-            .cboActionOnSendValues = LanReg.x0488.ResString(39, ILang.ResStringType.RSCaptions) & ";" _
-                                       & LanReg.x0488.ResString(142, ILang.ResStringType.RSCaptions)
-            .cboSaveInOLValues = LanReg.x0488.ResString(16, ILang.ResStringType.RSConstants) & ";" _
-                                   & LanReg.x0488.ResString(17, ILang.ResStringType.RSConstants) & ";" _
-                                   & LanReg.x0488.ResString(18, ILang.ResStringType.RSConstants)
-            .cboInitialSelectionValues = LanReg.x0488.ResString(46, ILang.ResStringType.RSConstants) & ";" _
-                                           & LanReg.x0488.ResString(99, ILang.ResStringType.RSCaptions) & ";" _
-                                           & LanReg.x0488.ResString(100, ILang.ResStringType.RSCaptions) & ";" _
-                                           & LanReg.x0488.ResString(188, ILang.ResStringType.RSCaptions) & ";" _
-                                           & LanReg.x0488.ResString(101, ILang.ResStringType.RSCaptions) & ";" _
-                                           & LanReg.x0488.ResString(212, ILang.ResStringType.RSCaptions)
-            .cboDateFirstValues = LanReg.x0488.ResString(40, ILang.ResStringType.RSConstants) & ";" _
-                                    & LanReg.x0488.ResString(41, ILang.ResStringType.RSConstants) & ";" _
-                                    & LanReg.x0488.ResString(44, ILang.ResStringType.RSConstants)
+            .cboActionOnSendValues = LanReg.LAN.ResString(39, ILang.ResStringType.RSCaptions) & ";" _
+                                       & LanReg.LAN.ResString(142, ILang.ResStringType.RSCaptions)
+            .cboSaveInOLValues = LanReg.LAN.ResString(16, ILang.ResStringType.RSConstants) & ";" _
+                                   & LanReg.LAN.ResString(17, ILang.ResStringType.RSConstants) & ";" _
+                                   & LanReg.LAN.ResString(18, ILang.ResStringType.RSConstants)
+            .cboInitialSelectionValues = LanReg.LAN.ResString(46, ILang.ResStringType.RSConstants) & ";" _
+                                           & LanReg.LAN.ResString(99, ILang.ResStringType.RSCaptions) & ";" _
+                                           & LanReg.LAN.ResString(100, ILang.ResStringType.RSCaptions) & ";" _
+                                           & LanReg.LAN.ResString(188, ILang.ResStringType.RSCaptions) & ";" _
+                                           & LanReg.LAN.ResString(101, ILang.ResStringType.RSCaptions) & ";" _
+                                           & LanReg.LAN.ResString(212, ILang.ResStringType.RSCaptions)
+            .cboDateFirstValues = LanReg.LAN.ResString(40, ILang.ResStringType.RSConstants) & ";" _
+                                    & LanReg.LAN.ResString(41, ILang.ResStringType.RSConstants) & ";" _
+                                    & LanReg.LAN.ResString(44, ILang.ResStringType.RSConstants)
             .txtDatePrefixValue = REG.PrefixDate
-            .cboJolietStorageValues = LanReg.x0488.ResString(42, ILang.ResStringType.RSConstants) & ";" & LanReg.x0488.ResString(43, ILang.ResStringType.RSConstants)
-            .cboAttachSeparateValues = LanReg.x0488.ResString(22, ILang.ResStringType.RSConstants) & ";" _
-                                         & LanReg.x0488.ResString(23, ILang.ResStringType.RSConstants) & ";" _
-                                         & LanReg.x0488.ResString(24, ILang.ResStringType.RSConstants)
-            .cboRenameAttachmentsValues = LanReg.x0488.ResString(143, ILang.ResStringType.RSCaptions) & ";" _
-                                            & LanReg.x0488.ResString(144, ILang.ResStringType.RSCaptions)
+            .cboJolietStorageValues = LanReg.LAN.ResString(42, ILang.ResStringType.RSConstants) & ";" & LanReg.LAN.ResString(43, ILang.ResStringType.RSConstants)
+            .cboAttachSeparateValues = LanReg.LAN.ResString(22, ILang.ResStringType.RSConstants) & ";" _
+                                         & LanReg.LAN.ResString(23, ILang.ResStringType.RSConstants) & ";" _
+                                         & LanReg.LAN.ResString(24, ILang.ResStringType.RSConstants)
+            .cboRenameAttachmentsValues = LanReg.LAN.ResString(143, ILang.ResStringType.RSCaptions) & ";" _
+                                            & LanReg.LAN.ResString(144, ILang.ResStringType.RSCaptions)
             .SaveDir1Value = REG.RootKlPr
             .SaveDir2Value = REG.RootCorr
             .SaveDirShortcutsValue = M2FMetaCollect.GetShortcutFolder
@@ -609,9 +609,9 @@ Err_Handler:
             Dim DummyType As Integer = 0
 
             If Meta.ItemSending Then
-               FriendlyName = LanReg.x0488.ResString(88, ILang.ResStringType.RSCaptions)
+               FriendlyName = LanReg.LAN.ResString(88, ILang.ResStringType.RSCaptions)
             Else
-               FriendlyName = LanReg.x0488.ResString(54, ILang.ResStringType.RSCaptions)
+               FriendlyName = LanReg.LAN.ResString(54, ILang.ResStringType.RSCaptions)
             End If
 
             With Meta.FCCommon
@@ -641,7 +641,7 @@ Err_Handler:
                ' Splitting on "%&^" turns the string into four arguments for message 34: Folder
                ' followed by three line breaks. A path containing "%&^" would be split as well. On
                ' Yes the nearest existing parent is used, which is "" when there is none.
-               OKAndere = MsgBox(LanReg.x0488.ResString(34, ILang.ResStringType.RSMsgBoxes, Split(Folder & "%&^" & vbCrLf & "%&^" & vbCrLf & "%&^" & vbCrLf, "%&^")), vbQuestion + vbYesNo) = vbYes
+               OKAndere = MsgBox(LanReg.LAN.ResString(34, ILang.ResStringType.RSMsgBoxes, Split(Folder & "%&^" & vbCrLf & "%&^" & vbCrLf & "%&^" & vbCrLf, "%&^")), vbQuestion + vbYesNo) = vbYes
                If OKAndere Then
                   Folder = HigherFolder(Folder)
                End If
@@ -665,7 +665,7 @@ Err_Handler:
                   ' This branch uses FolderBrowserDialog1 of frmInteractor, which only
                   ' InteropFormAvailable(M2FForm.Interact) creates. That form must exist before a
                   ' multi-mail save.
-                  SelectedPath = BrowseFolder(Nothing, frmInteractor.FolderBrowserDialog1, Folder, LanReg.x0488.ResString(54, ILang.ResStringType.RSCaptions))
+                  SelectedPath = BrowseFolder(Nothing, frmInteractor.FolderBrowserDialog1, Folder, LanReg.LAN.ResString(54, ILang.ResStringType.RSCaptions))
                Else
                   Using Dlg As New CommonSaveFileDialog()
                      Dlg.EnsureFileExists = False
@@ -685,12 +685,12 @@ Err_Handler:
                      ' SaveAtt receives.
                      If M2FMetaCollect.GetSaveAttValue() Then
                         ' Select filter for save attachements
-                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.x0488.ResString(14, ILang.ResStringType.RSConstants), "*.msg"))
-                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.x0488.ResString(13, ILang.ResStringType.RSConstants), "*.msg"))
+                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.LAN.ResString(14, ILang.ResStringType.RSConstants), "*.msg"))
+                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.LAN.ResString(13, ILang.ResStringType.RSConstants), "*.msg"))
                      Else
                         ' Filter for no attachements save
-                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.x0488.ResString(13, ILang.ResStringType.RSConstants), "*.msg"))
-                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.x0488.ResString(14, ILang.ResStringType.RSConstants), "*.msg"))
+                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.LAN.ResString(13, ILang.ResStringType.RSConstants), "*.msg"))
+                        Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.LAN.ResString(14, ILang.ResStringType.RSConstants), "*.msg"))
 
                      End If
                      ' Initial Directory of Common Save Dialog
@@ -740,7 +740,7 @@ Err_Handler:
                         .SaveAtt = Conversions.LongToBool(DummyType)
                      End If
 
-                     SelectedPath = M2FLib.x0040(SelectedPath, False)
+                     SelectedPath = M2FLib.GoodPath(SelectedPath, False)
                      .MapFldr = SelectedPath
                   End With
 
@@ -785,10 +785,10 @@ Err_Handler:
             '#######################################
             ' Stap #300: Browse dialog tonen
             '#######################################
-            frmDialogs.BrowseDirTitle = LanReg.x0488.ResString(54, ILang.ResStringType.RSCaptions)
+            frmDialogs.BrowseDirTitle = LanReg.LAN.ResString(54, ILang.ResStringType.RSCaptions)
             frmDialogs.BrowseDirSelectedPath = SelectedPath
             If frmDialogs.ShowBrowseDirs Then
-               Meta.FCCommon.MapFldr = M2FLib.x0040(frmDialogs.BrowseDirSelectedPath, True)
+               Meta.FCCommon.MapFldr = M2FLib.GoodPath(frmDialogs.BrowseDirSelectedPath, True)
                With Meta.FCOutput
                   .Cancel = False
                   .x0429 = False
@@ -865,25 +865,25 @@ Err_Handler:
          With frmDragNDrop
             ' Teksten
             x0189("Taal")
-            .lblDirSaveIn = LanReg.x0488.ResString(139, ILang.ResStringType.RSCaptions)
-            .lblDirShortcuts = LanReg.x0488.ResString(63, ILang.ResStringType.RSCaptions) & ":"
-            .OutlookKeepLabel = LanReg.x0488.ResString(50, ILang.ResStringType.RSCaptions)
-            .OutlookKeepTooltip = LanReg.x0488.ResString(65, ILang.ResStringType.RSCaptions)
-            .AttachmentsSaveCheckbox = LanReg.x0488.ResString(53, ILang.ResStringType.RSCaptions)
-            .AttachmentsSaveTooltip = LanReg.x0488.ResString(150)
-            .DropBoxLabel = LanReg.x0488.ResString(39, ILang.ResStringType.RSCommon)
-            .DragDropTooltip = LanReg.x0488.ResString(40, ILang.ResStringType.RSCommon)
-            .CancelLabel = LanReg.x0488.ResString(5, ILang.ResStringType.RSCaptions)
-            .txtCancelled = LanReg.x0488.ResString(41, ILang.ResStringType.RSCommon)
-            .txtEnterDirFirst = LanReg.x0488.ResString(50, ILang.ResStringType.RSCommon)
-            .txtDirNotFound = LanReg.x0488.ResString(42, ILang.ResStringType.RSCommon)
-            .txtErrorFirstItem = LanReg.x0488.ResString(43, ILang.ResStringType.RSCommon)
-            .txtOneMoment = LanReg.x0488.ResString(44, ILang.ResStringType.RSCommon)
-            .txtProcessingItem = LanReg.x0488.ResString(45, ILang.ResStringType.RSCommon)
-            .txtReady = LanReg.x0488.ResString(46, ILang.ResStringType.RSCommon)
-            .txtBrowseFolderCaption = LanReg.x0488.ResString(112, ILang.ResStringType.RSCaptions)
-            .txtSelectValidItems = LanReg.x0488.ResString(47, ILang.ResStringType.RSCommon)
-            .txtTooManyItems = LanReg.x0488.ResString(48, ILang.ResStringType.RSCommon)
+            .lblDirSaveIn = LanReg.LAN.ResString(139, ILang.ResStringType.RSCaptions)
+            .lblDirShortcuts = LanReg.LAN.ResString(63, ILang.ResStringType.RSCaptions) & ":"
+            .OutlookKeepLabel = LanReg.LAN.ResString(50, ILang.ResStringType.RSCaptions)
+            .OutlookKeepTooltip = LanReg.LAN.ResString(65, ILang.ResStringType.RSCaptions)
+            .AttachmentsSaveCheckbox = LanReg.LAN.ResString(53, ILang.ResStringType.RSCaptions)
+            .AttachmentsSaveTooltip = LanReg.LAN.ResString(150)
+            .DropBoxLabel = LanReg.LAN.ResString(39, ILang.ResStringType.RSCommon)
+            .DragDropTooltip = LanReg.LAN.ResString(40, ILang.ResStringType.RSCommon)
+            .CancelLabel = LanReg.LAN.ResString(5, ILang.ResStringType.RSCaptions)
+            .txtCancelled = LanReg.LAN.ResString(41, ILang.ResStringType.RSCommon)
+            .txtEnterDirFirst = LanReg.LAN.ResString(50, ILang.ResStringType.RSCommon)
+            .txtDirNotFound = LanReg.LAN.ResString(42, ILang.ResStringType.RSCommon)
+            .txtErrorFirstItem = LanReg.LAN.ResString(43, ILang.ResStringType.RSCommon)
+            .txtOneMoment = LanReg.LAN.ResString(44, ILang.ResStringType.RSCommon)
+            .txtProcessingItem = LanReg.LAN.ResString(45, ILang.ResStringType.RSCommon)
+            .txtReady = LanReg.LAN.ResString(46, ILang.ResStringType.RSCommon)
+            .txtBrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
+            .txtSelectValidItems = LanReg.LAN.ResString(47, ILang.ResStringType.RSCommon)
+            .txtTooManyItems = LanReg.LAN.ResString(48, ILang.ResStringType.RSCommon)
 
             ' Waarden
             x0189("Waarden")
@@ -944,55 +944,55 @@ Err_Handler:
                TraceSteps &= "c"
                x0189("Begin Initializing")
                .SimpleFolderBrowser = x0786
-               .lblDir1RadioButton = LanReg.x0488.ResString(189, ILang.ResStringType.RSCaptions)
-               .lblDir2RadioButton = LanReg.x0488.ResString(190, ILang.ResStringType.RSCaptions)
-               .lblFavsRadioButton = LanReg.x0488.ResString(187, ILang.ResStringType.RSCaptions)
-               .lblDir3RadioButton = LanReg.x0488.ResString(191, ILang.ResStringType.RSCaptions)
-               .lblPrev1RadioButton = LanReg.x0488.ResString(192, ILang.ResStringType.RSCaptions)
-               .lblPrev2RadioButton = LanReg.x0488.ResString(179, ILang.ResStringType.RSCaptions)
-               .lblDirSaveIn = LanReg.x0488.ResString(139, ILang.ResStringType.RSCaptions)
-               .lblBtnSave = LanReg.x0488.ResString(45, ILang.ResStringType.RSCaptions)
-               .lblBtnDontSave = LanReg.x0488.ResString(46, ILang.ResStringType.RSCaptions)
-               .lblBtnCancel = LanReg.x0488.ResString(47, ILang.ResStringType.RSCaptions)
-               .lblSubjectText = LanReg.x0488.ResString(48, ILang.ResStringType.RSCaptions)
-               .lblChkSubjectMail = LanReg.x0488.ResString(194, ILang.ResStringType.RSCaptions)
-               .lblChkSubjectParent = LanReg.x0488.ResString(49, ILang.ResStringType.RSCaptions)
-               .lblSaveInOl = LanReg.x0488.ResString(50, ILang.ResStringType.RSCaptions)
-               .lblSaveInOlTooltip = LanReg.x0488.ResString(65, ILang.ResStringType.RSCaptions)
-               .lblSaveInOlParent = LanReg.x0488.ResString(195, ILang.ResStringType.RSCaptions)
-               .lblSaveInOlParentTooltip = LanReg.x0488.ResString(65, ILang.ResStringType.RSCaptions)
-               .lblSaveAtt = LanReg.x0488.ResString(53, ILang.ResStringType.RSCaptions)
-               .lblSaveAttTooltip = LanReg.x0488.ResString(150)
-               .lblSaveAttParent = LanReg.x0488.ResString(196, ILang.ResStringType.RSCaptions)
-               .lblSaveAttParentTooltip = LanReg.x0488.ResString(150)
-               .lblRemoveAtts = LanReg.x0488.ResString(214, ILang.ResStringType.RSCaptions)
-               .lblRemoveAttsParent = LanReg.x0488.ResString(214, ILang.ResStringType.RSCaptions)
-               .lblRemoveAttsTooltip = LanReg.x0488.ResString(251, ILang.ResStringType.RSCaptions)
-               .lblRemoveAttsParentTooltip = LanReg.x0488.ResString(251, ILang.ResStringType.RSCaptions)
-               .lblName = LanReg.x0488.ResString(249, ILang.ResStringType.RSCaptions)
-               .lblNameParent = LanReg.x0488.ResString(249, ILang.ResStringType.RSCaptions)
-               .lblNameTooltip = LanReg.x0488.ResString(250, ILang.ResStringType.RSCaptions)
-               .lblNameParentTooltip = LanReg.x0488.ResString(250, ILang.ResStringType.RSCaptions)
+               .lblDir1RadioButton = LanReg.LAN.ResString(189, ILang.ResStringType.RSCaptions)
+               .lblDir2RadioButton = LanReg.LAN.ResString(190, ILang.ResStringType.RSCaptions)
+               .lblFavsRadioButton = LanReg.LAN.ResString(187, ILang.ResStringType.RSCaptions)
+               .lblDir3RadioButton = LanReg.LAN.ResString(191, ILang.ResStringType.RSCaptions)
+               .lblPrev1RadioButton = LanReg.LAN.ResString(192, ILang.ResStringType.RSCaptions)
+               .lblPrev2RadioButton = LanReg.LAN.ResString(179, ILang.ResStringType.RSCaptions)
+               .lblDirSaveIn = LanReg.LAN.ResString(139, ILang.ResStringType.RSCaptions)
+               .lblBtnSave = LanReg.LAN.ResString(45, ILang.ResStringType.RSCaptions)
+               .lblBtnDontSave = LanReg.LAN.ResString(46, ILang.ResStringType.RSCaptions)
+               .lblBtnCancel = LanReg.LAN.ResString(47, ILang.ResStringType.RSCaptions)
+               .lblSubjectText = LanReg.LAN.ResString(48, ILang.ResStringType.RSCaptions)
+               .lblChkSubjectMail = LanReg.LAN.ResString(194, ILang.ResStringType.RSCaptions)
+               .lblChkSubjectParent = LanReg.LAN.ResString(49, ILang.ResStringType.RSCaptions)
+               .lblSaveInOl = LanReg.LAN.ResString(50, ILang.ResStringType.RSCaptions)
+               .lblSaveInOlTooltip = LanReg.LAN.ResString(65, ILang.ResStringType.RSCaptions)
+               .lblSaveInOlParent = LanReg.LAN.ResString(195, ILang.ResStringType.RSCaptions)
+               .lblSaveInOlParentTooltip = LanReg.LAN.ResString(65, ILang.ResStringType.RSCaptions)
+               .lblSaveAtt = LanReg.LAN.ResString(53, ILang.ResStringType.RSCaptions)
+               .lblSaveAttTooltip = LanReg.LAN.ResString(150)
+               .lblSaveAttParent = LanReg.LAN.ResString(196, ILang.ResStringType.RSCaptions)
+               .lblSaveAttParentTooltip = LanReg.LAN.ResString(150)
+               .lblRemoveAtts = LanReg.LAN.ResString(214, ILang.ResStringType.RSCaptions)
+               .lblRemoveAttsParent = LanReg.LAN.ResString(214, ILang.ResStringType.RSCaptions)
+               .lblRemoveAttsTooltip = LanReg.LAN.ResString(251, ILang.ResStringType.RSCaptions)
+               .lblRemoveAttsParentTooltip = LanReg.LAN.ResString(251, ILang.ResStringType.RSCaptions)
+               .lblName = LanReg.LAN.ResString(249, ILang.ResStringType.RSCaptions)
+               .lblNameParent = LanReg.LAN.ResString(249, ILang.ResStringType.RSCaptions)
+               .lblNameTooltip = LanReg.LAN.ResString(250, ILang.ResStringType.RSCaptions)
+               .lblNameParentTooltip = LanReg.LAN.ResString(250, ILang.ResStringType.RSCaptions)
 
-               .lblPrintMail = LanReg.x0488.ResString(197, ILang.ResStringType.RSCaptions)
-               .lblPrintMailTooltip = LanReg.x0488.ResString(199, ILang.ResStringType.RSCaptions)
-               .lblPrintMailParent = LanReg.x0488.ResString(198, ILang.ResStringType.RSCaptions)
-               .lblPrintMailParentTooltip = LanReg.x0488.ResString(199, ILang.ResStringType.RSCaptions)
+               .lblPrintMail = LanReg.LAN.ResString(197, ILang.ResStringType.RSCaptions)
+               .lblPrintMailTooltip = LanReg.LAN.ResString(199, ILang.ResStringType.RSCaptions)
+               .lblPrintMailParent = LanReg.LAN.ResString(198, ILang.ResStringType.RSCaptions)
+               .lblPrintMailParentTooltip = LanReg.LAN.ResString(199, ILang.ResStringType.RSCaptions)
 
-               .BrowseFolderCaption = LanReg.x0488.ResString(112, ILang.ResStringType.RSCaptions)
-               .ErrorMsgTypePath = LanReg.x0488.ResString(82, ILang.ResStringType.RSMsgBoxes)
-               .ErrorMsgPathTooLong = LanReg.x0488.ResString(51, ILang.ResStringType.RSErrors, 195)
-               .ErrorMsgSaveParent = LanReg.x0488.ResString(65, ILang.ResStringType.RSMsgBoxes)
-               .ExternalErrorMsg = LanReg.x0488.ResString(7, ILang.ResStringType.RSMsgBoxes)
+               .BrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
+               .ErrorMsgTypePath = LanReg.LAN.ResString(82, ILang.ResStringType.RSMsgBoxes)
+               .ErrorMsgPathTooLong = LanReg.LAN.ResString(51, ILang.ResStringType.RSErrors, 195)
+               .ErrorMsgSaveParent = LanReg.LAN.ResString(65, ILang.ResStringType.RSMsgBoxes)
+               .ExternalErrorMsg = LanReg.LAN.ResString(7, ILang.ResStringType.RSMsgBoxes)
                ' The placeholders $1 to $5 are passed as arguments so the text comes back as a
                ' template. MakeWillBePathMsg fills the same template.
-               .WillBePathMsg = LanReg.x0488.ResString(19, ILang.ResStringType.RSMsgBoxes, Split("$1%&^$2%&^$3%&^$4%&^$5", "%&^"))
-               .CannotProcess = LanReg.x0488.ResString(97, ILang.ResStringType.RSMsgBoxes)
-               .AttachmentsWillBeSavedInCaption = LanReg.x0488.ResString(215, ILang.ResStringType.RSCaptions)
-               .ErrorDirIsFile = LanReg.x0488.ResString(54, ILang.ResStringType.RSCaptions) & "." & vbCrLf & LanReg.x0488.ResString(230, ILang.ResStringType.RSCaptions)
-               .DriveNotFound = LanReg.x0488.ResString(98, ILang.ResStringType.RSMsgBoxes)
-               .ServerDirNotFound = LanReg.x0488.ResString(99, ILang.ResStringType.RSMsgBoxes)
-               .NameNotEmpty = LanReg.x0488.ResString(202, ILang.ResStringType.RSMsgBoxes)
+               .WillBePathMsg = LanReg.LAN.ResString(19, ILang.ResStringType.RSMsgBoxes, Split("$1%&^$2%&^$3%&^$4%&^$5", "%&^"))
+               .CannotProcess = LanReg.LAN.ResString(97, ILang.ResStringType.RSMsgBoxes)
+               .AttachmentsWillBeSavedInCaption = LanReg.LAN.ResString(215, ILang.ResStringType.RSCaptions)
+               .ErrorDirIsFile = LanReg.LAN.ResString(54, ILang.ResStringType.RSCaptions) & "." & vbCrLf & LanReg.LAN.ResString(230, ILang.ResStringType.RSCaptions)
+               .DriveNotFound = LanReg.LAN.ResString(98, ILang.ResStringType.RSMsgBoxes)
+               .ServerDirNotFound = LanReg.LAN.ResString(99, ILang.ResStringType.RSMsgBoxes)
+               .NameNotEmpty = LanReg.LAN.ResString(202, ILang.ResStringType.RSMsgBoxes)
 
                ' The heights are captured once, at the first initialization of this instance.
                .InitialGrpSaveHeight = .grpSave.Size.Height
@@ -1098,10 +1098,10 @@ Err_Handler:
             .ShortCutButton = Not Meta.FCInput.UseEasy
             ' Popup teksten
             If .ShortCutButton Then
-               .ShortcutToolTip = LanReg.x0488.ResString(66, ILang.ResStringType.RSCaptions)
-               .ShortcutCaption = LanReg.x0488.ResString(63, ILang.ResStringType.RSCaptions)
-               .ShortcutPrompt = LanReg.x0488.ResString(59, ILang.ResStringType.RSCaptions)
-               .ShortcutDelete = LanReg.x0488.ResString(55, ILang.ResStringType.RSMsgBoxes)
+               .ShortcutToolTip = LanReg.LAN.ResString(66, ILang.ResStringType.RSCaptions)
+               .ShortcutCaption = LanReg.LAN.ResString(63, ILang.ResStringType.RSCaptions)
+               .ShortcutPrompt = LanReg.LAN.ResString(59, ILang.ResStringType.RSCaptions)
+               .ShortcutDelete = LanReg.LAN.ResString(55, ILang.ResStringType.RSMsgBoxes)
             End If
 
             ' Form operation
@@ -1151,7 +1151,7 @@ Err_Handler:
             ' created here. When it already exists, Path stays the parent folder. A failed
             ' creation is logged and Path is unchanged.
             If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SubjectIsSubfolder", "").ToLower = "true" Then
-               Dim ExtraSubfolder As String = M2FLib.x0040(Meta.FCOutput.Path, True) & StringManipulations.FilterPathASCII(.valSubjectText)
+               Dim ExtraSubfolder As String = M2FLib.GoodPath(Meta.FCOutput.Path, True) & StringManipulations.FilterPathASCII(.valSubjectText)
                If Not System.IO.Directory.Exists(ExtraSubfolder) Then
                   Try
                      System.IO.Directory.CreateDirectory(ExtraSubfolder)
@@ -1238,19 +1238,19 @@ Err_Handler:
             End If
 
             ' Teksten
-            .FormTitle = LanReg.x0488.ResString(217, ILang.ResStringType.RSCaptions)
-            .GroupBoxCaption = LanReg.x0488.ResString(218, ILang.ResStringType.RSCaptions)
-            .MakeButtonCaption = LanReg.x0488.ResString(219, ILang.ResStringType.RSCaptions)
-            .RestoreButtonCaption = LanReg.x0488.ResString(220, ILang.ResStringType.RSCaptions)
-            .ExitButtonCaption = LanReg.x0488.ResString(221, ILang.ResStringType.RSCaptions)
-            .TextErrOccurred = LanReg.x0488.ResString(222, ILang.ResStringType.RSCaptions)
-            .TextbckQuestion = LanReg.x0488.ResString(223, ILang.ResStringType.RSCaptions)
-            .TextbckCreated = LanReg.x0488.ResString(224, ILang.ResStringType.RSCaptions)
-            .TextbckNotCreated = LanReg.x0488.ResString(225, ILang.ResStringType.RSCaptions)
-            .TextresCannot = LanReg.x0488.ResString(226, ILang.ResStringType.RSCaptions)
-            .TextresQuestion = LanReg.x0488.ResString(227, ILang.ResStringType.RSCaptions)
-            .TextresSuccess = LanReg.x0488.ResString(228, ILang.ResStringType.RSCaptions)
-            .TextresNoSuccess = LanReg.x0488.ResString(229, ILang.ResStringType.RSCaptions)
+            .FormTitle = LanReg.LAN.ResString(217, ILang.ResStringType.RSCaptions)
+            .GroupBoxCaption = LanReg.LAN.ResString(218, ILang.ResStringType.RSCaptions)
+            .MakeButtonCaption = LanReg.LAN.ResString(219, ILang.ResStringType.RSCaptions)
+            .RestoreButtonCaption = LanReg.LAN.ResString(220, ILang.ResStringType.RSCaptions)
+            .ExitButtonCaption = LanReg.LAN.ResString(221, ILang.ResStringType.RSCaptions)
+            .TextErrOccurred = LanReg.LAN.ResString(222, ILang.ResStringType.RSCaptions)
+            .TextbckQuestion = LanReg.LAN.ResString(223, ILang.ResStringType.RSCaptions)
+            .TextbckCreated = LanReg.LAN.ResString(224, ILang.ResStringType.RSCaptions)
+            .TextbckNotCreated = LanReg.LAN.ResString(225, ILang.ResStringType.RSCaptions)
+            .TextresCannot = LanReg.LAN.ResString(226, ILang.ResStringType.RSCaptions)
+            .TextresQuestion = LanReg.LAN.ResString(227, ILang.ResStringType.RSCaptions)
+            .TextresSuccess = LanReg.LAN.ResString(228, ILang.ResStringType.RSCaptions)
+            .TextresNoSuccess = LanReg.LAN.ResString(229, ILang.ResStringType.RSCaptions)
 
             ' Form operation
             .ShowDialog()
@@ -1287,11 +1287,11 @@ Err_Handler:
          If Not InteropFormAvailable(M2FForm.Sharepoint) Then Return ""
 
          With frmSharepoint
-            .FormTitle = LanReg.x0488.ResString(237, ILang.ResStringType.RSCaptions)
-            .BrowseButtonCaption = LanReg.x0488.ResString(102)
-            .CancelButtonCaption = LanReg.x0488.ResString(108)
-            .MessageLine1 = LanReg.x0488.ResString(238, ILang.ResStringType.RSCaptions)
-            .MessageLine2 = LanReg.x0488.ResString(239, ILang.ResStringType.RSCaptions)
+            .FormTitle = LanReg.LAN.ResString(237, ILang.ResStringType.RSCaptions)
+            .BrowseButtonCaption = LanReg.LAN.ResString(102)
+            .CancelButtonCaption = LanReg.LAN.ResString(108)
+            .MessageLine1 = LanReg.LAN.ResString(238, ILang.ResStringType.RSCaptions)
+            .MessageLine2 = LanReg.LAN.ResString(239, ILang.ResStringType.RSCaptions)
             .InitialPath = InitialPath
             .ShowDialog()
             If .ErrorMsg <> "" Then
@@ -1510,7 +1510,7 @@ Err_Handler:
       If hasPermission(FolderNaam) Then
          CheckPermissie = True
       Else
-         Msg = LanReg.x0488.ResString(50, ILang.ResStringType.RSMsgBoxes, "'" & FolderNaam & "'.")
+         Msg = LanReg.LAN.ResString(50, ILang.ResStringType.RSMsgBoxes, "'" & FolderNaam & "'.")
          MsgBox(Msg, MsgBoxStyle.Exclamation, "MailToFile")
          CheckPermissie = False
       End If
@@ -1533,7 +1533,7 @@ Err_Handler:
       On Error GoTo Err_Handler
 
       x0188("hasPermission")
-      FolderName = M2FLib.x0040(FolderName, True)
+      FolderName = M2FLib.GoodPath(FolderName, True)
       If Not System.IO.Directory.Exists(FolderName) Then
          ' Root
          FolderName = FileDirLib.DriveRoot(FolderName)
@@ -1642,19 +1642,19 @@ Err_Handler:
       Dim Lang As Short
       Dim BaseDir As String
 
-      Lang = LanReg.x0488.Language
-      BaseDir = M2FLib.x0040(System.AppDomain.CurrentDomain.BaseDirectory, True)
+      Lang = LanReg.LAN.Language
+      BaseDir = M2FLib.GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True)
 
       Select Case Lang
-         Case mcInterface.Lan.DU
+         Case eLanguages.NLD
             theLicenseFile = BaseDir & "Licentievoorwaarden MailToFile.txt"
-         Case mcInterface.Lan.US
+         Case eLanguages.ENU
             theLicenseFile = BaseDir & "License Conditions MailToFile.txt"
-         Case mcInterface.Lan.GE
+         Case eLanguages.DEU
             theLicenseFile = BaseDir & "Lizenzkonditionen MailToFile.txt"
-         Case mcInterface.Lan.FR
+         Case eLanguages.FRA
             theLicenseFile = BaseDir & "Conditions de Licence MailToFile.txt"
-         Case mcInterface.Lan.PL
+         Case eLanguages.PLK
             theLicenseFile = BaseDir & "Warunki licencyjne MailToFile.txt"
          Case Else
             theLicenseFile = BaseDir & "License Conditions MailToFile.txt"
@@ -1854,14 +1854,14 @@ Err_Handler:
          '###########################################################
          ' #100: Makkelijk geval: path already exists
          '###########################################################
-         If System.IO.Directory.Exists(M2FLib.x0040(FullPath, False)) Then
+         If System.IO.Directory.Exists(M2FLib.GoodPath(FullPath, False)) Then
             WillBePathNET = True
          Else
             ' #200: Eerst inhoud pad
             If Not (FullPath.StartsWith("\\") Or FullPath.Contains(":\")) Then
                ' Example: "Offers\Acme" becomes the My Documents path followed by "Offers\Acme".
                ' Only UNC paths and paths containing ":\" count as absolute.
-               FullPath = M2FLib.x0040(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), True) & FullPath
+               FullPath = M2FLib.GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), True) & FullPath
             End If
 
             '###########################################################
@@ -1881,7 +1881,7 @@ Err_Handler:
                If ExistingDirectory = "" Then
                   ' Try to map once more
                   x0189("ExistingDir is empty! Try mapping once more.")
-                  Return LocalNetwork.x0217(NonExistingDirectory)
+                  Return LocalNetwork.RepairDrive(NonExistingDirectory)
                End If
 
                '###########################################################
@@ -1914,7 +1914,7 @@ Err_Handler:
    Private Function MakeWillBePathMsg(Existing As String, Nonexisting As String) As String
       Try
          ' Format string eerst
-         Dim sMsg As String = LanReg.x0488.ResString(19, ILang.ResStringType.RSMsgBoxes, Split("$1%&^$2%&^$3%&^$4%&^$5", "%&^"))
+         Dim sMsg As String = LanReg.LAN.ResString(19, ILang.ResStringType.RSMsgBoxes, Split("$1%&^$2%&^$3%&^$4%&^$5", "%&^"))
          If Not sMsg.Contains("$1") OrElse Not sMsg.Contains("$2") OrElse Not sMsg.Contains("$3") OrElse Not sMsg.Contains("$4") OrElse Not sMsg.Contains("$5") Then
             Return m_WillBePathMsgDefault
          Else

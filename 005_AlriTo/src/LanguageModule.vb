@@ -19,8 +19,8 @@ Friend Module LanguageModule
         On Error Resume Next
         ' Like "" matches only an empty code. An empty code, or an error reading it, gives the
         ' site root.
-        If Not LanReg.x0488.LanguageCode Like "" Then
-            LanguageFolder = "/" & LanReg.x0488.LanguageCode & "/"
+        If Not LanReg.LAN.LanguageCode Like "" Then
+            LanguageFolder = "/" & LanReg.LAN.LanguageCode & "/"
         End If
         M2FSite = "www.vendor-site.example" & LanguageFolder
     End Function

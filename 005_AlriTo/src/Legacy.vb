@@ -10,7 +10,7 @@ Imports AlriTo.PublicValues
 Imports AlriTo.StringManipulations
 Imports M2FRoutines.M2FLib
 Imports AlriTo.DSO21Properties
-Imports mcInterface
+Imports AlriTo.mcInterface
 Imports AlriTo.DatabaseController
 
 Module Legacy
@@ -73,21 +73,21 @@ Module Legacy
     ''' </summary>
     Public Function DoLegacy(ByRef Subdir As String) As Boolean
         Try
-            m_Root = x0040(Subdir, True, "\")
+            m_Root = GoodPath(Subdir, True, "\")
             Dim LegacyDirs As Integer
             If m_From = "" And m_Till = "" And IsNothing(ExcludeDirs) Then Return True
 
-            Dim sMsg As String = LanReg.x0488.ResString(28, ILang.ResStringType.RSCommon, Nothing)
+            Dim sMsg As String = LanReg.LAN.ResString(28, ILang.ResStringType.RSCommon, Nothing)
             If m_From <> "" Then
-                sMsg &= " " & LanReg.x0488.ResString(29, ILang.ResStringType.RSCommon, Nothing) & vbNewLine & m_Root & m_From & vbNewLine
+                sMsg &= " " & LanReg.LAN.ResString(29, ILang.ResStringType.RSCommon, Nothing) & vbNewLine & m_Root & m_From & vbNewLine
             End If
             If m_Till <> "" Then
-                sMsg &= " " & LanReg.x0488.ResString(30, ILang.ResStringType.RSCommon, Nothing) & vbNewLine & m_Root & m_Till & vbNewLine
+                sMsg &= " " & LanReg.LAN.ResString(30, ILang.ResStringType.RSCommon, Nothing) & vbNewLine & m_Root & m_Till & vbNewLine
             End If
             LegacyDirs = ExcludeDirs.Count
             If LegacyDirs > 0 Then
                 ' Resource 32 or 33 is chosen by the count, singular for one folder.
-                sMsg = Trim(sMsg & " " & LanReg.x0488.ResString(31, ILang.ResStringType.RSCommon, Nothing) & " " & LegacyDirs.ToString & " " & LanReg.x0488.ResString(IIf(LegacyDirs = 1, 32, 33), ILang.ResStringType.RSCommon, Nothing) & " " & LanReg.x0488.ResString(31, ILang.ResStringType.RSCommon, Nothing))
+                sMsg = Trim(sMsg & " " & LanReg.LAN.ResString(31, ILang.ResStringType.RSCommon, Nothing) & " " & LegacyDirs.ToString & " " & LanReg.LAN.ResString(IIf(LegacyDirs = 1, 32, 33), ILang.ResStringType.RSCommon, Nothing) & " " & LanReg.LAN.ResString(31, ILang.ResStringType.RSCommon, Nothing))
                 ' Each backslash gets a trailing space, so "C:\Mail\A" shows as "C:\ Mail\ A". A
                 ' line break right before the final "?" is dropped.
                 Return MsgBox((sMsg.Replace("\", "\ ") & "?").Replace(vbNewLine & "?", "?"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbYes
@@ -102,7 +102,7 @@ Module Legacy
     End Function
     Public Sub RunLegacy(Root As String, ByRef Recurse As Boolean)
         Try
-            If LanReg.REG.DebugMode = False Then MailToFilePad.x0192(True, False, True)
+            If LanReg.REG.DebugMode = False Then MailToFilePad.GetUserFolder(True, False, True)
 
             x0190("x0748", x0748.ToString)
             x0190("x0793", x0793.ToString)
@@ -128,7 +128,7 @@ Module Legacy
                 ' instead.
                 If RTFName = "" Then RTFName = "the Legacy-logfile"
                 m_ErrorLogFile.Close() : m_ErrorLogFile = Nothing
-                MsgBox(LanReg.x0488.ResString(40, ILang.ResStringType.RSErrors, Split(vbNewLine & "%&^" & Trim(RTFName) & "%&^" & vbNewLine, "%&^")), MsgBoxStyle.Exclamation, LanReg.x0488.ResString(67, ILang.ResStringType.RSCaptions, Nothing))
+                MsgBox(LanReg.LAN.ResString(40, ILang.ResStringType.RSErrors, Split(vbNewLine & "%&^" & Trim(RTFName) & "%&^" & vbNewLine, "%&^")), MsgBoxStyle.Exclamation, LanReg.LAN.ResString(67, ILang.ResStringType.RSCaptions, Nothing))
             End If
         Catch ex As Exception
             x0187(ex.Message, "RunLegacy")
@@ -145,7 +145,7 @@ Module Legacy
             Try
                 StScr.CancelSaving = False : StScr.CancelSavingVisible = True : StScr.Show() : StScr.CancelSavingVisible = True : StScr.Initialize() : StScr.Refresh() : StScr.Refresh()
 
-                If m_Till <> "" Then StScr.UpdateStatus(LanReg.x0488.ResString(232, ILang.ResStringType.RSCaptions, Nothing))
+                If m_Till <> "" Then StScr.UpdateStatus(LanReg.LAN.ResString(232, ILang.ResStringType.RSCaptions, Nothing))
             Catch ex As Exception
                 x0187(ex.Message, "OpenOLMailsFromRoot[1]")
             End Try
@@ -154,7 +154,7 @@ Module Legacy
             ' stopped early.
             AllItemsRoot(Root, Recurse)
             Try
-                StScr.UpdateStatus(LanReg.x0488.ResString(76, ILang.ResStringType.RSMsgBoxes, Nothing))
+                StScr.UpdateStatus(LanReg.LAN.ResString(76, ILang.ResStringType.RSMsgBoxes, Nothing))
                 ProcessRecoveryList()
                 CheckSavedMsgs()
                 StScr.Verberg()
@@ -215,7 +215,7 @@ Module Legacy
                 If StScr.OnderbreekViaStatusScherm Then
                     StScr.ResetCancelSaving()
                     ' Answering No stops this folder and the whole walk.
-                    If MsgBox(LanReg.x0488.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
+                    If MsgBox(LanReg.LAN.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
                         Aborted = True
                         StopLgcy(Aborted, FolderPath, DirGzLijst.Count)
                         Return Not Aborted
@@ -274,7 +274,7 @@ Module Legacy
             End If
             If x0748 Then
                 x0189("Try to delete legacy.m2ftmp and legacy.m2fxml")
-                LegacyRootXmlName = x0040(FolderPath, True, "\") & "legacy.m2ftmp"
+                LegacyRootXmlName = GoodPath(FolderPath, True, "\") & "legacy.m2ftmp"
                 If IO.File.Exists(LegacyRootXmlName) Then
                     ' If the temp file cannot be removed, the folder is skipped but the walk goes
                     ' on.
@@ -285,7 +285,7 @@ Module Legacy
                         Return Not Aborted
                     End If
                 End If
-                LegacyRootXmlName = x0040(FolderPath, True, "\") & "legacy.m2fxml"
+                LegacyRootXmlName = GoodPath(FolderPath, True, "\") & "legacy.m2fxml"
                 If IO.File.Exists(LegacyRootXmlName) Then
                     If TryDeleteFile(LegacyRootXmlName, True) = False Then
                         x0187("Delete file: " & LegacyRootXmlName, -47)
@@ -322,12 +322,12 @@ Module Legacy
                     If x0794 Then
                         For Each MsgFile In DirGzLijst
                             LC = LC + 1
-                            StScr.UpdateStatus(LanReg.x0488.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
+                            StScr.UpdateStatus(LanReg.LAN.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
 
                             x0189("Checking File '" & MsgFile.ToString & "'...")
                             If StScr.OnderbreekViaStatusScherm Then
                                 StScr.ResetCancelSaving()
-                                If MsgBox(LanReg.x0488.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
+                                If MsgBox(LanReg.LAN.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
                                     Aborted = True
                                     StopLgcy(Aborted, FolderPath, DirGzLijst.Count)
                                     Return Not Aborted
@@ -401,11 +401,11 @@ Module Legacy
             Dim MetaData As FCMeta
             For Each MsgFile In DirGzLijst
                 LC = LC + 1
-                StScr.UpdateStatus(LanReg.x0488.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
+                StScr.UpdateStatus(LanReg.LAN.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
 
                 If StScr.OnderbreekViaStatusScherm Then
                     StScr.ResetCancelSaving()
-                    If MsgBox(LanReg.x0488.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
+                    If MsgBox(LanReg.LAN.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
                         Aborted = True
                         StopLgcy(Aborted, FolderPath, DirGzLijst.Count)
                         Return Not Aborted
@@ -425,7 +425,7 @@ Module Legacy
                                     AddToLog(MailInLijst)
                                     Aborted = False
                                 Else
-                                    Aborted = MsgBox(LanReg.x0488.ResString(22, ILang.ResStringType.RSErrors, MsgFile.ToString) & vbNewLine & LanReg.x0488.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbNo
+                                    Aborted = MsgBox(LanReg.LAN.ResString(22, ILang.ResStringType.RSErrors, MsgFile.ToString) & vbNewLine & LanReg.LAN.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbNo
                                 End If
                             End If
                             If Aborted Then
@@ -469,7 +469,7 @@ Module Legacy
     End Function
     Private Sub StopLgcy(Aborted As Boolean, FolderPath As String, FileCount As Integer)
         Try
-            Dim LegacyRootXmlName As String = x0040(FolderPath, True, "\") & "legacy.m2ftmp"
+            Dim LegacyRootXmlName As String = GoodPath(FolderPath, True, "\") & "legacy.m2ftmp"
             ' Runs only under the same condition as StartLegacy in LegacyPerFolder. On abort, or
             ' when the folder had no files, the legacy data is discarded. Otherwise StopLegacy
             ' runs and the temp file is removed afterwards. Outside the condition only
@@ -603,7 +603,7 @@ Module Legacy
             If EF.DeleteFiles(FolderPath, "*.m2ftmp*") Then
                 If EF.LastError <> "" Then x0187("DeleteXmlFiles: " & EF.LastError, -643)
             Else
-                Dim m2fxmlPad As String = x0040(FolderPath, True, "\")
+                Dim m2fxmlPad As String = GoodPath(FolderPath, True, "\")
                 m2fxmlFile = Dir(m2fxmlPad & "*.m2fxml*", vbNormal)
                 Do While m2fxmlFile Like "" = False
                     IO.File.Delete(m2fxmlPad & m2fxmlFile)
@@ -621,7 +621,7 @@ Module Legacy
     End Sub
     Private Sub RecreateDirGz(FolderName As String)
         Try
-            Dim FolderPath As String = x0040(FolderName, False, "\")
+            Dim FolderPath As String = GoodPath(FolderName, False, "\")
             If Not FolderPath.Contains("\") Then
                 x0187("Unexpected folder: " & FolderName, -3938)
                 Return
@@ -883,11 +883,11 @@ Module Legacy
                 NewFolderPath = Left(NieuwNaam, InStrRev(NieuwNaam, "\"))
                 If CheckPathLen(NewFolderPath, False, False) = False Then
                     If LanReg.REG.ContinueLegacy Then
-                        If x0654 Then AddToLog(LanReg.x0488.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
+                        If x0654 Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
                         Abort = False
                     Else
-                        Abort = MsgBox(LanReg.x0488.ResString(37, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbNo
-                        If Abort = False AndAlso x0654 Then AddToLog(LanReg.x0488.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
+                        Abort = MsgBox(LanReg.LAN.ResString(37, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbNo
+                        If Abort = False AndAlso x0654 Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
                     End If
                     PathTooLong = True
                     Found = False
@@ -964,8 +964,8 @@ Module Legacy
             x0190("Root", Root)
             If Root = "" Then Return
             If IO.Directory.Exists(Root) = False Then
-                MsgBox(LanReg.x0488.ResString(17, ILang.ResStringType.RSCaptions, Root))
-                x0187("User message: " & LanReg.x0488.ResString(17, ILang.ResStringType.RSCaptions, Root), -436)
+                MsgBox(LanReg.LAN.ResString(17, ILang.ResStringType.RSCaptions, Root))
+                x0187("User message: " & LanReg.LAN.ResString(17, ILang.ResStringType.RSCaptions, Root), -436)
                 Return
             End If
             cFilteredFiles = 0 : cFolders = 0
@@ -989,24 +989,24 @@ Module Legacy
             x0190("Root", Root)
             Dim InExcludeDir As Boolean
             Dim IsLegacyRoot As Boolean
-            StScr.UpdateStatus(LanReg.x0488.ResString(232, ILang.ResStringType.RSCaptions, Nothing) & vbNewLine & Root)
+            StScr.UpdateStatus(LanReg.LAN.ResString(232, ILang.ResStringType.RSCaptions, Nothing) & vbNewLine & Root)
             InExcludeDir = False
 
             ' The test is the root path compared to m_Root, ignoring case.
-            IsLegacyRoot = StrComp(x0040(Root, True, "\"), m_Root, vbTextCompare) = 0
+            IsLegacyRoot = StrComp(GoodPath(Root, True, "\"), m_Root, vbTextCompare) = 0
             If Recurse Then
                 If IO.Directory.Exists(Root) Then
                     If ExcludeDirs.Count > 0 Then
                         For Each sTempDir As String In Split(EF.GetDirectoryList(Root), "|")
                             ' List.Contains compares exactly and is case-sensitive, so an exclude
                             ' entry must match the listed path either as given or in x0040 form.
-                            If Not (ExcludeDirs.Contains(sTempDir) Or ExcludeDirs.Contains(x0040(sTempDir, True, "\"))) Then
-                                If sTempDir <> "" Then SubdirList.Add(x0040(sTempDir, True, "\"))
+                            If Not (ExcludeDirs.Contains(sTempDir) Or ExcludeDirs.Contains(GoodPath(sTempDir, True, "\"))) Then
+                                If sTempDir <> "" Then SubdirList.Add(GoodPath(sTempDir, True, "\"))
                             End If
                         Next
                     Else
                         For Each sTempDir As String In Split(EF.GetDirectoryList(Root), "|")
-                            If sTempDir <> "" Then SubdirList.Add(x0040(sTempDir, True, "\"))
+                            If sTempDir <> "" Then SubdirList.Add(GoodPath(sTempDir, True, "\"))
                         Next
                     End If
                     ' Subfolders are processed in sorted order.
@@ -1071,7 +1071,7 @@ Module Legacy
     ''' </summary>
     Private Function SmallerThan(ByVal Subdir As String, Optional ByVal OrEqual As Boolean = False) As Boolean
         Try
-            Dim DirToTest As String = x0040(Subdir, True, "\").ToLower
+            Dim DirToTest As String = GoodPath(Subdir, True, "\").ToLower
             Dim RootToTest As String = (m_Root & m_Till).ToLower
             ' Compare 2 strings (as far as possible)
             If Len(DirToTest) <> Len(RootToTest) Then
@@ -1102,7 +1102,7 @@ Module Legacy
     ''' </summary>
     Private Function LargerThan(ByVal Subdir As String, Optional ByVal OrEqual As Boolean = False) As Boolean
         Try
-            Dim DirToTest As String = x0040(Subdir, False, "\").ToLower
+            Dim DirToTest As String = GoodPath(Subdir, False, "\").ToLower
             Dim RootToTest As String = (m_Root & m_From).ToLower
             ' Compare 2 strings (as far as possible)
             If Len(DirToTest) <> Len(RootToTest) Then

@@ -31,13 +31,13 @@ Module List
             Dim EmailFolders As List(Of String)
             Dim mystring As String
             Dim Result As Boolean
-            LogPlus("voor opvragen x0620")
+            x0189("voor opvragen x0620")
             EmailFolders = RegToList(M2FRegType.MailToFile_USER_SETTINGS, "EmailFolderTest", "|")
-            LogPlus("na opvragen x0620")
+            x0189("na opvragen x0620")
             mystring = String.Join("|", EmailFolders.ToArray)
-            LogPlus("voor wegschrijven mystring in registry")
+            x0189("voor wegschrijven mystring in registry")
             Result = ListToReg(M2FRegType.MailToFile_USER_SETTINGS, "EmailFolderTest", "|", EmailFolders)
-            LogPlus("na wegschrijven mystring in registry")
+            x0189("na wegschrijven mystring in registry")
             MsgBox("x0620.Count=" & EmailFolders.Count & vbNewLine &
                    "myString.Length=" & mystring.Length.ToString &
                    "Wegschrijven gelukt=" & Result.ToString)
@@ -78,7 +78,7 @@ Module List
         Try
             Return GetM2FRegINIValue(RegKey, KeyName, DefaultValue).Split(Separator).ToList
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "RegToList")
+            PublicValues.x0187(ex.Message, "RegToList")
             ' On failure this returns Nothing rather than an empty list, so callers must check
             ' before using the result.
             RegToList = Nothing
@@ -97,7 +97,7 @@ Module List
             ' block and ends as False.
             Return SetM2FRegValue(RegKey, KeyName, String.Join(Separator, EmailFolders.ToArray), Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "ListToReg")
+            PublicValues.x0187(ex.Message, "ListToReg")
             ListToReg = False
         End Try
     End Function 'ListToReg

@@ -20,7 +20,7 @@ Module LocalNetwork
             Dim AnyFoundOK As Boolean = False
             If DrivesAndPaths Is Nothing OrElse DrivesAndPaths.Count = 0 Then
                 ErrMsg = "Argument 'DrivesAndPaths' is Empty or Nothing!!"
-                LogPlus(ErrMsg)
+                x0189(ErrMsg)
                 Return False
             End If
 
@@ -37,7 +37,7 @@ Module LocalNetwork
                 ElseIf RootPathExists(Item) Then
                     AnyFoundOK = AnyFoundOK Or Result
                 Else
-                    PublicValues.LogValue("CheckDrives > x0223 (DOES NOT EXIST)", Item)
+                    PublicValues.x0190("CheckDrives > x0223 (DOES NOT EXIST)", Item)
                     ' Or evaluates both sides, so RepairDrive still runs for this drive after an
                     ' earlier entry already succeeded.
                     AnyFoundOK = AnyFoundOK Or RepairDrive(Item)
@@ -46,7 +46,7 @@ Module LocalNetwork
 
             Return AnyFoundOK
         Catch ex As Exception
-            PublicValues.LogError(ex.Message)
+            PublicValues.x0187(ex.Message)
             Return False
         Finally
 
@@ -68,7 +68,7 @@ Module LocalNetwork
             If Drive5 <> "" Then oDriveList.Add(M2FLib.ResolvePath(Drive5))
             Return oDriveList
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "DriveList")
+            PublicValues.x0187(ex.Message, "DriveList")
             Return New List(Of String)
         End Try
     End Function
@@ -83,10 +83,10 @@ Module LocalNetwork
             Dim RemotePath As String
             Dim TaskId As Double
             Dim attempts As Integer = 0
-            PublicValues.LogFunctionState("x0217", True)
-            PublicValues.LogValue("x0223", FolderPath)
+            PublicValues.x0188("x0217", True)
+            PublicValues.x0190("x0223", FolderPath)
             If Directory.Exists(FolderPath) Then
-                LogPlus("Folder '" & FolderPath & "' bestaat gewoon!!")
+                x0189("Folder '" & FolderPath & "' bestaat gewoon!!")
                 Return True
             End If
             If FolderPath.Length < 3 Then
@@ -95,19 +95,19 @@ Module LocalNetwork
             ' A UNC path has no drive letter to reconnect, so only its existence is reported.
             If FolderPath.StartsWith("\\") Then Return Directory.Exists(FolderPath)
             If FolderPath.Substring(1, 2) <> ":\" Then Return False
-            PublicValues.LogValue("DriveLetter", DriveLetter)
+            PublicValues.x0190("DriveLetter", DriveLetter)
             RemotePath = GetDriveRemotePath(DriveLetter)
             If RemotePath = "" Then
-                LogPlus("Drive '" & DriveLetter & "' niet gevonden in registry!!")
+                x0189("Drive '" & DriveLetter & "' niet gevonden in registry!!")
                 Return False
             End If
             ' Drive found; try to reconnect
-            Dim SystemFolder As String = M2FLib.AdjustTrailingSeparator(System.Environment.GetFolderPath(Environment.SpecialFolder.System), True, "\")
+            Dim SystemFolder As String = M2FLib.GoodPath(System.Environment.GetFolderPath(Environment.SpecialFolder.System), True, "\")
             Dim oCommand As String = SystemFolder
             ' Quotes are stripped and the path is wrapped once, so a remote path with spaces stays
             ' one argument. Example: net.exe use H: "\\server\share".
             oCommand &= "net.exe use " & DriveLetter & ": " & ControlChars.Quote & RemotePath.Replace(ControlChars.Quote, "") & ControlChars.Quote
-            LogPlus("EXECUTING: " & oCommand)
+            x0189("EXECUTING: " & oCommand)
             ' GO
             Do
                 ' Shell does not wait for net.exe. The loop starts it up to five times, 100 ms
@@ -118,19 +118,19 @@ Module LocalNetwork
                 System.Windows.Forms.Application.DoEvents()
                 attempts += 1
             Loop Until attempts = 5
-            PublicValues.LogValue("TaskID", TaskId.ToString)
-            PublicValues.LogValue("loops", (attempts + 1).ToString)
-            PublicValues.LogValue("Directory.Exists(" & FolderPath.Substring(0, 3).ToString & ")", Directory.Exists(FolderPath.Substring(0, 3)).ToString)
+            PublicValues.x0190("TaskID", TaskId.ToString)
+            PublicValues.x0190("loops", (attempts + 1).ToString)
+            PublicValues.x0190("Directory.Exists(" & FolderPath.Substring(0, 3).ToString & ")", Directory.Exists(FolderPath.Substring(0, 3)).ToString)
             ' The result depends only on the drive letter being listed, not on the folder itself
             ' existing.
             Dim DriveFound As Boolean = DriveExists(FolderPath.Substring(0, 1))
-            PublicValues.LogValue("Drive.Exists(" & FolderPath.Substring(0, 1).ToString & ")", DriveFound.ToString)
+            PublicValues.x0190("Drive.Exists(" & FolderPath.Substring(0, 1).ToString & ")", DriveFound.ToString)
             Return DriveFound
         Catch ex As Exception
-            PublicValues.LogError(ex.Message)
+            PublicValues.x0187(ex.Message)
             Return False
         Finally
-            PublicValues.LogFunctionState("x0217", False)
+            PublicValues.x0188("x0217", False)
         End Try
 
     End Function 'Repair Drive
@@ -143,7 +143,7 @@ Module LocalNetwork
             DriveLetter = Char.ToUpper(DriveLetter)
             Return System.Environment.GetLogicalDrives().Any(Function(drive) drive.StartsWith(DriveLetter))
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0218")
+            PublicValues.x0187(ex.Message, "x0218")
             Return False
         End Try
     End Function
@@ -174,7 +174,7 @@ Module LocalNetwork
             Return RemotePath
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0219")
+            PublicValues.x0187(ex.Message, "x0219")
             Return ""
         End Try
     End Function
@@ -199,7 +199,7 @@ Module LocalNetwork
             Return s1
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0220")
+            PublicValues.x0187(ex.Message, "x0220")
             Return ""
         End Try
     End Function
@@ -215,7 +215,7 @@ Module LocalNetwork
             Return Directory.Exists(Base)
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0221")
+            PublicValues.x0187(ex.Message, "x0221")
             Return False
         Finally
 
@@ -228,7 +228,7 @@ Module LocalNetwork
             Return Directory.Exists(RootPath(FullPath))
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "RootPathExists")
+            PublicValues.x0187(ex.Message, "RootPathExists")
             Return False
         End Try
 
@@ -240,13 +240,13 @@ Module LocalNetwork
     ''' </summary>
     Friend Function RootPath(ByVal FullPath As String) As String
         Try
-            Dim MyPath As String = M2FLib.AdjustTrailingSeparator(FullPath, False, "\")
+            Dim MyPath As String = M2FLib.GoodPath(FullPath, False, "\")
             If MyPath.Contains("\") Then
                 MyPath = MyPath.Substring(0, MyPath.IndexOf("\"))
             End If
             Return MyPath
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "RootPath")
+            PublicValues.x0187(ex.Message, "RootPath")
             Return ""
         End Try
 
@@ -287,7 +287,7 @@ Module LocalNetwork
             If OpenedKey Is Nothing Then Return DefaultValue
             Return CStr(OpenedKey.GetValue(Subkey_Name, DefaultValue))
         Catch ex As Exception
-            PublicValues.Logger.ErrorR("GetRegKeyValue: " & ex.Message, CType(ex.HResult, String))
+            PublicValues.x0187("GetRegKeyValue: " & ex.Message, CType(ex.HResult, String))
             Return DefaultValue
         Finally
             If OpenedKey IsNot Nothing Then

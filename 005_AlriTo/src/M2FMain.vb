@@ -122,13 +122,13 @@ Module M2FMain
                     ' continues without a parent.
                     tmpParent.Make(CType(getMAPI(), Outlook._NameSpace).GetItemFromID(ParentEntryID, ParentStoreID), False, False, "")
                 Catch ex As Exception
-                    LogText("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
                     tmpParent = Nothing
                 End Try
             End If
             Collect(FCMeta, Selectie, EMail, tmpParent, ItemSending)
             FCMeta.FCInput.Nag = Reclame(CheckExtraFuncties:=True)
-            LogText("Meta screen owner is: " & Handle.ToString, CLogger.LogCommandType.StandardLog_Command)
+            x0189("Meta screen owner is: " & Handle.ToString, CLogger.LogCommandType.StandardLog_Command)
             Interact(FCMeta, (EMail Is Nothing))
             PerfTimer.TimerReset()
             Bewaar(FCMeta, Selectie, EMail, tmpParent)
@@ -139,8 +139,8 @@ Module M2FMain
             End If
             Return FCMeta
         Catch ex2 As Exception
-            MsgBox(Language.ResString(9, 4000, ex2.HResult.ToString) & " (" & M2FSite() & ")", MsgBoxStyle.Exclamation, "MailToFile")
-            LogText(ex2.Message, "")
+            MsgBox(LAN.ResString(9, 4000, ex2.HResult.ToString) & " (" & M2FSite() & ")", MsgBoxStyle.Exclamation, "MailToFile")
+            x0187(ex2.Message, "")
             Return FCMeta
         Finally
             PublicValues.PerfCount("Mail2File", False)
@@ -265,8 +265,8 @@ Module M2FMain
             Dim i As Integer
             Dim r As Short
             Dim Ntz As New mcInterface.NagScreen
-            LogtextToBeTranslated("MailToFileLicense", MailToFileLicense(False).ToString)
-            LogtextToBeTranslated("x0488.Language", Language.Language.ToString)
+            x0190("MailToFileLicense", MailToFileLicense(False).ToString)
+            x0190("x0488.Language", LAN.Language.ToString)
             ' Any license value in this list skips all reminder screens and returns an empty
             ' NagScreen. Reminders below only act for value 4096.
             If (MailToFileLicense(False) = 131072 Or MailToFileLicense(False) = 1 Or MailToFileLicense(False) = 0 Or MailToFileLicense(False) = 8 Or MailToFileLicense(False) = 128) Then
@@ -275,16 +275,16 @@ Module M2FMain
 
             If ShowMessage Then
                 SScr.lblRegister.Visible = True
-                SScr.BovenDeStreep = Language.ResString(56, ILang.ResStringType.RSMsgBoxes, Nothing)
-                SScr.lblLicensee.Text = Language.ResString(56, ILang.ResStringType.RSMsgBoxes, Nothing)
-                SScr.OnderDeStreep = Language.ResString(57, ILang.ResStringType.RSMsgBoxes, Nothing)
+                SScr.BovenDeStreep = LAN.ResString(56, ILang.ResStringType.RSMsgBoxes, Nothing)
+                SScr.lblLicensee.Text = LAN.ResString(56, ILang.ResStringType.RSMsgBoxes, Nothing)
+                SScr.OnderDeStreep = LAN.ResString(57, ILang.ResStringType.RSMsgBoxes, Nothing)
 
                 SScr.Display(clsInfoScreen.InfoDisplayType.DemoTimeScreen)
                 Return New mcInterface.NagScreen
             End If
 
             If InitMailCounter And MailToFileLicense(False) = 4096 Then
-                LogText("InitMailCounter", CLogger.LogCommandType.StandardLog_Command)
+                x0189("InitMailCounter", CLogger.LogCommandType.StandardLog_Command)
                 ' Seeds the previous count so that the first later count check treats only the
                 ' newest mail as new. 0 means not seeded yet.
                 If mPrevCount = 0 Then
@@ -295,7 +295,7 @@ Module M2FMain
 
             Dim aantalMailsString As String = ""
             If CheckAantalMails Then
-                LogText("CheckAantalMails", CLogger.LogCommandType.StandardLog_Command)
+                x0189("CheckAantalMails", CLogger.LogCommandType.StandardLog_Command)
                 If MailToFileLicense(False) <> 4096 Then Return New mcInterface.NagScreen
                 i = REG.EmailCounter
                 If mPrevCount = 0 Then
@@ -306,12 +306,12 @@ Module M2FMain
                 ' Once the first date has passed, every counted mail from 2 upward shows the
                 ' screen, not just every tenth one.
                 If Date1Elapsed() Then
-                    LogtextToBeTranslated("Date1Elapsed", "True")
+                    x0190("Date1Elapsed", "True")
                     NagDue = True
                 Else
-                    LogtextToBeTranslated("Date1Elapsed", "False")
-                    LogtextToBeTranslated("MCount", CStr(mPrevCount))
-                    LogtextToBeTranslated("Mails", CStr(i))
+                    x0190("Date1Elapsed", "False")
+                    x0190("MCount", CStr(mPrevCount))
+                    x0190("Mails", CStr(i))
                     Dim k As Integer
                     ' Nags when any counter value since the last check is a multiple of 10. This
                     ' catches a step that jumps over it. With mPrevCount 18 and i 21, the value 20
@@ -332,7 +332,7 @@ Module M2FMain
                 SScr.lblRegister.Visible = True
                 r = RandomNumber(0, 2)
                 If i <> 1 Then
-                    If Language.Language = 4 Then
+                    If LAN.Language = 4 Then
                         aantalMailsString = "i"
                     Else
                         aantalMailsString = "s"
@@ -341,11 +341,11 @@ Module M2FMain
                 ' Builds three substitution values: the count, the plural suffix (empty when i is
                 ' 1) and a line break.
                 Dim splits As String() = Split(i & "%&^" & aantalMailsString & "%&^" & vbCrLf, "%&^")
-                SScr.BovenDeStreep = Language.ResString(119 + r, ILang.ResStringType.RSCaptions, splits)
+                SScr.BovenDeStreep = LAN.ResString(119 + r, ILang.ResStringType.RSCaptions, splits)
                 If r = 1 Then
-                    SScr.OnderDeStreep = Language.ResString(122 + r, ILang.ResStringType.RSCaptions, Nothing) & " " + M2FSite()
+                    SScr.OnderDeStreep = LAN.ResString(122 + r, ILang.ResStringType.RSCaptions, Nothing) & " " + M2FSite()
                 Else
-                    SScr.OnderDeStreep = Language.ResString(122 + r, ILang.ResStringType.RSCaptions, Nothing)
+                    SScr.OnderDeStreep = LAN.ResString(122 + r, ILang.ResStringType.RSCaptions, Nothing)
                 End If
                 SScr.Display(clsInfoScreen.InfoDisplayType.DemoTimeScreen)
                 Return New mcInterface.NagScreen
@@ -354,11 +354,11 @@ Module M2FMain
             ' At most one message per call, in this order: the first tip, then the trial-start
             ' notice, then the time-up notice.
             If CheckExtraFuncties Then
-                LogText("CheckExtraFuncties", CLogger.LogCommandType.StandardLog_Command)
+                x0189("CheckExtraFuncties", CLogger.LogCommandType.StandardLog_Command)
                 ' The tip is shown once per add-in session, because OLSession stays True for the
                 ' life of the module.
                 If MailToFileLicense(False) = 4096 And REG.TOSeen = False And OLSession = False Then
-                    LogText("REG.HasSeenToolsOptions = False", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("REG.HasSeenToolsOptions = False", CLogger.LogCommandType.StandardLog_Command)
                     Ntz.RegisterLbl = True
                     r = RandomNumber(1, 6)
                     ' A stored tip number from 1 to 6 overrides the random choice. Either way the
@@ -366,9 +366,9 @@ Module M2FMain
                     If REG.Tip >= 1 And REG.Tip <= 6 Then
                         r = REG.Tip
                     End If
-                    LogtextToBeTranslated("Tip", CStr(r))
-                    Ntz.Line2 = Language.ResString(154, ILang.ResStringType.RSCaptions, Nothing)
-                    Ntz.Line1 = Language.ResString(155, ILang.ResStringType.RSCaptions, Nothing) & vbCrLf & Language.ResString(155 + r, ILang.ResStringType.RSCaptions, Nothing)
+                    x0190("Tip", CStr(r))
+                    Ntz.Line2 = LAN.ResString(154, ILang.ResStringType.RSCaptions, Nothing)
+                    Ntz.Line1 = LAN.ResString(155, ILang.ResStringType.RSCaptions, Nothing) & vbCrLf & LAN.ResString(155 + r, ILang.ResStringType.RSCaptions, Nothing)
                     Ntz.Show = True
                     OLSession = True
                     Return Ntz
@@ -383,22 +383,22 @@ Module M2FMain
                     Ntz.RegisterLbl = False
                     Dim splitstr() As String
                     splitstr = Split(vbCrLf & "%&^" & (GetDemoTime()).ToString, "%&^")
-                    Ntz.Line1 = Language.ResString(125 + r, ILang.ResStringType.RSCaptions, splitstr)
-                    Ntz.Line2 = Language.ResString(128 + r, ILang.ResStringType.RSCaptions, Nothing)
+                    Ntz.Line1 = LAN.ResString(125 + r, ILang.ResStringType.RSCaptions, splitstr)
+                    Ntz.Line2 = LAN.ResString(128 + r, ILang.ResStringType.RSCaptions, Nothing)
                     Ntz.Show = True
                     Return Ntz
                 End If
 
                 If mTimeIsRunning = True Then
-                    LogtextToBeTranslated("TimeIsRunning", "True")
+                    x0190("TimeIsRunning", "True")
                     ' The time-up notice clears mTimeIsRunning, so it appears once until TSet is
                     ' raised again.
                     If REG.TimeIsUp = True Then
                         mTimeIsRunning = False
                         r = RandomNumber(0, 2)
                         Ntz.RegisterLbl = True
-                        Ntz.Line1 = Language.ResString(131 + r, ILang.ResStringType.RSCaptions, vbCrLf)
-                        Ntz.Line2 = Language.ResString(134 + r, ILang.ResStringType.RSCaptions, Language.ResString(118, ILang.ResStringType.RSCaptions, Nothing))
+                        Ntz.Line1 = LAN.ResString(131 + r, ILang.ResStringType.RSCaptions, vbCrLf)
+                        Ntz.Line2 = LAN.ResString(134 + r, ILang.ResStringType.RSCaptions, LAN.ResString(118, ILang.ResStringType.RSCaptions, Nothing))
                         Ntz.Show = True
                     End If
                 End If
@@ -406,7 +406,7 @@ Module M2FMain
 
             Return Ntz
         Catch ex As Exception
-            LogText(ex.Message, "")
+            x0187(ex.Message, "")
             Return New mcInterface.NagScreen
         Finally
             PerfCount("Reclame", False)
@@ -429,8 +429,8 @@ Module M2FMain
                 With SScr
                     s &= "d"
                     .lblRegister.Visible = True
-                    .BovenDeStreep = Language.ResString(152, ILang.ResStringType.RSCaptions, Nothing)
-                    .OnderDeStreep = Trim(Language.ResString(123, ILang.ResStringType.RSCaptions, Nothing)) & " " & M2FSite()
+                    .BovenDeStreep = LAN.ResString(152, ILang.ResStringType.RSCaptions, Nothing)
+                    .OnderDeStreep = Trim(LAN.ResString(123, ILang.ResStringType.RSCaptions, Nothing)) & " " & M2FSite()
                     .Display(clsInfoScreen.InfoDisplayType.DemoTimeOver)
                     s &= "e"
                     EindDatumBereikt = True
@@ -442,7 +442,7 @@ Module M2FMain
             End If
         Catch ex As Exception
             s &= "G"
-            LogText(ex.Message, "EindDatumBereikt")
+            x0187(ex.Message, "EindDatumBereikt")
             Return True
         End Try
     End Function
@@ -518,7 +518,7 @@ Module M2FMain
             m_WaardeBekend = True
             Return m_AccInfo
         Catch ex As Exception
-            LogText(ex.Message, "")
+            x0187(ex.Message, "")
             Return FCBewaar.UserName
         Finally
             PublicValues.PerfCount("DefaultAccountInfo: [" & m_AccInfo & "]", False)
@@ -555,7 +555,7 @@ Module M2FMain
         End With
         With Meta.FCOutput
             .Cancel = False
-            .Processed = False
+            .x0429 = False
             .Save = False
         End With
     End Sub
@@ -573,7 +573,7 @@ Module M2FMain
                 rdodefFldr = GetStore(Store_ID).GetDefaultFolder(defFldr)
             Catch ex As Exception
                 rdodefFldr = Nothing
-                LogText("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                x0189("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
             End Try
             If rdodefFldr Is Nothing Then Return False
 
@@ -589,7 +589,7 @@ Module M2FMain
 
             Return False
         Catch ex As Exception
-            LogText(ex.Message, "IsSubfolderOfDefaultFolder")
+            x0187(ex.Message, "IsSubfolderOfDefaultFolder")
             Return False
         End Try
 
@@ -605,7 +605,7 @@ Module M2FMain
                 rdodefFldr = GetStore(Store_ID).GetDefaultFolder(CType(defFldr, Redemption.rdoDefaultFolders))
             Catch ex As Exception
                 rdodefFldr = Nothing
-                LogText("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                x0189("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
             End Try
             If rdodefFldr Is Nothing Then Return False
 
@@ -647,8 +647,8 @@ Module M2FMain
 
             NewActStore = Nothing
 
-            LogtextToBeTranslated("RDO_S.Profiles.Count", RDO_S().Profiles.Count.ToString)
-            LogtextToBeTranslated("RDO_S.Accounts.Count", RDO_S().Accounts.Count.ToString)
+            x0190("RDO_S.Profiles.Count", RDO_S().Profiles.Count.ToString)
+            x0190("RDO_S.Accounts.Count", RDO_S().Accounts.Count.ToString)
 
             GetTmpSavedir()
             ' RDO store objects
@@ -656,17 +656,17 @@ Module M2FMain
             Outlookstorecount = AddInInstance.OLApplication.Session.Stores.Count
 
 
-            LogtextToBeTranslated("RDO_S.Stores.Count", RStorecount.ToString)
-            LogtextToBeTranslated("x0058.Session.Stores.Count", Outlookstorecount.ToString)
+            x0190("RDO_S.Stores.Count", RStorecount.ToString)
+            x0190("x0058.Session.Stores.Count", Outlookstorecount.ToString)
             If RStorecount <> Outlookstorecount Then
-                LogText("StoreCount error!", "")
+                x0187("StoreCount error!", "")
             End If
 
 
             For p = 1 To RDO_S().Profiles.Count
-                LogtextToBeTranslated("  Profile " & p.ToString & " Name", RDO_S().Profiles.Item(p))
+                x0190("  Profile " & p.ToString & " Name", RDO_S().Profiles.Item(p))
             Next
-            LogtextToBeTranslated("  Current Profile", RDO_S().ProfileName)
+            x0190("  Current Profile", RDO_S().ProfileName)
 
             DefaultAccount = Nothing
             TempStore = True
@@ -744,13 +744,13 @@ Module M2FMain
 
                     AllAccounts.Add(NewAccount)
                 Catch ex As Exception
-                    LogText(ex.Message, "(Log 1 Single account)")
+                    x0187(ex.Message, "(Log 1 Single account)")
                 End Try
 
                 NewAccount = Nothing
             Next RAcc
 
-            LogText("----------------------STORES------------------------", CLogger.LogCommandType.StandardLog_Command)
+            x0189("----------------------STORES------------------------", CLogger.LogCommandType.StandardLog_Command)
 
             i = 0
             For Each RStore As RDOStore In RDO_S().Stores
@@ -763,7 +763,7 @@ Module M2FMain
                         NewActStore = New ActiveStore
                         lh &= "c"
                         NewActStore.StoreName = .Name
-                        LogtextToBeTranslated("RStore.Name (" & i.ToString & ")", NewActStore.StoreName)
+                        x0190("RStore.Name (" & i.ToString & ")", NewActStore.StoreName)
                         lh &= "d"
                         Dim err As Boolean = False
                         Try
@@ -786,14 +786,14 @@ Module M2FMain
                                     lh &= "5"
                                     RStore.Remove()
                                     lh &= "6"
-                                    LogText("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
+                                    x0189("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
                                     Continue For
                                 End If
                             Catch ex As Exception
                                 lh &= "7"
                                 RStore.Remove()
                                 lh &= "8"
-                                LogText("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
+                                x0189("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
                                 Continue For
                             End Try
 
@@ -802,44 +802,44 @@ Module M2FMain
                         lh &= "9"
 
 
-                        LogtextToBeTranslated("  RStore.Type", NewActStore.StoreType)
+                        x0190("  RStore.Type", NewActStore.StoreType)
                         NewActStore.IsDefaultStore = .Default
-                        LogtextToBeTranslated("  RStore.IsDefaultStore", NewActStore.IsDefaultStore.ToString)
+                        x0190("  RStore.IsDefaultStore", NewActStore.IsDefaultStore.ToString)
                         ' Stores without an account are left out of MyStores. The temporary PST is
                         ' the exception; it is matched by display name, which is the file name
                         ' without ".pst".
                         If .StoreAccount Is Nothing Then
                             If .Name <> M2FTempStore.Replace(".pst", "") Then
-                                LogText("  >RDOStore.StoreAccount is Nothing so account is no longer valid! Recommendation: Check this account.", CLogger.LogCommandType.StandardLog_Command)
+                                x0189("  >RDOStore.StoreAccount is Nothing so account is no longer valid! Recommendation: Check this account.", CLogger.LogCommandType.StandardLog_Command)
                                 Continue For
                             End If
                         End If
 
                         lh &= "e"
                         NewActStore.AccountName = GetAccountName(.StoreAccount)
-                        LogtextToBeTranslated("  RStore.Account.Name", NewActStore.AccountName)
+                        x0190("  RStore.Account.Name", NewActStore.AccountName)
 
                         lh &= "f"
                         NewActStore.AccountID = GetAccountID(.StoreAccount)
-                        LogtextToBeTranslated("  RStore.Account.ID", NewActStore.AccountID.ToString)
+                        x0190("  RStore.Account.ID", NewActStore.AccountID.ToString)
 
                         lh &= "g"
                         Try
                             NewActStore.ConnectedAccount = .StoreAccount
                             If .StoreAccount Is Nothing Then
-                                LogtextToBeTranslated("  RStore.ConnectedAccount", "Nothing")
+                                x0190("  RStore.ConnectedAccount", "Nothing")
                             Else
-                                LogtextToBeTranslated("  RStore.ConnectedAccount", NewActStore.ConnectedAccount.Name)
+                                x0190("  RStore.ConnectedAccount", NewActStore.ConnectedAccount.Name)
                             End If
                         Catch ex As Exception
-                            LogtextToBeTranslated("  RStore.ConnectedAccount", "?? [Error]")
+                            x0190("  RStore.ConnectedAccount", "?? [Error]")
                         End Try
 
                         NewActStore.StoreID = .EntryID
 
                         If NewActStore.StoreID = "" Then
                             lh &= "0"
-                            LogText("Before calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("Before calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
                             Try
                                 ' Some stores report an empty EntryID. The root folder's StoreID
                                 ' is used as the fallback.
@@ -849,14 +849,14 @@ Module M2FMain
                                 lh &= "2"
                             End Try
 
-                            LogText("After calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("After calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
                         End If
 
-                        LogtextToBeTranslated("  RStore.StoreID", NewActStore.StoreID)
+                        x0190("  RStore.StoreID", NewActStore.StoreID)
 
                         lh &= "h"
                         NewActStore.StoreIDHashcode = NewActStore.StoreID.GetHashCode()
-                        LogtextToBeTranslated("  RStore.Hashcode", NewActStore.StoreIDHashcode.ToString)
+                        x0190("  RStore.Hashcode", NewActStore.StoreIDHashcode.ToString)
 
                         ' IMAP4 and EAS stores are flagged as IsHotmail together with Hotmail
                         ' stores.
@@ -868,7 +868,7 @@ Module M2FMain
                             NewActStore.IsHotmail = True
                         End If
 
-                        LogtextToBeTranslated("  RStore.IsHotmail", NewActStore.IsHotmail.ToString)
+                        x0190("  RStore.IsHotmail", NewActStore.IsHotmail.ToString)
 
                         ' IMAP stores are marked DontSaveHere, so SaveAllowed returns False for
                         ' them.
@@ -880,7 +880,7 @@ Module M2FMain
                         lh &= "j"
                         NewActStore.StorePath = GetStorePath(RStore)
                         NewActStore.StorePath = GetUNCPath(NewActStore.StorePath)
-                        LogtextToBeTranslated("  RStore.StorePath", NewActStore.StorePath)
+                        x0190("  RStore.StorePath", NewActStore.StorePath)
 
                         lh &= "k"
                         If NewActStore.StorePath <> "" Then
@@ -898,7 +898,7 @@ Module M2FMain
                                     If System.IO.File.Exists(NewActStore.StorePath) Then
                                         lh &= "1"
                                     Else
-                                        LogText("Impossible: store not found", "Store is supposed to be: " & NewActStore.StorePath)
+                                        x0187("Impossible: store not found", "Store is supposed to be: " & NewActStore.StorePath)
                                     End If
                                 End If
 
@@ -911,16 +911,16 @@ Module M2FMain
                                 End If
                                 lh &= "m"
                             End If
-                            LogtextToBeTranslated("  RStore.isReadOnly", NewActStore.isReadOnly.ToString)
+                            x0190("  RStore.isReadOnly", NewActStore.isReadOnly.ToString)
                         Else
-                            LogtextToBeTranslated("  RStore.isReadOnly", "<not applicable>")
+                            x0190("  RStore.isReadOnly", "<not applicable>")
                         End If
                         If .StoreAccount Is Nothing Then
                             NewActStore.IsExchange = False
                         Else
                             NewActStore.IsExchange = .StoreAccount.IsExchange
                         End If
-                        LogtextToBeTranslated("  RStore.IsExchange", NewActStore.IsExchange.ToString)
+                        x0190("  RStore.IsExchange", NewActStore.IsExchange.ToString)
                         lh &= "x"
                         If NewActStore.IsExchange = True Then
                             lh &= "z"
@@ -929,19 +929,19 @@ Module M2FMain
                             Catch ex As Exception
                                 lh &= "0"
                             End Try
-                            LogtextToBeTranslated("  RStore.Account.ExchangeName", NewActStore.AccountExchangeName)
+                            x0190("  RStore.Account.ExchangeName", NewActStore.AccountExchangeName)
                             Try
                                 NewActStore.ExchangeIsCached = CBool(CObj(RStore).IsCached)
-                                LogtextToBeTranslated("  RStore.Account.ExchangeIsCached", NewActStore.ExchangeIsCached.ToString)
+                                x0190("  RStore.Account.ExchangeIsCached", NewActStore.ExchangeIsCached.ToString)
                             Catch
-                                LogtextToBeTranslated("  RStore.Account.ExchangeIsCached", "??")
+                                x0190("  RStore.Account.ExchangeIsCached", "??")
                             End Try
                             lh &= "1"
                             Try
                                 NewActStore.ExchangeIsArchive = CBool(CObj(RStore).IsArchive)
-                                LogtextToBeTranslated("  RStore.Account.ExchangeIsArchive", NewActStore.ExchangeIsArchive.ToString)
+                                x0190("  RStore.Account.ExchangeIsArchive", NewActStore.ExchangeIsArchive.ToString)
                             Catch
-                                LogtextToBeTranslated("  RStore.Account.ExchangeIsArchive", "??")
+                                x0190("  RStore.Account.ExchangeIsArchive", "??")
                             End Try
                             ' Non-cached, online Exchange stores are marked DontSaveHere.
                             If Not NewActStore.ExchangeIsCached Then
@@ -963,48 +963,48 @@ Module M2FMain
                         If pM2FDefaultStoreID = "" Then
                             If .EntryID = RDO_S().Stores.DefaultStore.EntryID Then
                                 pM2FDefaultStoreID = NewActStore.StoreID
-                                LogtextToBeTranslated("M2FDefaultStoreID", CStr(pM2FDefaultStoreID.GetHashCode))
+                                x0190("M2FDefaultStoreID", CStr(pM2FDefaultStoreID.GetHashCode))
                             End If
                         End If
                     End With
-                    LogtextToBeTranslated("  RStore.Account.DontSaveHere", NewActStore.DontSaveHere.ToString)
-                    LogtextToBeTranslated("  RStore.Account.Address", NewActStore.AccountAddress)
+                    x0190("  RStore.Account.DontSaveHere", NewActStore.DontSaveHere.ToString)
+                    x0190("  RStore.Account.Address", NewActStore.AccountAddress)
                     MyStores.Add(NewActStore)
                     lh &= "3"
                 Catch ex As Exception
-                    LogText("Stores " & i.ToString & " (" & lh & ") error: " & ex.Message, CStr(ex.HResult))
+                    x0187("Stores " & i.ToString & " (" & lh & ") error: " & ex.Message, CStr(ex.HResult))
                 Finally
                     NewActStore = Nothing
                 End Try
             Next RStore
 
-            LogText("----------------------ACCOUNTS----------------------", CLogger.LogCommandType.StandardLog_Command)
+            x0189("----------------------ACCOUNTS----------------------", CLogger.LogCommandType.StandardLog_Command)
             Dim j As Integer = 0
 
             For n As Integer = 0 To AllAccounts.Count - 1
                 j += 1
-                LogtextToBeTranslated("RAccount.Name (" & (n + 1).ToString & ")", AllAccounts(n).Name)
-                LogtextToBeTranslated("  RAccount.AccountType", AllAccounts(n).AccountType)
-                LogtextToBeTranslated("  RAccount.SMTPAddress", AllAccounts(n).SMTPAddress)
-                LogtextToBeTranslated("  RAccount.IsDefaultAccount", AllAccounts(n).IsDefaultAccount.ToString)
-                LogtextToBeTranslated("  RAccount.ID", AllAccounts(n).ID.ToString)
-                LogtextToBeTranslated("  RAccount.IsHotmail", AllAccounts(n).IsHotmail.ToString)
-                LogtextToBeTranslated("  RAccount.IsExchange", AllAccounts(n).IsExchange.ToString)
+                x0190("RAccount.Name (" & (n + 1).ToString & ")", AllAccounts(n).Name)
+                x0190("  RAccount.AccountType", AllAccounts(n).AccountType)
+                x0190("  RAccount.SMTPAddress", AllAccounts(n).SMTPAddress)
+                x0190("  RAccount.IsDefaultAccount", AllAccounts(n).IsDefaultAccount.ToString)
+                x0190("  RAccount.ID", AllAccounts(n).ID.ToString)
+                x0190("  RAccount.IsHotmail", AllAccounts(n).IsHotmail.ToString)
+                x0190("  RAccount.IsExchange", AllAccounts(n).IsExchange.ToString)
                 If AllAccounts(n).IsExchange Then
-                    LogtextToBeTranslated("  RAccount.ExchangeName", AllAccounts(n).ExchangeName)
-                    LogtextToBeTranslated("  RAccount.IsCached", AllAccounts(n).IsCached.ToString)
-                    LogtextToBeTranslated("  RAccount.IsArchive", AllAccounts(n).IsArchive.ToString)
+                    x0190("  RAccount.ExchangeName", AllAccounts(n).ExchangeName)
+                    x0190("  RAccount.IsCached", AllAccounts(n).IsCached.ToString)
+                    x0190("  RAccount.IsArchive", AllAccounts(n).IsArchive.ToString)
                 End If
-                LogtextToBeTranslated("  RAccount.StorePath", AllAccounts(n).StorePath)
-                LogtextToBeTranslated("  RAccount.StoreID", AllAccounts(n).StoreID)
-                LogtextToBeTranslated("  RAccount.Hashcode", AllAccounts(n).StoreIDHashcode.ToString)
+                x0190("  RAccount.StorePath", AllAccounts(n).StorePath)
+                x0190("  RAccount.StoreID", AllAccounts(n).StoreID)
+                x0190("  RAccount.Hashcode", AllAccounts(n).StoreIDHashcode.ToString)
             Next
 
-            LogText("----------------------------------------------------", CLogger.LogCommandType.StandardLog_Command)
-            LogtextToBeTranslated("REG.ActionOnSend", REG.ActionOnSend.ToString)
-            LogtextToBeTranslated("ContainsIMAPAccOrStore", ContainsIMAPAccOrStore.ToString)
-            LogtextToBeTranslated("x0760", UseMapi.ToString)
-            LogtextToBeTranslated("Add_M2F_Pst", TempStore.ToString)
+            x0189("----------------------------------------------------", CLogger.LogCommandType.StandardLog_Command)
+            x0190("REG.ActionOnSend", REG.ActionOnSend.ToString)
+            x0190("ContainsIMAPAccOrStore", ContainsIMAPAccOrStore.ToString)
+            x0190("x0760", UseMapi.ToString)
+            x0190("Add_M2F_Pst", TempStore.ToString)
 
             ' Removed only after the loop, so the store collection is not changed while it is
             ' being enumerated.
@@ -1012,13 +1012,13 @@ Module M2FMain
                 RemoveM2FStore()
             End If
             If pM2FDefaultStoreID = "" Then
-                LogText("==> NB: Default StoreID not determined!", CLogger.LogCommandType.StandardLog_Command)
+                x0189("==> NB: Default StoreID not determined!", CLogger.LogCommandType.StandardLog_Command)
             Else
                 LogHashCode(pM2FDefaultStoreID, "StoreID", False)
             End If
 
         Catch ex As Exception
-            LogText(ex.Message, "")
+            x0187(ex.Message, "")
         Finally
             PerfCount("LogAllStoresAndAccounts", False)
         End Try
@@ -1064,7 +1064,7 @@ Module M2FMain
             End Try
             Return s
         Catch ex As Exception
-            LogText(ex.Message, "GetAccountName")
+            x0187(ex.Message, "GetAccountName")
             Return ""
         End Try
     End Function
@@ -1080,7 +1080,7 @@ Module M2FMain
             s = RAcc.ID
         Catch ex As Exception
             s = -1
-            LogText(ex.Message, "GetAccountID")
+            x0187(ex.Message, "GetAccountID")
         End Try
         Return s
     End Function
@@ -1128,7 +1128,7 @@ Module M2FMain
             Next
             Return Nothing
         Catch ex As Exception
-            LogText(ex.Message, "GetAccStore")
+            x0187(ex.Message, "GetAccStore")
             Return Nothing
         End Try
     End Function
@@ -1161,7 +1161,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            LogText(ex.Message, "GetStoreID")
+            x0187(ex.Message, "GetStoreID")
             Return ""
         End Try
     End Function
@@ -1191,7 +1191,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            LogText(ex.Message, "GetSMTPAddress")
+            x0187(ex.Message, "GetSMTPAddress")
             Return ""
         End Try
     End Function
@@ -1223,7 +1223,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            LogText(ex.Message, "GetAccountPath")
+            x0187(ex.Message, "GetAccountPath")
             Return ""
         End Try
     End Function
@@ -1308,11 +1308,11 @@ Module M2FMain
             End Try
 
             If RetVal = "" Then
-                LogText("GetStorePath <empty> (" + lh + ")", CLogger.LogCommandType.StandardLog_Command)
+                x0189("GetStorePath <empty> (" + lh + ")", CLogger.LogCommandType.StandardLog_Command)
             End If
             Return RetVal
         Catch ex As Exception
-            LogText(ex.Message, "GetStorePath (" + lh + ")")
+            x0187(ex.Message, "GetStorePath (" + lh + ")")
             Return RetVal
         End Try
     End Function
@@ -1329,7 +1329,7 @@ Module M2FMain
 
             Return RetVal
         Catch ex As Exception
-            LogText(ex.Message, "RAccPath")
+            x0187(ex.Message, "RAccPath")
             Return ""
         End Try
     End Function
@@ -1360,7 +1360,7 @@ Module M2FMain
             If Not ContainsDeliverToFolder(RAcc) Then Return ""
             Return CObj(RAcc).DeliverToStore.Name
         Catch ex As Exception
-            LogText(ex.Message, "RAccName")
+            x0187(ex.Message, "RAccName")
             Return ""
         End Try
     End Function
@@ -1372,7 +1372,7 @@ Module M2FMain
             If CObj(RAcc).DeliverToStore.RootFolder Is Nothing Then Return ""
             Return CObj(RAcc).DeliverToStore.RootFolder.StoreID
         Catch ex As Exception
-            LogText(ex.Message, "RAccStoreID")
+            x0187(ex.Message, "RAccStoreID")
             Return ""
         End Try
     End Function
@@ -1383,7 +1383,7 @@ Module M2FMain
             If Not ContainsDeliverToFolder(RAcc) Then Return False
             Return CObj(RAcc).DeliverToStore.Default
         Catch ex As Exception
-            LogText(ex.Message, "RAccDefault")
+            x0187(ex.Message, "RAccDefault")
             Return False
         End Try
     End Function
@@ -1396,7 +1396,7 @@ Module M2FMain
             If CObj(RAcc).DeliverToFolder.Store.EntryID = "" Then Return False
             Return True
         Catch ex As Exception
-            LogText(ex.Message, "ContainsStore_EntryID")
+            x0187(ex.Message, "ContainsStore_EntryID")
             Return False
         End Try
     End Function
@@ -1431,7 +1431,7 @@ Module M2FMain
             Next
             Return MailAddress
         Catch ex As Exception
-            LogText(ex.Message, "GetValidAddress")
+            x0187(ex.Message, "GetValidAddress")
             Return MailAddress
         End Try
     End Function
@@ -1447,7 +1447,7 @@ Module M2FMain
             Next
             Return GetDefaultStore()
         Catch ex As Exception
-            LogText(ex.Message, "GetStore")
+            x0187(ex.Message, "GetStore")
             Return GetDefaultStore()
         End Try
     End Function
@@ -1456,7 +1456,7 @@ Module M2FMain
         Try
             Return CType(RDO_S.Stores.DefaultStore, RDOStore)
         Catch ex As Exception
-            LogText(ex.Message, "GetDefaultStore")
+            x0187(ex.Message, "GetDefaultStore")
             Return Nothing
         End Try
     End Function
@@ -1464,9 +1464,9 @@ Module M2FMain
     Public Sub LogDefaultAccount()
         Try
             Dim defAcc As String = CType(RDO_S.Accounts.GetOrder(Redemption.rdoAccountCategory.acMail), RDOAccountOrderList).Item(1).CurrentUser.SMTPAddress
-            LogtextToBeTranslated("Redemption Default Account", defAcc)
+            x0190("Redemption Default Account", defAcc)
         Catch ex As Exception
-            LogText("Redemption Default Account could not be determined", CLogger.LogCommandType.StandardLog_Command)
+            x0189("Redemption Default Account could not be determined", CLogger.LogCommandType.StandardLog_Command)
         End Try
     End Sub
 
@@ -1484,7 +1484,7 @@ Module M2FMain
             Next
             Return False
         Catch ex As Exception
-            LogText(ex.Message, "IsExchangeAccount")
+            x0187(ex.Message, "IsExchangeAccount")
             Return False
         End Try
     End Function
@@ -1502,7 +1502,7 @@ Module M2FMain
             Next
             Return False
         Catch ex As Exception
-            LogText(ex.Message, "IsNonCachedExchangeAccount")
+            x0187(ex.Message, "IsNonCachedExchangeAccount")
             Return False
         End Try
     End Function
@@ -1521,7 +1521,7 @@ Module M2FMain
             Next
             Return True
         Catch ex As Exception
-            LogText(ex.Message, "SaveAllowed")
+            x0187(ex.Message, "SaveAllowed")
             Return True
         End Try
     End Function
@@ -1535,7 +1535,7 @@ Module M2FMain
                 TempStore.Remove()
             End If
         Catch ex As Exception
-            LogText(ex.Message, "RemoveM2FStore")
+            x0187(ex.Message, "RemoveM2FStore")
         End Try
     End Sub
 
@@ -1552,7 +1552,7 @@ Module M2FMain
             Next
             Return ""
         Catch ex As Exception
-            LogText(ex.Message, "GetMailToFileTempStoreID")
+            x0187(ex.Message, "GetMailToFileTempStoreID")
             Return ""
         End Try
 
@@ -1574,7 +1574,7 @@ Module M2FMain
             End If
             EMail = Nothing
         Catch ex As Exception
-            LogText(ex.Message, "KillM2F_Item")
+            x0187(ex.Message, "KillM2F_Item")
         End Try
     End Sub
 
@@ -1593,7 +1593,7 @@ Module M2FMain
 
             If DoGarbage Then CollectGarbage()
         Catch ex As Exception
-            LogText(ex.Message, "KillObject [Object]")
+            x0187(ex.Message, "KillObject [Object]")
         End Try
     End Sub
 
@@ -1606,7 +1606,7 @@ Module M2FMain
             GC.Collect()
             Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            LogText(ex.Message, "CollectGarbage")
+            x0187(ex.Message, "CollectGarbage")
         End Try
     End Sub
 
@@ -1647,23 +1647,23 @@ Module M2FMain
             ' holds. If this fails the value stays "", and BlackListed(String) never matches "".
             ParentStoreID = m2f.OLMail.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            LogText(ex.Message, "SaveMailItem 2 > StoreIDHash")
+            x0187(ex.Message, "SaveMailItem 2 > StoreIDHash")
         End Try
         SaveFailed = False
         Try
             ' Items already saved, and items in stores that refused saving earlier, are skipped
             ' without a message.
-            If m2f.OLMail.Saved Then LogText("[MailItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then LogText("[MailItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLMail.Saved Then x0189("[MailItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then x0189("[MailItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 ' With pSkipSave the method exits without saving and without trying the Redemption
                 ' fallback.
                 If Not pSkipSave Then
                     m2f.OLMail.Save()
-                    LogText("[MailItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[MailItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    LogText("[MailItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[MailItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
@@ -1672,13 +1672,13 @@ Module M2FMain
             ' attempt.
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                LogText("[MailItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                x0189("[MailItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            LogText(ex.Message, "[SaveMailItem 2 / " & Origin & "]")
+            x0187(ex.Message, "[SaveMailItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
@@ -1686,15 +1686,15 @@ Module M2FMain
         ' After both attempts fail, the store is added to the list so later saves there are
         ' skipped silently. " (*)" marks that the store hash could not be determined.
         If SaveFailed Then
-            LogText("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
-                MsgBox(Language.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    LogText("!! Mailitem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("!! Mailitem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                LogText(ex.Message, "SaveMailItem 2 > UserMessage")
+                x0187(ex.Message, "SaveMailItem 2 > UserMessage")
             End Try
 
         End If
@@ -1705,47 +1705,47 @@ Module M2FMain
         Try
             ParentStoreID = m2f.OLReport.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            LogText(ex.Message, "SaveReportItem 2 > StoreIDHash")
+            x0187(ex.Message, "SaveReportItem 2 > StoreIDHash")
         End Try
         SaveFailed = False
         Try
             ' Same save sequence and list handling as SaveMailItem, applied to a delivery report.
-            If m2f.OLReport.Saved Then LogText("[ReportItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then LogText("[ReportItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLReport.Saved Then x0189("[ReportItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then x0189("[ReportItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 If Not pSkipSave Then
                     m2f.OLReport.Save()
-                    LogText("[ReportItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[ReportItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    LogText("[ReportItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[ReportItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
             End Try
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                LogText("[ReportItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                x0189("[ReportItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            LogText(ex.Message, "[SaveReportItem 2 / " & Origin & "]")
+            x0187(ex.Message, "[SaveReportItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
 
         If SaveFailed Then
-            LogText("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
-                MsgBox(Language.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    LogText("!! ReportItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("!! ReportItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                LogText(ex.Message, "SaveReportItem 2 > UserMessage")
+                x0187(ex.Message, "SaveReportItem 2 > UserMessage")
             End Try
 
         End If
@@ -1756,21 +1756,21 @@ Module M2FMain
         Try
             ParentStoreID = m2f.OLMeeting.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            LogText(ex.Message, "SaveMeetingItem 2 > StoreIDHash")
+            x0187(ex.Message, "SaveMeetingItem 2 > StoreIDHash")
         End Try
 
         SaveFailed = False
         Try
             ' Same save sequence and list handling as SaveMailItem, applied to a meeting item.
-            If m2f.OLMeeting.Saved Then LogText("[MeetingItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then LogText("[MeetingItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLMeeting.Saved Then x0189("[MeetingItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then x0189("[MeetingItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 If Not pSkipSave Then
                     m2f.OLMeeting.Save()
-                    LogText("[MeetingItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[MeetingItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    LogText("[MeetingItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[MeetingItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
@@ -1778,26 +1778,26 @@ Module M2FMain
 
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                LogText("[MeetingItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                x0189("[MeetingItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            LogText(ex.Message, "[SaveMeetingItem 2 / " & Origin & "]")
+            x0187(ex.Message, "[SaveMeetingItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
         If SaveFailed Then
-            LogText("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
-                MsgBox(Language.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    LogText("!! MeetingItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("!! MeetingItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                LogText(ex.Message, "SaveMeetingItem 2 > UserMessage")
+                x0187(ex.Message, "SaveMeetingItem 2 > UserMessage")
             End Try
 
         End If
@@ -1812,16 +1812,16 @@ Module M2FMain
             ' are treated the same.
             Return BlackListedStores.Contains(m2f.oRDOMail.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            LogText(ex.Message, "BlackListed [M2F_Mail]")
+            x0187(ex.Message, "BlackListed [M2F_Mail]")
             ' Logs which link in the chain was Nothing, for diagnosing the failure.
-            LogtextToBeTranslated("x0769 Is Nothing", (BlackListedStores Is Nothing).ToString)
-            LogtextToBeTranslated("m2f Is Nothing", (m2f Is Nothing).ToString)
+            x0190("x0769 Is Nothing", (BlackListedStores Is Nothing).ToString)
+            x0190("m2f Is Nothing", (m2f Is Nothing).ToString)
             If m2f IsNot Nothing Then
-                LogtextToBeTranslated("m2f.oRDOMail Is Nothing", (m2f.oRDOMail Is Nothing).ToString)
+                x0190("m2f.oRDOMail Is Nothing", (m2f.oRDOMail Is Nothing).ToString)
                 If m2f.oRDOMail IsNot Nothing Then
-                    LogtextToBeTranslated("m2f.oRDOMail.Store Is Nothing", (m2f.oRDOMail.Store Is Nothing).ToString)
+                    x0190("m2f.oRDOMail.Store Is Nothing", (m2f.oRDOMail.Store Is Nothing).ToString)
                     If m2f.oRDOMail.Store IsNot Nothing Then
-                        LogtextToBeTranslated("m2f.oRDOMail.Store.EntryID Is Nothing", (m2f.oRDOMail.Store.EntryID Is Nothing).ToString)
+                        x0190("m2f.oRDOMail.Store.EntryID Is Nothing", (m2f.oRDOMail.Store.EntryID Is Nothing).ToString)
                     End If
                 End If
             End If
@@ -1839,7 +1839,7 @@ Module M2FMain
             If BlackListedStores.Count = 0 Then Return False
             Return BlackListedStores.Contains(m2fRDO.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            LogText(ex.Message, "BlackListed [RDOMail]")
+            x0187(ex.Message, "BlackListed [RDOMail]")
             Return False
         End Try
 
@@ -1869,7 +1869,7 @@ Module M2FMain
 
             Return BlackListedStores.Contains(ItemStore.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            LogText(ex.Message, "BlackListed [Object]")
+            x0187(ex.Message, "BlackListed [Object]")
             Return False
         End Try
     End Function
@@ -1882,7 +1882,7 @@ Module M2FMain
             If strHash = "" Then Return False
             Return BlackListedStores.Contains(strHash)
         Catch ex As Exception
-            LogText(ex.Message, "BlackListed [Hash]")
+            x0187(ex.Message, "BlackListed [Hash]")
             Return False
         End Try
     End Function

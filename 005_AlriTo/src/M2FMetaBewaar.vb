@@ -32,7 +32,7 @@ Module M2FMetaBewaar
                     ' A library URL needs licence 131072 with SharePoint enabled, or licence 4096;
                     ' otherwise the whole save is cancelled, including the parent.
                     If Not ((MailToFileLicense(False) = 131072 And PublicValues.pSharepoint) Or MailToFileLicense(False) = 4096) Then
-                        MsgBox(LanReg.x0488().ResString(206, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(206, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                         Meta.FCOutput.Save = False
                         Meta.FCOutput.Cancel = True
                         Meta.FCCommon.SaveParent = False
@@ -69,7 +69,7 @@ Module M2FMetaBewaar
                                 'Check for "MailToFileAttachments.html":
                                 For i As Integer = EMail.OlMailRef.Attachments.Count To 1 Step -1
                                     If (StrComp(EMail.OlMailRef.Attachments(i).FileName, "MailToFileAttachments.html", CompareMethod.Text) = 0) Then
-                                        MsgBox(LanReg.x0488().ResString(52, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                                        MsgBox(LanReg.LAN().ResString(52, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                                         Exit Sub
                                     End If
                                 Next

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports AlriTo.M2FRoutines
 Imports MailToFileProps
-Imports mcInterface
+Imports AlriTo.mcInterface
 
 Module M2FMetaCollect
     ''' <summary>
@@ -26,7 +26,7 @@ Module M2FMetaCollect
 
         Try
 
-            PublicValues.LogFunction(functionname, True)
+            PublicValues.x0188(functionname, True)
 
             ' IIf evaluates both branches, so MovedOrDeleted always runs, even for Nothing. It
             ' returns True for Nothing, which matches the fallback value.
@@ -38,14 +38,14 @@ Module M2FMetaCollect
                 m2f.ItemSending = (ItemSendingStatus <> M2FMain.SendStatus.NotSending)
             End If
 
-            PublicValues.LogValue("m2f Is Nothing", (m2f Is Nothing).ToString)
+            PublicValues.x0190("m2f Is Nothing", (m2f Is Nothing).ToString)
 
             ' A missing REG is only logged here. Later reads sit inside their own Try blocks, so
             ' the method continues with defaults.
             Try
-                PublicValues.LogValue("REG() Is Nothing", (LanReg.REG() Is Nothing).ToString)
+                PublicValues.x0190("REG() Is Nothing", (LanReg.REG() Is Nothing).ToString)
                 If LanReg.REG() Is Nothing Then
-                    PublicValues.LogError("REG", LanReg.LastError)
+                    PublicValues.x0187("REG", LanReg.LastError)
                 End If
             Catch ex As Exception
             End Try
@@ -106,10 +106,10 @@ Module M2FMetaCollect
                     .UseFSDlg = LanReg.REG.SSFileOpenDialog
                     If m2f IsNot Nothing Then
                         flow &= "l"
-                        m2f.TitleDeleteSubdir = BasicFunctions.StringToBool(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
+                        m2f.TitleDeleteSubdir = BasicFunctions.x0629(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
                         m2f.TitleDeleteText = LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteText", "")
                     End If
-                    .TDelSubdir = BasicFunctions.StringToBool(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
+                    .TDelSubdir = BasicFunctions.x0629(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
                     .TDelText = LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteText", "")
                     .TDelMinLen = PublicValues.pTitleMinLength
                     ' Clamped so the minimum title length is at least 1.
@@ -200,11 +200,11 @@ Module M2FMetaCollect
                     flow &= "V"
                 End Try
 
-                PublicValues.LogValue(".RootKlPr (radiobtn1)", .RootKlPr)
-                PublicValues.LogValue(".RootCorr (radiobtn2)", .RootCorr)
-                PublicValues.LogValue(".RootFldr (radiobtn4)", .RootFldr)
-                PublicValues.LogValue(".RootPrev", .RootPrev)
-                PublicValues.LogValue("Selectie Is Nothing", BasicFunctions.BoolToString(Selectie Is Nothing))
+                PublicValues.x0190(".RootKlPr (radiobtn1)", .RootKlPr)
+                PublicValues.x0190(".RootCorr (radiobtn2)", .RootCorr)
+                PublicValues.x0190(".RootFldr (radiobtn4)", .RootFldr)
+                PublicValues.x0190(".RootPrev", .RootPrev)
+                PublicValues.x0190("Selectie Is Nothing", BasicFunctions.x0628(Selectie Is Nothing))
 
                 If Selectie Is Nothing Then
                     flow &= "w"
@@ -279,7 +279,7 @@ Module M2FMetaCollect
                         End If
                         x = Nothing
                     Catch ex As Exception
-                        PublicValues.LogError(ex.Message, functionname & " > FirstMail")
+                        PublicValues.x0187(ex.Message, functionname & " > FirstMail")
                     End Try
                 End If
 
@@ -317,8 +317,8 @@ Module M2FMetaCollect
                             m2f.RootPrevious = EmailBewerkingen.GetPrevious(m2f)
                         End If
                         flow &= "2"
-                        m2f.RootPrevious = GetToken(m2f.RootPrevious, False, "\")
-                        PublicValues.LogValue("m2f.RootPrevious", m2f.RootPrevious)
+                        m2f.RootPrevious = GoodPath(m2f.RootPrevious, False, "\")
+                        PublicValues.x0190("m2f.RootPrevious", m2f.RootPrevious)
 
                         .RootPrev = m2f.RootPrevious
                     End If
@@ -443,10 +443,10 @@ Module M2FMetaCollect
                     End If
                     flow &= "9"
                 End If
-                .RootPrev = GetToken(.RootPrev, False, "\")
-                PublicValues.LogValue(".RootPrev", .RootPrev)
-                PublicValues.LogValue(".MapKlPr [1]", .MapKlPr)
-                PublicValues.LogValue(".MapCorr [1]", .MapCorr)
+                .RootPrev = GoodPath(.RootPrev, False, "\")
+                PublicValues.x0190(".RootPrev", .RootPrev)
+                PublicValues.x0190(".MapKlPr [1]", .MapKlPr)
+                PublicValues.x0190(".MapCorr [1]", .MapCorr)
 
                 ' A folder name is derived only when no suggestion came from VoorstelDomein. The
                 ' prefix comparison ignores case. Example: RootKlPr "D:\Clients" and RootPrev
@@ -465,7 +465,7 @@ Module M2FMetaCollect
                                 End If
                             End If
                         End If
-                        PublicValues.LogValue(".MapKlPr [2]", .MapKlPr)
+                        PublicValues.x0190(".MapKlPr [2]", .MapKlPr)
                     End If
                     If .MapCorr = "" Then
                         If .RootPrev.ToLower.StartsWith(.RootCorr.ToLower) Then
@@ -479,7 +479,7 @@ Module M2FMetaCollect
                                 End If
                             End If
                         End If
-                        PublicValues.LogValue(".MapCorr [2]", .MapCorr)
+                        PublicValues.x0190(".MapCorr [2]", .MapCorr)
                     End If
                 End If
 
@@ -513,11 +513,11 @@ Module M2FMetaCollect
                 If PublicValues.pMerkel Then
                     ' The two branches read through different calls. PrintParent defaults to True
                     ' here and to False below.
-                    .PrintMail = BasicFunctions.StringToBool(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False", Nothing))
-                    .PrintParent = BasicFunctions.StringToBool(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "True", Nothing))
+                    .PrintMail = BasicFunctions.x0629(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False", Nothing))
+                    .PrintParent = BasicFunctions.x0629(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "True", Nothing))
                 Else
-                    .PrintMail = BasicFunctions.StringToBool(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False"))
-                    .PrintParent = BasicFunctions.StringToBool(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "False"))
+                    .PrintMail = BasicFunctions.x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False"))
+                    .PrintParent = BasicFunctions.x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "False"))
                 End If
 
                 .IsDemo = (MailToFileLicense(False) = M2FKeyLevels.M2F_Demo_kl)
@@ -564,9 +564,9 @@ Module M2FMetaCollect
             End With
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "")
+            PublicValues.x0187(ex.Message, "")
         Finally
-            PublicValues.LogFunction(functionname & " (" & flow & ")", False)
+            PublicValues.x0188(functionname & " (" & flow & ")", False)
         End Try
 
     End Sub
@@ -596,7 +596,7 @@ Module M2FMetaCollect
             Return False
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "MovedOrDeleted")
+            PublicValues.x0187(ex.Message, "MovedOrDeleted")
             ' Any failure counts as moved or deleted, so callers fall back to the no-parent
             ' behaviour.
             Return True
@@ -611,30 +611,30 @@ Module M2FMetaCollect
             Case M2FKeyLevels.M2F_Trial_kl
             Case M2FKeyLevels.M2F_Easy_kl
                 If (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue1, CompareMethod.Text) = 0) Then
-                    Return "Full (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Full (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue3, CompareMethod.Text) = 0) Then
                     Return "Easy"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue4, CompareMethod.Text) = 0) Then
-                    Return "Smart (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Smart (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue5, CompareMethod.Text) = 0) Then
-                    Return "Sharepoint (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Sharepoint (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 Else
                     Return "Easy"
                 End If
             Case M2FKeyLevels.M2F_Smart_kl
                 If (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue1, CompareMethod.Text) = 0) Then
-                    Return "Full (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Full (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue3, CompareMethod.Text) = 0) Then
-                    Return "Easy (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Easy (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue4, CompareMethod.Text) = 0) Then
-                    Return "Smart (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Smart (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 ElseIf (StrComp(LanReg.REG.ConfigKey, LanReg.REG.ConfigKeyValue5, CompareMethod.Text) = 0) Then
-                    Return "Sharepoint (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                    Return "Sharepoint (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
                 Else
                     Return "SaveAs"
                 End If
             Case M2FKeyLevels.M2F_Demo_kl
-                Return "Demo (" & LanReg.Lang().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
+                Return "Demo (" & LanReg.LAN().ResString(153, ILang.ResStringType.RSCaptions, Nothing) & ")"
             Case M2FKeyLevels.M2F_Full_kl
                 Return "Full"
         End Select
@@ -675,7 +675,7 @@ Module M2FMetaCollect
                 Return Conversions.BoolToInt(LanReg.REG.Behouden Like LanReg.REG.BehoudenValue2)
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetSaveInOLValue")
+            PublicValues.x0187(ex.Message, "GetSaveInOLValue")
             Return LanReg.REG.BehoudenValue2
         End Try
 
@@ -689,7 +689,7 @@ Module M2FMetaCollect
                 LanReg.REG.BewaarInOutlook = SetValue
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "SetSaveInOLValue")
+            PublicValues.x0187(ex.Message, "SetSaveInOLValue")
         End Try
     End Sub
 
@@ -703,7 +703,7 @@ Module M2FMetaCollect
                 Return LanReg.REG.AttachmentsOpslaan = LanReg.REG.AttachmentsOpslaanValue2
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetSaveAttValue")
+            PublicValues.x0187(ex.Message, "GetSaveAttValue")
             Return False
         End Try
     End Function
@@ -713,7 +713,7 @@ Module M2FMetaCollect
                 LanReg.REG.SaveAtt = SetValue
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "SetSaveAttValue")
+            PublicValues.x0187(ex.Message, "SetSaveAttValue")
         End Try
     End Sub
 
@@ -723,21 +723,21 @@ Module M2FMetaCollect
         Dim BehoudDefault As String
 
         Try
-            PublicValues.LogFunction("TIJDELIJK " & "SaveInOLParentValue", True)
+            PublicValues.x0188("TIJDELIJK " & "SaveInOLParentValue", True)
 
             BehoudValue = LanReg.REG.BehoudParent
             BehoudDefault = LanReg.REG.BehoudParentValueDefault
 
             flow &= "b"
-            PublicValues.LogValue("REG.BehoudParent", BehoudValue)
-            PublicValues.LogValue("REG.BehoudParentValueDefault", BehoudDefault)
+            PublicValues.x0190("REG.BehoudParent", BehoudValue)
+            PublicValues.x0190("REG.BehoudParentValueDefault", BehoudDefault)
 
             ' In the default mode, the parent follows the mail's keep-in-Outlook value.
             If (BehoudValue Like BehoudDefault) Then
                 flow &= "c"
                 Dim cReturn As Integer = GetSaveInOLValue()
-                PublicValues.LogValue("GetSaveInOLValue()", cReturn.ToString)
-                PublicValues.LogMessage("Return value = " & cReturn.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.x0190("GetSaveInOLValue()", cReturn.ToString)
+                PublicValues.x0189("Return value = " & cReturn.ToString, CLogger.LogCommandType.StandardLog_Command)
                 flow &= "d"
                 Return cReturn
             End If
@@ -748,30 +748,30 @@ Module M2FMetaCollect
             Dim waarde2 As String = LanReg.REG.BehoudParentValue2
             Dim LeenWaarde As Integer = LanReg.REG.BewaarParentInOutlook
 
-            PublicValues.LogValue("REG.BehoudParentValue1", waarde1)
-            PublicValues.LogValue("REG.BehoudParentValue2", waarde2)
-            PublicValues.LogValue("REG.BewaarParentInOutlook", LeenWaarde.ToString)
+            PublicValues.x0190("REG.BehoudParentValue1", waarde1)
+            PublicValues.x0190("REG.BehoudParentValue2", waarde2)
+            PublicValues.x0190("REG.BewaarParentInOutlook", LeenWaarde.ToString)
 
             ' In the first mode, the stored parent choice is returned. Otherwise the result is
             ' whether the mode matches BehoudParentValue2.
             If LanReg.REG.BehoudParent Like waarde1 Then
                 flow &= "e"
-                PublicValues.LogMessage("Return value = " & LeenWaarde.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.x0189("Return value = " & LeenWaarde.ToString, CLogger.LogCommandType.StandardLog_Command)
                 Return LeenWaarde
             End If
 
             flow &= "f"
             Dim xx As Boolean = LanReg.REG.BehoudParent Like waarde2
             Dim x As Boolean = Conversions.BoolToInt(xx)
-            PublicValues.LogMessage("Return value = 'REG.BehoudParent Like REG.BehoudParentValue2' = " & x.ToString, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.x0189("Return value = 'REG.BehoudParent Like REG.BehoudParentValue2' = " & x.ToString, CLogger.LogCommandType.StandardLog_Command)
             Return Conversions.BoolToInt(x)
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "TIJDELIJK " & "SaveInOLParentValue")
+            PublicValues.x0187(ex.Message, "TIJDELIJK " & "SaveInOLParentValue")
             Dim xx As Boolean = False
             Return Conversions.BoolToInt(xx)
         Finally
-            PublicValues.LogFunction("TIJDELIJK " & "SaveInOLParentValue" & " (" & flow & ")", False)
+            PublicValues.x0188("TIJDELIJK " & "SaveInOLParentValue" & " (" & flow & ")", False)
         End Try
     End Function
     Public Function SaveAttParentValue() As Boolean
@@ -814,11 +814,11 @@ Module M2FMetaCollect
             ' parent is ByRef, so an error clears the caller's parent reference as well as
             ' returning False. Collect passes its own ByRef argument here, so the clearing reaches
             ' Collect's caller.
-            PublicValues.LogError(ex.Message, "SaveOrigValue")
+            PublicValues.x0187(ex.Message, "SaveOrigValue")
             parent = Nothing
             Return False
         Finally
-            PublicValues.LogValue("SaveOrigValue flow", flow)
+            PublicValues.x0190("SaveOrigValue flow", flow)
         End Try
     End Function
 
@@ -827,35 +827,35 @@ Module M2FMetaCollect
         Try
             ' The configured folder is used when set. Otherwise the default folder is created and
             ' written back to the setting, so later calls reuse it.
-            Dim Dir As String = GetToken(ResolvePath(LanReg.REG.ShortcutFolder), True, "\")
+            Dim Dir As String = GoodPath(ResolvePath(LanReg.REG.ShortcutFolder), True, "\")
             If Dir = "" Then
                 Dir = GetM2FShortcutFolder()
                 LanReg.REG.ShortcutFolder = Dir
             End If
             Return Dir
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetShortcutFolder")
+            PublicValues.x0187(ex.Message, "GetShortcutFolder")
             ' On error, the user's Favorites folder is used instead.
-            Return GetToken(Environment.GetFolderPath(Environment.SpecialFolder.Favorites), True, "\")
+            Return GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.Favorites), True, "\")
         End Try
     End Function
     Friend Function GetM2FShortcutFolder() As String
         Try
             Dim DefaultDir As String = MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue())
-            DefaultDir = GetToken(DefaultDir, True, "\") & "Shortcuts\"
+            DefaultDir = GoodPath(DefaultDir, True, "\") & "Shortcuts\"
             If My.Computer.FileSystem.DirectoryExists(DefaultDir) = False Then
                 Try
                     My.Computer.FileSystem.CreateDirectory(DefaultDir)
                 Catch ex As Exception
-                    PublicValues.LogError(ex.Message, "GetM2FShortcutFolder->Create directory '" & DefaultDir & "'")
+                    PublicValues.x0187(ex.Message, "GetM2FShortcutFolder->Create directory '" & DefaultDir & "'")
                     ' "" tells the caller the default shortcut folder could not be created.
                     Return ""
                 End Try
             End If
-            PublicValues.LogValue("m2f ShortcutDir [created]", DefaultDir)
+            PublicValues.x0190("m2f ShortcutDir [created]", DefaultDir)
             Return DefaultDir
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetM2FShortcutFolder")
+            PublicValues.x0187(ex.Message, "GetM2FShortcutFolder")
             Return ""
         End Try
 
@@ -873,31 +873,31 @@ Module M2FMetaCollect
         End If
 
         Try
-            DefaultDir = GetToken(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "TempSaveFolder", ""), True, "\")
+            DefaultDir = GoodPath(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "TempSaveFolder", ""), True, "\")
             If DefaultDir = "" Then
-                DefaultDir = GetToken(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\") & "MailToFile\"
+                DefaultDir = GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\") & "MailToFile\"
             End If
             If My.Computer.FileSystem.DirectoryExists(DefaultDir) = False Then
                 Try
                     My.Computer.FileSystem.CreateDirectory(DefaultDir)
                 Catch ex As Exception
-                    PublicValues.LogError(ex.Message, "Create directory '" & DefaultDir & "'")
+                    PublicValues.x0187(ex.Message, "Create directory '" & DefaultDir & "'")
                     ' This fallback folder is not created here. If it does not exist, the check
                     ' after UNC conversion returns "".
-                    DefaultDir = GetToken(MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue()), True, "\") & "Tmp\"
+                    DefaultDir = GoodPath(MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue()), True, "\") & "Tmp\"
                 End Try
             End If
 
             m_TempDir = DefaultDir
             m_TempDir = EFLibrary.GetUNCPath(m_TempDir)
-            PublicValues.LogValue("Temp folder", m_TempDir)
+            PublicValues.x0190("Temp folder", m_TempDir)
             ' Existence is tested on the UNC form, because that is the path callers receive.
             If My.Computer.FileSystem.DirectoryExists(m_TempDir) = False Then
                 m_TempDir = ""
             End If
             Return m_TempDir
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetTmpSavedir '" & m_TempDir & "'")
+            PublicValues.x0187(ex.Message, "GetTmpSavedir '" & m_TempDir & "'")
             m_TempDir = ""
             Return ""
         End Try
@@ -916,9 +916,9 @@ Module M2FMetaCollect
         End If
 
         Try
-            PubDir = GetToken(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\") & "MailToFile\SavedFiles\"
+            PubDir = GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\") & "MailToFile\SavedFiles\"
             ShoDir = MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue())
-            ShoDir = GetToken(ShoDir, True, "\") & "SavedFiles\"
+            ShoDir = GoodPath(ShoDir, True, "\") & "SavedFiles\"
 
             If Directory.Exists(PubDir) Then
             Else
@@ -953,7 +953,7 @@ Module M2FMetaCollect
 
             Return m_SavedFilesDir
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "GetTmpSavedir '" & m_SavedFilesDir & "'")
+            PublicValues.x0187(ex.Message, "GetTmpSavedir '" & m_SavedFilesDir & "'")
             m_SavedFilesDir = ""
             Return m_SavedFilesDir
         End Try

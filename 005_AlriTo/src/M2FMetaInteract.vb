@@ -6,11 +6,11 @@ Module M2FMetaInteract
 	''' </summary>
 	Friend Sub Interact(ByRef Meta As mcInterface.FCMeta, ByRef IsMultiSelect As Boolean)
 		Try
-            PublicValues.LogTrace("Interact", True)
+            PublicValues.x0188("Interact", True)
             Dim TestList As List(Of String) = DriveList(LanReg.REG.RootKlPr, LanReg.REG.RootCorr,
                                                     LanReg.REG.RootFldr, LanReg.REG.ShortcutFolder, "")
             CheckDrives(TestList)
-            PublicValues.LogVariable("PublicValues.MCI Is Nothing", (PublicValues.MCI Is Nothing).ToString)
+            PublicValues.x0190("PublicValues.MCI Is Nothing", (PublicValues.MCI Is Nothing).ToString)
             ' Answering No to the date warning ends the call here, so no dialog opens.
             If DateTimeWarning() Then Exit Try
             PublicValues.M2FFFLogFromScript = True
@@ -21,9 +21,9 @@ Module M2FMetaInteract
                 InteropForms.RunInteractorNET(Meta, IsMultiSelect, Nothing, "", False)
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "")
+            PublicValues.x0187(ex.Message, "")
         Finally
-            PublicValues.LogTrace("Interact", False)
+            PublicValues.x0188("Interact", False)
         End Try
 	End Sub
 	Private Function DateTimeWarning() As Boolean
@@ -40,15 +40,15 @@ Module M2FMetaInteract
 				' whatever the answer.
 				INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "DateTimeWarning", "True", Microsoft.Win32.RegistryValueKind.String)
 				' No is the default button, and only a No answer stops the filing.
-				Return MsgBox(LanReg.Language().ResString(204, ILang.ResStringType.RSMsgBoxes, s1, vbCrLf) & vbCrLf & vbCrLf &
-							  LanReg.Language().ResString(203, ILang.ResStringType.RSMsgBoxes), vbYesNo + vbDefaultButton2 + vbQuestion _
+				Return MsgBox(LanReg.LAN().ResString(204, ILang.ResStringType.RSMsgBoxes, s1, vbCrLf) & vbCrLf & vbCrLf &
+							  LanReg.LAN().ResString(203, ILang.ResStringType.RSMsgBoxes), vbYesNo + vbDefaultButton2 + vbQuestion _
 							  , "MailToFile") = MsgBoxResult.No
             Else
                 Return False
             End If
         Catch ex As Exception
             ' A failed check lets the filing go on.
-            PublicValues.LogError(ex.Message, "DateTimeWarning")
+            PublicValues.x0187(ex.Message, "DateTimeWarning")
             Return False
         End Try
     End Function

@@ -301,11 +301,11 @@ Public Class M2F_Mail
 
             If CreateNew Then
                 Try
-                    Log("Make with CreateNew argument set to True", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Make with CreateNew argument set to True", CLogger.LogCommandType.StandardLog_Command)
                     m_RDOItem = RDO_S.GetMessageFromMsgFile(FullName, True)
                 Catch ex As Exception
                     m_ErrorMsg = ex.Message
-                    Log(ex.Message, "Make (FullName) [2nd time]")
+                    x0187(ex.Message, "Make (FullName) [2nd time]")
                     Return False
                 End Try
             End If
@@ -346,7 +346,7 @@ Public Class M2F_Mail
 
         Catch ex As Exception
             m_ErrorMsg = ex.Message
-            Log(ex.Message, "Make (FullName)")
+            x0187(ex.Message, "Make (FullName)")
             Return False
         End Try
 
@@ -368,8 +368,8 @@ Public Class M2F_Mail
         Dim lFlow As String = "a"
 
         Try
-            Log("Make(Object)", True)
-            LogValue("Object Is Nothing", (olObject Is Nothing).ToString)
+            x0188("Make(Object)", True)
+            x0190("Object Is Nothing", (olObject Is Nothing).ToString)
 
             ' Saving is skipped when DontSave is set, the item is blacklisted, or SkipCopyAndSave
             ' is on. pSkipSave suppresses just the Save call. A failed save is logged and Make
@@ -377,14 +377,14 @@ Public Class M2F_Mail
             If Not DontSave And Not M2FMain.BlackListed(olObject) And Not AddInCode.SkipCopyAndSave Then
                 Try
                     lFlow &= "b"
-                    Log("> Saving Object", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("> Saving Object", CLogger.LogCommandType.StandardLog_Command)
                     If Not PublicValues.pSkipSave Then
                         olObject.Save()
                     End If
                     lFlow &= "c"
                 Catch ex As Exception
                     lFlow &= "D"
-                    Log(ex.Message, "Make(object).Save [is not critical]")
+                    x0187(ex.Message, "Make(object).Save [is not critical]")
                 End Try
             End If
 
@@ -392,10 +392,10 @@ Public Class M2F_Mail
             Try
                 ObjSubject = olObject.Subject
                 lFlow &= "x"
-                LogValue("Subject", ObjSubject)
+                x0190("Subject", ObjSubject)
             Catch ex As Exception
                 lFlow &= "Y"
-                Log(ex.Message, "Get object subject")
+                x0187(ex.Message, "Get object subject")
             End Try
 
             Try
@@ -473,7 +473,7 @@ Public Class M2F_Mail
                         Me.m_RDOItem = RDO_S.GetRDOObjectFromOutlookObject(olObject, True)
                         lFlow &= "4"
                     Catch ex As Exception
-                        Log(ex.Message, "Make RDOItem from Object")
+                        x0187(ex.Message, "Make RDOItem from Object")
                     End Try
                 End If
 
@@ -515,13 +515,13 @@ Public Class M2F_Mail
 
                     If olOutlookMailItem Is Nothing Then
                         lFlow &= "m"
-                        Log("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
+                        x0189("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = CType(olObject, Outlook.MailItem)
                     End If
 
                 Else
                     lFlow &= "n"
-                    Log("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
                     olOutlookMailItem = CType(olObject, Outlook.MailItem)
                 End If
 
@@ -535,7 +535,7 @@ Public Class M2F_Mail
                     ' fails or the item is not a ReportItem, Make returns False.
                     olOutlookReportItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.ReportItem)
                 Else
-                    Log("LATE BINDING! (Report object)", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("LATE BINDING! (Report object)", CLogger.LogCommandType.StandardLog_Command)
                     olOutlookReportItem = CType(olObject, Outlook.ReportItem)
                 End If
 
@@ -547,7 +547,7 @@ Public Class M2F_Mail
                         Me.m_RDOItem = RDO_S.GetRDOObjectFromOutlookObject(olOutlookReportItem)
                         lFlow &= "3"
                     Catch ex As Exception
-                        Log(ex.Message, "Make -> IsReport (trying to create RDOItem)")
+                        x0187(ex.Message, "Make -> IsReport (trying to create RDOItem)")
                     End Try
 
                 End If
@@ -557,8 +557,8 @@ Public Class M2F_Mail
 
                 m_CurrentObjectType = ObjectType.OutlookMeeting
 
-                LogValue("m_RDOItem_EntryID", m_RDOItem_EntryID)
-                LogValue("m_RDOItem_StoreID", m_RDOItem_StoreID)
+                x0190("m_RDOItem_EntryID", m_RDOItem_EntryID)
+                x0190("m_RDOItem_StoreID", m_RDOItem_StoreID)
                 If m_RDOItem_EntryID <> "" And Not IsNewItem Then
                     lFlow &= "1"
                     ' Both branches end with the same object; the first assigns it late-bound,
@@ -567,7 +567,7 @@ Public Class M2F_Mail
                     lFlow &= "2"
                 Else
                     lFlow &= "3"
-                    Log("LATE BINDING! (Meeting object)", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("LATE BINDING! (Meeting object)", CLogger.LogCommandType.StandardLog_Command)
                     lFlow &= "4"
                     olOutlookMeetingItem = CType(olObject, Outlook.MeetingItem)
                 End If
@@ -575,7 +575,7 @@ Public Class M2F_Mail
 
             Try
                 lFlow &= "q"
-                LogValue("EmailDate initial", olObject.SentOn.ToString)
+                x0190("EmailDate initial", olObject.SentOn.ToString)
             Catch ex As Exception
                 lFlow &= "R"
             End Try
@@ -586,9 +586,9 @@ Public Class M2F_Mail
                 M2FMain.KillObject(olObject, True)
             Else
                 If m_RDOItem Is Nothing Then
-                    Log("Should not happen: RDOMail Is Nothing", "")
+                    x0187("Should not happen: RDOMail Is Nothing", "")
                 Else
-                    LogValue("Me.R_FolderPath", Me.R_FolderPath)
+                    x0190("Me.R_FolderPath", Me.R_FolderPath)
                 End If
 
             End If
@@ -597,11 +597,11 @@ Public Class M2F_Mail
         Catch ex As Exception
             lFlow &= "U"
             m_ErrorMsg = ex.Message
-            Log(ex.Message, "")
+            x0187(ex.Message, "")
             RetVal = False
         Finally
             flow = lFlow
-            Log("Make(Object) (" & lFlow & ")", False)
+            x0188("Make(Object) (" & lFlow & ")", False)
         End Try
 
         Return RetVal
@@ -654,7 +654,7 @@ Public Class M2F_Mail
                 Try
                     Flow &= "m"
                     If m_CurrentObjectType <> ObjectType.OutlookEmail Then
-                        Call Log("Current Item not saved because type=" & m_CurrentObjectType.ToString, "CopyToTempStore")
+                        Call x0187("Current Item not saved because type=" & m_CurrentObjectType.ToString, "CopyToTempStore")
                         Flow &= "N"
                         Return False
                     End If
@@ -676,14 +676,14 @@ Public Class M2F_Mail
 
             If Not NewSaved Then
                 Flow &= "s"
-                Call Log("Unable to move RDO mailitem to MailToFileTempStore", "CopyToTempStore (" & Flow & ")")
+                Call x0187("Unable to move RDO mailitem to MailToFileTempStore", "CopyToTempStore (" & Flow & ")")
                 Return False
             Else
                 Return True
             End If
 
         Catch ex As Exception
-            Call Log(ex.Message, "CopyToTempStore (" & Flow & ")")
+            Call x0187(ex.Message, "CopyToTempStore (" & Flow & ")")
             Return False
         End Try
 
@@ -711,7 +711,7 @@ Public Class M2F_Mail
                 Select Case m_CurrentObjectType
                     Case ObjectType.OutlookReport
                         If olOutlookReportItem Is Nothing Then
-                            Call Log("TRYCAST! (Report object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Report object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookReportItem = TryCast(olOutlookMailItem, Outlook.ReportItem)
                         End If
                         If olOutlookReportItem Is Nothing Then
@@ -719,7 +719,7 @@ Public Class M2F_Mail
                         End If
                     Case ObjectType.OutlookMeeting
                         If olOutlookMeetingItem Is Nothing Then
-                            Call Log("TRYCAST! (Meeting object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Meeting object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMeetingItem = TryCast(olOutlookMailItem, Outlook.MeetingItem)
                         End If
                         If olOutlookMeetingItem Is Nothing Then
@@ -745,7 +745,7 @@ Public Class M2F_Mail
                         Flow &= "b"
                         If olOutlookMailItem Is Nothing Then
                             Flow &= "c"
-                            Call Log("TRYCAST! (Mail object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Mail object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                         End If
                         If Not olOutlookMailItem Is Nothing Then
@@ -757,7 +757,7 @@ Public Class M2F_Mail
                         Flow &= "e"
                         If olOutlookReportItem Is Nothing Then
                             Flow &= "k"
-                            Call Log("TRYCAST! (Report object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Report object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                         End If
                         If Not olOutlookReportItem Is Nothing Then
@@ -768,7 +768,7 @@ Public Class M2F_Mail
                         Flow &= "f"
                         If olOutlookMeetingItem Is Nothing Then
                             Flow &= "l"
-                            Call Log("TRYCAST! (Meeting object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Meeting object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                         End If
                         If Not olOutlookMeetingItem Is Nothing Then
@@ -791,7 +791,7 @@ Public Class M2F_Mail
                 Return Nothing
 
             Catch ex As Exception
-                Log(ex.Message, "M2F_Item > UserProperties [GET] (" & Flow & ")")
+                x0187(ex.Message, "M2F_Item > UserProperties [GET] (" & Flow & ")")
                 Return Nothing
             End Try
         End Get
@@ -809,7 +809,7 @@ Public Class M2F_Mail
             Select Case m_CurrentObjectType
                 Case ObjectType.OutlookEmail
                     If olOutlookMailItem Is Nothing Then
-                        Call Log("TRYCAST! (Mail object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Mail object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                     End If
                     If Not olOutlookMailItem Is Nothing Then
@@ -822,7 +822,7 @@ Public Class M2F_Mail
 
                 Case ObjectType.OutlookReport
                     If olOutlookReportItem Is Nothing Then
-                        Call Log("TRYCAST! (Report object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Report object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                     End If
                     If Not olOutlookReportItem Is Nothing Then
@@ -835,7 +835,7 @@ Public Class M2F_Mail
 
                 Case ObjectType.OutlookMeeting
                     If olOutlookMeetingItem Is Nothing Then
-                        Call Log("TRYCAST! (Meeting object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Meeting object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                     End If
                     If Not olOutlookMeetingItem Is Nothing Then
@@ -851,8 +851,8 @@ Public Class M2F_Mail
             End Select
 
         Catch ex As Exception
-            Call Log("Userprop '" & PropName & "' (value=" & PropValue.ToString & ") not added to Outlook item", CLogger.LogCommandType.StandardLog_Command)
-            Call Log(ex.Message, "AddUserProperty")
+            Call x0189("Userprop '" & PropName & "' (value=" & PropValue.ToString & ") not added to Outlook item", CLogger.LogCommandType.StandardLog_Command)
+            Call x0187(ex.Message, "AddUserProperty")
             Return False
         End Try
 
@@ -870,7 +870,7 @@ Public Class M2F_Mail
                 ' string.
                 Return CObj(m_RDOItem).Location
             Catch ex As Exception
-                Call Log(ex.Message, "GetMeetingLocation")
+                Call x0187(ex.Message, "GetMeetingLocation")
                 Return ""
             End Try
         End Get
@@ -947,7 +947,7 @@ Public Class M2F_Mail
                 End If
 
             Catch ex As Exception
-                Call Log(ex.Message, "M2F_Mail > Sent")
+                Call x0187(ex.Message, "M2F_Mail > Sent")
                 Return True
             End Try
         End Get
@@ -1112,7 +1112,7 @@ Public Class M2F_Mail
 
                 Return m_M2F_MailStatus
             Catch ex As Exception
-                Log(ex.Message, "GetMailStatus")
+                x0187(ex.Message, "GetMailStatus")
                 m_M2F_MailStatus = M2F_MailStatus.Unknown
                 Return m_M2F_MailStatus
             End Try
@@ -1153,7 +1153,7 @@ Public Class M2F_Mail
                 ReceivedByName = RDOItem.ReceivedByName.ToString
             End If
 
-            LogValue("RDOItem.ReceivedByName", ReceivedByName)
+            x0190("RDOItem.ReceivedByName", ReceivedByName)
 
             ' Direction rests only on ReceivedByName: empty means Outgoing, any value means
             ' Incoming. Reports short-circuit to Incoming, and an exception gives Unknown.
@@ -1163,7 +1163,7 @@ Public Class M2F_Mail
                 Return M2F_MailStatus.Incoming
             End If
         Catch ex As Exception
-            Log(ex.Message, "GetMailStatus [RDO]")
+            x0187(ex.Message, "GetMailStatus [RDO]")
             Return M2F_MailStatus.Unknown
         End Try
     End Function
@@ -1182,7 +1182,7 @@ Public Class M2F_Mail
                 ReceivedByName = OLMItem.ReceivedByName.ToString
             End If
 
-            LogValue("EMail.ReceivedByName", ReceivedByName)
+            x0190("EMail.ReceivedByName", ReceivedByName)
 
             If ReceivedByName = "" Then
                 Return M2F_MailStatus.Outgoing
@@ -1190,7 +1190,7 @@ Public Class M2F_Mail
                 Return M2F_MailStatus.Incoming
             End If
         Catch ex As Exception
-            Log(ex.Message, "GetMailStatus [OL]")
+            x0187(ex.Message, "GetMailStatus [OL]")
             Return M2F_MailStatus.Unknown
         End Try
     End Function
@@ -1213,9 +1213,9 @@ Public Class M2F_Mail
                     Dim MessageID As String = olOutlookMailItem.PropertyAccessor.GetProperty(PR_InternetMessageId)
                     m_InternalID = MessageID.GetHashCode()
 
-                    Log("InternalID set to: " & m_InternalID, CLogger.LogCommandType.StandardLog_Command)
+                    x0189("InternalID set to: " & m_InternalID, CLogger.LogCommandType.StandardLog_Command)
                 Catch ex As Exception
-                    Call Log(ex.Message, "InternalID [GET]")
+                    Call x0187(ex.Message, "InternalID [GET]")
                 End Try
             End If
             Return m_InternalID
@@ -1236,7 +1236,7 @@ Public Class M2F_Mail
                 Try
                     m_MailID = Conversions.M2FDateFormat(SaveProcedures.EMailDate(Me), False) & " " & SaveProcedures.GetFromFormat(Me)
                 Catch ex As Exception
-                    Call Log(ex.Message, "MailID [GET]")
+                    Call x0187(ex.Message, "MailID [GET]")
                 End Try
             End If
             Return m_MailID
@@ -1556,14 +1556,14 @@ Public Class M2F_Mail
                                     If StrComp(m_MySender, OLMail.SendUsingAccount.SmtpAddress, vbTextCompare) <> 0 Then
                                         Flow &= "e"
                                         NewSender = OLMail.SendUsingAccount.SmtpAddress
-                                        Call Log("Sender address Changed from " & m_MySender & " to " & NewSender, CLogger.LogCommandType.StandardLog_Command)
+                                        Call x0189("Sender address Changed from " & m_MySender & " to " & NewSender, CLogger.LogCommandType.StandardLog_Command)
                                         m_MySender = NewSender
                                     End If
                                 Else
-                                    Call Log("Sender address not checked because SendUsingAccount Is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                                    Call x0189("Sender address not checked because SendUsingAccount Is Nothing", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             Else
-                                Call Log("Sender address not checked because x0383 Is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                                Call x0189("Sender address not checked because x0383 Is Nothing", CLogger.LogCommandType.StandardLog_Command)
                             End If
                         End If
                     Catch ex As Exception
@@ -1575,7 +1575,7 @@ Public Class M2F_Mail
                 Return m_MySender
 
             Catch ex As Exception
-                Call Log(ex.Message, "MySender (" & Flow & ")")
+                Call x0187(ex.Message, "MySender (" & Flow & ")")
                 Return m_MySender
             End Try
         End Get
@@ -1633,7 +1633,7 @@ Public Class M2F_Mail
                 Return m_MySenderName
 
             Catch ex As Exception
-                Call Log(ex.Message, "MySenderName")
+                Call x0187(ex.Message, "MySenderName")
                 m_MySenderName = ""
                 Return m_MySenderName
             End Try
@@ -1649,7 +1649,7 @@ Public Class M2F_Mail
         Get
             Dim Flow As String = "a"
             Try
-                Log("MySenderAddress", True)
+                x0188("MySenderAddress", True)
 
                 If Redetermine Then m_MySenderAddress = ""
 
@@ -1675,7 +1675,7 @@ Public Class M2F_Mail
                             m_MySenderAddress = olOutlookMailItem.SenderEmailAddress
                         End If
 
-                        LogValue("m_MySenderAddress (1)", m_MySenderAddress)
+                        x0190("m_MySenderAddress (1)", m_MySenderAddress)
 
                         ' Every candidate goes through the same filter. If it is not a valid
                         ' address, PossibleExchange may map an Exchange "/o" name to that
@@ -1698,7 +1698,7 @@ Public Class M2F_Mail
                         Flow &= "c"
                         m_MySenderAddress = m_RDOItem.SenderEmailAddress
 
-                        LogValue("m_MySenderAddress (2)", m_MySenderAddress)
+                        x0190("m_MySenderAddress (2)", m_MySenderAddress)
 
                         If IsValidEmailFormat(m_MySenderAddress) = False Then
                             m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1719,7 +1719,7 @@ Public Class M2F_Mail
                                                 Flow &= "e"
                                                 m_MySenderAddress = m_RDOItem.Store.StoreAccount.CurrentUser.SMTPAddress
 
-                                                LogValue("m_MySenderAddress (3)", m_MySenderAddress)
+                                                x0190("m_MySenderAddress (3)", m_MySenderAddress)
                                                 If IsValidEmailFormat(m_MySenderAddress) = False Then
                                                     m_MySenderAddress = PossibleExchange(m_MySenderAddress)
                                                     If IsValidEmailFormat(m_MySenderAddress) = False Then
@@ -1741,7 +1741,7 @@ Public Class M2F_Mail
                                 If Not m_RDOItem.Sender Is Nothing Then
                                     Flow &= "g"
                                     m_MySenderAddress = m_RDOItem.Sender.SMTPAddress
-                                    LogValue("m_MySenderAddress (4)", m_MySenderAddress)
+                                    x0190("m_MySenderAddress (4)", m_MySenderAddress)
 
                                     If IsValidEmailFormat(m_MySenderAddress) = False Then
                                         m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1779,7 +1779,7 @@ Public Class M2F_Mail
                                 m_MySenderAddress = olOutlookMailItem.SenderEmailAddress
                             End If
 
-                            LogValue("m_MySenderAddress (6)", m_MySenderAddress)
+                            x0190("m_MySenderAddress (6)", m_MySenderAddress)
 
                             If Not IsValidEmailFormat(m_MySenderAddress) Then
                                 m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1802,13 +1802,13 @@ Public Class M2F_Mail
                 Return m_MySenderAddress
 
             Catch ex As Exception
-                Call Log(ex.Message, "")
+                Call x0187(ex.Message, "")
                 m_MySenderAddress = ""
                 Return m_MySenderAddress
 
             Finally
-                LogValue("m_MySenderAddress", m_MySenderAddress)
-                Log("MySenderAddress (" & Flow & ")", False)
+                x0190("m_MySenderAddress", m_MySenderAddress)
+                x0188("MySenderAddress (" & Flow & ")", False)
 
             End Try
         End Get
@@ -1840,7 +1840,7 @@ Public Class M2F_Mail
 
                 Return RetVal
             Catch ex As Exception
-                Log(ex.Message, "[M2F_Mail].SentOnBehalfOfName")
+                x0187(ex.Message, "[M2F_Mail].SentOnBehalfOfName")
                 Return ""
             End Try
 
@@ -1874,7 +1874,7 @@ Public Class M2F_Mail
 
                 Return Outlook.OlBodyFormat.olFormatUnspecified
             Catch ex As Exception
-                Log(ex.Message, "[M2F_Mail].BodyFormat")
+                x0187(ex.Message, "[M2F_Mail].BodyFormat")
                 Return Outlook.OlBodyFormat.olFormatUnspecified
             End Try
 
@@ -1887,7 +1887,7 @@ Public Class M2F_Mail
         Get
             Dim Flow As String = "a"
             Try
-                Log("MyRecipients [GET]", True)
+                x0188("MyRecipients [GET]", True)
                 Dim Rcp As String = ""
 
                 ' Reports and unknown items always yield an empty list, and any recipients cached
@@ -1985,17 +1985,17 @@ Public Class M2F_Mail
                 Flow &= "u"
 
                 If m_MyRecipients.Count > 0 Then
-                    LogValue("m_MyRecipients.Item(0)", m_MyRecipients(0))
+                    x0190("m_MyRecipients.Item(0)", m_MyRecipients(0))
 
                 End If
 
                 Return m_MyRecipients
             Catch ex As Exception
-                Call Log(ex.Message, "")
+                Call x0187(ex.Message, "")
                 ' A failure returns Nothing, not an empty list, so callers have to handle both.
                 Return Nothing
             Finally
-                Log("MyRecipients [GET] (" & Flow & ")", False)
+                x0188("MyRecipients [GET] (" & Flow & ")", False)
 
             End Try
         End Get
@@ -2018,7 +2018,7 @@ Public Class M2F_Mail
 
             m_MyRecipients.Add(Recip)
         Catch ex As Exception
-            Call Log(ex.Message, "AddRecipients")
+            Call x0187(ex.Message, "AddRecipients")
         End Try
     End Sub
 
@@ -2027,11 +2027,11 @@ Public Class M2F_Mail
         Dim Flow As String = "a"
         Try
             Dim TestAddress As String = ""
-            Log("GetRecipientOL", True)
+            x0188("GetRecipientOL", True)
 
             Flow &= "b"
             TestAddress = GetRecipNameOL(Recip)
-            LogValue("Recip.Name", TestAddress)
+            x0190("Recip.Name", TestAddress)
             ' Name is checked first and again last, the second time without the RetVal = "" guard.
             ' So a Name that is itself a valid address wins over both address fields.
             If IsValidEmailFormat(TestAddress) Then RetVal = TestAddress
@@ -2039,24 +2039,24 @@ Public Class M2F_Mail
 
             Flow &= "c"
             TestAddress = GetRecipAddressEntryAddressOL(Recip)
-            LogValue("Recip.AddressEntry.Address", TestAddress)
+            x0190("Recip.AddressEntry.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "d"
             TestAddress = GetRecipAddressOL(Recip)
-            LogValue("Recip.Address", TestAddress)
+            x0190("Recip.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "e"
             TestAddress = GetRecipNameOL(Recip)
-            LogValue("Recip.Name", TestAddress)
+            x0190("Recip.Name", TestAddress)
             If IsValidEmailFormat(TestAddress) Then RetVal = TestAddress
 
             Flow &= "f"
 
             Flow &= "g"
             TestAddress = GetExchangeMailAddressOL(Recip.AddressEntry)
-            LogValue("GetExchangeMailAddressOL", TestAddress)
+            x0190("GetExchangeMailAddressOL", TestAddress)
             ' The bracket parse is the last resort, and its result is not format-checked.
             If TestAddress <> "" AndAlso RetVal = "" Then RetVal = TestAddress
 
@@ -2064,12 +2064,12 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
             Return ""
 
         Finally
-            LogValue("GetRecipientOL", RetVal)
-            Log("GetRecipientOL (" & Flow & ")", False)
+            x0190("GetRecipientOL", RetVal)
+            x0188("GetRecipientOL (" & Flow & ")", False)
         End Try
     End Function
 
@@ -2080,7 +2080,7 @@ Public Class M2F_Mail
         Try
             Dim TestAddress As String = ""
 
-            Log("GetRecipientRdm", True)
+            x0188("GetRecipientRdm", True)
 
             Try
                 ' AddressEntry.SMTPAddress is tried first. A failure reading it leaves TestAddress
@@ -2095,7 +2095,7 @@ Public Class M2F_Mail
                     Flow &= "d"
                     TestAddress = Recip.AddressEntry.SMTPAddress
                 End If
-                LogValue("Recip.AddressEntry.SMTPAddress", TestAddress)
+                x0190("Recip.AddressEntry.SMTPAddress", TestAddress)
 
                 Flow &= "e"
             Catch ex As Exception
@@ -2106,28 +2106,28 @@ Public Class M2F_Mail
 
             Flow &= "g"
             TestAddress = GetRecipSMTPAddressRdm(Recip)
-            LogValue("Recip.SMTPAddress", TestAddress)
+            x0190("Recip.SMTPAddress", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "h"
             TestAddress = GetRecipAddressRdm(Recip)
-            LogValue("Recip.Address", TestAddress)
+            x0190("Recip.Address", TestAddress)
 
             Flow &= "i"
             TestAddress = GetRecipNameRdm(Recip)
-            LogValue("Recip.Name", TestAddress)
+            x0190("Recip.Name", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
-            Call Log("Start of temporary logging", CLogger.LogCommandType.StandardLog_Command)
+            Call x0189("Start of temporary logging", CLogger.LogCommandType.StandardLog_Command)
 
             Flow &= "j"
             TestAddress = GetRecipAddressEntryAddressRdm(Recip)
-            LogValue("Recip.AddressEntry.Address", TestAddress)
+            x0190("Recip.AddressEntry.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "k"
             TestAddress = GetRecipAddressRdm(Recip)
-            LogValue("Recip.Address", TestAddress)
+            x0190("Recip.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "l"
@@ -2136,12 +2136,12 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
             Return ""
 
         Finally
-            LogValue("GetRecipientRdm", RetVal)
-            Log("GetRecipientRdm (" & Flow & ")", False)
+            x0190("GetRecipientRdm", RetVal)
+            x0188("GetRecipientRdm (" & Flow & ")", False)
         End Try
     End Function
 
@@ -2170,7 +2170,7 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call Log(ex.Message, "GetExchangeMailAddressOL")
+            Call x0187(ex.Message, "GetExchangeMailAddressOL")
             Return ""
         End Try
     End Function
@@ -2181,7 +2181,7 @@ Public Class M2F_Mail
         Try
             Return Recip.SMTPAddress
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipSMTPAddressRdm")
+            Call x0187(ex.Message, "GetRecipSMTPAddressRdm")
             Return ""
         End Try
     End Function
@@ -2190,7 +2190,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Address
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipAddressRdm")
+            Call x0187(ex.Message, "GetRecipAddressRdm")
             Return ""
         End Try
     End Function
@@ -2199,7 +2199,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Address
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipAddressOL")
+            Call x0187(ex.Message, "GetRecipAddressOL")
             Return ""
         End Try
     End Function
@@ -2208,7 +2208,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Name
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipNameRdm")
+            Call x0187(ex.Message, "GetRecipNameRdm")
             Return ""
         End Try
     End Function
@@ -2217,7 +2217,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Name
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipNameOL")
+            Call x0187(ex.Message, "GetRecipNameOL")
             Return ""
         End Try
     End Function
@@ -2227,7 +2227,7 @@ Public Class M2F_Mail
         Try
             Return Recip.AddressEntry.Address
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipAddressEntryAddressRdm")
+            Call x0187(ex.Message, "GetRecipAddressEntryAddressRdm")
             Return ""
         End Try
     End Function
@@ -2235,7 +2235,7 @@ Public Class M2F_Mail
         Try
             Return Recip.AddressEntry.Address
         Catch ex As Exception
-            Call Log(ex.Message, "GetRecipAddressEntryAddressOL")
+            Call x0187(ex.Message, "GetRecipAddressEntryAddressOL")
             Return ""
         End Try
     End Function
@@ -2246,21 +2246,21 @@ Public Class M2F_Mail
     ''' </summary>
     Private Sub LogPropertyAccessorRdm(Recip As Redemption.RDORecipient)
         Try
-            Log("LogPropertyAccessorRdm", True)
+            x0188("LogPropertyAccessorRdm", True)
             Dim ResString As String = ""
 
             Dim PC As Outlook.PropertyAccessor = CObj(Recip.AddressEntry).PropertyAccessor
             Try
                 Const PR_REPLY_RECIPIENT_ENTRIES = "http://schemas.microsoft.com/mapi/proptag/0x004F0102"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_ENTRIES))
-                LogValue("PR_REPLY_RECIPIENT_ENTRIES", ResString)
+                x0190("PR_REPLY_RECIPIENT_ENTRIES", ResString)
             Catch ex As Exception
             End Try
 
             Try
                 Const PR_REPLY_RECIPIENT_NAMES = "http://schemas.microsoft.com/mapi/proptag/0x0050001E"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_NAMES))
-                LogValue("PR_REPLY_RECIPIENT_NAMES", ResString)
+                x0190("PR_REPLY_RECIPIENT_NAMES", ResString)
             Catch ex As Exception
             End Try
 
@@ -2268,36 +2268,36 @@ Public Class M2F_Mail
             Try
                 Const PR_MESSAGE_RECIPIENTS = "http://schemas.microsoft.com/mapi/proptag/0x0E12000D"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_MESSAGE_RECIPIENTS))
-                LogValue("PR_MESSAGE_RECIPIENTS", ResString)
+                x0190("PR_MESSAGE_RECIPIENTS", ResString)
             Catch ex As Exception
             End Try
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
 
         Finally
-            Log("LogPropertyAccessorRdm", False)
+            x0188("LogPropertyAccessorRdm", False)
 
         End Try
     End Sub
 
     Private Sub LogPropertyAccessorOL(Recip As Outlook.Recipient)
         Try
-            Log("LogPropertyAccessorOL", True)
+            x0188("LogPropertyAccessorOL", True)
             Dim ResString As String = ""
 
             Dim PC As Outlook.PropertyAccessor = Recip.AddressEntry.PropertyAccessor
             Try
                 Const PR_REPLY_RECIPIENT_ENTRIES = "http://schemas.microsoft.com/mapi/proptag/0x004F0102"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_ENTRIES))
-                LogValue("PR_REPLY_RECIPIENT_ENTRIES", ResString)
+                x0190("PR_REPLY_RECIPIENT_ENTRIES", ResString)
             Catch ex As Exception
             End Try
 
             Try
                 Const PR_REPLY_RECIPIENT_NAMES = "http://schemas.microsoft.com/mapi/proptag/0x0050001E"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_NAMES))
-                LogValue("PR_REPLY_RECIPIENT_NAMES", ResString)
+                x0190("PR_REPLY_RECIPIENT_NAMES", ResString)
             Catch ex As Exception
             End Try
 
@@ -2305,15 +2305,15 @@ Public Class M2F_Mail
             Try
                 Const PR_MESSAGE_RECIPIENTS = "http://schemas.microsoft.com/mapi/proptag/0x0E12000D"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_MESSAGE_RECIPIENTS))
-                LogValue("PR_MESSAGE_RECIPIENTS", ResString)
+                x0190("PR_MESSAGE_RECIPIENTS", ResString)
             Catch ex As Exception
             End Try
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
 
         Finally
-            Log("LogPropertyAccessorOL", False)
+            x0188("LogPropertyAccessorOL", False)
 
         End Try
     End Sub
@@ -2350,7 +2350,7 @@ Public Class M2F_Mail
                         Flow &= "b"
                         If OLMail Is Nothing Then
                             Flow &= "c"
-                            Call Log("TRYCAST! (Mail object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Mail object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
                             ' TryCast yields Nothing when the Redemption collection does not
                             ' expose the Outlook interface.
                             Return TryCast(m_RDOItem.Attachments, Outlook.Attachments)
@@ -2368,7 +2368,7 @@ Public Class M2F_Mail
                         Flow &= "f"
                         If OLReport Is Nothing Then
                             Flow &= "g"
-                            Call Log("TRYCAST! (Report object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("TRYCAST! (Report object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
                             Return (TryCast(m_RDOItem.Attachments, Outlook.Attachments))
                         Else
                             Flow &= "h"
@@ -2379,7 +2379,7 @@ Public Class M2F_Mail
                         Return Nothing
                 End Select
             Catch ex As Exception
-                Call Log(ex.Message, "Attachments (" & Flow & ")")
+                Call x0187(ex.Message, "Attachments (" & Flow & ")")
                 Return Nothing
             End Try
         End Get
@@ -2471,7 +2471,7 @@ Public Class M2F_Mail
                     Return Nothing
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "SentOn")
+                Call x0187(ex.Message, "SentOn")
                 Return Nothing
             End Try
         End Get
@@ -2502,7 +2502,7 @@ Public Class M2F_Mail
                     Return Nothing
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "ReceivedOn")
+                Call x0187(ex.Message, "ReceivedOn")
                 Return Nothing
             End Try
         End Get
@@ -2549,7 +2549,7 @@ Public Class M2F_Mail
 
                 Return RetVal
             Catch ex As Exception
-                Call Log(ex.Message, "SaveSentMessageFolder Get")
+                Call x0187(ex.Message, "SaveSentMessageFolder Get")
                 Return RetVal
             End Try
         End Get
@@ -2567,27 +2567,27 @@ Public Class M2F_Mail
                             Flow &= "d"
                             Try
                                 Flow &= "e"
-                                Call LogValue("RDOMail.SaveSentMessageFolder (before)", m_RDOItem.SaveSentMessageFolder.FolderPath)
+                                Call x0190("RDOMail.SaveSentMessageFolder (before)", m_RDOItem.SaveSentMessageFolder.FolderPath)
                             Catch ex As Exception
                                 Flow &= "F"
-                                Call Log(ex.Message, "SaveSentMessageFolder Set RDOMail 1")
+                                Call x0187(ex.Message, "SaveSentMessageFolder Set RDOMail 1")
                             End Try
 
                             Try
                                 Flow &= "g"
                                 m_RDOItem.SaveSentMessageFolder = Value
                                 Flow &= "h"
-                                Call LogValue("RDOMail.SaveSentMessageFolder (after)", m_RDOItem.SaveSentMessageFolder.FolderPath)
+                                Call x0190("RDOMail.SaveSentMessageFolder (after)", m_RDOItem.SaveSentMessageFolder.FolderPath)
                             Catch ex As Exception
                                 Flow &= "I"
-                                Call Log(ex.Message, "SaveSentMessageFolder Set RDOMail 2")
+                                Call x0187(ex.Message, "SaveSentMessageFolder Set RDOMail 2")
                             End Try
                         End If
                     Else
                         Flow &= "j"
                         Try
                             Flow &= "k"
-                            Call LogValue("OLMailItem.SaveSentMessageFolder (before)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
+                            Call x0190("OLMailItem.SaveSentMessageFolder (before)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
                         Catch ex As Exception
                             Flow &= "L"
                         End Try
@@ -2597,14 +2597,14 @@ Public Class M2F_Mail
                             olOutlookMailItem.SaveSentMessageFolder = Value
                             Flow &= "n"
 
-                            Call LogValue("OLMailItem.SaveSentMessageFolder (after)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
+                            Call x0190("OLMailItem.SaveSentMessageFolder (after)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
                         Catch ex As Exception
                             Flow &= "O"
                         End Try
                     End If
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "SaveSentMessageFolder Set (" & Flow & ")")
+                Call x0187(ex.Message, "SaveSentMessageFolder Set (" & Flow & ")")
             End Try
         End Set
     End Property
@@ -2617,12 +2617,12 @@ Public Class M2F_Mail
         Set(value As Outlook.MAPIFolder)
             Try
                 If value Is Nothing Then
-                    LogValue("ItemDefaultSaveSentMessageFolder [SET]", "Nothing")
+                    x0190("ItemDefaultSaveSentMessageFolder [SET]", "Nothing")
                 Else
-                    LogValue("ItemDefaultSaveSentMessageFolder [SET]", value.FolderPath)
+                    x0190("ItemDefaultSaveSentMessageFolder [SET]", value.FolderPath)
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "ItemDefaultSaveSentMessageFolder [SET]")
+                Call x0187(ex.Message, "ItemDefaultSaveSentMessageFolder [SET]")
             End Try
             m_DefaultSaveSentMessageFolder = value
         End Set
@@ -2649,7 +2649,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call Log(ex.Message, "MyTo")
+                Call x0187(ex.Message, "MyTo")
                 Return ""
             End Try
         End Get
@@ -2672,7 +2672,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call Log(ex.Message, "MyCC")
+                Call x0187(ex.Message, "MyCC")
                 Return ""
             End Try
         End Get
@@ -2695,7 +2695,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call Log(ex.Message, "MyBCC")
+                Call x0187(ex.Message, "MyBCC")
                 Return ""
             End Try
         End Get
@@ -2887,7 +2887,7 @@ Public Class M2F_Mail
             End If
 
         Catch ex As Exception
-            Call Log(ex.Message, "PrintOLMail")
+            Call x0187(ex.Message, "PrintOLMail")
             Return False
         End Try
     End Function
@@ -2968,7 +2968,7 @@ Public Class M2F_Mail
                     Return ""
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "M2F_Mail.OutlookSubject")
+                Call x0187(ex.Message, "M2F_Mail.OutlookSubject")
                 Return ""
             End Try
         End Get
@@ -3012,7 +3012,7 @@ Public Class M2F_Mail
             Return True
 
         Catch ex As Exception
-            Call Log(ex.Message, "IsRead")
+            Call x0187(ex.Message, "IsRead")
             Return False
         End Try
     End Function
@@ -3047,7 +3047,7 @@ Public Class M2F_Mail
                 m_RDOItem.Delete()
             End If
         Catch ex As Exception
-            Call Log(ex.Message, "Delete")
+            Call x0187(ex.Message, "Delete")
         End Try
     End Sub
 
@@ -3081,7 +3081,7 @@ Public Class M2F_Mail
             Flow &= "e"
 
         Catch ex As Exception
-            Call Log(ex.Message, "M2F_Mail.KillAllObjects (" & Flow & ")")
+            Call x0187(ex.Message, "M2F_Mail.KillAllObjects (" & Flow & ")")
         End Try
     End Sub
 
@@ -3106,13 +3106,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookMailItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.MailItem)
                     Else
-                        Call Log("TRYCAST! (Mail object in x0383)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Mail object in x0383)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                     End If
                     Return olOutlookMailItem
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "Property M2F_Mail>x0383")
+                Call x0187(ex.Message, "Property M2F_Mail>x0383")
                 Return Nothing
             End Try
         End Get
@@ -3133,13 +3133,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookReportItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.ReportItem)
                     Else
-                        Call Log("TRYCAST! (Report object in OLReport)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Report object in OLReport)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                     End If
                     Return olOutlookReportItem
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "Property M2F_Mail>OLReport")
+                Call x0187(ex.Message, "Property M2F_Mail>OLReport")
                 Return Nothing
             End Try
         End Get
@@ -3156,13 +3156,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookMeetingItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.MeetingItem)
                     Else
-                        Call Log("TRYCAST! (Meeting object in OLMeeting)", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("TRYCAST! (Meeting object in OLMeeting)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                     End If
                     Return olOutlookMeetingItem
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "Property M2F_Mail>OLMeeting")
+                Call x0187(ex.Message, "Property M2F_Mail>OLMeeting")
                 Return Nothing
             End Try
         End Get
@@ -3203,23 +3203,23 @@ Public Class M2F_Mail
     'Don't perform adaptatons to this function as it is in use in the migration
     Friend Function SenderDomainKnown() As Boolean
         Try
-            Log("SenderDomainKnown", True)
+            x0188("SenderDomainKnown", True)
             Dim SenderAddress As String = ""
             If m_RDOItem.Sender IsNot Nothing Then
                 SenderAddress = m_RDOItem.Sender.Address
             End If
-            LogValue("SenderAddress", SenderAddress)
+            x0190("SenderAddress", SenderAddress)
 
             ' Any sender address containing "/o" or "/cn=" in any case counts as internal, before
             ' any domain check. A missing m_RDOItem ends in the Catch with False.
             If SenderAddress.ToLower.Contains("/o") Or SenderAddress.ToLower.Contains("/cn=") Then
-                Log("Sender has company exchange address so this is an internal mail", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Sender has company exchange address so this is an internal mail", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             End If
 
             Dim AddressDomain As String = StringManipulations.GetFromWhereRev(SenderAddress, "@", True)
-            LogValue("AddressDomain", AddressDomain)
-            LogValue("GetBedrijfsExtensie", M2FLib.GetBedrijfsExtensie())
+            x0190("AddressDomain", AddressDomain)
+            x0190("GetBedrijfsExtensie", M2FLib.GetBedrijfsExtensie())
             ' With no own domains configured, every sender counts as unknown. The list is
             ' ";"-separated, empty entries are skipped, and the match ignores case.
             If M2FLib.GetBedrijfsExtensie() = "" Then
@@ -3227,15 +3227,15 @@ Public Class M2F_Mail
                 Exit Function
             Else
                 Dim OwnDomains() As String = Split(M2FLib.GetBedrijfsExtensie(), ";")
-                Log("After OwnDomains", CLogger.LogCommandType.StandardLog_Command)
+                x0189("After OwnDomains", CLogger.LogCommandType.StandardLog_Command)
                 SenderDomainKnown = InSArray(AddressDomain, OwnDomains)
             End If
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
             Return False
         Finally
-            Log("SenderDomainKnown", False)
+            x0188("SenderDomainKnown", False)
 
         End Try
     End Function
@@ -3289,29 +3289,29 @@ Public Class M2F_Mail
                 Flow &= "d"
                 If UserPropsModule.existsReference(Me) Then
 
-                    LogValue("existsReference", "True")
+                    x0190("existsReference", "True")
 
                     If UserPropsModule.IsEmptyReference(Me) Or MakeNewRef Then
                         Flow &= "e"
                         UserPropsModule.DeleteReference(Me)
-                        Log("Delete Ref en Add Ref", CLogger.LogCommandType.StandardLog_Command)
+                        x0189("Delete Ref en Add Ref", CLogger.LogCommandType.StandardLog_Command)
                         Return UserPropsModule.addReference(Me, NewRefString)
                     End If
                     Flow &= "f"
 
-                    Log("Get Ref", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Get Ref", CLogger.LogCommandType.StandardLog_Command)
                     Return UserPropsModule.getReference(Me)
 
                 Else
 
-                    LogValue("existsReference", "False")
-                    Log("Add Ref", CLogger.LogCommandType.StandardLog_Command)
+                    x0190("existsReference", "False")
+                    x0189("Add Ref", CLogger.LogCommandType.StandardLog_Command)
                     Return UserPropsModule.addReference(Me, NewRefString)
 
                 End If
 
             Catch ex As Exception
-                Call Log(ex.Message, "Reference (" & Flow & ")")
+                Call x0187(ex.Message, "Reference (" & Flow & ")")
                 Return EmptyReference()
             End Try
         End Get
@@ -3353,7 +3353,7 @@ Public Class M2F_Mail
             Return UserPropsModule.addID(Me, -1)
 
         Catch ex As Exception
-            Call Log(ex.Message, "MakeArchiveID [M2F_Mail]")
+            Call x0187(ex.Message, "MakeArchiveID [M2F_Mail]")
             Return NoID
         End Try
     End Function
@@ -3366,7 +3366,7 @@ Public Class M2F_Mail
     Friend Function Move(ByRef DestFldr As Outlook.MAPIFolder) As Object
         Dim Flow As String = "a"
         Try
-            Log("Move", True)
+            x0188("Move", True)
 
             Flow &= "b"
             Select Case m_CurrentObjectType
@@ -3396,10 +3396,10 @@ Public Class M2F_Mail
             Return Nothing
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
             Return Nothing
         Finally
-            Log("Move (" & Flow & ")", False)
+            x0188("Move (" & Flow & ")", False)
 
         End Try
     End Function
@@ -3413,10 +3413,10 @@ Public Class M2F_Mail
         Dim Flow As String = "a"
 
         Try
-            Log("SaveAs", True)
+            x0188("SaveAs", True)
             If m_CurrentObjectType = ObjectType.Unknown Then
                 Flow &= "b"
-                Call Log("m_CurrentObjectType Unknown! ([err]?)", CLogger.LogCommandType.StandardLog_Command)
+                Call x0189("m_CurrentObjectType Unknown! ([err]?)", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
 
@@ -3433,7 +3433,7 @@ Public Class M2F_Mail
                     Flow &= "e"
                     m_SaveAsType = Redemption.rdoSaveAsType.olMSGUnicode
                 End If
-                Call Log("SaveAsType = " & m_SaveAsType.ToString & " (" & (CInt(m_SaveAsType) * 1).ToString & ")", CLogger.LogCommandType.StandardLog_Command)
+                Call x0189("SaveAsType = " & m_SaveAsType.ToString & " (" & (CInt(m_SaveAsType) * 1).ToString & ")", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             FullName = PublicValues.ApplyAllowedChars(FullName)
@@ -3444,10 +3444,10 @@ Public Class M2F_Mail
                 ' Read-only removal is tried three ways in turn. The file is deleted only once it
                 ' is no longer read-only.
                 Dim isReadOnlyFSO As Boolean = FileSystemManipulation.isReadOnly(FullName)
-                LogValue("isReadOnlyFSO (1)", isReadOnlyFSO.ToString)
+                x0190("isReadOnlyFSO (1)", isReadOnlyFSO.ToString)
                 If isReadOnlyFSO Then
                     Flow &= "h"
-                    Call Log("Remove ReadOnly attribute...", CLogger.LogCommandType.StandardLog_Command)
+                    Call x0189("Remove ReadOnly attribute...", CLogger.LogCommandType.StandardLog_Command)
                     Dim ReadOnlyCleared As Boolean = FileSystemManipulation.ClearReadOnlyNew(FullName)
                     If Not ReadOnlyCleared Then
                         ReadOnlyCleared = FileSystemManipulation.ClearReadOnlyFSO(FullName)
@@ -3455,18 +3455,18 @@ Public Class M2F_Mail
 
                     If Not ReadOnlyCleared Then
                         Flow &= "i"
-                        Call Log("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
+                        Call x0189("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
 
                         If Not FileSystemManipulation.ForceRemoveReadOnly(FullName) Then
                             Flow &= "j"
-                            Call Log("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
+                            Call x0189("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
                         End If
 
                     End If
 
                     isReadOnlyFSO = FileSystemManipulation.isReadOnly(FullName)
                     Flow &= "k"
-                    LogValue("isReadOnlyFSO (2)", isReadOnlyFSO.ToString)
+                    x0190("isReadOnlyFSO (2)", isReadOnlyFSO.ToString)
                 End If
 
                 If Not isReadOnlyFSO Then
@@ -3487,7 +3487,7 @@ Public Class M2F_Mail
 
             If System.IO.File.Exists(FullName) Then
                 Flow &= "q"
-                Call Log("File not removed (" & FullName & ")", "")
+                Call x0187("File not removed (" & FullName & ")", "")
 
             Else
                 If Not m_RDOItem Is Nothing Then
@@ -3518,9 +3518,9 @@ Public Class M2F_Mail
             End If
 
         Catch ex As Exception
-            Call Log(ex.Message, "")
+            Call x0187(ex.Message, "")
         Finally
-            Log("SaveAs (" & Flow & ")", False)
+            x0188("SaveAs (" & Flow & ")", False)
         End Try
     End Sub
 
@@ -3550,7 +3550,7 @@ Public Class M2F_Mail
                 Return False
 
             Catch ex As Exception
-                Call Log(ex.Message, "Saved [M2F_Mail]")
+                Call x0187(ex.Message, "Saved [M2F_Mail]")
                 Return False
             End Try
         End Get
@@ -3596,7 +3596,7 @@ Public Class M2F_Mail
 
                 Return m_HTMLBody
             Catch ex As Exception
-                Call Log(ex.Message, "HTMLBody [GET]")
+                Call x0187(ex.Message, "HTMLBody [GET]")
                 Return ""
             End Try
         End Get
@@ -3613,7 +3613,7 @@ Public Class M2F_Mail
                     m_RDOItem.HTMLBody = m_HTMLBody
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "HTMLBody [SET]")
+                Call x0187(ex.Message, "HTMLBody [SET]")
             End Try
         End Set
     End Property
@@ -3651,7 +3651,7 @@ Public Class M2F_Mail
                     End If
                 End If
             Catch ex As Exception
-                Call Log(ex.Message, "Body [GET]")
+                Call x0187(ex.Message, "Body [GET]")
                 m_Body = ""
             End Try
             Return m_Body
@@ -3679,7 +3679,7 @@ Public Class M2F_Mail
                 End If
                 Return False
             Catch ex As Exception
-                Call Log(ex.Message, "Property IsExchange")
+                Call x0187(ex.Message, "Property IsExchange")
                 Return False
             End Try
         End Get
@@ -3693,13 +3693,13 @@ Public Class M2F_Mail
         Try
             If DontSaveMail Then
                 If m_AccountType = AccountType.ExchangeNoncached Then
-                    Log(">>Exchange > [IsEXMail or IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189(">>Exchange > [IsEXMail or IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
 
                 ElseIf m_IsMsgFile Then
-                    Log("[IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
 
                 Else
-                    Log("[not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("[not saved!]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Return True
             End If
@@ -3730,7 +3730,7 @@ Public Class M2F_Mail
 
             Return True
         Catch ex As Exception
-            Call Log(ex.Message, "x0590 [M2F_Mail]")
+            Call x0187(ex.Message, "x0590 [M2F_Mail]")
             Return False
         End Try
     End Function
@@ -3838,7 +3838,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call Log(ex.Message, "FillProps (" & Flow & ")")
+            Call x0187(ex.Message, "FillProps (" & Flow & ")")
         End Try
     End Sub
 
@@ -3882,7 +3882,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call Log(ex.Message, "FillAttachments")
+            Call x0187(ex.Message, "FillAttachments")
         End Try
     End Sub
 
@@ -3893,7 +3893,7 @@ Public Class M2F_Mail
         Try
             Return CStr(m_RDOItem.EntryID)
         Catch ex As Exception
-            Call Log(ex.Message, "Get_RDOMail_EntryID")
+            Call x0187(ex.Message, "Get_RDOMail_EntryID")
             Return ""
         End Try
     End Function
@@ -3910,7 +3910,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call Log(ex.Message, "Get_RDOMail_StoreID")
+            Call x0187(ex.Message, "Get_RDOMail_StoreID")
             Return ""
         End Try
     End Function
@@ -3929,7 +3929,7 @@ Public Class M2F_Mail
 
                 Return m_RDOItem.Store.EntryID
             Catch ex As Exception
-                Call Log(ex.Message, "Property R_StoreID")
+                Call x0187(ex.Message, "Property R_StoreID")
                 Return ""
             End Try
         End Get
@@ -3941,7 +3941,7 @@ Public Class M2F_Mail
 
                 Return m_RDOItem.Parent.EntryID
             Catch ex As Exception
-                Call Log(ex.Message, "Property R_FolderID")
+                Call x0187(ex.Message, "Property R_FolderID")
                 Return ""
             End Try
         End Get
@@ -3969,7 +3969,7 @@ Public Class M2F_Mail
                 End If
                 Return m_RDOItem.Parent.FolderPath
             Catch ex As Exception
-                Call Log(ex.Message, "Property R_FolderPath")
+                Call x0187(ex.Message, "Property R_FolderPath")
                 Return ""
             End Try
         End Get
@@ -3980,7 +3980,7 @@ Public Class M2F_Mail
             Try
                 Return m_RDOItem.Parent.Name
             Catch ex As Exception
-                Call Log(ex.Message, "Property R_FolderName")
+                Call x0187(ex.Message, "Property R_FolderName")
                 Return ""
             End Try
         End Get
@@ -3991,7 +3991,7 @@ Public Class M2F_Mail
             Try
                 Return m_RDOItem.EntryID
             Catch ex As Exception
-                Call Log(ex.Message, "Property R_EntryID")
+                Call x0187(ex.Message, "Property R_EntryID")
                 Return ""
             End Try
         End Get
@@ -4013,21 +4013,21 @@ Public Class M2F_Mail
     Friend Sub RemoveTempStoreMail()
         Try
             If PublicValues.pM2FDefaultStoreID = "" Then
-                Call Log("Cannot remove emails permanently because StoreID of M2FTempStorage store in unknown", "DoRemove")
+                Call x0187("Cannot remove emails permanently because StoreID of M2FTempStorage store in unknown", "DoRemove")
                 Exit Sub
             Else
                 Try
                     If m_RDOItem.Store.EntryID <> PublicValues.pM2FDefaultStoreID Then
-                        Call Log("NOT REMOVING MAIL BECAUSE MAIL.StoreID = " & m_RDOItem.Store.EntryID.GetHashCode.ToString, "RemoveTempStoreMail")
+                        Call x0187("NOT REMOVING MAIL BECAUSE MAIL.StoreID = " & m_RDOItem.Store.EntryID.GetHashCode.ToString, "RemoveTempStoreMail")
                         Exit Sub
                     End If
 
                 Catch ex As Exception
-                    Call Log(ex.Message, "RemoveTempStoreMail 1")
+                    Call x0187(ex.Message, "RemoveTempStoreMail 1")
                 End Try
             End If
         Catch ex As Exception
-            Call Log(ex.Message, "RemoveTempStoreMail 2")
+            Call x0187(ex.Message, "RemoveTempStoreMail 2")
         End Try
     End Sub
 
@@ -4059,7 +4059,7 @@ Public Class M2F_Mail
 
             Return MBody = MLatestBody
         Catch ex As Exception
-            Call Log(ex.Message, "SameBody")
+            Call x0187(ex.Message, "SameBody")
             Return False
         End Try
     End Function
@@ -4086,7 +4086,7 @@ Public Class M2F_Mail
             End If
             Return AddressIn
         Catch ex As Exception
-            Call Log(ex.Message, "PossibleExchange")
+            Call x0187(ex.Message, "PossibleExchange")
             Return AddressIn
         End Try
     End Function
@@ -4161,17 +4161,17 @@ Public Class M2F_Mail
             Dim rNames As String = CStr(olOutlookMailItem.ItemProperties(cName).Value)
 
             If rNames <> "" Then
-                LogValue(cName & " recipient", rNames)
-                Log("Resolve before", CLogger.LogCommandType.StandardLog_Command)
+                x0190(cName & " recipient", rNames)
+                x0189("Resolve before", CLogger.LogCommandType.StandardLog_Command)
                 For Each MyRecipient As String In rNames.Split(";")
                     MyRecipient = MyRecipient.Trim
                     olOutlookMailItem.Recipients.Item(MyRecipient).Resolve()
                 Next
-                Log("Resolve after", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Resolve after", CLogger.LogCommandType.StandardLog_Command)
 
             End If
         Catch ex As Exception
-            Call Log(ex.Message, "Resolving " & cName & " recipient")
+            Call x0187(ex.Message, "Resolving " & cName & " recipient")
         End Try
     End Sub
 

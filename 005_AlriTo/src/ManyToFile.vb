@@ -81,7 +81,7 @@ Module ManyToFile
                 End If
                 m_ErrorLogManyToF.Close()
                 m_ErrorLogManyToF = Nothing
-                MsgBox(LanReg.X0488.ResString(54, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & Trim(m_LogFileName) & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, LanReg.X0488.ResString(78, ILang.ResStringType.RSCaptions).Replace("&", ""))
+                MsgBox(LanReg.LAN.ResString(54, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & Trim(m_LogFileName) & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, LanReg.LAN.ResString(78, ILang.ResStringType.RSCaptions).Replace("&", ""))
             End If
         Catch ex As System.Exception
             x0187(ex.Message)
@@ -135,8 +135,8 @@ Module ManyToFile
             Dim FName As String = CurrentFolder.Name
 
             StScr.UpdateStatus(
-                LanReg.X0488.ResString(9, ILang.ResStringType.RSCommon, FName) & vbCrLf &
-                LanReg.X0488.ResString(10, ILang.ResStringType.RSCommon, CurrentDirectory))
+                LanReg.LAN.ResString(9, ILang.ResStringType.RSCommon, FName) & vbCrLf &
+                LanReg.LAN.ResString(10, ILang.ResStringType.RSCommon, CurrentDirectory))
 
             x0190("CurrentFolder.Name", FName)
             x0190("CurrentDirectory", CurrentDirectory)
@@ -158,14 +158,14 @@ Module ManyToFile
             ' always saved.
             If RangePath <> "" Then
                 ' root of the given subfolder...
-                If Left(x0040(CurrentFolder.FolderPath, True), Len(x0040(RangePath, True))) = x0040(RangePath, True) Then
+                If Left(GoodPath(CurrentFolder.FolderPath, True), Len(GoodPath(RangePath, True))) = GoodPath(RangePath, True) Then
                     If RangeFrom <> "" Then
-                        If SmallerThan(CurrentFolder.FolderPath, x0040(RangePath, True) & RangeFrom) Then
+                        If SmallerThan(CurrentFolder.FolderPath, GoodPath(RangePath, True) & RangeFrom) Then
                             SaveThisFolder = False
                         End If
                     End If
                     If RangeTill <> "" Then
-                        If GreaterThan(CurrentFolder.FolderPath, x0040(RangePath, True) & RangeTill) Then
+                        If GreaterThan(CurrentFolder.FolderPath, GoodPath(RangePath, True) & RangeTill) Then
                             SaveThisFolder = False
                         End If
                     End If
@@ -330,7 +330,7 @@ Module ManyToFile
 
                         SubDir = CurrentDirectory
                         If Not InSameDir Then
-                            SubDir = x0040(SubDir, True) & FilterFileASCII(SubFolder.Name).Trim
+                            SubDir = GoodPath(SubDir, True) & FilterFileASCII(SubFolder.Name).Trim
 
                             '  ... kill illegal characters...
                             x0190("NextDirectory", SubDir)

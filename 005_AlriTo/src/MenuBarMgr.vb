@@ -34,12 +34,12 @@ Friend Module MenuBarMgr
         'standard in menu 'File', may (could) become obsolete; when the Legacy is the only version
         With LegacyButtonSpecs 'specifications for the MailToFileLegacy button
             .BeginGroup = False
-            .Caption = LanReg.RR(76)                         '"M&ailToFileOud"
+            .Caption = LanReg.LAN.ResString(76, ILang.ResStringType.RSCaptions)                         '"M&ailToFileOud"
             .Location = OutlookBars.FileMenubar         'OLmenubar
             .PictureIndex = 0
             .Ranking = 4
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption
-            .Tooltip = LanReg.RR(77)                         '"Activeer het oude menu (zonder lint)"
+            .Tooltip = LanReg.LAN.ResString(77, ILang.ResStringType.RSCaptions)                         '"Activeer het oude menu (zonder lint)"
         End With
     End Function
 
@@ -50,7 +50,7 @@ Friend Module MenuBarMgr
         With VeelToFileButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True  'B
-            .Caption = LanReg.RR(78)                         '"&VeelToFile"
+            .Caption = LanReg.LAN.ResString(78, ILang.ResStringType.RSCaptions)                         '"&VeelToFile"
             .Location = OutlookBars.FileMenubar     'C
             .PictureIndex = 0           'E
             ' Rankings in the File menubar run: MailToFile 1, VeelToFile 3, Legacy 4, Help 5,
@@ -59,7 +59,7 @@ Friend Module MenuBarMgr
             .Ranking = 3                'A  './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption   'D
-            .Tooltip = LanReg.RR(79)                         '"Massaal opslaan van meerdere e-mails"
+            .Tooltip = LanReg.LAN.ResString(79, ILang.ResStringType.RSCaptions)                         '"Massaal opslaan van meerdere e-mails"
         End With
     End Function
 
@@ -78,9 +78,9 @@ Friend Module MenuBarMgr
             ' tooltip therefore reflects the license state when the menu is built, not when the
             ' button is later hovered.
             If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
-                .Tooltip = LanReg.RR(114) '"Maak een correspondentie-item"
+                .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
-                .Tooltip = LanReg.RR(80) '"Kijk hoe je sneller e-maildossiers maakt"
+                .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
             End If
         End With
     End Function
@@ -100,9 +100,9 @@ Friend Module MenuBarMgr
             ' This is the same license-dependent tooltip as on the File-menu button. Keep the
             ' three MailToFile specs in step.
             If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
-                .Tooltip = LanReg.RR(114) '"Maak een correspondentie-item"
+                .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
-                .Tooltip = LanReg.RR(80) '"Kijk hoe je sneller e-maildossiers maakt"
+                .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
             End If
         End With
     End Function
@@ -118,9 +118,9 @@ Friend Module MenuBarMgr
             .Ranking = 4              ' './ Volgorde in menubalk 
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption   'D
             If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
-                .Tooltip = LanReg.RR(114) '"Maak een correspondentie-item"
+                .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
-                .Tooltip = LanReg.RR(80) '"Kijk hoe je sneller e-maildossiers maakt"
+                .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
             End If
         End With
     End Function
@@ -141,7 +141,7 @@ Friend Module MenuBarMgr
             ' On the standard bar, FileOpen ranks 2, ahead of the MailToFile button at 3.
             .Ranking = 2  ' './ Volgorde in menubalk (beter ook: plaatsings-optie)
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption      'D
-            .Tooltip = LanReg.RR(82) '"Open de opslagmap"
+            .Tooltip = LanReg.LAN.ResString(82, ILang.ResStringType.RSCaptions) '"Open de opslagmap"
         End With
     End Function
 
@@ -151,13 +151,13 @@ Friend Module MenuBarMgr
         With HelpFileMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True 'B
-            .Caption = LanReg.RR(84)                         '"Help-bestand"
+            .Caption = LanReg.LAN.ResString(84, ILang.ResStringType.RSCaptions)                         '"Help-bestand"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 5           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(85)                         '"handleiding opvragen"
+            .Tooltip = LanReg.LAN.ResString(85, ILang.ResStringType.RSCaptions)                         '"handleiding opvragen"
         End With
     End Function
 
@@ -166,13 +166,13 @@ Friend Module MenuBarMgr
         With HelpInfoMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True 'B
-            .Caption = LanReg.RR(84)                         '"Help-bestand"
+            .Caption = LanReg.LAN.ResString(84, ILang.ResStringType.RSCaptions)                         '"Help-bestand"
             .Location = OutlookBars.InfoMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 7           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(85)                         '"handleiding opvragen"
+            .Tooltip = LanReg.LAN.ResString(85, ILang.ResStringType.RSCaptions)                         '"handleiding opvragen"
         End With
     End Function
 
@@ -182,13 +182,13 @@ Friend Module MenuBarMgr
         With OptionsMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = False
-            .Caption = LanReg.RR(213)                         '"&Settings"
+            .Caption = LanReg.LAN.ResString(213, ILang.ResStringType.RSCaptions)                         '"&Settings"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 6           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(211)                         '"to set several options"
+            .Tooltip = LanReg.LAN.ResString(211, ILang.ResStringType.RSCaptions)                         '"to set several options"
         End With
     End Function
 
@@ -204,7 +204,7 @@ Friend Module MenuBarMgr
             .PictureIndex = 100                'E
             .Ranking = 4              ' './ Volgorde in menubalk 
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption   'D
-            .Tooltip = LanReg.RR(164) '"Schrijf sneller met tekstbouwstenen"
+            .Tooltip = LanReg.LAN.ResString(164, ILang.ResStringType.RSCaptions) '"Schrijf sneller met tekstbouwstenen"
         End With
     End Function
 
@@ -214,13 +214,13 @@ Friend Module MenuBarMgr
         With TableViewMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True 'B
-            .Caption = LanReg.RR(203)                        '"Overview activation"
+            .Caption = LanReg.LAN.ResString(203, ILang.ResStringType.RSCaptions)                        '"Overview activation"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 8           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(201)                        '"activate the MailToFile Overview of specific fields"
+            .Tooltip = LanReg.LAN.ResString(201, ILang.ResStringType.RSCaptions)                        '"activate the MailToFile Overview of specific fields"
         End With
     End Function
 
@@ -230,7 +230,7 @@ Friend Module MenuBarMgr
         With RemoveExclMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True 'B
-            .Caption = LanReg.RR(247)                        '"Remove exclusion"
+            .Caption = LanReg.LAN.ResString(247, ILang.ResStringType.RSCaptions)                        '"Remove exclusion"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 9           'A './ Volgorde in menubalk 
@@ -238,7 +238,7 @@ Friend Module MenuBarMgr
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
             ' The tooltip ends with the AutoColumnLabel setting in single quotes, read when the
             ' spec is built. With the fallback ">]", it ends in '>]'.
-            .Tooltip = LanReg.RR(248) & "'" _
+            .Tooltip = LanReg.LAN.ResString(248, ILang.ResStringType.RSCaptions) & "'" _
             & INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AutoColumnLabel", ">]") & "'"
         End With
     End Function
@@ -250,13 +250,13 @@ Friend Module MenuBarMgr
         With MaintenanceMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = True 'B
-            .Caption = LanReg.RR(216)                        '"Maintenance"
+            .Caption = LanReg.LAN.ResString(216, ILang.ResStringType.RSCaptions)                        '"Maintenance"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 9           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(4)                          '"MailToFile moet handmatig worden opgestart. Selecteer daar de functie die je wilt uitvoeren"
+            .Tooltip = LanReg.LAN.ResString(4, ILang.ResStringType.RSCaptions)                          '"MailToFile moet handmatig worden opgestart. Selecteer daar de functie die je wilt uitvoeren"
         End With
     End Function
 
@@ -266,13 +266,13 @@ Friend Module MenuBarMgr
         With BackupMenuButtonSpecs
             'forceer constante positie van groep
             .BeginGroup = False 'B
-            .Caption = LanReg.RR(217)                        '"Backup/Restore"
+            .Caption = LanReg.LAN.ResString(217, ILang.ResStringType.RSCaptions)                        '"Backup/Restore"
             .Location = OutlookBars.FileMenubar       'ZE
             .PictureIndex = 0        'E
             .Ranking = 10           'A './ Volgorde in menubalk 
             'forceer constante positie van groep
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonCaption      'D
-            .Tooltip = LanReg.RR(218)                        '"Make a back-up of your profile structure and folder settings. Or restore it."
+            .Tooltip = LanReg.LAN.ResString(218, ILang.ResStringType.RSCaptions)                        '"Make a back-up of your profile structure and folder settings. Or restore it."
         End With
     End Function
 

@@ -38,13 +38,13 @@ Module Options
             ' giving -1, is also True.
             REG().ActionOnSend = CBool(1 - CbActionOnSendListIndex)
             KKey = KKey & "b"
-            If StrComp(CbSaveInOLText, x0488.ResString(16, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then ' Map instellingen
+            If StrComp(CbSaveInOLText, LAN.ResString(16, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then ' Map instellingen
                 KKey = KKey & "c"
                 REG().Behouden = REG().BehoudenValue3
-            ElseIf StrComp(CbSaveInOLText, x0488.ResString(17, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf StrComp(CbSaveInOLText, LAN.ResString(17, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
                 KKey = KKey & "d"
                 REG().Behouden = REG().BehoudenValue2
-            ElseIf StrComp(CbSaveInOLText, x0488.ResString(18, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf StrComp(CbSaveInOLText, LAN.ResString(18, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
                 KKey = KKey & "e"
                 REG().Behouden = REG().BehoudenValue1
             Else
@@ -83,13 +83,13 @@ Module Options
                 End If
             End If
 
-            If StrComp(CbAttApartText, x0488.ResString(22, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            If StrComp(CbAttApartText, LAN.ResString(22, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
                 KKey = KKey & "k"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue1
-            ElseIf StrComp(CbAttApartText, x0488.ResString(23, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf StrComp(CbAttApartText, LAN.ResString(23, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
                 KKey = KKey & "l"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue2
-            ElseIf StrComp(CbAttApartText, x0488.ResString(24, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf StrComp(CbAttApartText, LAN.ResString(24, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
                 KKey = KKey & "m"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue3
             Else
@@ -138,10 +138,10 @@ Module Options
             ' configuration key as changed.
             If REG().x0175 Then
                 KKey = KKey & "q"
-                If x0488.Language <> CbLanguageListIndex Then
+                If LAN.Language <> CbLanguageListIndex Then
                     KKey = KKey & "r"
                     REG().ConfigKeyChanged = True
-                    x0488.Language = CbLanguageListIndex
+                    LAN.Language = CbLanguageListIndex
                 End If
             End If
             KKey = KKey & "s"
@@ -175,20 +175,20 @@ Module Options
                 Exit Sub
             End If
             Select Case Behouden
-                Case x0488.ResString(16, ILang.ResStringType.RSConstants)   ' Map instellingen
+                Case LAN.ResString(16, ILang.ResStringType.RSConstants)   ' Map instellingen
                     REG().Behouden = REG().BehoudenValue3
-                Case x0488.ResString(17, ILang.ResStringType.RSConstants)
+                Case LAN.ResString(17, ILang.ResStringType.RSConstants)
                     REG().Behouden = REG().BehoudenValue2
-                Case x0488.ResString(18, ILang.ResStringType.RSConstants)
+                Case LAN.ResString(18, ILang.ResStringType.RSConstants)
                     REG().Behouden = REG().BehoudenValue1
             End Select
             Behouden = REG().AttachmentsOpslaan
             Select Case Behouden
-                Case x0488.ResString(22, ILang.ResStringType.RSConstants)
+                Case LAN.ResString(22, ILang.ResStringType.RSConstants)
                     REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue1
-                Case x0488.ResString(23, ILang.ResStringType.RSConstants)
+                Case LAN.ResString(23, ILang.ResStringType.RSConstants)
                     REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue2
-                Case x0488.ResString(24, ILang.ResStringType.RSConstants)
+                Case LAN.ResString(24, ILang.ResStringType.RSConstants)
                     REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue3
             End Select
 
@@ -210,11 +210,11 @@ Module Options
     ''' </summary>
     Private Function DisplayString2ConfigKey(ByVal dispStr As String) As String
         Select Case dispStr
-            Case x0488.ResString(34, ILang.ResStringType.RSConstants) '"Standaard"
+            Case LAN.ResString(34, ILang.ResStringType.RSConstants) '"Standaard"
                 DisplayString2ConfigKey = REG().ConfigKeyValue1
-            Case x0488.ResString(35, ILang.ResStringType.RSConstants) '"Windows Verkenner"
+            Case LAN.ResString(35, ILang.ResStringType.RSConstants) '"Windows Verkenner"
                 DisplayString2ConfigKey = REG().ConfigKeyValue3
-            Case x0488.ResString(36, ILang.ResStringType.RSConstants) '"Classificeer"
+            Case LAN.ResString(36, ILang.ResStringType.RSConstants) '"Classificeer"
                 DisplayString2ConfigKey = REG().ConfigKeyValue2
             Case "MailToFile Smart"
                 DisplayString2ConfigKey = REG().ConfigKeyValue4
@@ -250,8 +250,8 @@ L0:
         For teller = 1 To Len(Prefix)
             If InStr(ValidDateChars, Mid(Prefix, teller, 1)) = 0 Then
                 If MsgBoxShow Then
-                    ValidatePrefix = MsgBox(x0488.ResString(44, ILang.ResStringType.RSErrors, x0488.ResString(183, ILang.ResStringType.RSCaptions)) & vbCrLf & " " &
-             x0488.ResString(69, ILang.ResStringType.RSMsgBoxes) & vbCrLf & " " & ValidDateChars(), MsgBoxStyle.Exclamation, "MailToFile")
+                    ValidatePrefix = MsgBox(LAN.ResString(44, ILang.ResStringType.RSErrors, LAN.ResString(183, ILang.ResStringType.RSCaptions)) & vbCrLf & " " &
+             LAN.ResString(69, ILang.ResStringType.RSMsgBoxes) & vbCrLf & " " & ValidDateChars(), MsgBoxStyle.Exclamation, "MailToFile")
                 Else
                     ValidatePrefix = MsgBoxResult.Ok
                 End If
@@ -278,11 +278,11 @@ L0:
     Public Function ConfigKey2DisplayString(configKey As String) As String
         Select Case configKey
             Case REG().ConfigKeyValue1
-                ConfigKey2DisplayString = x0488.ResString(34, ILang.ResStringType.RSConstants) '"Standaard"
+                ConfigKey2DisplayString = LAN.ResString(34, ILang.ResStringType.RSConstants) '"Standaard"
             Case REG().ConfigKeyValue3
-                ConfigKey2DisplayString = x0488.ResString(35, ILang.ResStringType.RSConstants) '"Windows Verkenner"
+                ConfigKey2DisplayString = LAN.ResString(35, ILang.ResStringType.RSConstants) '"Windows Verkenner"
             Case REG().ConfigKeyValue2
-                ConfigKey2DisplayString = x0488.ResString(36, ILang.ResStringType.RSConstants) '"Classificeer"
+                ConfigKey2DisplayString = LAN.ResString(36, ILang.ResStringType.RSConstants) '"Classificeer"
             Case REG().ConfigKeyValue4
                 ConfigKey2DisplayString = "MailToFile Smart"
             Case REG().ConfigKeyValue5

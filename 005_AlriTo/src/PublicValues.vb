@@ -199,7 +199,7 @@ Module PublicValues
         ' the first call, so a later language change is not reflected.
         If Not m_AttachmentsAvailableSet Then
             ' The leading space lets the result be appended directly to another text.
-            m_AttachmentsAvailable = " " & Trim(LanReg.x0488().ResString(4, ILang.ResStringType.RSConstants, Nothing))
+            m_AttachmentsAvailable = " " & Trim(LanReg.LAN().ResString(4, ILang.ResStringType.RSConstants, Nothing))
             m_AttachmentsAvailableSet = True
         End If
         Return m_AttachmentsAvailable
@@ -207,7 +207,7 @@ Module PublicValues
 
     Public Function ReceivedSender() As String
         If Not m_ReceivedSenderSet Then
-            m_ReceivedSender = " " & Trim(LanReg.x0488().ResString(5, ILang.ResStringType.RSConstants, Nothing)) & " "
+            m_ReceivedSender = " " & Trim(LanReg.LAN().ResString(5, ILang.ResStringType.RSConstants, Nothing)) & " "
             ' A resource text that is just " ¯ " is replaced by the default arrow sign. The same
             ' rule applies in SentReceiver.
             If m_ReceivedSender Like " ¯ " Then
@@ -220,7 +220,7 @@ Module PublicValues
 
     Public Function SentReceiver() As String
         If Not m_SentReceiverSet Then
-            m_SentReceiver = " " & Trim(LanReg.x0488().ResString(6, ILang.ResStringType.RSConstants, Nothing)) & " "
+            m_SentReceiver = " " & Trim(LanReg.LAN().ResString(6, ILang.ResStringType.RSConstants, Nothing)) & " "
             If m_SentReceiver Like " ¯ " Then
                 m_SentReceiver = " » "
             End If
@@ -231,7 +231,7 @@ Module PublicValues
 
     Public Function StrRegDefReply() As String
         If Not m_DefReplySet Then
-            m_DefReply = LanReg.x0488().ResString(7, ILang.ResStringType.RSConstants, Nothing)
+            m_DefReply = LanReg.LAN().ResString(7, ILang.ResStringType.RSConstants, Nothing)
             m_DefReplySet = True
         End If
         Return m_DefReply
@@ -239,7 +239,7 @@ Module PublicValues
 
     Public Function DefaultParserType() As String
         If Not m_DefaultParserTypeSet Then
-            m_DefaultParserType = LanReg.x0488().ResString(11, ILang.ResStringType.RSConstants, Nothing)
+            m_DefaultParserType = LanReg.LAN().ResString(11, ILang.ResStringType.RSConstants, Nothing)
             m_DefaultParserTypeSet = True
         End If
         Return m_DefaultParserType
@@ -292,7 +292,7 @@ Module PublicValues
                 x0668 = New CLogger
             End If
             sMessage = "MailToFile Version " & CurrentAppVersion() & " " & M2FLanguage(True).ToUpper & " " & x0768 & "-bit - " & M2FLicenseString()
-            sMessage &= " - Windows " & WindowsVersion().ToString() & " (" & x0197() & ")"
+            sMessage &= " - Windows " & WindowsVersion().ToString() & " (" & M2FLib.GetOSVersion() & ")"
             sMessage &= " " & x0198(False, True, True)
             sMessage &= " - Outlook " & x0203(False, True, True) & " " & OutlookLanguageID(True)
             x0189(sMessage)
@@ -325,7 +325,7 @@ Module PublicValues
 
     Public Sub InitRegEnLan()
         Try
-            If x0488() Is Nothing Then x0187("x0488 Is Nothing!", 13)
+            If LAN() Is Nothing Then x0187("x0488 Is Nothing!", 13)
             If REG() Is Nothing Then x0187("REG Is Nothing!", 13)
             CheckDebugMode()
         Catch ex As Exception
@@ -443,7 +443,7 @@ Module PublicValues
             Dim sD As String = ""
             If FullVersion Then
                 sD = GetRegistryValue(RegistryHive.LocalMachine, "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\Outlook.exe", "Path", Nothing, RegistryValueKind.Unknown)
-                If sD <> "" Then sD = GetFileVersion(x0040(sD, True, "\") & "outlook.exe")
+                If sD <> "" Then sD = GetFileVersion(GoodPath(sD, True, "\") & "outlook.exe")
             End If
             If sD = "" Then
                 sD = GetRegistryValue(RegistryHive.ClassesRoot, "Outlook.Application\CurVer", "", Nothing, RegistryValueKind.Unknown)
@@ -571,10 +571,10 @@ Module PublicValues
             Static COVersion As String = ""
             Dim CompNo As Short
             If COVersion Like "" Then
-                COVersion = x0205(Registry.ClassesRoot, "Outlook.Application\CurVer", "", "")
+                COVersion = INIRegistryLib.ReadRegString(Registry.ClassesRoot, "Outlook.Application\CurVer", "", "")
                 ' Falls back to the ProgID under the Outlook.Application CLSID when CurVer is
                 ' empty or holds an error text.
-                If COVersion Like "" Or COVersion.ToLower.Contains("error") Then COVersion = x0205(Registry.ClassesRoot, "CLSID\{0006F03A-0000-0000-C000-000000000046}\ProgID", "", "")
+                If COVersion Like "" Or COVersion.ToLower.Contains("error") Then COVersion = INIRegistryLib.ReadRegString(Registry.ClassesRoot, "CLSID\{0006F03A-0000-0000-C000-000000000046}\ProgID", "", "")
                 If Not COVersion Like "" Then
                     ' "Outlook.Application.16" becomes "16". Anything after a further dot is
                     ' dropped, so "16.0" also becomes "16".
@@ -782,7 +782,7 @@ Module PublicValues
 
     Public Function MailToFileXmlMailFullname(ByVal x0636 As String) As String
         Try
-            Dim sPath As String = x0040(x0636, True, "\")
+            Dim sPath As String = GoodPath(x0636, True, "\")
             ' A missing folder returns "" without logging an error. Callers have to treat "" as
             ' "no index".
             If System.IO.Directory.Exists(sPath) = False Then Return "" 'Function exit, geen error melden
@@ -796,7 +796,7 @@ Module PublicValues
 
     Public Function MailToFileXmlDirFullname(ByVal x0636 As String) As String
         Try
-            Dim sPath As String = x0040(x0636, True, "\")
+            Dim sPath As String = GoodPath(x0636, True, "\")
             If System.IO.Directory.Exists(sPath) = False Then Return "" 'Function exit, geen error melden
             sPath &= "mailtofiledir.xml.gz"
             Return sPath
@@ -940,7 +940,7 @@ Module PublicValues
         End Try
     End Function
 
-    Public Function VeryQuickly(ByVal sw As M2FRoutines.M2FLib.StopWatch, ByVal timeDiff As Long) As Boolean
+    Public Function VeryQuickly(ByVal sw As M2FLib.StopWatch, ByVal timeDiff As Long) As Boolean
         Try
             ' With no stopwatch the elapsed time is not "very quick", so False is returned.
             If sw Is Nothing Then Return False
@@ -961,9 +961,9 @@ Module PublicValues
             ' The lookup order is the 32-bit view under Wow6432Node, then the native SKULanguage,
             ' then InstallLanguage, and finally the first installed UI language. The result is "0"
             ' if none gives a positive number.
-            Dim NR As Integer = x0205(Registry.LocalMachine, "SOFTWARE\Wow6432Node\Microsoft\Office\" & OL & "\Common\LanguageResources", "SKULanguage", -1)
-            If NR <= 0 Then NR = x0205(Registry.LocalMachine, "SOFTWARE\Microsoft\Office\" & OL & "\Common\LanguageResources", "SKULanguage", -1)
-            If NR <= 0 Then NR = x0205(Registry.LocalMachine, "SOFTWARE\Microsoft\Office\" & OL & "\Common\LanguageResources", "InstallLanguage", -1)
+            Dim NR As Integer = INIRegistryLib.ReadRegString(Registry.LocalMachine, "SOFTWARE\Wow6432Node\Microsoft\Office\" & OL & "\Common\LanguageResources", "SKULanguage", -1)
+            If NR <= 0 Then NR = INIRegistryLib.ReadRegString(Registry.LocalMachine, "SOFTWARE\Microsoft\Office\" & OL & "\Common\LanguageResources", "SKULanguage", -1)
+            If NR <= 0 Then NR = INIRegistryLib.ReadRegString(Registry.LocalMachine, "SOFTWARE\Microsoft\Office\" & OL & "\Common\LanguageResources", "InstallLanguage", -1)
             If NR <= 0 Then NR = ReadUIs(OL, True)
             If NR <= 0 Then Return "0"
             Dim sR As String = NR
@@ -1211,7 +1211,7 @@ L0:
         End Try
     End Sub
 
-    Public Sub x0188(ProcName As String, Start As Boolean)
+    Public Sub x0188(ProcName As String, Optional Start As Boolean = True)
         Try
             If x0668 Is Nothing Then Exit Sub
             If x0669 = True Then Exit Sub

@@ -87,7 +87,7 @@ Public Class RibbonM2F
             ' Only the inspector button may go on without an active explorer, since it works from
             ' the active inspector and never indexes gObjInOutExpl. Every other control would
             ' index the explorer list with a negative value, so the click is logged and dropped.
-            If activeID < 0 And Not control.Id = "M2F_M2F_Insp" Then LogMessage("ActiveExplorerID niet gevonden > EXIT", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If activeID < 0 And Not control.Id = "M2F_M2F_Insp" Then x0189("ActiveExplorerID niet gevonden > EXIT", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Select Case control.Id
 
@@ -97,7 +97,7 @@ Public Class RibbonM2F
                 Case "M2F_M2F_Insp"
                     Dim errSTEP As String = "a"
                     Try
-                        LogMessage("R_Action>InspectorButton_Click START", CLogger.LogCommandType.StandardLog_Command)
+                        x0189("R_Action>InspectorButton_Click START", CLogger.LogCommandType.StandardLog_Command)
 
                         expl = pAddIn.gApp.ActiveInspector()
                         ' The window handle is taken once, before the loop, and every wrapper is
@@ -136,9 +136,9 @@ Public Class RibbonM2F
                         errSTEP &= "k"
                     Catch ex As Exception
                         errSTEP &= "L"
-                        LogError(ex.Message, "R_Action > InspectorButton_Click")
+                        x0187(ex.Message, "R_Action > InspectorButton_Click")
                     Finally
-                        LogMessage("R_Action>InspectorButton_Click END", CLogger.LogCommandType.StandardLog_Command)
+                        x0189("R_Action>InspectorButton_Click END", CLogger.LogCommandType.StandardLog_Command)
                     End Try
                 Case "M2F_Open", "M2F_Open2"
                     pAddIn.gObjInOutExpl(activeID).StartFileOpen()
@@ -171,7 +171,7 @@ Public Class RibbonM2F
                     ' Drag-and-drop needs Outlook 15 or later. Older versions get an information
                     ' message instead, which matches R_Visible hiding the button below 15.
                     If GetOLVersionShort() < 15 Then
-                        MsgBox(LanReg.M2FLang().ResString(49, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Information, "MailToFile")
+                        MsgBox(LanReg.LAN().ResString(49, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Information, "MailToFile")
                     Else
                         pAddIn.gObjInOutExpl(activeID).StartDragDrop()
                     End If
@@ -182,8 +182,8 @@ Public Class RibbonM2F
         Catch ex As Exception
             ' Any failure in a command is logged and then reported to the user with a generic
             ' message, so no exception reaches Outlook.
-            LogError(ex.Message, "R_Action")
-            MsgBox(LanReg.M2FLang().ResString(206, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+            x0187(ex.Message, "R_Action")
+            MsgBox(LanReg.LAN().ResString(206, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
         End Try
     End Sub
 
@@ -212,7 +212,7 @@ Public Class RibbonM2F
                 Case "M2F_Open", "M2F_Open2"
                     R_Label = MenuBarMgr.FileOpenMainButtonSpecs.Caption
                 Case "M2F_More"
-                    R_Label = LanReg.M2FLang().ResString(205, ILang.ResStringType.RSCaptions, Nothing)
+                    R_Label = LanReg.LAN().ResString(205, ILang.ResStringType.RSCaptions, Nothing)
                 Case "M2F_Many"
                     R_Label = MenuBarMgr.VeelToFileButtonSpecs.Caption
                 Case "M2F_Leg"
@@ -227,7 +227,7 @@ Public Class RibbonM2F
                     R_Label = MenuBarMgr.RemoveExclMenuButtonSpecs.Caption
                 Case "M2F_Sep3"
                 Case "M2F_Register"
-                    R_Label = LanReg.M2FLang().ResString(104, ILang.ResStringType.RSCaptions, Nothing)
+                    R_Label = LanReg.LAN().ResString(104, ILang.ResStringType.RSCaptions, Nothing)
                 Case "M2F_Options"
                     R_Label = MenuBarMgr.OptionsMenuButtonSpecs.Caption
                 Case "M2F_Sep4"
@@ -241,7 +241,7 @@ Public Class RibbonM2F
             End Select
 
         Catch ex As Exception
-            LogError(ex.Message, "R_Label")
+            x0187(ex.Message, "R_Label")
             ' If a label lookup fails, the control shows "<unknown>" instead of going blank.
             ' Separators and unlisted IDs get an empty label.
             R_Label = "<unknown>"
@@ -259,7 +259,7 @@ Public Class RibbonM2F
             Case "M2F_Open", "M2F_Open2"
                 R_ScreenTip = MenuBarMgr.FileOpenMainButtonSpecs.Caption
             Case "M2F_More"
-                R_ScreenTip = LanReg.M2FLang().ResString(205, ILang.ResStringType.RSCaptions, Nothing)
+                R_ScreenTip = LanReg.LAN().ResString(205, ILang.ResStringType.RSCaptions, Nothing)
             Case "M2F_Many"
                 R_ScreenTip = MenuBarMgr.VeelToFileButtonSpecs.Caption
             Case "M2F_Leg"
@@ -290,9 +290,9 @@ Public Class RibbonM2F
             Case "M2F_Open", "M2F_Open2"
                 R_SuperTip = MenuBarMgr.FileOpenMainButtonSpecs.Tooltip
             Case "M2F_More"
-                R_SuperTip = LanReg.M2FLang().ResString(204, ILang.ResStringType.RSCaptions, Nothing)
+                R_SuperTip = LanReg.LAN().ResString(204, ILang.ResStringType.RSCaptions, Nothing)
             Case "M2F_Drop"
-                R_SuperTip = LanReg.M2FLang().ResString(236, ILang.ResStringType.RSCaptions, Nothing)
+                R_SuperTip = LanReg.LAN().ResString(236, ILang.ResStringType.RSCaptions, Nothing)
             Case "M2F_Many"
                 R_SuperTip = MenuBarMgr.VeelToFileButtonSpecs.Tooltip
             Case "M2F_Leg"
@@ -347,7 +347,7 @@ Public Class RibbonM2F
                     R_Visible = True
             End Select
         Catch ex As Exception
-            LogError(ex.Message, "R_Visible")
+            x0187(ex.Message, "R_Visible")
             R_Visible = True
         End Try
     End Function
@@ -363,7 +363,7 @@ Public Class RibbonM2F
             pRibbonload = True
             R_Enable = True
         Catch ex As Exception
-            LogError(ex.Message, "R_Enable")
+            x0187(ex.Message, "R_Enable")
             pRibbonload = True
             R_Enable = True
         End Try

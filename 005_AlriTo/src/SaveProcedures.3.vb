@@ -15,9 +15,9 @@ Partial Module SaveProcedures
         Dim aFile As System.IO.FileInfo = Nothing
         Dim bFile As System.IO.FileInfo = Nothing
         Try
-            LogMethod("MoveAllFromTempToDestination", True)
+            x0188("MoveAllFromTempToDestination", True)
             Dim TempFiles As String = GetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing)
-            LogValue("TempMsgFiles (registry)", TempFiles)
+            x0190("TempMsgFiles (registry)", TempFiles)
             ' Nothing is pending. The Finally block still logs the method exit.
             If TempFiles = "" Then Exit Sub
             Progress = Progress & "b"
@@ -43,8 +43,8 @@ Partial Module SaveProcedures
                             aFile = New FileInfo(FilePair(0))
                             bFile = New FileInfo(FilePair(1))
 
-                            LogValue("FilePair(0)", FilePair(0))
-                            LogValue("FilePair(1)", FilePair(1))
+                            x0190("FilePair(0)", FilePair(0))
+                            x0190("FilePair(1)", FilePair(1))
                             Progress = Progress & "4"
                             If aFile.Exists Then
                                 Progress = Progress & "d"
@@ -59,12 +59,12 @@ Partial Module SaveProcedures
                                     Try
                                         Const NewAttr As FileAttributes = FileAttributes.Archive Or FileAttributes.ReadOnly
                                         If (Not bFile.Attributes = FileAttributes.Archive) Or 1 = 1 Then
-                                            LogWrite("Changing target file attributes from " & bFile.Attributes.ToString & " to " & NewAttr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                                            x0189("Changing target file attributes from " & bFile.Attributes.ToString & " to " & NewAttr.ToString, CLogger.LogCommandType.StandardLog_Command)
                                             bFile.Attributes = NewAttr
                                             bFile.Refresh()
                                         End If
                                     Catch ex As Exception
-                                        LogError(ex.Message, "Set file attributes of targetfile. Could be hidden!")
+                                        x0187(ex.Message, "Set file attributes of targetfile. Could be hidden!")
                                     End Try
                                     Try
                                         aFile.IsReadOnly = False
@@ -72,15 +72,15 @@ Partial Module SaveProcedures
                                         aFile.Delete()
                                         aFile.Refresh()
                                     Catch ex As Exception
-                                        LogError(ex.Message, "Trying to delete sourcefile")
+                                        x0187(ex.Message, "Trying to delete sourcefile")
                                         ' The info file then stays in the temp folder with nothing
                                         ' pointing to it.
                                         Continue For 'otherwise move info file
                                     End Try
                                 Else
                                     Progress = Progress & "f"
-                                    LogValue("FileTo.DirectoryName", bFile.DirectoryName)
-                                    LogValue("Directory.Exists(FileTo.DirectoryName)", Directory.Exists(bFile.DirectoryName).ToString)
+                                    x0190("FileTo.DirectoryName", bFile.DirectoryName)
+                                    x0190("Directory.Exists(FileTo.DirectoryName)", Directory.Exists(bFile.DirectoryName).ToString)
                                     ' Failed directories are collected for one warning. fromdir
                                     ' keeps only the last source folder, so the warning names a
                                     ' single location.
@@ -114,15 +114,15 @@ Partial Module SaveProcedures
                                                     aFile.Refresh()
                                                     Progress = Progress & "j"
                                                 Catch ex As Exception
-                                                    LogError(ex.Message, "Source file not deleted but Copy successful")
+                                                    x0187(ex.Message, "Source file not deleted but Copy successful")
                                                 End Try
                                             Else
                                                 Progress = Progress & "k"
-                                                LogError("Target file not found, Copy failed", "")
+                                                x0187("Target file not found, Copy failed", "")
                                                 Continue For
                                             End If
                                         Catch ex As Exception
-                                            LogError(ex.Message, "Copy error")
+                                            x0187(ex.Message, "Copy error")
                                             Continue For 'otherwise more loss
                                         End Try
 
@@ -148,7 +148,7 @@ Partial Module SaveProcedures
                                         aFile.Refresh()
                                         Progress = Progress & "o"
                                     Catch ex As Exception
-                                        LogError(ex.Message, "Trying to move " & FilePair(0))
+                                        x0187(ex.Message, "Trying to move " & FilePair(0))
                                         Continue For
                                     End Try
                                 End If
@@ -159,13 +159,13 @@ Partial Module SaveProcedures
                                     End If
                                 Catch ex As Exception
                                     Progress = Progress & "p"
-                                    LogError(ex.Message, "Trying to delete " & FilePair(0))
+                                    x0187(ex.Message, "Trying to delete " & FilePair(0))
                                 End Try
 
                                 Progress = Progress & "q"
                             Else
                                 Progress = Progress & "r"
-                                LogWrite("Source file not found: " & aFile.Name, CLogger.LogCommandType.StandardLog_Command)
+                                x0189("Source file not found: " & aFile.Name, CLogger.LogCommandType.StandardLog_Command)
                             End If
                         End If
                     End If
@@ -182,13 +182,13 @@ Partial Module SaveProcedures
             LogTempData()
 
         Catch ex As Exception
-            LogError(ex.Message, "")
+            x0187(ex.Message, "")
             LogTempData()
 
         Finally
             aFile = Nothing
             bFile = Nothing
-            LogMethod("MoveAllFromTempToDestination (" & Progress & ")", False)
+            x0188("MoveAllFromTempToDestination (" & Progress & ")", False)
         End Try
     End Sub
 
@@ -204,15 +204,15 @@ Partial Module SaveProcedures
             Catch ex As Exception
                 Temp = "<Nothing>"
             End Try
-            LogValue("x0085.SaveSentMessageFolder", Temp)
+            x0190("x0085.SaveSentMessageFolder", Temp)
             Try
                 Temp = EMail.R_FolderPath
             Catch ex As Exception
                 Temp = "<Nothing>"
             End Try
-            LogValue("EMail.Parent.FolderPath", Temp)
+            x0190("EMail.Parent.FolderPath", Temp)
         Catch ex As Exception
-            LogError(ex.Message, "LogMailInfo")
+            x0187(ex.Message, "LogMailInfo")
         End Try
     End Sub
     ''' <summary>

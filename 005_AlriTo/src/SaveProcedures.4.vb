@@ -66,7 +66,7 @@ Partial Module SaveProcedures
             ' ManyToFile run clears it, no shown line sets it back to True, and later failures
             ' only get logged.
             Static blnShow As Boolean = True
-            PublicValues.LogFunction("M2FSingleSaveDotNET", True)
+            PublicValues.x0188("M2FSingleSaveDotNET", True)
             With EMail
                 If Not IsAttachment Then
                     startTask &= "b"
@@ -76,14 +76,14 @@ Partial Module SaveProcedures
                     startTask &= "c"
                 End If
 
-                PublicValues.LogValue("EMail.UserProperties.Count 1", .UserProperties.Count.ToString)
+                PublicValues.x0190("EMail.UserProperties.Count 1", .UserProperties.Count.ToString)
                 If .MyAttachments Is Nothing Then
                     nAtts = 0
                 Else
                     nAtts = .MyAttachments.Count
                 End If
 
-                PublicValues.LogValue("EMail.MyAttachments.Count", nAtts.ToString)
+                PublicValues.x0190("EMail.MyAttachments.Count", nAtts.ToString)
 
                 ' The .msg name is built before the attachments, with the same fldrNr the
                 ' attachment names use below.
@@ -175,7 +175,7 @@ Partial Module SaveProcedures
 
                     FNbase = 240 - FnfL
                     If FNbase < 45 Then
-                        PublicValues.LogInfo("File name length will be " & FNbase.ToString & "!", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.x0189("File name length will be " & FNbase.ToString & "!", CLogger.LogCommandType.StandardLog_Command)
                     End If
                 End If
                 extN = 1
@@ -233,13 +233,13 @@ Partial Module SaveProcedures
                     startTask &= "j"
                     FldrN = .FilePath
                 End If
-                FldrN = M2FLib.CheckEndChar(FldrN, True, "\")
+                FldrN = M2FLib.GoodPath(FldrN, True, "\")
                 ' The whole save stops before any attachment or the mail is written if an
                 ' attachment carries the M2FAttHtml name.
                 If PublicValues.pIxtetro Then
                     For i = nAtts - 1 To 0 Step -1
                         If StrComp(.MyAttachments(i).Filename, M2FAttHtml, CompareMethod.Text) = 0 Then
-                            MsgBox(LanReg.GetLanguage().ResString(52, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                            MsgBox(LanReg.LAN().ResString(52, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                             M2FSingleSaveDotNET = False
                             Exit Function
                         End If
@@ -259,7 +259,7 @@ Partial Module SaveProcedures
 
                             If oRDOAttachment Is Nothing Then
                                 startTask &= "E"
-                                PublicValues.LogInfo("[Err???] Item " & n + 1 & ": Att Is Nothing !!", CLogger.LogCommandType.StandardLog_Command)
+                                PublicValues.x0189("[Err???] Item " & n + 1 & ": Att Is Nothing !!", CLogger.LogCommandType.StandardLog_Command)
                             Else
                                 startTask &= "F"
                                 If .MyAttachments(n).Filename = "" Then
@@ -274,11 +274,11 @@ Partial Module SaveProcedures
                                 .MyAttachments(n).Filename = fullPathAndName.Substring(fullPathAndName.LastIndexOf("\") + 1)
                                 startTask &= "G"
                                 fnp = GetAttFileNameParts(.MyAttachments(n))
-                                PublicValues.LogValue("Attachment FullName", fullPathAndName)
+                                PublicValues.x0190("Attachment FullName", fullPathAndName)
 
                                 ' Splitting on "%&^" turns the file name and a line break into the
                                 ' two arguments of the resource caption.
-                                PublicValues.StScr.UpdateStatus(LanReg.GetLanguage().ResString(87, ILang.ResStringType.RSCaptions, Split(fileName & "%&^" & vbCrLf, "%&^")) & " " & FldrN)
+                                PublicValues.StScr.UpdateStatus(LanReg.LAN().ResString(87, ILang.ResStringType.RSCaptions, Split(fileName & "%&^" & vbCrLf, "%&^")) & " " & FldrN)
 
                                 ' In ManyToFile mode an existing attachment file ends the whole
                                 ' call with True. The mail and the remaining attachments are then
@@ -310,7 +310,7 @@ Partial Module SaveProcedures
                                         .MyAttachments(n).DestinationPath = fullPathAndName.Substring(0, fullPathAndName.LastIndexOf(slash))
                                         fullPathAndName = PublicValues.TmpSaveDir & Path.GetFileName(fullPathAndName)
                                     End If
-                                    PublicValues.LogInfo("Attachment fullname Changed to: " & fullPathAndName, CLogger.LogCommandType.StandardLog_Command)
+                                    PublicValues.x0189("Attachment fullname Changed to: " & fullPathAndName, CLogger.LogCommandType.StandardLog_Command)
                                     ItemSaved = TrySaveAtt(oRDOAttachment, fullPathAndName)
                                     If ItemSaved Then
                                         startTask &= "L"
@@ -328,7 +328,7 @@ Partial Module SaveProcedures
                                             startTask &= "N"
                                             'Change attachments save date
                                             If Not PublicValues.EF.FileSetDateTime(fullPathAndName, saveDateTime) Then
-                                                PublicValues.LogError("EF.FileSetDateTime is False!", "")
+                                                PublicValues.x0187("EF.FileSetDateTime is False!", "")
                                             Else
                                                 fdtIsSaved = True
                                             End If
@@ -354,7 +354,7 @@ Partial Module SaveProcedures
                                             M2FMetaData = New mcInterface.FCMeta
                                             binaryM2F = Legacy.UpdateFile(M2FMetaData, fullPathAndName, False, True, FullNameM2F)
                                             .MyAttachments(n).FullName = FullNameM2F
-                                            PublicValues.LogValue("UpdateFile of msg attachment", binaryM2F.ToString)
+                                            PublicValues.x0190("UpdateFile of msg attachment", binaryM2F.ToString)
                                         End If
 
                                         If Not PublicValues.SkipAttachments And Not PublicValues.ManyToFileMode Then
@@ -366,13 +366,13 @@ Partial Module SaveProcedures
                                                 If ItemSaved And System.IO.File.Exists(fullPathAndName) And backupPath <> "" Then
                                                     LnkFileName = M2FMetaCollect.GetSavedFilesFolder()
                                                     If LnkFileName = "" Then
-                                                        PublicValues.LogError("SERIOUS ERROR: Cannot find or create SavedFiles folder", "")
+                                                        PublicValues.x0187("SERIOUS ERROR: Cannot find or create SavedFiles folder", "")
                                                         ' Without a SavedFiles folder, the rest of this
                                                         ' attachment's steps are skipped and the loop goes
                                                         ' on with the next attachment.
                                                         Continue For
                                                     End If
-                                                    TestDir = M2FLib.CheckEndChar(backupPath, False, "\")
+                                                    TestDir = M2FLib.GoodPath(backupPath, False, "\")
                                                     If TestDir.Contains("\") Then
                                                         fullPathAndName = TestDir.Substring(0, TestDir.LastIndexOf("\"))
                                                         TestDir = TestDir.Substring(TestDir.LastIndexOf("\") + 1)
@@ -384,24 +384,24 @@ Partial Module SaveProcedures
                                                     ' the destination path, not the tmp copy.
                                                     ' Destinations starting with "https" get no
                                                     ' shortcut.
-                                                    If Not .MyAttachments(n).DestinationPath.StartsWith("https") AndAlso Directory.Exists(LnkFileName) AndAlso M2FLib.MakeShortcut(LnkFileName, TestDir, M2FLib.CheckEndChar(.MyAttachments(n).DestinationPath, True, "\") & TestDir, False) Then
+                                                    If Not .MyAttachments(n).DestinationPath.StartsWith("https") AndAlso Directory.Exists(LnkFileName) AndAlso M2FLib.MakeShortcut(LnkFileName, TestDir, M2FLib.GoodPath(.MyAttachments(n).DestinationPath, True, "\") & TestDir, False) Then
                                                         linkMade = True
                                                     End If
                                                 Else
-                                                    PublicValues.LogError("Shortcut not made", "")
-                                                    PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
-                                                    PublicValues.LogValue("FullName", backupLnkPath)
-                                                    PublicValues.LogValue("SaveFile", backupPath)
+                                                    PublicValues.x0187("Shortcut not made", "")
+                                                    PublicValues.x0190("ItemSaved", ItemSaved.ToString)
+                                                    PublicValues.x0190("FullName", backupLnkPath)
+                                                    PublicValues.x0190("SaveFile", backupPath)
                                                 End If
                                             Catch ex As Exception
-                                                PublicValues.LogError(ex.Message, "create shortcut of saved file")
+                                                PublicValues.x0187(ex.Message, "create shortcut of saved file")
                                             End Try
                                         End If
 
                                     Else
                                         startTask &= "R"
                                         .MyAttachments(n).Status = M2F_Attachment.AttachmentSaveIO.IOError
-                                        PublicValues.LogError("Attachment '" & fullPathAndName & "' not saved!", "")
+                                        PublicValues.x0187("Attachment '" & fullPathAndName & "' not saved!", "")
                                     End If ' ItemSaved
                                 End If ' IOWant
                                 startTask &= "S"
@@ -424,8 +424,8 @@ Partial Module SaveProcedures
                 GetMailIDFormat(EMail)
                 startTask &= "k"
                 ConversationIndex = .Conversation_Index
-                PublicValues.LogValue("ConversationIndex", ConversationIndex)
-                PublicValues.LogValue("InternalID", EMail.InternalID)
+                PublicValues.x0190("ConversationIndex", ConversationIndex)
+                PublicValues.x0190("InternalID", EMail.InternalID)
 
                 ' The reference is taken before the .msg is written. The same DbRef goes into the
                 ' file properties and into the database record.
@@ -440,13 +440,13 @@ Partial Module SaveProcedures
                 For i = .MyAttachments.Count - 1 To 0 Step -1
                     If .MyAttachments(i) IsNot Nothing AndAlso .MyAttachments(i).RenameToZip <> "" Then
                         If Not File.Exists(.MyAttachments(i).RenameToZip) Then
-                            PublicValues.LogError("Attachment '" & .MyAttachments(i).RenameToZip & "' not found!", "")
+                            PublicValues.x0187("Attachment '" & .MyAttachments(i).RenameToZip & "' not found!", "")
                         Else
                             Try
                                 .oRDOMail.Attachments.Item(i + 1).Delete()
                                 .oRDOMail.Attachments.Add(.MyAttachments(i).RenameToZip)
                             Catch ex As Exception
-                                PublicValues.LogError("Replace Attachment '" & .MyAttachments(i).RenameToZip & "' with zip!", "")
+                                PublicValues.x0187("Replace Attachment '" & .MyAttachments(i).RenameToZip & "' with zip!", "")
                             End Try
                             Kill(.MyAttachments(i).RenameToZip)
                             deletedZIP = True
@@ -466,11 +466,11 @@ Partial Module SaveProcedures
                 ' This is the name the mail would have with a forced .msg extension. Further down,
                 ' a different-named copy under this name is deleted.
                 ExtractFullName = .FilePath & GetFileName(EMail, ".msg")
-                PublicValues.LogValue(".FileName.DateTimePart", .FileName.DateTimePart)
-                PublicValues.LogValue("SaveDate", saveDateTime.ToString)
+                PublicValues.x0190(".FileName.DateTimePart", .FileName.DateTimePart)
+                PublicValues.x0190("SaveDate", saveDateTime.ToString)
 
                 fullPathAndName = .FilePath & GetFileName(EMail, "")
-                PublicValues.LogValue("FullName (1)", fullPathAndName)
+                PublicValues.x0190("FullName (1)", fullPathAndName)
 
                 Meta.FCOutput.SaveDateTime = .MyDateTime
 
@@ -486,20 +486,20 @@ Partial Module SaveProcedures
                             fullPathAndName = Left(.FilePath & GetFileName(EMail, ""), Len(.FilePath & GetFileName(EMail, "")) - Len(.FileName.Extension)) & _
                             "_#" & IncementChar & .FileName.Extension
                         Loop
-                        PublicValues.LogValue("FullName (2)", fullPathAndName)
+                        PublicValues.x0190("FullName (2)", fullPathAndName)
                         If IncementChar > 0 Then
                             fnData = .FileName
                             fnData.Suffix = "_#" & IncementChar
                             .FileName = fnData
                         End If
                     End If
-                    PublicValues.LogValue("FullName (3)", fullPathAndName)
+                    PublicValues.x0190("FullName (3)", fullPathAndName)
                     ' The allowed-character filter is applied once more to the full path. The
                     ' result is adopted only when it differs, ignoring case.
                     Dim fnNew As String = PublicValues.ApplyAllowedChars(fullPathAndName)
                     If StrComp(fullPathAndName, fnNew, CompareMethod.Text) <> 0 Then
                         fullPathAndName = fnNew
-                        PublicValues.LogValue("FullName (3/2)", fullPathAndName)
+                        PublicValues.x0190("FullName (3/2)", fullPathAndName)
                     End If
 
                     If fullPathAndName <> "" Then
@@ -508,13 +508,13 @@ Partial Module SaveProcedures
                         If SafeDeleteFile(EMail, fullPathAndName) Then
                             startTask &= "p"
                             PublicValues.StScr.UpdateStatus(
-                            LanReg.GetLanguage().ResString(86, ILang.ResStringType.RSCaptions,
+                            LanReg.LAN().ResString(86, ILang.ResStringType.RSCaptions,
                             Split(.FileName.MsgSubjectPart & ".msg%&^" & vbCrLf & "%&^" & .FilePath, "%&^")))
                             'Only for update counters
                             PublicValues.UpdateCountersOnly = True
                             EmailBewerkingen.EMailSave(EMail, False, False)
 
-                            PublicValues.LogValue("FullName (4)", fullPathAndName)
+                            PublicValues.x0190("FullName (4)", fullPathAndName)
                             If Not fullPathAndName.StartsWith("https") And Not EMail.IsMsgFile _
                                         AndAlso .Settings.DateInFileName AndAlso ExtractFullName <> "" And ExtractFullName <> fullPathAndName AndAlso System.IO.File.Exists(ExtractFullName) Then
                                 If Not InteropForms.TryDelete(ExtractFullName) And EMail.IsMsgFile Then
@@ -546,27 +546,27 @@ Partial Module SaveProcedures
                                     ' it.
                                     If Not System.IO.Directory.Exists(PublicValues.TmpSaveDir) Then
                                         Try
-                                            PublicValues.LogInfo("tmp dir not found, trying to recreate", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.x0189("tmp dir not found, trying to recreate", CLogger.LogCommandType.StandardLog_Command)
                                             PublicValues.TmpSaveDir = M2FMetaCollect.GetTmpSavedir()
                                         Catch ex As Exception
-                                            PublicValues.LogError(ex.Message, "Trying to create dir '" & PublicValues.TmpSaveDir & "'")
+                                            PublicValues.x0187(ex.Message, "Trying to create dir '" & PublicValues.TmpSaveDir & "'")
                                         End Try
                                     End If
                                     EMail.SaveAs(fullPathAndName)
-                                    PublicValues.LogValue("FullName(5)", fullPathAndName)
+                                    PublicValues.x0190("FullName(5)", fullPathAndName)
                                 End If
                                 ' Success is judged by the file existing, not by SaveAs returning.
                                 ItemSaved = System.IO.File.Exists(fullPathAndName)
                             Else
                                 ItemSaved = EMail.IsMsgFile
                             End If
-                            PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
+                            PublicValues.x0190("ItemSaved", ItemSaved.ToString)
 
                             If PublicValues.ManyToFileMode And Not ItemSaved Then
                                 ManyToFile.AddToManyToFileLog("File not saved: " & fullPathAndName)
                             End If
                             If ItemSaved Then
-                                PublicValues.LogValue("EMail.NewMail", .NewMail)
+                                PublicValues.x0190("EMail.NewMail", .NewMail)
                                 ' New mails get M2F info only when AddM2FInfo is set. Other items
                                 ' that are not .msg files always get it.
                                 If .NewMail Then
@@ -576,7 +576,7 @@ Partial Module SaveProcedures
                                 ElseIf Not EMail.IsMsgFile Then
                                     UserPropsModule.add_M2FInfo(EMail)
                                 End If
-                                PublicValues.LogValue("FullName (6)", fullPathAndName)
+                                PublicValues.x0190("FullName (6)", fullPathAndName)
                                 dboProps = DSO21Properties.PropertiesToUpdateFrom(EMail)
 
                                 ' A read-only file gets no property update and no suffix change.
@@ -592,7 +592,7 @@ Partial Module SaveProcedures
                                     ' the suffix is appended, the old→new pair goes into the
                                     ' recovery list, and the path is rebuilt from the new name.
                                     DSO21Properties.UpdateProperties(dboProps, FnfMsgL, "")
-                                    PublicValues.LogValue("FullName (7)", fullPathAndName)
+                                    PublicValues.x0190("FullName (7)", fullPathAndName)
                                     If FnfMsgL <> "" Then
                                         fnData = .FileName
                                         fnData.Suffix &= FnfMsgL
@@ -605,40 +605,40 @@ Partial Module SaveProcedures
                                             fullPathAndName = PublicValues.TmpSaveDir & newFileName
                                             Meta.FCOutput.FileName = newFileName
                                         End If
-                                        PublicValues.LogValue("FullName (8)", fullPathAndName)
+                                        PublicValues.x0190("FullName (8)", fullPathAndName)
                                     End If
                                 End If
                                 'Change message save date
-                                PublicValues.LogValue(".Data.DateTime [Before MySetFileTime]", .MyDateTime.ToString)
+                                PublicValues.x0190(".Data.DateTime [Before MySetFileTime]", .MyDateTime.ToString)
                                 ' The date is set before RenameFileToMsg2 and tried once more
                                 ' after it, only if the first attempt failed.
                                 fdtIsSaved = False
                                 If Not PublicValues.EF.FileSetDateTime(fullPathAndName, .MyDateTime) Then
-                                    PublicValues.LogError("EF.FileSetDateTime is False!", "")
+                                    PublicValues.x0187("EF.FileSetDateTime is False!", "")
                                     fdtIsSaved = False
                                 Else
                                     fdtIsSaved = True
                                 End If
-                                PublicValues.LogValue("fDTIsSet", fdtIsSaved.ToString)
-                                PublicValues.LogValue("FullName (9)", fullPathAndName)
+                                PublicValues.x0190("fDTIsSet", fdtIsSaved.ToString)
+                                PublicValues.x0190("FullName (9)", fullPathAndName)
                                 Dim renamedToMsg As Boolean = RenameFileToMsg2(fullPathAndName, False)
-                                PublicValues.LogValue("RenameFileToMsg2", renamedToMsg.ToString)
-                                PublicValues.LogValue("FullName (10)", fullPathAndName)
+                                PublicValues.x0190("RenameFileToMsg2", renamedToMsg.ToString)
+                                PublicValues.x0190("FullName (10)", fullPathAndName)
 
                                 If Not fdtIsSaved AndAlso Not PublicValues.EF.FileSetDateTime(fullPathAndName, .MyDateTime) Then
-                                    PublicValues.LogError("EF.FileSetDateTime is False!", "")
+                                    PublicValues.x0187("EF.FileSetDateTime is False!", "")
                                 End If
-                                PublicValues.LogValue("FullName (11)", fullPathAndName)
+                                PublicValues.x0190("FullName (11)", fullPathAndName)
                                 ' ItemSaved is checked again afterwards because the file may have
                                 ' been renamed since SaveAs.
                                 PublicValues.SaveXml(fullPathAndName, dboProps, False)
                                 ItemSaved = System.IO.File.Exists(fullPathAndName)
-                                PublicValues.LogValue("ItemSaved", ItemSaved)
+                                PublicValues.x0190("ItemSaved", ItemSaved)
 
                                 If LanReg.REG.UseDB And Not PublicValues.ManyToFileMode Then
                                     ' The record stores the destination path, not the tmp copy.
                                     DatabaseController.UpdateRefRecord(DbRef, backupPath, .MyDateTime, .ProjectDir)
-                                    PublicValues.LogValue("FullName (12)", fullPathAndName)
+                                    PublicValues.x0190("FullName (12)", fullPathAndName)
                                 End If
                                 AddToSavedMsgList(GetFileName(Meta.FCOutput.DestinationPath, Meta.FCOutput.FileName), Meta.FCOutput.SaveDateTime)
                             Else
@@ -647,19 +647,19 @@ Partial Module SaveProcedures
                                     Dim msgtext As String
 
                                     'Save error
-                                    msgtext = LanReg.GetLanguage().ResString(42, ILang.ResStringType.RSErrors, Nothing)
+                                    msgtext = LanReg.LAN().ResString(42, ILang.ResStringType.RSErrors, Nothing)
                                     If PublicValues.LastSaveAsError <> "" Then
                                         msgtext &= vbCrLf & "Error 14823 - Redemption SaveAs error"
                                         msgtext &= vbCrLf & vbCrLf & "Error Message:" & vbCrLf & PublicValues.LastSaveAsError
                                     End If
 
-                                    msgtext &= vbCrLf & vbCrLf & LanReg.GetLanguage().ResString(53, ILang.ResStringType.RSErrors, Nothing)
+                                    msgtext &= vbCrLf & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors, Nothing)
 
                                     ' The box is shown only while the logger is on. Otherwise the
                                     ' failure is only logged, under code -778.
                                     If PublicValues.Logger.LoggerOn Then
                                         PublicValues.StScr.Verberg()
-                                        PublicValues.LogError("Item not saved. User message: " & msgtext, -777)
+                                        PublicValues.x0187("Item not saved. User message: " & msgtext, -777)
                                         If Not PublicValues.SilentMode Then
                                             If PublicValues.ManyToFileMode And PublicValues.ManyToFileQuiet Then
                                                 blnShow = False
@@ -671,25 +671,25 @@ Partial Module SaveProcedures
                                             End If
                                         End If
                                     Else
-                                        PublicValues.LogError("Item not saved. (geen gebruikersmelding): " & msgtext, -778)
+                                        PublicValues.x0187("Item not saved. (geen gebruikersmelding): " & msgtext, -778)
                                     End If
                                 Else
-                                    PublicValues.LogInfo("No action. Don't save msg second time", CLogger.LogCommandType.StandardLog_Command)
+                                    PublicValues.x0189("No action. Don't save msg second time", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             End If
                         Else
-                            PublicValues.LogInfo("Could not safely delete existing file", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.x0189("Could not safely delete existing file", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Else
-                        PublicValues.LogError("Should not happen: FullName is empty!", "SingleSave > If FullName ...")
+                        PublicValues.x0187("Should not happen: FullName is empty!", "SingleSave > If FullName ...")
                     End If
                 End If
 
                 LogRecipients(EMail, " b")
 
-                PublicValues.LogValue("EMail.OLItemIsNotNothing 1", BasicFunctions.BoolToString(.OLItem Is Nothing))
+                PublicValues.x0190("EMail.OLItemIsNotNothing 1", BasicFunctions.x0628(.OLItem Is Nothing))
                 Dim mailMoved As Boolean = False
-                PublicValues.LogValue("EMail.UserProperties.Count 2", EMail.UserProperties.Count.ToString)
+                PublicValues.x0190("EMail.UserProperties.Count 2", EMail.UserProperties.Count.ToString)
                 ' The steps below run only after a successful save to an existing path.
                 If ItemSaved Then
                     If FileSystemManipulation.isPath(.FilePath, False, False, False) Then
@@ -708,10 +708,10 @@ Partial Module SaveProcedures
                                 End If
                                 startTask &= "1"
                             Catch ex As Exception
-                                PublicValues.LogError(ex.Message, "[Add user properties to mailitem]")
+                                PublicValues.x0187(ex.Message, "[Add user properties to mailitem]")
                             End Try
                         End If
-                        PublicValues.LogValue("EMail.UserProperties.Count 3", EMail.UserProperties.Count.ToString)
+                        PublicValues.x0190("EMail.UserProperties.Count 3", EMail.UserProperties.Count.ToString)
                         If Not EMail.IsMsgFile Then
                             ' A subject already holding a tag is passed through RemoveFromNew
                             ' before the new tag is added. A subject that starts with ">]" is
@@ -719,7 +719,7 @@ Partial Module SaveProcedures
                             ' subject gets a non-breaking space before ">]" instead.
                             If INIRegistryLib.M2FRegSetting("AddInternalDirToSubject", False) Then
                                 startTask &= "v"
-                                PublicValues.LogValue(".MySubject 1", .MySubject(False))
+                                PublicValues.x0190(".MySubject 1", .MySubject(False))
                                 If .MySubject(False) Is Nothing Then
                                     .MySubject(False) = ""
                                 End If
@@ -734,7 +734,7 @@ Partial Module SaveProcedures
                                         .MySubject(False) = ""
                                     End If
                                 End If
-                                PublicValues.LogValue(".MySubject 2", .MySubject(False))
+                                PublicValues.x0190(".MySubject 2", .MySubject(False))
                                 If EmailBewerkingen.InternalMail(EMail, False) AndAlso .FilePath <> "" Then
                                     If .MySubject(False) = "" Then
                                         .MySubject(False) = .MySubject(False) & Chr(160) & ">]" & .FilePath
@@ -742,14 +742,14 @@ Partial Module SaveProcedures
                                         .MySubject(False) = .MySubject(False) & " >]" & .FilePath
                                     End If
                                 End If
-                                PublicValues.LogValue(".MySubject 3", .MySubject(False))
+                                PublicValues.x0190(".MySubject 3", .MySubject(False))
                                 .Save(False, False)
                             End If
                         End If
 
                         ' A mail still being sent is not moved or printed.
                         If Not .ItemSending Then
-                            PublicValues.LogValue("EMail.OLItemIsNotNothing 2", BasicFunctions.BoolToString(.OLItem IsNot Nothing))
+                            PublicValues.x0190("EMail.OLItemIsNotNothing 2", BasicFunctions.x0628(.OLItem IsNot Nothing))
                             savedIn = .FilePath & GetFileName(EMail, "")
                             ' With a tmp folder, the check has to look at the tmp copy, because
                             ' the file is not at FilePath yet.
@@ -757,8 +757,8 @@ Partial Module SaveProcedures
                                 savedIn = fullPathAndName
                             End If
                             If System.IO.File.Exists(savedIn) Then
-                                PublicValues.LogValue("file.exists(" & savedIn & ")", "True")
-                                PublicValues.LogValue("EMail.OLItemIsNotNothing 3", BasicFunctions.BoolToString(.OLItem IsNot Nothing))
+                                PublicValues.x0190("file.exists(" & savedIn & ")", "True")
+                                PublicValues.x0190("EMail.OLItemIsNotNothing 3", BasicFunctions.x0628(.OLItem IsNot Nothing))
                                 AddInCode.ShowSaveStatus(EMail, "4")
                                 Dim OutMail As Object = Nothing
                                 ' The move is tried twice. The error box appears only when both
@@ -766,7 +766,7 @@ Partial Module SaveProcedures
                                 If Not MoveMail(EMail, fullPathAndName, fileNameExtension, OutMail) Then
                                     If Not MoveMail(EMail, fullPathAndName, fileNameExtension, OutMail) Then
                                         If Not INIRegistryLib.M2FRegSetting("SaveUnread", False) Then
-                                            MsgBox(LanReg.GetLanguage().ResString(31, ILang.ResStringType.RSErrors, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                                            MsgBox(LanReg.LAN().ResString(31, ILang.ResStringType.RSErrors, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                                         End If
                                     Else
                                         mailMoved = True
@@ -780,15 +780,15 @@ Partial Module SaveProcedures
                                     ' ManyToFile or SkipAttachments runs.
                                     If Not PublicValues.ManyToFileMode And Not PublicValues.SkipAttachments AndAlso .PrintMail Then
                                         If .PrintOLMail() Then
-                                            PublicValues.LogInfo("Printing success", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.x0189("Printing success", CLogger.LogCommandType.StandardLog_Command)
                                         Else
-                                            PublicValues.LogInfo("Printing NOT success", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.x0189("Printing NOT success", CLogger.LogCommandType.StandardLog_Command)
                                         End If
                                     End If
                                 End If
                                 AddInCode.ShowSaveStatus(EMail, "5")
                             Else
-                                PublicValues.LogValue("file.exists(" & savedIn & ")", "FALSE!")
+                                PublicValues.x0190("file.exists(" & savedIn & ")", "FALSE!")
                             End If
                         End If
 
@@ -815,7 +815,7 @@ Partial Module SaveProcedures
                         Else
                             fullPathAndName = TestDir
                         End If
-                        PublicValues.LogValue("FullName (13)", fullPathAndName)
+                        PublicValues.x0190("FullName (13)", fullPathAndName)
                         If EMail.IsMsgFile Then
                             fullPathAndName = backupLnkPath.Substring(0, backupLnkPath.LastIndexOf(slash) + 1)
                             If Directory.Exists(LnkFileName) AndAlso M2FLib.MakeShortcut(LnkFileName, TestDir, fullPathAndName, False) Then
@@ -827,13 +827,13 @@ Partial Module SaveProcedures
                             End If
                         End If
                     Else
-                        PublicValues.LogError("Shortcut not made", "")
-                        PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
-                        PublicValues.LogValue("FullName", backupLnkPath)
-                        PublicValues.LogValue("SaveFile", backupPath)
+                        PublicValues.x0187("Shortcut not made", "")
+                        PublicValues.x0190("ItemSaved", ItemSaved.ToString)
+                        PublicValues.x0190("FullName", backupLnkPath)
+                        PublicValues.x0190("SaveFile", backupPath)
                     End If
                 Catch ex As Exception
-                    PublicValues.LogError(ex.Message, "create shortcut of saved file")
+                    PublicValues.x0187(ex.Message, "create shortcut of saved file")
                 End Try
             End If
 
@@ -843,12 +843,12 @@ Partial Module SaveProcedures
                 Try
                     EMail.OriginalOLItem.Save()
                 Catch ex As Exception
-                    PublicValues.LogError(ex.Message, "M2FSingleSaveDotNET>Save OriginalOLItem. THERE WILL PROBABLY BE A SAVE QUSTION FROM OUTLOOK ON SHUTDOWN")
+                    PublicValues.x0187(ex.Message, "M2FSingleSaveDotNET>Save OriginalOLItem. THERE WILL PROBABLY BE A SAVE QUSTION FROM OUTLOOK ON SHUTDOWN")
                 End Try
             End If
 
-            PublicValues.LogValue("AttSaved", linkMade)
-            PublicValues.LogValue("MsgSaved", msgLinkMade)
+            PublicValues.x0190("AttSaved", linkMade)
+            PublicValues.x0190("MsgSaved", msgLinkMade)
 
             ' Only the newest MaxShortcuts links are kept. Each key starts with the 14-character
             ' yyyyMMddHHmmss write time, so a plain string sort is chronological, and
@@ -876,7 +876,7 @@ Partial Module SaveProcedures
                         Next
                     End If
                 Catch ex As Exception
-                    PublicValues.LogError("clean up lnk files", "")
+                    PublicValues.x0187("clean up lnk files", "")
                 End Try
             End If
 
@@ -885,14 +885,14 @@ Partial Module SaveProcedures
         Catch ex As Exception
             ' On any error the mail is kept in Outlook by clearing RemoveFromOL and saving it, and
             ' False is returned.
-            PublicValues.LogError(ex.Message, "")
+            PublicValues.x0187(ex.Message, "")
             If Not EMail Is Nothing Then
                 EMail.RemoveFromOL = False
                 EMail.Save(False, False)
             End If
             M2FSingleSaveDotNET = False
         Finally
-            PublicValues.LogFunction("M2FSingleSaveDotNET (" & startTask & ")", False)
+            PublicValues.x0188("M2FSingleSaveDotNET (" & startTask & ")", False)
         End Try
     End Function
 End Module

@@ -21,7 +21,7 @@ Partial Module SaveProcedures
                 ' An empty Store_ID is never taken as a match, even if a store has an empty ID.
                 If Store_ID <> "" AndAlso M2FMain.MyStores(n).StoreID = Store_ID Then
                     Result &= "b"
-                    LogA("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
                     Return Store_ID
                 End If
             Next
@@ -94,14 +94,14 @@ Partial Module SaveProcedures
                     For i = 0 To M2FMain.MyStores.Count - 1
                         MyStores = MyStores & M2FMain.MyStores(i).StoreName & ";"
                     Next
-                    LogA("Looking in stores " & MyStores, CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Looking in stores " & MyStores, CLogger.LogCommandType.StandardLog_Command)
                     Dim j As Integer = 1
                     ' Store names are joined with ";" and each lookup appends ";", so a folder
                     ' name only matches when it ends at a separator in the list.
                     While Not f Is Nothing AndAlso MyStores.Contains(f.Name & ";") = False
                         Result &= "i"
                         Try
-                            LogF("x0450.Name (" & j.ToString & ")", f.Name)
+                            x0190("x0450.Name (" & j.ToString & ")", f.Name)
                         Catch ex As Exception
                         End Try
                         j = j + 1
@@ -140,7 +140,7 @@ Partial Module SaveProcedures
             If MyStoreID = "" Then MyStoreID = Store_ID
             If MyStoreID = Store_ID Then
                 Result &= "n"
-                LogA("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
+                x0189("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
             Else
                 Result &= "o"
                 LogHashCode(MyStoreID, "Changed-into Store_ID", False)
@@ -177,7 +177,7 @@ Partial Module SaveProcedures
         Next
         Return Nothing
 ReturnError:
-        ErrorLog.ErrorR("GetOLStoreFolder: " & Err.Description, CStr(Err.Number))
+        x0187("GetOLStoreFolder: " & Err.Description, CStr(Err.Number))
         ' The function's implicit return variable is never assigned, so errors return Nothing.
         Return GetOLStoreFolder
     End Function
@@ -234,13 +234,13 @@ ReturnError:
                         Dim RDOAtt As Redemption.RDOAttachment = EMail.oRDOMail.Attachments.Item(n + 1)
                         Result &= "i"
                         InLineR = IsInlineAttachmentM2F_Item(RDOAtt, BodyFormat, HTMLBody)
-                        LogF("IsInLineResult", InLineR.ToString)
+                        x0190("IsInLineResult", InLineR.ToString)
                     End If
                 Catch ex As Exception
                     Result &= "J"
                     InLineR = M2F_Attachment.InLineResult.ILError
                 End Try
-                LogF("IsInLineResult", InLineR.ToString)
+                x0190("IsInLineResult", InLineR.ToString)
                 ' ILUnknown is handled the same as ILError. The attachment is marked IOError and
                 ' its inline status becomes ILError.
                 If InLineR = M2F_Attachment.InLineResult.ILError Or InLineR = M2F_Attachment.InLineResult.ILUnknown Then
@@ -307,7 +307,7 @@ ReturnError:
             A1 = EMail.MyAttachments(l)
             InLineR = IsInlineAttachmentM2F_Item(EMail.oRDOMail.Attachments.Item(l + 1), OlBodyFormat, HTMLBody)
 
-            LogF("IsInLineResult", InLineR.ToString)
+            x0190("IsInLineResult", InLineR.ToString)
             If InLineR = M2F_Attachment.InLineResult.ILError Or InLineR = M2F_Attachment.InLineResult.ILUnknown Then
                 A1.Status = M2F_Attachment.AttachmentSaveIO.IOError
                 A1.InlineStatus = M2F_Attachment.InLineResult.ILError
@@ -331,7 +331,7 @@ ReturnError:
             If SaveAtt = False Then
                 A1.Status = M2F_Attachment.AttachmentSaveIO.IODont
             End If
-            LogF("CalcSingleAttachment.Status", A1.Status.ToString)
+            x0190("CalcSingleAttachment.Status", A1.Status.ToString)
             Return A1
         Catch ex As Exception
             ErrR(ex.Message, "")
@@ -484,7 +484,7 @@ ReturnError:
                     End If
                 End If
             Next
-            LogF("GetAttachmentsFormat", Result)
+            x0190("GetAttachmentsFormat", Result)
             Return Result
         Catch ex As Exception
             ErrR(ex.Message, "GetAttachmentsFormat")
@@ -530,26 +530,26 @@ ReturnError:
         Try
             LogHashCode("GetSenderAddress", True)
             Dim S As String = GetValidAddress(EMail.MySenderAddress(False, False))
-            LogF("EMail.MySenderAddress", S)
+            x0190("EMail.MySenderAddress", S)
             If S = "" AndAlso isUitMail(EMail, False) Then
                 S = EmailBewerkingen.GetSafeCurrentUser.Address
-                LogF("GetSafeCurrentUser.Address", S)
+                x0190("GetSafeCurrentUser.Address", S)
                 If S = "" Then
                     ' SentOnBehalfOfName is a name, so it survives only if it passes the e-mail
                     ' format check below.
                     S = EMail.SentOnBehalfOfName
-                    LogF("EMail.SentOnBehalfOfName", S)
+                    x0190("EMail.SentOnBehalfOfName", S)
                 End If
                 If S = "" AndAlso EMail.oRDOMail IsNot Nothing Then
                     S = EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address
-                    LogF("EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address", S)
+                    x0190("EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address", S)
                 End If
                 If IsValidEmailFormat(S) = False Then S = ""
             End If
             ' Every path, including a non-empty MySenderAddress, must pass the format check, or
             ' the result is "".
             If IsValidEmailFormat(S) = False Then S = ""
-            LogF("Return Value", S)
+            x0190("Return Value", S)
             Return S
         Catch ex As Exception
             ErrR(ex.Message, "")

@@ -148,10 +148,10 @@ Partial Module SaveProcedures
                 End If
             End If
             If EMail.FileTitle Like "" Then
-                myMsgSrcFil = x0488().ResString(103, ILang.ResStringType.RSCaptions, Nothing)
+                myMsgSrcFil = LAN().ResString(103, ILang.ResStringType.RSCaptions, Nothing)
             ElseIf EMail.FileTitle = Chr(1) & Chr(1) Then
                 suffix += "d"
-                myMsgSrcFil = x0488().ResString(103, ILang.ResStringType.RSCaptions, Nothing)
+                myMsgSrcFil = LAN().ResString(103, ILang.ResStringType.RSCaptions, Nothing)
             Else
                 suffix += "e"
                 EMail.FileTitle = RemoveFromNew(EMail.FileTitle, " >]")

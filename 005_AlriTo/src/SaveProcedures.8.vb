@@ -47,7 +47,7 @@ Partial Module SaveProcedures
             Next
             AllDateTimeElementsUsed = True
         Catch ex As Exception
-            LogError(ex.Message, "AllDateTimeElementsUsed")
+            x0187(ex.Message, "AllDateTimeElementsUsed")
             AllDateTimeElementsUsed = False
         End Try
     End Function
@@ -161,7 +161,7 @@ Partial Module SaveProcedures
                         SafeDeleteFile = True
                         Exit Function
                     Catch ex As Exception
-                        LogError(ex.Message, "Trying to delete: " & FullName)
+                        x0187(ex.Message, "Trying to delete: " & FullName)
                     End Try
                 End If
                 NewFullName = Dir()
@@ -180,11 +180,11 @@ Partial Module SaveProcedures
                     Exit Function
                 End If
             Next
-            LogError("Mail2File may possibly overwrite existing file. Last found char = " & CurrSelected(CurrSelected.Count - 1), "")
+            x0187("Mail2File may possibly overwrite existing file. Last found char = " & CurrSelected(CurrSelected.Count - 1), "")
             SafeDeleteFile = True
             Exit Function
         Catch ex As Exception
-            LogError(ex.Message, "")
+            x0187(ex.Message, "")
             SafeDeleteFile = False
         Finally
             TraceProcedure("SafeDeleteFile", False)
@@ -359,7 +359,7 @@ Partial Module SaveProcedures
                 End If
             End If
         Catch ex As Exception
-            LogError(ex.Message, "(" & tmpErrorStr & ")")
+            x0187(ex.Message, "(" & tmpErrorStr & ")")
             If Receivers Is Nothing Then
                 Return Sender
             End If
@@ -394,7 +394,7 @@ Partial Module SaveProcedures
                 IsZipFile = False
             End If
         Catch ex As Exception
-            LogError(ex.Message, "IsZipFile")
+            x0187(ex.Message, "IsZipFile")
             IsZipFile = False
         End Try
     End Function
@@ -437,7 +437,7 @@ Partial Module SaveProcedures
         End If
         Exit Sub
 errhand:
-        ErrHandler.ErrorR(Err.Description, Err.Number)
+        x0187(Err.Description, Err.Number)
     End Sub
 
 End Module

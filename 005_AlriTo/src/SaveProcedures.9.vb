@@ -11,7 +11,7 @@ Partial Module SaveProcedures
         ' Any error jumps to the handler before REG.RecoveryList is rewritten, so the stored list
         ' stays exactly as it was.
         On Error GoTo ProcessRecoveryList_Error
-        LogMethod("ProcessRecoveryList", True)
+        x0188("ProcessRecoveryList", True)
         Dim RecoveryList As Object
         RecoveryList = Split(REG.RecoveryList, RecSeparator1)
         Dim i As Int16
@@ -28,7 +28,7 @@ Partial Module SaveProcedures
                 RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
             ElseIf Not File.Exists(RecoveryFilenameL) Then
                 ' File bestaat niet, voeg False toe
-                LogMessage(RecoveryFilenameL & " bestaat niet meer!", CLogger.LogCommandType.StandardLog_Command)
+                x0189(RecoveryFilenameL & " bestaat niet meer!", CLogger.LogCommandType.StandardLog_Command)
                 RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
             Else
                 ' The property is read while the file is still at its recovery path, before the
@@ -36,14 +36,14 @@ Partial Module SaveProcedures
                 NewMergedDSOPropS = DSO21Properties.GetCustomPropertyFromFile(RecoveryFilenameL, "Ref")
                 ' recovery bestand is bestaand
                 If ForceDeleteFile(OldFilenameL) Then
-                    LogMessage("Verwijderen van '" & OldFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Verwijderen van '" & OldFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
                     File.Move(RecoveryFilenameL, OldFilenameL)
-                    LogMessage("Hernoemen in '" & RecoveryFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Hernoemen in '" & RecoveryFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
                     If Not NewMergedDSOPropS Like "" Then
                         If DatabaseController.UpdateRefRecord(NewMergedDSOPropS, OldFilenameL, #1/1/1900#, "") Then
-                            LogMessage("Database-update gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("Database-update gelukt!", CLogger.LogCommandType.StandardLog_Command)
                         Else
-                            LogMessage("Database-update mislukt!", CLogger.LogCommandType.StandardLog_Command)
+                            x0189("Database-update mislukt!", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     End If
                     RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
@@ -73,13 +73,13 @@ Partial Module SaveProcedures
             NewRecoveryListS = Left(NewRecoveryListS, Len(NewRecoveryListS) - Len(RecSeparator1))
         End If
         REG.RecoveryList = NewRecoveryListS
-        LogValue("REG.RecoveryList", REG.RecoveryList)
+        x0190("REG.RecoveryList", REG.RecoveryList)
 
-        LogMethod("ProcessRecoveryList", False)
+        x0188("ProcessRecoveryList", False)
         Exit Sub
 ProcessRecoveryList_Error:
-        Tracer.ErrorR(Err.Description, Err.Number)
-        LogMethod("ProcessRecoveryList", False)
+        x0187(Err.Description, Err.Number)
+        x0188("ProcessRecoveryList", False)
     End Sub
 #End Region
 #Region "S"
@@ -92,9 +92,9 @@ ProcessRecoveryList_Error:
             ' New entries start unchecked, so CheckSavedMsgs keeps them until a pass finds their
             ' times already correct.
             SmL.HasBeenPositiveChecked = False
-            SavedMsgs.Add(SmL) ' toevoegen aan lijst van msgs (eigenschappen)
+            x0808.Add(SmL) ' toevoegen aan lijst van msgs (eigenschappen)
         Catch ex As Exception
-            LogError(ex.Message, "AddToSavedMsgList")
+            x0187(ex.Message, "AddToSavedMsgList")
         End Try
     End Sub
 
@@ -112,24 +112,24 @@ ProcessRecoveryList_Error:
             Dim DateTimeValue As Date
             Dim hasbeenchanged As Boolean = False
 
-            LogMethod("CheckSavedMsgs", True)
-            LogStr &= SavedMsgs.Count
+            x0188("CheckSavedMsgs", True)
+            LogStr &= x0808.Count
             ' The loop runs backwards so that RemoveAt(i) never shifts an entry that has not been
             ' visited yet.
-            For i = SavedMsgs.Count - 1 To 0 Step -1
+            For i = x0808.Count - 1 To 0 Step -1
                 tmpChkStr &= "b"
                 fi = Nothing
-                secondmsgname = SavedMsgs(i).FullDestinationName
+                secondmsgname = x0808(i).FullDestinationName
                 ' Web addresses are never checked or removed, so they stay in the list across
                 ' calls.
                 If Not secondmsgname.StartsWith("https") Then
-                    HasBeenPositiveChecked = SavedMsgs(i).HasBeenPositiveChecked
-                    DateTimeValue = SavedMsgs(i).DateTimeValue
+                    HasBeenPositiveChecked = x0808(i).HasBeenPositiveChecked
+                    DateTimeValue = x0808(i).DateTimeValue
                     fi = New IO.FileInfo(secondmsgname)
                     tmpChkStr &= "c"
                     If Not fi.Exists Then
                         tmpChkStr &= "d"
-                        SavedMsgs.RemoveAt(i)
+                        x0808.RemoveAt(i)
                     Else
                         hasbeenchanged = False
                         If fi.CreationTime <> DateTimeValue Then
@@ -167,24 +167,24 @@ ProcessRecoveryList_Error:
                             ' remove item from savedmsgs
                             ' this item has been checked before and was unchanged
                             tmpChkStr &= "i"
-                            SavedMsgs.RemoveAt(i)
+                            x0808.RemoveAt(i)
                         Else
                             If Not hasbeenchanged Then
                                 tmpChkStr &= "j"
-                                SavedMsgs(i).HasBeenPositiveChecked = True
+                                x0808(i).HasBeenPositiveChecked = True
                             End If
                             tmpChkStr &= "k"
                         End If
                     End If
                 End If
             Next
-            LogStr &= ", After: " & SavedMsgs.Count
+            LogStr &= ", After: " & x0808.Count
         Catch ex As Exception
             tmpChkStr &= "L"
-            LogError(ex.Message)
+            x0187(ex.Message)
         Finally
             fi = Nothing
-            LogMethod("CheckSavedMsgs [" & LogStr & "] (" & tmpChkStr & ")", False)
+            x0188("CheckSavedMsgs [" & LogStr & "] (" & tmpChkStr & ")", False)
         End Try
     End Sub
 #End Region
@@ -193,7 +193,7 @@ ProcessRecoveryList_Error:
         ' verwijder uit de lijst alle directories en dubbele items
         If REG.RecoveryList Like "" Then Exit Sub
         On Error GoTo CheckRecoveryList_Error
-        LogMethod("CheckRecoveryList", True)
+        x0188("CheckRecoveryList", True)
         Dim RecoveryList As Object
         RecoveryList = Split(REG.RecoveryList, RecSeparator1)
         Dim i As Int16
@@ -218,7 +218,7 @@ ProcessRecoveryList_Error:
         If IsNothing(CorrectRecoveryList) Then
             ' niets toegevoegd, leegmaken lijst
             REG.RecoveryList = ""
-            LogMethod("CheckRecoveryList (leeggemaakt)", False)
+            x0188("CheckRecoveryList (leeggemaakt)", False)
             Exit Sub
         End If
         ' eerste niveau sorteren op Oldnames, alfabetisch
@@ -269,13 +269,13 @@ ProcessRecoveryList_Error:
         NewRecoveryListS = NewRecoveryListS & RecoveryList(UBound(RecoveryList)) & RecSeparator1
         NewRecoveryListS = Left(NewRecoveryListS, Len(NewRecoveryListS) - Len(RecSeparator1))
         REG.RecoveryList = NewRecoveryListS
-        LogValue("REG.RecoveryList", REG.RecoveryList)
+        x0190("REG.RecoveryList", REG.RecoveryList)
 
-        LogMethod("CheckRecoveryList", False)
+        x0188("CheckRecoveryList", False)
         Exit Sub
 CheckRecoveryList_Error:
-        Tracer.ErrorR(Err.Description, Err.Number)
-        LogMethod("CheckRecoveryList", False)
+        x0187(Err.Description, Err.Number)
+        x0188("CheckRecoveryList", False)
     End Sub
 #End Region
 #Region "F"
@@ -303,29 +303,29 @@ Failure:
             If Not Right(FullName, Len("m2f")) = "m2f" Then Return False
 
             Dim NewNameS As String = Left(FullName, Len(FullName) - Len("m2f")) & "msg"
-            Tracer.Value("NewName", NewNameS)
+            x0190("NewName", NewNameS)
             If Not EF.RenameFilenameExtension(FullName, "msg") Then
                 ' failed
                 Rename(FullName, NewNameS)
                 If EF.LastError <> "" Then
-                    LogError("RenameVariableToMsg_2: " & EF.LastError, -432)
+                    x0187("RenameVariableToMsg_2: " & EF.LastError, -432)
                 End If
             End If
             ' success
             FullName = NewNameS
             Try
                 If File.Exists(NewNameS) Then
-                    LogMessage("Rename to msg succeeded", CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Rename to msg succeeded", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    LogError("Rename to msg failed!")
+                    x0187("Rename to msg failed!")
                 End If
             Catch ex As Exception
-                LogError(ex.Message, "RenameFileToMsg (x)")
+                x0187(ex.Message, "RenameFileToMsg (x)")
             End Try
             Return True
         Catch ex As Exception
-            LogError(ex.Message, "RenameFileToMsg_1")
-            If Not StringToBool(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS,
+            x0187(ex.Message, "RenameFileToMsg_1")
+            If Not x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS,
                         "ContinueLegacy", "False")) Then
                 ' CancelLegacy is only written when cancelling is allowed and ContinueLegacy is
                 ' off; otherwise it keeps the caller's value.
@@ -333,7 +333,7 @@ Failure:
                     CancelLegacy = MsgBox(ResStrings.
                         ResString(45,
                         ILang.ResStringType.RSErrors,
-                        RestoredDirNameS) & vbCrLf & ResStrings.ResString(37, ILang.ResStringType.RSCommon, Nothing), vbCritical +
+                        RestoredDirNameS) & vbCrLf & LAN.ResString(37, ILang.ResStringType.RSCommon, Nothing), vbCritical +
                         vbOKCancel, "MailToFile") = MsgBoxResult.Cancel
                 Else
                     MsgBox(ResStrings.
@@ -351,18 +351,18 @@ Failure:
         ' rename file from .m2f to .msg for recovery
         Dim fiMsg As FileInfo = Nothing
         Try
-            LogMethod("RenameFileToMsg2", True)
+            x0188("RenameFileToMsg2", True)
             If Not FullName.EndsWith("m2f") Then
-                LogValue("FullName", FullName)
+                x0190("FullName", FullName)
                 Return False
             End If
             Dim NewName As String = Left(FullName, FullName.Length - "msg".Length) & "msg"
-            LogValue("NewName", NewName)
+            x0190("NewName", NewName)
             If RenameOnly Then Return NewName
             ' An existing .msg counts as success without moving anything, and FullName keeps its
             ' .m2f name.
             If File.Exists(NewName) Then
-                LogMessage("File already exists", CLogger.LogCommandType.StandardLog_Command)
+                x0189("File already exists", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             End If
             fiMsg = New FileInfo(FullName)
@@ -373,24 +373,24 @@ Failure:
                 FullName = NewName
                 Return True
             End If
-            LogError("Rename not successful!")
+            x0187("Rename not successful!")
             Return False
         Catch ex As Exception
-            LogError(ex.Message, ex.HResult)
+            x0187(ex.Message, ex.HResult)
             Return False
         Finally
             If fiMsg IsNot Nothing Then fiMsg = Nothing
-            LogMethod("RenameFileToMsg2", False)
+            x0188("RenameFileToMsg2", False)
         End Try
     End Function
 
     Public Function RenameVariableToM2F(ByRef FullName As String) As Boolean
         ' rename variable copy from .msg to .m2f internally
         Try
-            LogMethod("RenameVariableToM2F", True)
+            x0188("RenameVariableToM2F", True)
             Dim NewName As String
             Dim Result As Boolean = False
-            LogValue("FullName1", FullName)
+            x0190("FullName1", FullName)
             ' Only the string changes; no file is touched. Names under 8 characters return False
             ' unchanged. Example: "C:\x\A.MSG" becomes "C:\x\A.m2f".
             If Len(FullName) < 8 Then
@@ -398,17 +398,17 @@ Failure:
             End If
             If Right(LCase(FullName), Len("msg")) Like LCase("msg") Then
                 NewName = Left(FullName, Len(FullName) - Len("msg")) & "m2f"
-                LogValue("NewName", NewName)
+                x0190("NewName", NewName)
                 FullName = NewName
                 Result = True
             End If
-            LogValue("FullName2", FullName)
+            x0190("FullName2", FullName)
             Return Result
         Catch ex As Exception
-            LogError(ex.Message)
+            x0187(ex.Message)
             Return False
         Finally
-            LogMethod("RenameVariableToM2F", False)
+            x0188("RenameVariableToM2F", False)
         End Try
     End Function
 
@@ -417,10 +417,10 @@ Failure:
         ' no checking of file, so must be OK
         ' rename only
         Try
-            LogMethod("RenameVariableToMsg", True)
-            LogValue("FullName", FullName)
+            x0188("RenameVariableToMsg", True)
+            x0190("FullName", FullName)
             If Len(FullName) < 8 Then
-                LogError("Name too small")
+                x0187("Name too small")
                 Return FullName
             End If
             Dim tmpS As String = ".msg"
@@ -432,13 +432,13 @@ Failure:
             ' A .msg extension in any case was returned as is above; otherwise "C:\x\a.m2f"
             ' becomes "C:\x\a.msg".
             Dim NewName As String = FullName.Substring(0, FullName.LastIndexOf(".") + 1) & "msg"
-            LogValue("NewName", NewName)
+            x0190("NewName", NewName)
             Return NewName
         Catch ex As Exception
-            LogError(ex.Message)
+            x0187(ex.Message)
             Return FullName
         Finally
-            LogMethod("RenameVariableToMsg", False)
+            x0188("RenameVariableToMsg", False)
         End Try
 
     End Function

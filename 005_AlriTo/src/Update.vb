@@ -127,7 +127,7 @@ Module Update
             Dim M2FURL As String = ""
             Dim idx As Integer = 0
             Dim M2FVersion As String = ""
-            Dim M2FMessThx As String = LanReg.x0488.ResString(95, ILang.ResStringType.RSMsgBoxes, Nothing)
+            Dim M2FMessThx As String = LanReg.LAN.ResString(95, ILang.ResStringType.RSMsgBoxes, Nothing)
 
             x0188("GetUpdateInfo", True)
             If LimitedLogging Then x0669 = True
@@ -158,7 +158,7 @@ Module Update
             MessageInfo &= "#@#"
             MessageInfo &= NETFWInfo()
             MessageInfo &= "#@#"
-            MessageInfo &= x0197() & "-" & x0203(False, False, False) & "-" & x0768
+            MessageInfo &= M2FLib.GetOSVersion() & "-" & x0203(False, False, False) & "-" & x0768
             MessageInfo &= "#@#"
 
             ProcessStep &= "c"
@@ -192,7 +192,7 @@ Module Update
             MessageInfo = Encrypt(MessageInfo)
 
             ProcessStep &= "g"
-            MessageName = "Mailtofile_Version_Information" & LanReg.x0488.LanguageCode & ".txt"
+            MessageName = "Mailtofile_Version_Information" & LanReg.LAN.LanguageCode & ".txt"
 
             'Misschien eerst maar toch eens kijken of Internet 3.0 werkt.
             'Dus buiten de normale volgorde eerst site nummer 0 uitproberen. Als er iets uitkomt. Goed

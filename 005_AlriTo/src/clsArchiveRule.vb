@@ -13,7 +13,7 @@ Public Class clsArchiveRule
   ''' Desktop.
   ''' </summary>
   Private m_WordDocsLastPath As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_DocsLast", "")
-  Private m_WordTemplate As String = M2FLib.AddTrailingDelimiter(AppDomain.CurrentDomain.BaseDirectory, True, "\") & "MailToFile-Archive-Template.dotx"
+  Private m_WordTemplate As String = M2FLib.GoodPath(AppDomain.CurrentDomain.BaseDirectory, True, "\") & "MailToFile-Archive-Template.dotx"
   Private Const m_Header As String = "MailToFile - Auto Archive Rule"
 
   ''' <summary>
@@ -83,7 +83,7 @@ Public Class clsArchiveRule
       m_RuleDocName = value
       ' The text box shows the full path built from m_RuleDocFolder as it is at this moment, so
       ' set the folder (through Initialize or RuleDocFolder) before the name.
-      txtRuleDoc.Text = M2FLib.AddTrailingDelimiter(m_RuleDocFolder, True, "\") & value
+      txtRuleDoc.Text = M2FLib.GoodPath(m_RuleDocFolder, True, "\") & value
     End Set
   End Property
 
@@ -294,7 +294,7 @@ Public Class clsArchiveRule
         End If
       End Using
 
-      AutoArchive.OpenDocument(M2FLib.AddTrailingDelimiter(sDocFolder, True, "\"), sDocName)
+      AutoArchive.OpenDocument(M2FLib.GoodPath(sDocFolder, True, "\"), sDocName)
 
     Catch ex As Exception
       MsgBox(ex.Message, MsgBoxStyle.Critical, m_Header)

@@ -50,14 +50,14 @@ Public Class clsInfoScreen
         m_ForeColor = lblClose.ForeColor
         m_LicenseeHeight = lblLicensee.Height
         m_LicenseeY = lblLicensee.Location.Y
-        RegisterText = LanReg.Lang().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
-        LicenseText = LanReg.Lang().ResString(117, ILang.ResStringType.RSCaptions, Nothing)
-        CloseText = LanReg.Lang().ResString(69, ILang.ResStringType.RSCaptions, Nothing)
-        LanguageCode = LanReg.Lang().LanguageCode
-        m_LicenseFileNotFoundErrMsg = LanReg.Lang().ResString(48, ILang.ResStringType.RSMsgBoxes, Nothing)
+        RegisterText = LanReg.LAN().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
+        LicenseText = LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing)
+        CloseText = LanReg.LAN().ResString(69, ILang.ResStringType.RSCaptions, Nothing)
+        LanguageCode = LanReg.LAN().LanguageCode
+        m_LicenseFileNotFoundErrMsg = LanReg.LAN().ResString(48, ILang.ResStringType.RSMsgBoxes, Nothing)
         LicFormFile = InteropForms.theLicenseFile()
-        LicFormFormTitle = LanReg.Lang().ResString(162, ILang.ResStringType.RSCaptions, Nothing)
-        LicFormButton = LanReg.Lang().ResString(163, ILang.ResStringType.RSCaptions, Nothing)
+        LicFormFormTitle = LanReg.LAN().ResString(162, ILang.ResStringType.RSCaptions, Nothing)
+        LicFormButton = LanReg.LAN().ResString(163, ILang.ResStringType.RSCaptions, Nothing)
     End Sub
 
 #End Region
@@ -261,7 +261,7 @@ Public Class clsInfoScreen
         Try
             ' The action is chosen by comparing the caption with resource strings. 118 opens the
             ' order page and 109 opens registration, so FillCaptions must set exactly these texts.
-            If lblRegister.Text = LanReg.Lang().ResString(118, ILang.ResStringType.RSCaptions, Nothing) Then
+            If lblRegister.Text = LanReg.LAN().ResString(118, ILang.ResStringType.RSCaptions, Nothing) Then
                 Dim url As String = "www.order-page.example"
 
                 If m_LanguageCode <> "" Then
@@ -269,9 +269,9 @@ Public Class clsInfoScreen
                     url = url + "/" & m_LanguageCode
                 End If
                 Dim O As Process = Process.Start(url)
-            ElseIf (lblRegister.Text = LanReg.Lang().ResString(109, ILang.ResStringType.RSCaptions, Nothing)) Then
+            ElseIf (lblRegister.Text = LanReg.LAN().ResString(109, ILang.ResStringType.RSCaptions, Nothing)) Then
                 If (My.Application.Info.Version.Major < 5 And PublicValues.GetOLVersionShort >= 16) Then
-                    MsgBox(LanReg.Lang().ResString(140, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LanReg.LAN().ResString(140, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Information, "MailToFile")
                     Return
                 End If
                 ' After a successful registration the stored ConfigKey is removed and the captions
@@ -295,7 +295,7 @@ Public Class clsInfoScreen
             FillCaptions()
             Me.ShowDialog()
         Catch ex As Exception
-            PublicValues.UserProp.ErrorR("Display: " & ex.Message, ex.HResult)
+            PublicValues.x0187("Display: " & ex.Message, ex.HResult)
         End Try
     End Sub
 
@@ -306,7 +306,7 @@ Public Class clsInfoScreen
         Try
             PublicValues.PerfMonTimer("FillCaptions", True)
 
-            Dim Licensee As String = Trim(LanReg.Lang().ResString(70, ILang.ResStringType.RSCaptions, Nothing)) & " "
+            Dim Licensee As String = Trim(LanReg.LAN().ResString(70, ILang.ResStringType.RSCaptions, Nothing)) & " "
             Dim VersionInfo As String
 
             ' The RegINaamW setting takes precedence, and RegINaam is used when it is empty.
@@ -315,7 +315,7 @@ Public Class clsInfoScreen
                 RegINaam = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RegINaam", "")
             End If
             If (RegINaam Like "") Then
-                Licensee = Licensee + LanReg.Lang().ResString(140, ILang.ResStringType.RSCaptions, Nothing)
+                Licensee = Licensee + LanReg.LAN().ResString(140, ILang.ResStringType.RSCaptions, Nothing)
             Else
                 ' A Label treats "&" as a mnemonic prefix, so it is doubled to show literally. For
                 ' example "A & B" is set as "A && B".
@@ -325,15 +325,15 @@ Public Class clsInfoScreen
             ' Capitalises only the first letter of resource 117, e.g. "LICENSE" becomes "License".
             ' An empty resource string makes Substring throw, which the Catch below logs, leaving
             ' the labels unchanged.
-            Licensee = Licensee + vbNewLine & LanReg.Lang().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.Lang().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower() & " >> " & LanReg.REG().LicenseString(M2FLicense.TMailToFileLicense.NotSet)
+            Licensee = Licensee + vbNewLine & LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower() & " >> " & LanReg.REG().LicenseString(M2FRoutines.M2FLicense.TMailToFileLicense.NotSet)
 
             If (M2FLib.LicenseHasEndDate()) Then
                 ' Resource 30 is used when the expiry date is still in the future, otherwise
                 ' resource 45.
                 If (M2FLib.LicenseExpiryDate(#1/1/0313#) > Now) Then
-                    Licensee = Licensee & " (" & LanReg.Lang().ResString(30, ILang.ResStringType.RSCommon, Nothing)
+                    Licensee = Licensee & " (" & LanReg.LAN().ResString(30, ILang.ResStringType.RSCommon, Nothing)
                 Else
-                    Licensee = Licensee & " (" & LanReg.Lang().ResString(45, ILang.ResStringType.RSMsgBoxes, Nothing)
+                    Licensee = Licensee & " (" & LanReg.LAN().ResString(45, ILang.ResStringType.RSMsgBoxes, Nothing)
                 End If
                 Licensee = Licensee & " " & M2FLib.LicenseExpiryDate(#1/1/0313#).ToShortDateString & ")"
             End If
@@ -345,18 +345,18 @@ Public Class clsInfoScreen
             Stap &= "b"
 
             With My.Application.Info.Version
-                VersionInfo = LanReg.Lang().ResString(15, ILang.ResStringType.RSConstants, Nothing) & " " & .Major & "." & .Minor & "." & CStr(.Build) _
+                VersionInfo = LanReg.LAN().ResString(15, ILang.ResStringType.RSConstants, Nothing) & " " & .Major & "." & .Minor & "." & CStr(.Build) _
                     & ", Outlook " & PublicValues.OL64bit & "-bit, Windows v " & PublicValues.WindowsVersion _
-                    & vbNewLine & Chr(169) & " 2002-" & Year(Now) & " Sample Software Ltd" & LanReg.Lang().ResString(33, ILang.ResStringType.RSConstants, Nothing)
+                    & vbNewLine & Chr(169) & " 2002-" & Year(Now) & " Sample Software Ltd" & LanReg.LAN().ResString(33, ILang.ResStringType.RSConstants, Nothing)
             End With
 
             ' The display type is published as text in MailToFileValue("DType").
             If m_DType = InfoDisplayType.DemoTimeScreen Then
                 PublicValues.MailToFileValue("DType") = "DemoTimeScreen"
-                lblRegister.Text = LanReg.Lang().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
+                lblRegister.Text = LanReg.LAN().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
             ElseIf m_DType = InfoDisplayType.DemoTimeOver Then
                 PublicValues.MailToFileValue("DType") = "DemoTimeOver"
-                lblRegister.Text = LanReg.Lang().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
+                lblRegister.Text = LanReg.LAN().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
             ElseIf m_DType = InfoDisplayType.HelpScreen Then
                 lblRegister.Visible = False
                 PublicValues.MailToFileValue("DType") = "HelpScreen"
@@ -368,9 +368,9 @@ Public Class clsInfoScreen
 
             Stap &= "c"
 
-            lblClose.Text = LanReg.Lang().ResString(69, ILang.ResStringType.RSCaptions, Nothing)
+            lblClose.Text = LanReg.LAN().ResString(69, ILang.ResStringType.RSCaptions, Nothing)
 
-            lblLicense.Text = LanReg.Lang().ResString(117, ILang.ResStringType.RSCaptions, Nothing)
+            lblLicense.Text = LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing)
             ' The register caption is cleared here and set again below only for demo and help
             ' types. lblRegister_Click acts only when the caption equals resource 118 or 109, so
             ' any other caption makes the link do nothing.
@@ -380,7 +380,7 @@ Public Class clsInfoScreen
 
             If (m_DType = InfoDisplayType.DemoTimeScreen Or m_DType = InfoDisplayType.DemoTimeOver) Then
                 If (lblRegister.Visible = True) Then
-                    lblRegister.Text = LanReg.Lang().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
+                    lblRegister.Text = LanReg.LAN().ResString(118, ILang.ResStringType.RSCaptions, Nothing)
                 End If
             Else
                 ' For non-demo types this overwrites any BovenDeStreep or OnderDeStreep set by the
@@ -389,7 +389,7 @@ Public Class clsInfoScreen
                 m_Bovendestreep = Licensee
                 m_Onderdestreep = VersionInfo
                 If (m_DType = InfoDisplayType.HelpScreen) Then
-                    lblRegister.Text = LanReg.Lang().ResString(109, ILang.ResStringType.RSCaptions, Nothing)
+                    lblRegister.Text = LanReg.LAN().ResString(109, ILang.ResStringType.RSCaptions, Nothing)
                 End If
             End If
 
@@ -415,7 +415,7 @@ Public Class clsInfoScreen
             lblLicenseData.Text = m_Onderdestreep
 
         Catch ex As Exception
-            PublicValues.ErrorR(ex.Message, "")
+            PublicValues.x0187(ex.Message, "")
         Finally
             PublicValues.PerfMonTimer("FillCaptions (" & Stap & ")", False)
         End Try

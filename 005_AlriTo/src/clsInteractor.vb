@@ -301,7 +301,7 @@ Public Class clsInteractor
             Me.f &= "b"
             Subdir = M2FLib.GetSlashChar(M2FLib.ResolvePath(m_FolderFldrRoot))
             ' The label shows the shortened Directory3 root with ampersands doubled.
-            Me.rdbDirectory3.Text = M2FLib.x0040(Me.m_rdbDirectory3Text & " " & CheckPathName(StringManipulations.GetShortenedPath(M2FLib.x0040(M2FLib.ResolvePath(m_FolderFldrRoot), True, Subdir), m_ShortenFactor)), True, Subdir)
+            Me.rdbDirectory3.Text = M2FLib.GoodPath(Me.m_rdbDirectory3Text & " " & CheckPathName(StringManipulations.GetShortenedPath(M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderFldrRoot), True, Subdir), m_ShortenFactor)), True, Subdir)
             Me.f &= "c"
             ' Easy mode offers only the Directory3 root, so it is checked and put into cboSaveIn
             ' straight away.
@@ -403,7 +403,7 @@ Public Class clsInteractor
             ' In Easy mode with a full license, cboSaveIn briefly shows the previous folder. The
             ' m_SavePath assignment below replaces it again.
             If m_UseEasy And m_IsFullLic Then
-                Me.cboSaveIn.Text = M2FLib.x0040(m_FolderPrevious, True, "\")
+                Me.cboSaveIn.Text = M2FLib.GoodPath(m_FolderPrevious, True, "\")
             End If
             ' The attachment paths start as the current target. cboSaveIn_TextChanged keeps them
             ' in step until a folder is picked with the attachment buttons.
@@ -1572,7 +1572,7 @@ Public Class clsInteractor
                 Me.cboSaveIn.Focus()
                 Exit Sub
             End If
-            If M2FLib.x0040(cboSaveIn.Text, True, "\").Length > 195 Then
+            If M2FLib.GoodPath(cboSaveIn.Text, True, "\").Length > 195 Then
                 MsgBox(m_ErrorMsgPathTooLong, MsgBoxStyle.Critical, "MailToFile")
                 Me.cboSaveIn.Focus()
                 Exit Sub
@@ -1580,14 +1580,14 @@ Public Class clsInteractor
 
             DriveList = LocalNetwork.DriveList(Me.cboSaveIn.Text, "", "", "", "")
             If LocalNetwork.CheckDrives(DriveList) = False Then
-                MsgBox(LanReg.x0488.ResString(101, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LanReg.LAN.ResString(101, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                 Me.cboSaveIn.Focus()
                 Exit Sub
             End If
             ' Targets inside the user's local application data folder are refused. The length test
             ' first skips paths too short to lie inside it.
-            If Me.cboSaveIn.Text.Length >= Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData).Length AndAlso M2FLib.x0040(cboSaveIn.Text, False, "\").StartsWith(M2FLib.x0040(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), False, "\")) Then
-                MsgBox(LanReg.x0488.ResString(254, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+            If Me.cboSaveIn.Text.Length >= Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData).Length AndAlso M2FLib.GoodPath(cboSaveIn.Text, False, "\").StartsWith(M2FLib.GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), False, "\")) Then
+                MsgBox(LanReg.LAN.ResString(254, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                 Me.cboSaveIn.Focus()
                 Exit Sub
             End If
@@ -1630,7 +1630,7 @@ Public Class clsInteractor
                 End If
                 SharepointManager.DisassembleSPLink(Me.cboSaveIn.Text, m_SPUrl, m_SPListname, m_SPFolders)
                 If m_SPListname = "" Then
-                    MsgBox(LanReg.x0488.ResString(241, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LanReg.LAN.ResString(241, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                     Me.cboFavsSub1.Focus()
                     Exit Sub
                 End If
@@ -1768,7 +1768,7 @@ Public Class clsInteractor
             ' table. Subject-based preselection (TitleAdjust) happens only on the scan path
             ' without SaveAsXml.
             If m_SaveAsXml Then
-                Dim RootFolderSlashed As String = M2FLib.x0040(RootFolderResolved, True, "\")
+                Dim RootFolderSlashed As String = M2FLib.GoodPath(RootFolderResolved, True, "\")
                 If Not FileSystemManipulation.DriveExists(RootFolderResolved) Then
                     PublicValues.x0187("Root folder does not exist: " & RootFolderResolved, -726)
                     Return Folders
@@ -1850,7 +1850,7 @@ Public Class clsInteractor
 
             Dim Folders As New List(Of String)
 
-            RootFolderSlashed = M2FLib.x0040(SubdirName, True, "\")
+            RootFolderSlashed = M2FLib.GoodPath(SubdirName, True, "\")
             SubjectFound = False
 
             Subject = Me.txtSubject.Text
@@ -1950,7 +1950,7 @@ Public Class clsInteractor
                 Else
                     f &= "d"
                     Dim slash As String = M2FLib.GetSlashChar(m_rdbPrevious1Text)
-                    .Text = m_rdbPrevious1Text & Space(1) & CheckPathName(M2FLib.x0040(m_FolderPrevious, True, slash))
+                    .Text = m_rdbPrevious1Text & Space(1) & CheckPathName(M2FLib.GoodPath(m_FolderPrevious, True, slash))
                 End If
                 f &= "e"
             End With
@@ -2068,11 +2068,11 @@ ByVal XmlFile As String) As DataSet
             End If
             f &= "c"
             DisplayPath = GetPath(M2FLib.ResolvePath(m_FolderKlPrRoot), Me.cboDir1Folder.Text, Me.cboDir1Sub1.Text, Me.cboDir1Sub2.Text)
-            Me.rdbDirectory1.Text = M2FLib.x0040(m_rdbDirectory1Text & " " & CheckPathName(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor)), True, "\")
+            Me.rdbDirectory1.Text = M2FLib.GoodPath(m_rdbDirectory1Text & " " & CheckPathName(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor)), True, "\")
             If Me.rdbDirectory1.Checked Then SaveRadio = DisplayPath
             f &= "d"
             DisplayPath = GetPath(M2FLib.ResolvePath(m_FolderCorrRoot), Me.cboDir2Folder.Text, Me.cboDir2Sub1.Text, Me.cboDir2Sub2.Text)
-            Me.rdbDirectory2.Text = M2FLib.x0040(m_rdbDirectory2Text & " " & CheckPathName(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor)), True, "\")
+            Me.rdbDirectory2.Text = M2FLib.GoodPath(m_rdbDirectory2Text & " " & CheckPathName(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor)), True, "\")
             If Me.rdbDirectory2.Checked Then SaveRadio = DisplayPath
             f &= "e"
 
@@ -2087,18 +2087,18 @@ ByVal XmlFile As String) As DataSet
 
             f &= "f"
             Slash = M2FLib.GetSlashChar(M2FLib.ResolvePath(m_FolderFldrRoot))
-            DisplayPath = M2FLib.x0040(M2FLib.ResolvePath(m_FolderFldrRoot), True, Slash)
+            DisplayPath = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderFldrRoot), True, Slash)
             If Me.rdbDirectory3.Checked Then SaveRadio = DisplayPath
 
             PublicValues.x0190("rdbPrevious.Checked", Me.rdbPrevious.Checked.ToString)
             f &= "g"
             Slash = M2FLib.GetSlashChar(m_FolderPrevious)
-            DisplayPath = M2FLib.x0040(M2FLib.ResolvePath(m_FolderPrevious), True, Slash)
+            DisplayPath = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderPrevious), True, Slash)
             If DisplayPath = "" Then
                 Me.rdbPrevious.Text = m_rdbPrevious1Text & Space(1) & m_rdbPrevious2Text
             Else
                 f &= "h"
-                Me.rdbPrevious.Text = m_rdbPrevious1Text & Space(1) & CheckPathName(M2FLib.x0040(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor), True, Slash))
+                Me.rdbPrevious.Text = m_rdbPrevious1Text & Space(1) & CheckPathName(M2FLib.GoodPath(StringManipulations.GetShortenedPath(DisplayPath, m_ShortenFactor), True, Slash))
                 If Me.rdbPrevious.Checked Then SaveRadio = DisplayPath
             End If
             f &= "i"
@@ -2127,18 +2127,18 @@ ByVal XmlFile As String) As DataSet
         Try
             Dim Result As String
 
-            Result = M2FLib.x0040(RootDir.Trim, True, "\")
+            Result = M2FLib.GoodPath(RootDir.Trim, True, "\")
 
             If MainDir <> "" Then
-                Result &= M2FLib.x0040(MainDir.Trim, True, "\")
+                Result &= M2FLib.GoodPath(MainDir.Trim, True, "\")
             End If
 
             If SubDir <> "" Then
-                Result &= M2FLib.x0040(SubDir.Trim, True, "\")
+                Result &= M2FLib.GoodPath(SubDir.Trim, True, "\")
             End If
 
             If Sub2Dir <> "" Then
-                Result &= M2FLib.x0040(Sub2Dir.Trim, True, "\")
+                Result &= M2FLib.GoodPath(Sub2Dir.Trim, True, "\")
             End If
 
             Return Result
@@ -2175,7 +2175,7 @@ ByVal XmlFile As String) As DataSet
             Else
                 DriveList = LocalNetwork.DriveList(CurrentText, "", "", "", "")
                 If LocalNetwork.CheckDrives(DriveList) = False Then
-                    MsgBox(LanReg.x0488.ResString(101, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LanReg.LAN.ResString(101, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                     Me.cboSaveIn.Focus()
                     Exit Sub
                 End If
@@ -2225,7 +2225,7 @@ ByVal XmlFile As String) As DataSet
         End If
 
         Title = m_BrowseFolderCaption
-        Dim SelectedDir As String = M2FLib.BrowseFolder(Me, Me.FolderBrowserDialog1, M2FLib.x0040(m_SaveAttPath, True, "\"), Title)
+        Dim SelectedDir As String = M2FLib.BrowseFolder(Me, Me.FolderBrowserDialog1, M2FLib.GoodPath(m_SaveAttPath, True, "\"), Title)
         If SelectedDir <> "" Then
             m_SaveAttPath = SelectedDir
             m_SaveAttPathDef = m_SaveAttPath
@@ -2248,7 +2248,7 @@ ByVal XmlFile As String) As DataSet
             If Not InteropForms.WillBePathNET(m_SaveAttPathParent, part1, part2) Then Exit Sub
         End If
         Title = m_BrowseFolderCaption
-        Dim SelectedDir As String = M2FLib.BrowseFolder(Me, Me.FolderBrowserDialog1, M2FLib.x0040(m_SaveAttPathParent, True, "\"), Title)
+        Dim SelectedDir As String = M2FLib.BrowseFolder(Me, Me.FolderBrowserDialog1, M2FLib.GoodPath(m_SaveAttPathParent, True, "\"), Title)
         If SelectedDir <> "" Then
             m_SaveAttPathParent = SelectedDir
             m_SaveAttPathParentDef = m_SaveAttPathParent
@@ -2391,7 +2391,7 @@ ByVal XmlFile As String) As DataSet
                 If Selection = "" Then Exit Sub
                 .m_Flow &= "1"
 
-                RootDirName = M2FLib.x0040(M2FLib.ResolvePath(m_FolderKlPrRoot), True, "\") & Selection
+                RootDirName = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderKlPrRoot), True, "\") & Selection
                 .m_Flow &= "2"
 
                 .m_Flow &= "3"
@@ -2400,7 +2400,7 @@ ByVal XmlFile As String) As DataSet
                 If System.IO.Directory.Exists(RootDirName) Then
                     Subdirectories = System.IO.Directory.GetDirectories(RootDirName) 'Obtain all folders directly beneath the root
                     For Each Folder As String In Subdirectories
-                        Folder = M2FLib.x0040(Folder, False, "\")
+                        Folder = M2FLib.GoodPath(Folder, False, "\")
                         If Folder.Length > 7 Then
                             .m_Flow &= "4[" & Folder.Substring(Folder.Length - 7) & "]"
                         Else
@@ -2435,7 +2435,7 @@ ByVal XmlFile As String) As DataSet
         Dim SubdirectoryName As String
 
         Try
-            RootDirName = M2FLib.x0040(M2FLib.x0040(M2FLib.ResolvePath(m_FolderKlPrRoot), True, "\") & Me.cboDir1Folder.Text, True, "\") & Me.cboDir1Sub1.Text
+            RootDirName = M2FLib.GoodPath(M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderKlPrRoot), True, "\") & Me.cboDir1Folder.Text, True, "\") & Me.cboDir1Sub1.Text
             m_Flow &= ";<Dir1sub2>"
 
             If Me.cboDir1Sub2.Items.Count = 0 AndAlso Me.cboDir1Sub1.Text <> "" Then
@@ -2446,7 +2446,7 @@ ByVal XmlFile As String) As DataSet
                     CBoDir1Sub2_local = Me.cboDir1Sub2
                     Subdirectories = System.IO.Directory.GetDirectories(RootDirName) 'Obtain all folders directly beneath the root
                     For Each Folder As String In Subdirectories
-                        Folder = M2FLib.x0040(Folder, False, "\")
+                        Folder = M2FLib.GoodPath(Folder, False, "\")
                         SubdirectoryName = Folder.Substring(Folder.LastIndexOf("\") + 1) 'Subdirectory name only
                         CBoDir1Sub2_local.Items.Add(SubdirectoryName) 'Populate combo
 
@@ -2519,7 +2519,7 @@ ByVal XmlFile As String) As DataSet
             'Load all dirs immediatelly beneath RootCorr combo1
             CBoDir2Sub1_local.Items.Clear()
 
-            Dim Root = M2FLib.x0040(M2FLib.ResolvePath(m_FolderCorrRoot), True, "\") & CorrFolder
+            Dim Root = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderCorrRoot), True, "\") & CorrFolder
             If System.IO.Directory.Exists(Root) Then
                 'Load directories available:
                 Subdirectories = System.IO.Directory.GetDirectories(Root) 'Obtain all folders directly beneath the root
@@ -2549,7 +2549,7 @@ ByVal XmlFile As String) As DataSet
 
         Try
             If Me.cboDir2Sub2.Items.Count = 0 AndAlso Me.cboDir2Sub1.Text <> "" Then
-                RootDirName = M2FLib.x0040(M2FLib.x0040(M2FLib.ResolvePath(m_FolderCorrRoot), True, "\") & Me.cboDir2Folder.Text, True, "\") & Me.cboDir2Sub1.Text
+                RootDirName = M2FLib.GoodPath(M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderCorrRoot), True, "\") & Me.cboDir2Folder.Text, True, "\") & Me.cboDir2Sub1.Text
                 CBoDir2Sub2_local = Me.cboDir2Sub2
                 If System.IO.Directory.Exists(RootDirName) Then
                     'Load directories available:
@@ -2736,7 +2736,7 @@ ByVal XmlFile As String) As DataSet
             ' The suggestion is applied only when m_SaveAttPath & m_SubdirSuggestion, after x0040,
             ' names an existing folder. Otherwise the typed text stays as it is.
             If m_SubdirSuggestion <> "" Then
-                m_SuggestedPath = M2FLib.x0040(m_SaveAttPath & m_SubdirSuggestion, True, "\")
+                m_SuggestedPath = M2FLib.GoodPath(m_SaveAttPath & m_SubdirSuggestion, True, "\")
                 If System.IO.Directory.Exists(m_SuggestedPath) Then
                     m_SkipSuggested = True
                     Me.cboSaveIn.Text = m_SuggestedPath
@@ -2911,12 +2911,12 @@ ByVal XmlFile As String) As DataSet
             Dim Slash As String = M2FLib.GetSlashChar(FolderText)
 
             FolderText = FixPathname(FolderText)
-            If M2FLib.x0040(FolderText, True, "\").Length > 195 Then
+            If M2FLib.GoodPath(FolderText, True, "\").Length > 195 Then
                 MsgBox(m_ErrorMsgPathTooLong, MsgBoxStyle.Critical, "MailToFile")
                 Me.cboSaveIn.Focus()
                 Exit Sub
             End If
-            Dim FullPath As String = M2FLib.x0040(FolderText, False, "\")
+            Dim FullPath As String = M2FLib.GoodPath(FolderText, False, "\")
             Dim Index As Integer = FullPath.LastIndexOf(Slash)
             Dim ShortcutProposal As String = IIf(Index = 0, FullPath, FullPath.Substring(Index + 1))
             Dim MyForm As frmShortcuts
@@ -2931,13 +2931,13 @@ ByVal XmlFile As String) As DataSet
                 .Changed = False
                 .DeletedShortcuts.Clear()
                 .scCaption = m_ShortcutCaption
-                .scFolderCaption = LanReg.x0488.ResString(252, ILang.ResStringType.RSCaptions, Nothing)
-                .scAddCaption = LanReg.x0488.ResString(54, ILang.ResStringType.RSMsgBoxes, Nothing)
-                .scGroupboxCaption = LanReg.x0488.ResString(253, ILang.ResStringType.RSCaptions, Nothing)
-                .scDeleteCaption = LanReg.x0488.ResString(52, ILang.ResStringType.RSMsgBoxes, Nothing)
+                .scFolderCaption = LanReg.LAN.ResString(252, ILang.ResStringType.RSCaptions, Nothing)
+                .scAddCaption = LanReg.LAN.ResString(54, ILang.ResStringType.RSMsgBoxes, Nothing)
+                .scGroupboxCaption = LanReg.LAN.ResString(253, ILang.ResStringType.RSCaptions, Nothing)
+                .scDeleteCaption = LanReg.LAN.ResString(52, ILang.ResStringType.RSMsgBoxes, Nothing)
                 ' Only the first letter of the caption keeps its case. For example, "CLOSE"
                 ' becomes "Close".
-                .scCloseCaption = LanReg.x0488.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.x0488.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower
+                .scCloseCaption = LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower
                 .scPrompt = m_ShortcutPrompt
                 .scDeleteQuestion = m_ShortcutDelete
 

@@ -154,7 +154,7 @@ Public Class clsRegistration
             WriteToDebugFile("theLicenseFile", strLicFile)   'for debugging license, do not remove
             ' Without the licence file a message is shown and no licence screen opens.
             If Not FileIO.FileSystem.FileExists(strLicFile) Then
-                MsgBox(LanReg.ResString(48, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                MsgBox(LanReg.LAN.ResString(48, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
                 Exit Sub
             End If
 

@@ -77,7 +77,7 @@ Public Class clsStatusScreen
             Application.DoEvents()
 
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "UpdateStatus")
+            PublicValues.x0187(ex.Message, "UpdateStatus")
         End Try
 
     End Sub
@@ -113,10 +113,10 @@ Public Class clsStatusScreen
 
     Private Sub clsStatusScreen_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.Text = LanReg.GetInstance().ResString(71, ILang.ResStringType.RSCaptions, Nothing) & IIf(PublicValues.m_scBeingRunByMacro, " [Auto Archive]", "")
-            btnCancel.Text = LanReg.GetInstance().ResString(72, ILang.ResStringType.RSCaptions, Nothing)
+            Me.Text = LanReg.LAN().ResString(71, ILang.ResStringType.RSCaptions, Nothing) & IIf(PublicValues.m_scBeingRunByMacro, " [Auto Archive]", "")
+            btnCancel.Text = LanReg.LAN().ResString(72, ILang.ResStringType.RSCaptions, Nothing)
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "clsStatusScreen_Load")
+            PublicValues.x0187(ex.Message, "clsStatusScreen_Load")
         End Try
 
     End Sub

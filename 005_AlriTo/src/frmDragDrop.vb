@@ -258,7 +258,7 @@ Public Class frmDragDrop
             SharepointManager.DisassembleSPLink(strLink, strSite, strList, strQuery)
 
             If strList = "" Then
-                ShowError(LanReg.x0488.ResString(241, ILang.ResStringType.RSCaptions, Nothing))
+                ShowError(LanReg.LAN.ResString(241, ILang.ResStringType.RSCaptions, Nothing))
                 cboSaveIn.Focus()
                 Exit Sub
             End If
@@ -471,18 +471,18 @@ Public Class frmDragDrop
                 Dim CheckOneMail As Boolean = False
                 If M2FLib.MailToFileLicense(False) = PublicValues.M2FLicenseStatus.x0829 Then
                     strMaxMail = 3
-                    strWarning = LanReg.x0488.ResString(24, ILang.ResStringType.RSMsgBoxes, Nothing)
+                    strWarning = LanReg.LAN.ResString(24, ILang.ResStringType.RSMsgBoxes, Nothing)
                 ElseIf M2FLib.MailToFileLicense(False) = PublicValues.M2FLicenseStatus.x0932 Then
                     If INIRegistryLib.M2FRegSetting("LegacySaveAs", False) Then
                         strMaxMail = 50
-                        strWarning = LanReg.x0488.ResString(25, ILang.ResStringType.RSMsgBoxes, Nothing)
+                        strWarning = LanReg.LAN.ResString(25, ILang.ResStringType.RSMsgBoxes, Nothing)
                     Else
                         strMaxMail = 3
-                        strWarning = LanReg.x0488.ResString(24, ILang.ResStringType.RSMsgBoxes, Nothing)
+                        strWarning = LanReg.LAN.ResString(24, ILang.ResStringType.RSMsgBoxes, Nothing)
                     End If
                 ElseIf M2FLib.MailToFileLicense(False) = PublicValues.M2FLicenseStatus.x0933 Then
                     strMaxMail = 50
-                    strWarning = LanReg.x0488.ResString(25, ILang.ResStringType.RSMsgBoxes, Nothing)
+                    strWarning = LanReg.LAN.ResString(25, ILang.ResStringType.RSMsgBoxes, Nothing)
                 Else
                     CheckOneMail = True
                 End If
@@ -709,27 +709,27 @@ Public Class frmDragDrop
             ' .splink in each of the same two folders. The first match wins.
             Dim strAddOn As String = M2FMetaCollect.GetShortcutFolder
 
-            Dim strShortcutFile As String = M2FLib.AddSlash(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
+            Dim strShortcutFile As String = M2FLib.GoodPath(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
             If System.IO.File.Exists(strShortcutFile) Then
-                cboSaveIn.Text = M2FLib.AddSlash(M2FLib.GetFilePart(strShortcutFile), True, "\")
+                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.GetFilePart(strShortcutFile), True, "\")
                 Exit Sub
             End If
 
             strAddOn = PublicValues.pAdditionalShortcuts
 
-            strShortcutFile = M2FLib.AddSlash(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
+            strShortcutFile = M2FLib.GoodPath(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
             If System.IO.File.Exists(strShortcutFile) Then
-                cboSaveIn.Text = M2FLib.AddSlash(M2FLib.GetFilePart(strShortcutFile), True, "\")
+                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.GetFilePart(strShortcutFile), True, "\")
                 Exit Sub
             End If
 
-            strShortcutFile = M2FLib.AddSlash(M2FMetaCollect.GetShortcutFolder, True, "\") + drpShortcuts.Text + ".splink"
+            strShortcutFile = M2FLib.GoodPath(M2FMetaCollect.GetShortcutFolder, True, "\") + drpShortcuts.Text + ".splink"
             If System.IO.File.Exists(strShortcutFile) Then
                 cboSaveIn.Text = M2FLib.ReadSPShortcut(strShortcutFile, "", "", "", "")
                 Exit Sub
             End If
 
-            strShortcutFile = M2FLib.AddSlash(strAddOn, True, "\") + drpShortcuts.Text + ".splink"
+            strShortcutFile = M2FLib.GoodPath(strAddOn, True, "\") + drpShortcuts.Text + ".splink"
             If System.IO.File.Exists(strShortcutFile) Then
                 cboSaveIn.Text = M2FLib.ReadSPShortcut(strShortcutFile, "", "", "", "")
                 Exit Sub

@@ -44,7 +44,7 @@ Friend Class frmShortcuts
                 AddedShortcuts.Add(txtName.Text)
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "btnAdd_Click")
+            PublicValues.x0187(ex.Message, "btnAdd_Click")
         End Try
     End Sub
 
@@ -66,7 +66,7 @@ Friend Class frmShortcuts
             If Not IO.File.Exists(strShortcut & ".lnk") Then
                 If Not IO.File.Exists(strShortcut & ".SPLink") Then
                     ' The file is already gone, so the list is reloaded to drop the stale name.
-                    MsgBox(LanReg.GetInstance().ResString(35, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & strShortcut, MsgBoxStyle.Exclamation, m_scCaption)
+                    MsgBox(LanReg.LAN().ResString(35, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & strShortcut, MsgBoxStyle.Exclamation, m_scCaption)
                     LoadDropdown()
                     Exit Sub
                 Else
@@ -84,7 +84,7 @@ Friend Class frmShortcuts
                 LoadDropdown()
                 Changed = True
             Catch ex3 As Exception
-                PublicValues.LogError(ex3.Message, "Trying to delete shortcut (" & cboShortcuts.Items(cboShortcuts.SelectedIndex) & ")")
+                PublicValues.x0187(ex3.Message, "Trying to delete shortcut (" & cboShortcuts.Items(cboShortcuts.SelectedIndex) & ")")
             End Try
         Catch ex2 As Exception
             MsgBox(ex2.Message, MsgBoxStyle.Critical, m_scCaption)

@@ -85,8 +85,8 @@ L0:
             PublicValues.x0190("Huidige Folder", Me.m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLFolder.Name)
             ProcessOLItem(m_ArchiveCollection.Item(m_OLFolderHandle).AT_SaveDir, m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLSubFolder, Item, ML_M2FMail)
             If PublicValues.x0662 Then
-                PublicValues.x0189("Melding aan gebruiker NA AFLOOP VAN ITEMADD: " & LanReg.x0488.ResString(75, ILang.ResStringType.RSMsgBoxes))
-                MsgBox(LanReg.x0488.ResString(75, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
+                PublicValues.x0189("Melding aan gebruiker NA AFLOOP VAN ITEMADD: " & LanReg.LAN.ResString(75, ILang.ResStringType.RSMsgBoxes))
+                MsgBox(LanReg.LAN.ResString(75, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
                 PublicValues.x0190("x0661 (Knop geklikt (auto-arch. was WEL bezig)", PublicValues.x0661)
             End If
 ' Reached both after normal processing and through Resume L0, so the guard is always cleared and

@@ -201,7 +201,7 @@ Friend Class x0647
             ' With a major version below 5 on Outlook 16 or later, only a message is shown.
             ' ConfigKey is removed only after RunRegistrationScreenNET returns True.
             If My.Application.Info.Version.Major < 5 And GetOLVersionShort() >= 16 Then
-                MsgBox(x0488().ResString(140, ILang.ResStringType.RSCaptions), MsgBoxStyle.Information, "MailToFile")
+                MsgBox(LAN().ResString(140, ILang.ResStringType.RSCaptions), MsgBoxStyle.Information, "MailToFile")
             Else
                 If RunRegistrationScreenNET() Then
                     DeleteM2FRegValue(M2FRegType.MailToFile_SETTINGS, "ConfigKey")
@@ -215,7 +215,7 @@ Friend Class x0647
     Private Sub OLMaintenanceMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
         Static TooManyTimes As Boolean
         If TooManyTimes Then
-            MsgBox(x0488().ResString(20, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
+            MsgBox(LAN().ResString(20, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
         End If
         ' Teller and TooManyTimes are Static, so they persist across calls on this instance.
         ' Teller goes back to 0 only on a correct entry. Past 3 entries every further entry is
@@ -224,10 +224,10 @@ Friend Class x0647
         Dim Pw As String = REG().RegINIValue(IReg.RegKey.User_Settings, "LogPw")
         Do
             Teller = Teller + 1
-            Pw = InputBox(x0488().ResString(2, ILang.ResStringType.RSInputBoxes), x0488().ResString(3, ILang.ResStringType.RSInputBoxes), Pw)
+            Pw = InputBox(LAN().ResString(2, ILang.ResStringType.RSInputBoxes), LAN().ResString(3, ILang.ResStringType.RSInputBoxes), Pw)
             If Pw Like "" Then Exit Sub
             If Teller > 3 Then
-                MsgBox(x0488().ResString(21, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical, "MailToFile") : x0795 = ">3 TimesPw: " & Pw
+                MsgBox(LAN().ResString(21, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical, "MailToFile") : x0795 = ">3 TimesPw: " & Pw
             ElseIf CorrectPw(Pw) Then
                 Teller = 0
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "LogPw", Pw, Microsoft.Win32.RegistryValueKind.String)
@@ -236,32 +236,32 @@ Friend Class x0647
                 Exit Do
             Else
                 x0795 = "FalsePw: " & Pw
-                MsgBox(x0488().ResString(21, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical, "MailToFile")
+                MsgBox(LAN().ResString(21, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical, "MailToFile")
             End If
             GetUpdateInfo(CurrentAppVersion(), DefaultAccountInfo)
         Loop
         If REG().DebugMode Then
-            If MsgBox(x0488().ResString(23, ILang.ResStringType.RSCommon), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.Yes Then
+            If MsgBox(LAN().ResString(23, ILang.ResStringType.RSCommon), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.Yes Then
                 REG().DebugMode = False
                 SetM2FRegValue(M2FRegType.FileOpen_USER_SETTINGS, "DebugMode", "False", Microsoft.Win32.RegistryValueKind.String)
-                MsgBox(x0488().ResString(25, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
+                MsgBox(LAN().ResString(25, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
                 ' After debug mode is switched once, TooManyTimes locks this menu for the life of
                 ' this instance.
                 x0787 = "Uit;" & Pw : TooManyTimes = True
             End If
         Else
-            If MsgBox(x0488().ResString(22, ILang.ResStringType.RSCommon), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.Yes Then
+            If MsgBox(LAN().ResString(22, ILang.ResStringType.RSCommon), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.Yes Then
                 REG().DebugMode = True
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "LogReader", "31", Microsoft.Win32.RegistryValueKind.String)
                 SetM2FRegValue(M2FRegType.FileOpen_USER_SETTINGS, "DebugMode", "True", Microsoft.Win32.RegistryValueKind.String)
-                MsgBox(x0488().ResString(24, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
+                MsgBox(LAN().ResString(24, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
                 x0787 = "Aan;" & Pw : TooManyTimes = True
             End If
         End If
     End Sub
 
     Private Sub OLBackupMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
-        If Not RunBackupNET() Then MsgBox(x0488().ResString(52, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
+        If Not RunBackupNET() Then MsgBox(LAN().ResString(52, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
     End Sub
 
     Private Sub OLMainScreenFileOpen_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
@@ -445,7 +445,7 @@ Friend Class x0647
             ' Legacy runs only when IsOffline() returns True.
             If Not IsOffline() Then
                 x0189("Not offline - aborting")
-                MsgBox(x0488().ResString(94, ILang.ResStringType.RSMsgBoxes, "Legacy"), MsgBoxStyle.Exclamation, "MailToFile - Legacy")
+                MsgBox(LAN().ResString(94, ILang.ResStringType.RSMsgBoxes, "Legacy"), MsgBoxStyle.Exclamation, "MailToFile - Legacy")
             Else
                 RunLegacyNET()
             End If
@@ -483,7 +483,7 @@ Friend Class x0647
             If Not x0747.x0388 Is Nothing Then
                 Folder = x0747.x0388
                 If Folder.Items.Count > 0 Then
-                    MsgBox(x0488().ResString(59, ILang.ResStringType.RSMsgBoxes, Folder.Name), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LAN().ResString(59, ILang.ResStringType.RSMsgBoxes, Folder.Name), MsgBoxStyle.Exclamation, "MailToFile")
                     x0189("ManyToFile not started because there are mails in m2f Temp!")
                     Exit Sub
                 End If
@@ -492,7 +492,7 @@ Friend Class x0647
 
             If Not IsOffline() Then
                 x0189("Not offline - aborting")
-                MsgBox(x0488().ResString(94, ILang.ResStringType.RSMsgBoxes, "ManyToFile"), MsgBoxStyle.Exclamation, "MailToFile - ManyToFile")
+                MsgBox(LAN().ResString(94, ILang.ResStringType.RSMsgBoxes, "ManyToFile"), MsgBoxStyle.Exclamation, "MailToFile - ManyToFile")
             Else
                 RunManyToFileNET()
             End If
@@ -509,12 +509,12 @@ Friend Class x0647
             x0668.TimerReset()
             Dim ActExpl As Microsoft.Office.Interop.Outlook.Explorer = ThisExplorer
             If ColumnVisible(ActExpl) Then
-                If MsgBox(x0488().ResString(170, ILang.ResStringType.RSCaptions, GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AutoColumnLabel", ">]")), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.No Then Exit Sub
+                If MsgBox(LAN().ResString(170, ILang.ResStringType.RSCaptions, GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AutoColumnLabel", ">]")), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.No Then Exit Sub
                 If Not RemoveColumn(ActExpl) Then
-                    MsgBox(x0488().ResString(171, ILang.ResStringType.RSCaptions) & vbNewLine & vbNewLine & LatestErrorMsg(), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LAN().ResString(171, ILang.ResStringType.RSCaptions) & vbNewLine & vbNewLine & LatestErrorMsg(), MsgBoxStyle.Exclamation, "MailToFile")
                 End If
             Else
-                If MsgBox(x0488().ResString(207, ILang.ResStringType.RSCaptions), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.No Then Exit Sub
+                If MsgBox(LAN().ResString(207, ILang.ResStringType.RSCaptions), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.No Then Exit Sub
                 AddColumn(ActExpl)
             End If
         Catch ex As Exception
@@ -947,7 +947,7 @@ Friend Class x0647
                 x0189("(" & UserPrp_ArchOK & " already set)") : Exit Sub
             End If
             x0189("=> USER MSGBOX <=")
-            Dim iReply As MsgBoxResult = MsgBox(x0488().ResString(96, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.YesNoCancel, ChangeItem.x0383.Subject)
+            Dim iReply As MsgBoxResult = MsgBox(LAN().ResString(96, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.YesNoCancel, ChangeItem.x0383.Subject)
             ' The entry ID is stored whatever the answer, so a second change for the same mail
             ' ends at the entry-ID check above instead of prompting again.
             m_CI_EntryID = ChangeItem.x0383.EntryID
@@ -1004,9 +1004,9 @@ Friend Class x0647
     Private Sub OLMenuRemoveEx_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
         Try
             x0188("OLMenuRemoveEx_Click", True)
-            If x0747.x0058.ActiveExplorer.Selection.Count = 0 Then MsgBox(x0488().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
+            If x0747.x0058.ActiveExplorer.Selection.Count = 0 Then MsgBox(LAN().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
             Dim Modified As Boolean = False
-            If MsgBox(x0488().ResString(247, ILang.ResStringType.RSCaptions) & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "MailToFile") = MsgBoxResult.Ok Then
+            If MsgBox(LAN().ResString(247, ILang.ResStringType.RSCaptions) & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "MailToFile") = MsgBoxResult.Ok Then
                 For Each oItem In x0747.x0058.ActiveExplorer.Selection
                     Try
                         If Not oItem.UserProperties Is Nothing AndAlso oItem.UserProperties.Count > 0 Then
@@ -1022,9 +1022,9 @@ Friend Class x0647
                 Next
                 If Modified Then
                     System.Windows.Forms.Application.DoEvents()
-                    MsgBox(x0488().ResString(46, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
+                    MsgBox(LAN().ResString(46, ILang.ResStringType.RSCommon), MsgBoxStyle.Information, "MailToFile")
                 Else
-                    MsgBox(x0488().ResString(208, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
+                    MsgBox(LAN().ResString(208, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
                 End If
             End If
         Catch ex As Exception
