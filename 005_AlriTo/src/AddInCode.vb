@@ -874,7 +874,7 @@ Module AddInCode
                 Else
                     folderName = Left(folderPath, separatorPosition - 1)
                 End If
-                folder = AllocFolder(folderName, folder)
+                folder = AllocFolder(folderName, folder, False)
             Loop
 
             Return folder
@@ -1338,10 +1338,10 @@ ErrorHandler:
                             Try
                                 If inspectorInfo.CV_Item IsNot Nothing Then
                                     flow += "z"
-                                    If inspectorInfo.CV_Item.x0383.Saved = False Then
+                                    If inspectorInfo.CV_Item.OLMail.Saved = False Then
                                         Try
                                             flow += "a"
-                                            If Not pSkipSave Then inspectorInfo.CV_Item.x0383.Save()
+                                            If Not pSkipSave Then inspectorInfo.CV_Item.OLMail.Save()
                                         Catch ex As Exception
                                             x0187(ex.Message, "x0437.CV_Item.x0383.Save()")
                                         End Try
@@ -1377,12 +1377,12 @@ ErrorHandler:
                             End If
                             Try
                                 x0190("SentOnBehalfOfName", inspectorInfo.CV_Item.SentOnBehalfOfName)
-                                If inspectorInfo.CV_Item.x0383.SendUsingAccount Is Nothing Then
+                                If inspectorInfo.CV_Item.OLMail.SendUsingAccount Is Nothing Then
                                     flow += "f"
                                     x0190("SendUsingAccount", "Nothing")
                                 Else
                                     flow += "g"
-                                    x0190("SendUsingAccount", inspectorInfo.CV_Item.x0383.SendUsingAccount.SmtpAddress)
+                                    x0190("SendUsingAccount", inspectorInfo.CV_Item.OLMail.SendUsingAccount.SmtpAddress)
                                 End If
                             Catch ex As Exception
                                 x0187(ex.Message, "Account logging")
@@ -1425,19 +1425,19 @@ ErrorHandler:
                                     x0189("M2FResult=Save")
                                 Else
                                     x0189("M2FResult=x0429")
-                                    If inspectorInfo.CV_Item.x0383.Subject <> inspectorInfo.CV_Item.MySubject(True) Then
+                                    If inspectorInfo.CV_Item.OLMail.Subject <> inspectorInfo.CV_Item.MySubject(True) Then
                                         flow += "j"
                                         ' When the result is not Save, the item's subject is set
                                         ' back from MySubject(True).
-                                        inspectorInfo.CV_Item.x0383.Subject = inspectorInfo.CV_Item.MySubject(True)
+                                        inspectorInfo.CV_Item.OLMail.Subject = inspectorInfo.CV_Item.MySubject(True)
                                     End If
                                 End If
                             End If
                             x0303(inspectorInfo.CV_Item, "ISC1")
                             Try
-                                If inspectorInfo.CV_Item.x0383.Saved = False Then
+                                If inspectorInfo.CV_Item.OLMail.Saved = False Then
                                     flow += "k"
-                                    If Not pSkipSave Then inspectorInfo.CV_Item.x0383.Save()
+                                    If Not pSkipSave Then inspectorInfo.CV_Item.OLMail.Save()
                                 End If
                             Catch ex As Exception
                                 x0187(ex.Message, "Trying to save child mail object")
@@ -2158,7 +2158,7 @@ ErrorHandler:
             If x0460.IsMsgFile = True Then Exit Sub
             Select Case x0460.M2F_ObjectType
                 ' Only these three object types are logged. Anything else logs nothing.
-                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.x0383.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLMail.Saved.ToString & " Subject=" & x0460.MySubject)
                 Case M2F_Mail.ObjectType.OutlookReport : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLReport.Saved.ToString & " Subject=" & x0460.MySubject)
                 Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
             End Select

@@ -29,7 +29,7 @@ Friend Module Conversions
                 Return d.ToString(cM2FDateFormatYearFirst)
             End If
         Catch ex1 As Exception
-            Call BERICHT(ex1.Message, "M2FDate")
+            Call x0187(ex1.Message, "M2FDate")
             Return d.ToString
         End Try
     End Function
@@ -44,7 +44,7 @@ Friend Module Conversions
             AttachIOToStr = Attach.Status & "?" & Attach.Filename & "?" & Attach.FullName & "?" & Attach.OriginalName
             AttachIOToStr = AttachIOToStr & "?" & Attach.DateTime & "?" & Attach.RenameToZip & "?" & Attach.InlineStatus
         Catch EX As Exception
-            Call BERICHT(EX.Message, "AttachIOToStr")
+            Call x0187(EX.Message, "AttachIOToStr")
             AttachIOToStr = ""
         End Try
     End Function
@@ -73,7 +73,7 @@ Friend Module Conversions
             AID.InlineStatus = CShort(AID2(6))
             StrToAttachIO = AID
         Catch EX As Exception
-            Call BERICHT(EX.Message, "StrToAttachIO")
+            Call x0187(EX.Message, "StrToAttachIO")
             StrToAttachIO = Nothing
         End Try
     End Function
@@ -102,7 +102,7 @@ Friend Module Conversions
             StrToAttachIOM2FItem = AID
 
         Catch EX As Exception
-            Call BERICHT(EX.Message, "StrToAttachIOM2FItem")
+            Call x0187(EX.Message, "StrToAttachIOM2FItem")
             ' On failure the partly filled attachment is returned, whereas StrToAttachIO returns
             ' Nothing.
             StrToAttachIOM2FItem = AID
@@ -137,7 +137,7 @@ Friend Module Conversions
             End If
             StrToTPBI_M2F = tbpi
         Catch EX As Exception
-            Call BERICHT(EX.Message, "StrToTPBI")
+            Call x0187(EX.Message, "StrToTPBI")
             StrToTPBI_M2F = Nothing
         End Try
     End Function
@@ -186,10 +186,10 @@ Friend Module Conversions
         Try
             CompareTimes = DateAndTime.DateDiff(DateInterval.Hour, Time1, Time2) < 3
         Catch ex1 As Exception
-            Call BERICHT(ex1.Message, "CompareTimes")
-            Call BerichtWaarde("Time1.ToString", Time1.ToString)
+            Call x0187(ex1.Message, "CompareTimes")
+            Call x0190("Time1.ToString", Time1.ToString)
 
-            Call BerichtWaarde("Time1.ToString", Time1.ToString)
+            Call x0190("Time1.ToString", Time1.ToString)
             Return False
         End Try
     End Function
@@ -226,10 +226,10 @@ Friend Module Conversions
             step1 = step1 & "h"
             Return CompareTimes(d1, d2)
         Catch ex1 As Exception
-            Call BERICHT(ex1.Message, "CompareTimes (string) (" & step1 & ")")
-            Call BerichtWaarde("Time1.ToString", d1.ToString)
+            Call x0187(ex1.Message, "CompareTimes (string) (" & step1 & ")")
+            Call x0190("Time1.ToString", d1.ToString)
 
-            Call BerichtWaarde("Time1.ToString", d1.ToString)
+            Call x0190("Time1.ToString", d1.ToString)
             Return False
         End Try
     End Function
@@ -260,7 +260,7 @@ Friend Module Conversions
             If S <> "" Then S = S.Substring(0, S.Length - Separator.Length)
             Return S
         Catch ex As Exception
-            Call BERICHT(ex.Message, "JoinList")
+            Call x0187(ex.Message, "JoinList")
             Return ""
         End Try
     End Function
@@ -287,12 +287,12 @@ Friend Module Conversions
                     ' checked.
                     For a As Integer = EMail.MyAttachments.Count - 1 To 0 Step -1
                         If EMail.MyAttachments.Item(a) Is Nothing Then
-                            BERICHT("MyAttachment.Item(" & a.ToString & ") Is Nothing and will be removed!", "")
+                            x0187("MyAttachment.Item(" & a.ToString & ") Is Nothing and will be removed!", "")
                             EMail.MyAttachments.RemoveAt(a)
                         End If
                     Next
                 Catch EX As Exception
-                    Call BERICHT(EX.Message, "Check MyAttachments")
+                    Call x0187(EX.Message, "Check MyAttachments")
                 End Try
                 ReDim AttachIOStr(EMail.MyAttachments.Count - 1)
                 For a As Integer = 0 To EMail.MyAttachments.Count - 1
@@ -318,12 +318,12 @@ Friend Module Conversions
             SIRecord(9) = Join(SaveAs_Str, ";")
             SIRecord(10) = Join(AttachIOStr, "~%~")
             SIRecord(11) = EMail.FileTitle
-            BerichtWaarde(".Data.Sender", EMail.MySender)
+            x0190(".Data.Sender", EMail.MySender)
             SIRecord(12) = EMail.MySender
             SIRecord(13) = JoinList(EMail.MyRecipients, "@*&%")
             SIRecord(14) = EMail.FileRef
             ' Stored as "True" or "False"; the readers turn it back with CBool.
-            SIRecord(15) = (EMail(False) = M2F_Mail.M2F_MailStatus.Outgoing).ToString
+            SIRecord(15) = (EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing).ToString
             SIRecord(16) = EMail.SavedFolderID
             SIRecord(17) = EMail.StoreIDOriginal
             ' Slot 18 is always "*" and neither reader uses it, but it keeps slots 19 to 23 in
@@ -336,7 +336,7 @@ Friend Module Conversions
             SIRecord(23) = EMail.InternalID
             SaveInformation2Str = Join(SIRecord, "#$%^")
         Catch EX As Exception
-            Call BERICHT(EX.Message, "SaveInformation2Str")
+            Call x0187(EX.Message, "SaveInformation2Str")
             Return Nothing
         End Try
     End Function
@@ -395,7 +395,7 @@ Friend Module Conversions
             SI_Return.InternalID = SI_myString(23)
             Return SI_Return
         Catch EX As Exception
-            Call BERICHT(EX.Message, "Str2SaveInformation")
+            Call x0187(EX.Message, "Str2SaveInformation")
             ' On failure the partly filled structure is returned, not Nothing.
             Return SI_Return
         End Try
@@ -462,7 +462,7 @@ Friend Module Conversions
             End With
             Return SI_Return
         Catch EX As Exception
-            Call BERICHT(EX.Message, "Str2SaveInformation [M2F_Mail]")
+            Call x0187(EX.Message, "Str2SaveInformation [M2F_Mail]")
             ' Unlike Str2SaveInformation, a failure here returns Nothing, so callers must check
             ' for it.
             Return Nothing

@@ -275,9 +275,9 @@ Module EmailBewerkingen
                         Stap &= "d"
                         Adressen &= email & ";"
                     Next
-                ElseIf Not M2FMail.x0383 Is Nothing Then
+                ElseIf Not M2FMail.OLMail Is Nothing Then
                     Stap &= "e"
-                    For Each Ontvanger As Microsoft.Office.Interop.Outlook.Recipient In M2FMail.x0383.Recipients
+                    For Each Ontvanger As Microsoft.Office.Interop.Outlook.Recipient In M2FMail.OLMail.Recipients
                         Stap &= "f"
                         If Ontvanger.Type = Outlook.OlMailRecipientType.olTo Then
                             Stap &= "g"
@@ -300,11 +300,11 @@ Module EmailBewerkingen
                 Adressen = GetFrom(M2FMail)
                 If Adressen = "" Then
                     Stap &= "k"
-                    If Not M2FMail.x0383 Is Nothing Then
+                    If Not M2FMail.OLMail Is Nothing Then
                         Stap &= "l"
                         ' When GetFrom finds no valid address, the Outlook item is tried first,
                         ' then the RDO item. These values are not format-checked.
-                        Adressen = M2FMail.x0383.SenderEmailAddress
+                        Adressen = M2FMail.OLMail.SenderEmailAddress
                     ElseIf Not M2FMail.oRDOMail Is Nothing Then
                         Stap &= "m"
                         Adressen = M2FMail.oRDOMail.SenderEmailAddress
@@ -705,11 +705,11 @@ Module EmailBewerkingen
 
             x0190("AlleenAan", AlleenAan.ToString)
             x0190("AllesBehalveBCC", AllesBehalveBCC.ToString)
-            x0190("M2FMail.x0383 Is Nothing", (M2FMail.x0383 Is Nothing).ToString)
+            x0190("M2FMail.x0383 Is Nothing", (M2FMail.OLMail Is Nothing).ToString)
 
             ' Without the Outlook item the stored list is returned as is, and Weergave, AlleenAan
             ' and AllesBehalveBCC have no effect.
-            If M2FMail.x0383 Is Nothing Then 'Outlook 2000, Exchange MSG files
+            If M2FMail.OLMail Is Nothing Then 'Outlook 2000, Exchange MSG files
                 If Not M2FMail.MyRecipients(False) Is Nothing Then
                     For ID As Integer = 1 To M2FMail.MyRecipients(False).Count
                         RecList.Add(M2FMail.MyRecipients(False).Item(ID - 1))
@@ -721,20 +721,20 @@ Module EmailBewerkingen
             End If
 
             ' Outlook's Recipients collection is 1-based, hence the loops from 1 to count.
-            count = M2FMail.x0383.Recipients.Count
+            count = M2FMail.OLMail.Recipients.Count
             x0190("RecipientCount", count.ToString)
             ' AllesBehalveBCC takes precedence over AlleenAan: To recipients come first, then CC,
             ' and BCC is left out.
             If AllesBehalveBCC Then
                 For ID As Integer = 1 To count
-                    If M2FMail.x0383.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olTo Then
-                        RecList.Add(OntvangerWeergave(M2FMail.x0383.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
+                    If M2FMail.OLMail.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olTo Then
+                        RecList.Add(OntvangerWeergave(M2FMail.OLMail.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
                     End If
                 Next
 
                 For ID As Integer = 1 To count
-                    If M2FMail.x0383.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olCC Then
-                        RecList.Add(OntvangerWeergave(M2FMail.x0383.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
+                    If M2FMail.OLMail.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olCC Then
+                        RecList.Add(OntvangerWeergave(M2FMail.OLMail.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
                     End If
                 Next
 
@@ -742,8 +742,8 @@ Module EmailBewerkingen
                 ' AlleenAan keeps To recipients only; otherwise all recipients are taken, BCC
                 ' included.
                 For ID As Integer = 1 To count
-                    If (AlleenAan = True And M2FMail.x0383.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olTo) Or AlleenAan = False Then
-                        RecList.Add(OntvangerWeergave(M2FMail.x0383.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
+                    If (AlleenAan = True And M2FMail.OLMail.Recipients.Item(ID).Type = Outlook.OlMailRecipientType.olTo) Or AlleenAan = False Then
+                        RecList.Add(OntvangerWeergave(M2FMail.OLMail.Recipients.Item(ID), Weergave, BedrijfsAdressenInkorten))
                     End If
                 Next
             End If

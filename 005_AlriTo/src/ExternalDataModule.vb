@@ -83,7 +83,7 @@ Module ExternalDataModule
                     .MySender = NewMail.MySender
                     .MyRecipients = NewMail.MyRecipients
                     .FileRef = NewMail.FileRef
-                    .SetMailStatus = NewMail.SetMailStatus
+                    .SetMailStatus = NewMail.MailStatus
                     .SavedFolderID = NewMail.SavedFolderID
                     .StoreIDViaFolder = NewMail.StoreIDViaFolder
                     .StoreIDOriginal = NewMail.StoreIDOriginal

@@ -370,7 +370,7 @@ Public Class ExternalFunctions
         Dim fiTmp As System.IO.FileInfo = Nothing
         Try
 
-            PublicValues.SetNewFlow("SaveFileAsXml", True)
+            PublicValues.x0188("SaveFileAsXml", True)
             ' The xml path is taken from _MsgFile before _SaveAsName replaces it, so the
             ' .m2fxml sits next to the original file while the mi_MsgFile value written inside
             ' holds the save-as name.
@@ -380,8 +380,8 @@ Public Class ExternalFunctions
                     _MsgFile = _SaveAsName
                 End If
             End If
-            PublicValues.SetTmp("FullMailName", FullMailName)
-            PublicValues.SetTmp("LegacyRunning", blnLegacy.ToString)
+            PublicValues.x0190("FullMailName", FullMailName)
+            PublicValues.x0190("LegacyRunning", blnLegacy.ToString)
 
             If FullMailName = "" Then
                 _ErrMsg = "No Filename given!"
@@ -425,7 +425,7 @@ Public Class ExternalFunctions
 
             If _MailSave.AddProperties(MakeProplist(), MailID) Then
 
-                PublicValues.SetTmp("MailID", MailID)
+                PublicValues.x0190("MailID", MailID)
                 If _MailSave.SaveFile() Then
                     If EFLibrary.FileFound(NewFullMailName, _Flow) Then
                         ' File.Move throws when the target exists, so an older .m2fxml has to
@@ -448,7 +448,7 @@ Public Class ExternalFunctions
             _ErrMsg = ex.Message
             Return False
         Finally
-            PublicValues.SetNewFlow("SaveFileAsXml", False)
+            PublicValues.x0188("SaveFileAsXml", False)
             fiTmp = Nothing
             ' Keeping _MailSave while legacy is running lets later calls add to the same
             ' legacy file.
@@ -817,7 +817,7 @@ Public Class ExternalFunctions
             If doLog.ToLower() = "true" Then
                 PublicValues.LOGFINDMAIL = True
             End If
-            PublicValues.SetNewFlow("FindMail", True)
+            PublicValues.x0188("FindMail", True)
             ResetErr()
             ResetMsg()
 
@@ -852,7 +852,7 @@ Public Class ExternalFunctions
             Else
                 SubFullName = _WatchDirectory & SubFullName
             End If
-            PublicValues.SetTmp("BasicFileName", SubFullName)
+            PublicValues.x0190("BasicFileName", SubFullName)
             Dim REquestFullName As String = SubFullName + RequestExtension
             Dim ANswerFullName As String = SubFullName + AnswerExtension
 
@@ -880,7 +880,7 @@ Public Class ExternalFunctions
                 fiDbr.Refresh()
                 Dim SubDirName As String = fiDbr.DirectoryName
                 x0189("Before sleep")
-                PublicValues.SetTmp("_Sleep", _Sleep.ToString)
+                PublicValues.x0190("_Sleep", _Sleep.ToString)
                 ' The answer is first checked only after SleepInMs (default 10 ms), to give
                 ' the service time to respond before polling starts.
                 System.Threading.Thread.Sleep(_Sleep)
@@ -974,7 +974,7 @@ Public Class ExternalFunctions
             _DBRef = ""
             Return False
         Finally
-            PublicValues.SetNewFlow("FindMail", False)
+            PublicValues.x0188("FindMail", False)
             ' Reset on every exit so logging from one FindMail call never carries over into
             ' later work.
             PublicValues.LOGFINDMAIL = False

@@ -229,7 +229,7 @@ Friend Class InspectorWrapper
 
 			' Outgoing items skip the unread handling, so a message being composed is not saved by
 			' closing it.
-			If CV_Item(False) <> M2F_Mail.M2F_MailStatus.Outgoing Then
+			If CV_Item.MailStatus(False) <> M2F_Mail.M2F_MailStatus.Outgoing Then
 				CV_Item_Close()
 			End If
 
@@ -367,12 +367,12 @@ Friend Class InspectorWrapper
 				x0189("SaveUnread: Unread=True", CLogger.LogCommandType.StandardLog_Command)
 				' Each toggle is followed by a save, so the item is never touched without being
 				' saved. It ends with UnRead False.
-				CV_Item.x0383.UnRead = True
-				CV_Item.x0383.Save()
+				CV_Item.OLMail.UnRead = True
+				CV_Item.OLMail.Save()
 				x0189("SaveUnread: Unread=False", CLogger.LogCommandType.StandardLog_Command)
 				System.Windows.Forms.Application.DoEvents()
-				CV_Item.x0383.UnRead = False
-				CV_Item.x0383.Save()
+				CV_Item.OLMail.UnRead = False
+				CV_Item.OLMail.Save()
 				x0189("SaveUnread: Saved", CLogger.LogCommandType.StandardLog_Command)
 				System.Windows.Forms.Application.DoEvents()
 				x0784 = False
@@ -446,7 +446,7 @@ Friend Class InspectorWrapper
 						StepTrace &= "d"
 						' FinalReleaseComObject drops every reference held by the runtime wrapper.
 						' Any other holder of the same wrapper fails on its next call.
-						If Me.CV_Item.x0383 Is Nothing = False Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(Me.CV_Item.x0383)
+						If Me.CV_Item.OLMail Is Nothing = False Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(Me.CV_Item.OLMail)
 						If Me.CV_Item.oRDOMail Is Nothing = False Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(Me.CV_Item.oRDOMail)
 					End If
 					'error accessing CV_Item

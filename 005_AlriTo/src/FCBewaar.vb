@@ -35,16 +35,16 @@ Module FCBewaar
                 Dim MailAdres As String = ""
                 Dim SubDir As String = ""
 
-                If EMail.Status = M2F_Mail.M2F_MailStatus.Incoming Then
+                If EMail.MailStatus = M2F_Mail.M2F_MailStatus.Incoming Then
                     MailAdres = EMail.MySenderAddress(False, False)
-                ElseIf EMail.Status = M2F_Mail.M2F_MailStatus.Outgoing Then
+                ElseIf EMail.MailStatus = M2F_Mail.M2F_MailStatus.Outgoing Then
                     MailAdres = EMail.MyRecipients(False)(0)
                 End If
 
                 ' An empty address is only logged; the folder updates below still run with it.
                 If MailAdres = "" Then
                     x &= "c"
-                    x0189("Domain not updated. No address found. MailStatus=" & EMail.Status.ToString, CLogger.LogCommandType.StandardLog_Command)
+                    x0189("Domain not updated. No address found. MailStatus=" & EMail.MailStatus.ToString, CLogger.LogCommandType.StandardLog_Command)
                 End If
 
                 x0189("Searching for " & MailAdres, CLogger.LogCommandType.StandardLog_Command)
@@ -96,7 +96,7 @@ Module FCBewaar
                 AddPrevious(TempStr, Meta.FCOutput.Path)
             End With
         Catch ex As Exception
-            ErrorR(ex.Message, "")
+            x0187(ex.Message, "")
         Finally
             x0188("SaveConnection (" & x & ")", False)
         End Try
@@ -106,13 +106,13 @@ Module FCBewaar
     ''' Status values not listed give &lt;kan niet&gt;.
     ''' </summary>
     Private Function Status2String(ByRef EMail As M2F_Mail) As String
-        If EMail.Status = M2F_Mail.M2F_MailStatus.Outgoing Then
+        If EMail.MailStatus = M2F_Mail.M2F_MailStatus.Outgoing Then
             Status2String = "Outgoing"
-        ElseIf EMail.Status = M2F_Mail.M2F_MailStatus.Incoming Then
+        ElseIf EMail.MailStatus = M2F_Mail.M2F_MailStatus.Incoming Then
             Status2String = "Incoming"
-        ElseIf EMail.Status = M2F_Mail.M2F_MailStatus.Internal Then
+        ElseIf EMail.MailStatus = M2F_Mail.M2F_MailStatus.Internal Then
             Status2String = "Internal"
-        ElseIf EMail.Status = M2F_Mail.M2F_MailStatus.Unknown Then
+        ElseIf EMail.MailStatus = M2F_Mail.M2F_MailStatus.Unknown Then
             Status2String = "Unknown"
         Else
             Status2String = "<kan niet>"
@@ -133,7 +133,7 @@ Module FCBewaar
             x0188("Phase2", True)
 
             ' SkipLogging is turned back off in the Finally, also after an exception.
-            If bSkipLog Then SkipLogging = True
+            If bSkipLog Then x0669 = True
 
             m_AbortSaving = False
 
@@ -171,7 +171,7 @@ Module FCBewaar
                     i = Selectie.Count
                 Catch ex As Exception
                     ' The count failure is logged and shown, and i stays -1.
-                    ErrorR(ex.Message, "Selectie.Count")
+                    x0187(ex.Message, "Selectie.Count")
                     MsgBox(LanReg.LAN().ResString(15, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation)
                 End Try
 
@@ -217,10 +217,10 @@ Module FCBewaar
 
 
         Catch ex As Exception
-            ErrorR(ex.Message, "")
+            x0187(ex.Message, "")
             Return False
         Finally
-            If bSkipLog Then SkipLogging = False
+            If bSkipLog Then x0669 = False
             x0188("Phase2", False)
 
             ' The Finally also hides the status screen when an exception ends the run early.
@@ -408,7 +408,7 @@ Module FCBewaar
 
                         x0189("EF.FindMail: Niet gevonden in Xml", CLogger.LogCommandType.StandardLog_Command)
                         If EF.LastError <> "" Then
-                            ErrorR("EF.FindMail: " & EF.LastError, -44)
+                            x0187("EF.FindMail: " & EF.LastError, -44)
 
                             If EF.LastMessage <> "" Then
                                 x0189("EF.FindMail: LastMessage=" & EF.LastMessage, CLogger.LogCommandType.StandardLog_Command)
@@ -575,7 +575,7 @@ Module FCBewaar
             ' Only the item being sent gets the new subject written to the Outlook item itself, so
             ' it goes out with the reference in its subject. A parent is never treated as sending.
             If m2f.ItemSending AndAlso m2f.OutlookSubject <> m2f.MySubject(False) Then
-                m2f.OutlookItem.Subject = m2f.MySubject(False)
+                m2f.OriginalOLItem.Subject = m2f.MySubject(False)
             End If
 
             m2f.SaveAsMsgMail = LanReg.REG().SaveAsMsg
@@ -625,7 +625,7 @@ Module FCBewaar
                         m2f.MySender(False) = GetSender_L(m2f)
                     End If
                 Catch ex As Exception
-                    ErrorR(ex.Message, "Assign m2f.MySender")
+                    x0187(ex.Message, "Assign m2f.MySender")
                 End Try
                 'Assign MyRecipients
                 Try
@@ -635,7 +635,7 @@ Module FCBewaar
                         m2f.MyRecipients(False) = OntvangersEMailWeergaveList(m2f, EMailWeergave.Beide, True, False, False)
                     End If
                 Catch ex As Exception
-                    ErrorR(ex.Message, "Assign m2f.MyRecipients")
+                    x0187(ex.Message, "Assign m2f.MyRecipients")
                 End Try
 
             End If
@@ -721,7 +721,7 @@ Module FCBewaar
         Catch ex As Exception
             ' If the exception comes after M2FSave succeeded, bResult is already True and the item
             ' still counts as saved.
-            ErrorR(ex.Message, "(" & x & ")")
+            x0187(ex.Message, "(" & x & ")")
             x0190("x0361", bResult.ToString)
             If LegacyMode Then
                 Legacy.AddToLog("Serious file error in: " & OldFilename)
@@ -756,7 +756,7 @@ Module FCBewaar
 
             Return True
         Catch ex As Exception
-            ErrorR(ex.Message, "TryDeleteFile 1")
+            x0187(ex.Message, "TryDeleteFile 1")
             Return False
         Finally
         End Try
@@ -788,7 +788,7 @@ Module FCBewaar
             Return Not Done
 
         Catch ex As Exception
-            ErrorR(ex.Message, "TryDeleteFile 2")
+            x0187(ex.Message, "TryDeleteFile 2")
             Return False
         End Try
 
@@ -840,7 +840,7 @@ Module FCBewaar
             Return Sender
 
         Catch ex As Exception
-            ErrorR(ex.Message, "GetSender (" & x & ")")
+            x0187(ex.Message, "GetSender (" & x & ")")
             Return ""
         End Try
     End Function
@@ -983,7 +983,7 @@ Fouttest:
                 Return True
             Else
                 x &= "k"
-                ErrorR("File not found (" & m2f.FilePath & SaveProcedures.GetFileName(EMail, "") & ")", "")
+                x0187("File not found (" & m2f.FilePath & SaveProcedures.GetFileName(EMail, "") & ")", "")
                 Return False
             End If
 
@@ -994,7 +994,7 @@ Fouttest:
             'Afronden
             Return True
         Catch ex As Exception
-            ErrorR(ex.Message, "")
+            x0187(ex.Message, "")
             Return False
         Finally
             InPhase4 = False
@@ -1071,7 +1071,7 @@ Fouttest:
             Return Dummy
 
         Catch ex As Exception
-            ErrorR(ex.Message, "ReadRegSettingsM2F")
+            x0187(ex.Message, "ReadRegSettingsM2F")
             Return Dummy
         End Try
     End Function
@@ -1148,7 +1148,7 @@ Fouttest:
 
             Return Result
         Catch ex As Exception
-            ErrorR(ex.Message, "CleanFullName")
+            x0187(ex.Message, "CleanFullName")
             Return FullName
         End Try
     End Function
@@ -1166,7 +1166,7 @@ Fouttest:
             x0190("UserName", m_GetUser)
             Return m_GetUser
         Catch ex As Exception
-            ErrorR(ex.Message, "UserName")
+            x0187(ex.Message, "UserName")
 
             Return ""
         End Try
@@ -1295,7 +1295,7 @@ Fouttest:
 
 
         Catch ex As Exception
-            ErrorR(ex.Message, "IsInlineAttachment (new)")
+            x0187(ex.Message, "IsInlineAttachment (new)")
             Return M2F_Attachment.InLineResult.ILError
         End Try
 

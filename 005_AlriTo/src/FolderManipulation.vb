@@ -99,7 +99,7 @@ Module FolderManipulation
         Dim rdoStore As Redemption.RDOStore = Nothing, rdoFolder As RDOFolder = Nothing
         ' Muting is switched off again in Finally on every exit, even if it was already on before
         ' the call.
-        If Not EnableLogging Then LogMuted = True
+        If Not EnableLogging Then x0669 = True
         ' Each step appends a letter. The string shows in the error log how far the call got.
         Dim stepTrace As String = "a"
         Try
@@ -150,7 +150,7 @@ Module FolderManipulation
         Finally
             rdoFolder = Nothing
             rdoStore = Nothing
-            LogMuted = False
+            x0669 = False
         End Try
     End Function
     Friend Function getMAPI() As Outlook.NameSpace
@@ -163,7 +163,7 @@ Module FolderManipulation
     End Function
     Friend Function MAPIDefaultFolderExists(ByVal Store_ID As String, ByVal FolderID As Outlook.OlDefaultFolders) As Boolean
         Try
-            LogEnable.MethodTrace("MAPIDefaultFolderExists", True)
+            x0188("MAPIDefaultFolderExists", True)
             LogHashCode(Store_ID, "StoreID")
             ' Returns False here rather than falling back to the default store, which an empty ID
             ' would do in GetMAPIDefaultFolder.
@@ -175,7 +175,7 @@ Module FolderManipulation
             x0187(ex.Message, "MAPIDefaultFolderExists")
             Return False
         Finally
-            LogEnable.MethodTrace("MAPIDefaultFolderExists", False)
+            x0188("MAPIDefaultFolderExists", False)
         End Try
     End Function
     Public Function RDO_S()

@@ -2778,7 +2778,7 @@ Public Class IReg
             ' request. The Boolean setters below follow the same pattern.
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case HernoemAttachmentsValue1, HernoemAttachmentsValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.HernoemAttachmentsIDString, _
+                    NewValue = x0629(UpdateSetting(Me.HernoemAttachmentsIDString, _
                         HernoemAttachmentsValueDefault, NewValue.ToString))
                     ClassVarHernoemAttachments = NewValue
             End Select
@@ -2846,9 +2846,9 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
 
             ' There is no validation here; the text stored comes from ConvBoolToStr.
-            NewValue = ConvStrToBool(UpdateSetting(Me.ConfigKeyChangedIDString, _
+            NewValue = x0629(UpdateSetting(Me.ConfigKeyChangedIDString, _
                         ConfigKeyChangedValueDefault, _
-                        ConvBoolToStr(NewValue)))
+                        x0628(NewValue)))
 
             ClassVarConfigKeyChanged = NewValue
             ValueIsKnownConfigKeyChanged = True
@@ -2870,9 +2870,9 @@ Public Class IReg
             Return ClassVarCheckZip
         End Get
         Set(ByVal NewValue As Boolean)
-            NewValue = ConvStrToBool(UpdateSetting(Me.CheckZipIDString, _
+            NewValue = x0629(UpdateSetting(Me.CheckZipIDString, _
                         CheckZipValueDefault, _
-                        ConvBoolToStr(NewValue)))
+                        x0628(NewValue)))
 
             ClassVarCheckZip = NewValue
             ValueIsKnownCheckZip = True
@@ -3369,7 +3369,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DebugModeValue1, DebugModeValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.DebugModeIDString, _
+                    NewValue = x0629(UpdateSetting(Me.DebugModeIDString, _
                         DebugModeValueDefault, NewValue.ToString))
                     ClassVarDebugMode = NewValue
                     ValueIsKnownDebugMode = True
@@ -3391,7 +3391,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case AttsInfoValue1, AttsInfoValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.AttsInfoIDString, _
+                    NewValue = x0629(UpdateSetting(Me.AttsInfoIDString, _
                         AttsInfoValueDefault, NewValue.ToString))
                     ClassVarAttsInfo = NewValue
                     ValueIsKnownAttsInfo = True
@@ -3412,7 +3412,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case QLoggingValue1, QLoggingValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.QLoggingIDString, _
+                    NewValue = x0629(UpdateSetting(Me.QLoggingIDString, _
                         QLoggingValueDefault, NewValue.ToString))
                     ClassVarQLogging = NewValue
                     ValueIsKnownQLogging = True
@@ -3534,7 +3534,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case StdKnopZichtbaarValue1, StdKnopZichtbaarValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.StdKnopZichtbaarIDString, _
+                    NewValue = x0629(UpdateSetting(Me.StdKnopZichtbaarIDString, _
                         StdKnopZichtbaarValueDefault, NewValue.ToString))
                     ClassVarStdKnopZichtbaar = NewValue
                     ValueIsKnownStdKnopZichtbaar = True
@@ -3579,7 +3579,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case BrievenboekINIValue1, BrievenboekINIValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.BrievenboekINIIDString, _
+                    NewValue = x0629(UpdateSetting(Me.BrievenboekINIIDString, _
                         BrievenboekINIValueDefault, NewValue.ToString))
                     ClassVarBrievenboekINI = NewValue
                     ValueIsKnownBrievenboekINI = True
@@ -3601,7 +3601,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case ContinueLegacyValue1, ContinueLegacyValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.ContinueLegacyIDString, _
+                    NewValue = x0629(UpdateSetting(Me.ContinueLegacyIDString, _
                         ContinueLegacyValueDefault, NewValue.ToString))
                     ClassVarContinueLegacy = NewValue
                     ValueIsKnownContinueLegacy = True
@@ -3623,7 +3623,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case AddProject2SubjectValue1, AddProject2SubjectValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.AddProject2SubjectIDString, _
+                    NewValue = x0629(UpdateSetting(Me.AddProject2SubjectIDString, _
                         AddProject2SubjectValueDefault, NewValue.ToString))
                     ClassVarAddProject2Subject = NewValue
                     ValueIsKnownAddProject2Subject = True
@@ -3676,7 +3676,7 @@ Public Class IReg
                 Return strValue
 
             Catch ex As Exception
-                MessageDisplay(ex.Message, "Voorloop")
+                x0187(ex.Message, "Voorloop")
                 strValue = ""
                 Return strValue
             Finally
@@ -4331,7 +4331,7 @@ Public Class IReg
                 Return ClassVarRootKlPrValueDefault
 
             Catch ex As Exception
-                MessageDisplay(ex.Message, "RootKlPrValueDefault property")
+                x0187(ex.Message, "RootKlPrValueDefault property")
                 Return ClassVarRootKlPrValueDefault
 
             End Try
@@ -4464,7 +4464,7 @@ Public Class IReg
 
             ' The cached Boolean is turned into "True" or "False" text for the license check. On
             ' expiry the default text is converted back with CBool.
-            If EvaluateTimer(ActionOnSendTimer, Me.ActionOnSendIDString, ConvBoolToStr(ClassVarActionOnSend)) Then
+            If EvaluateTimer(ActionOnSendTimer, Me.ActionOnSendIDString, x0628(ClassVarActionOnSend)) Then
                 ClassVarActionOnSend = CBool(ActionOnSendValueDefault)
             End If
 
@@ -4476,7 +4476,7 @@ Public Class IReg
             ' pdc brackets the setter, and the closing call receives the letters collected in
             ' ActionOnSendSetStep. "abce" means stored, "abde" means held under the demo clock,
             ' and "af" means rejected.
-            pdc("ActionOnSend", True)
+            x0188("ActionOnSend", True)
             Dim ActionOnSendSetStep As String = "a"
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case ActionOnSendValue1, ActionOnSendValue2
@@ -4499,7 +4499,7 @@ Public Class IReg
                 Case Else
                     ActionOnSendSetStep = ActionOnSendSetStep & "f"
             End Select
-            pdc("ActionOnSend (" & ActionOnSendSetStep & ")", False)
+            x0188("ActionOnSend (" & ActionOnSendSetStep & ")", False)
         End Set
     End Property
 
@@ -4517,7 +4517,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DateInFilenameValue1, DateInFilenameValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.DateInFilenameIDString, _
+                    NewValue = x0629(UpdateSetting(Me.DateInFilenameIDString, _
                         DateInFilenameValueDefault, NewValue.ToString))
                     ClassVarDateInFilename = NewValue
                     ValueIsKnownDateInFilename = True
@@ -4538,7 +4538,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case TOSeenValue1, TOSeenValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.TOSeenIDString, _
+                    NewValue = x0629(UpdateSetting(Me.TOSeenIDString, _
                         TOSeenValueDefault, NewValue.ToString))
                     ClassVarTOSeen = NewValue
                     ValueIsKnownTOSeen = True
@@ -4575,7 +4575,7 @@ Public Class IReg
 
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DateFirstValue1, DateFirstValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.DateFirstIDString, _
+                    NewValue = x0629(UpdateSetting(Me.DateFirstIDString, _
                         DateFirstValueDefault, NewValue.ToString))
                     ClassVarDateFirst = NewValue
                     ValueIsKnownDateFirst = True
@@ -4597,7 +4597,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case NoDefaultDirValue1, NoDefaultDirValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.NoDefaultDirIDString, _
+                    NewValue = x0629(UpdateSetting(Me.NoDefaultDirIDString, _
                         NoDefaultDirValueDefault, NewValue.ToString))
                     ClassVarNoDefaultDir = NewValue
                     ValueIsKnownNoDefaultDir = True
@@ -4789,7 +4789,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case SaveAttValue1, SaveAttValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.SaveAttIDString, _
+                    NewValue = x0629(UpdateSetting(Me.SaveAttIDString, _
                         SaveAttValueDefault, NewValue.ToString))
                     ClassVarSaveAtt = NewValue
                     ValueIsKnownSaveAtt = True
@@ -4859,7 +4859,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case UsePrefixValue1, UsePrefixValue2
-                    NewValue = ConvStrToBool(UpdateSetting(Me.UsePrefixIDString, _
+                    NewValue = x0629(UpdateSetting(Me.UsePrefixIDString, _
                         UsePrefixValueDefault, NewValue.ToString))
                     ClassVarUsePrefix = NewValue
             End Select
@@ -5040,7 +5040,7 @@ Public Class IReg
         Catch ex As Exception
             ' On failure the requested Value is returned as if it had been stored, so the caller's
             ' cached field follows the request.
-            MessageDisplay(ex.Message, "UpdateSetting (" & RegDoc & ")")
+            x0187(ex.Message, "UpdateSetting (" & RegDoc & ")")
             Return Value
         Finally
             ' This runs on every path, including the early return for a policy value.
@@ -5106,19 +5106,19 @@ Public Class IReg
             ' The validation message is shown, but registration goes on, so the license level
             ' below is still read and stored.
             If M2FLib.ExtLicense.ErrorMsg <> "" Then
-                MessageDisplay(M2FLib.ExtLicense.ErrorMsg,
+                x0187(M2FLib.ExtLicense.ErrorMsg,
                                 CStr(-557))
             End If
 
             ClassVarMailToFileLicense = _
                 M2FLib.ExtLicense.IGetMailToFileLicense(INaam, ValidatorA)
 
-            M2FLib.LicenseExpiryYear = M2FLib.ExtLicense.ExpiryYear
-            M2FLib.LicenseExpiryDate = M2FLib.ExtLicense.ExpiryDate
+            M2FLib.LicenseExpiryYear(M2FLib.ExtLicense.ExpiryYear)
+            M2FLib.LicenseExpiryDate(M2FLib.ExtLicense.ExpiryDate)
 
-            M2FLib.RegINaam = INaam
+            M2FLib.RegINaam(INaam)
 
-            M2FLib.RegRCode = ValidatorA & pSubscribtionID
+            M2FLib.RegRCode(ValidatorA & pSubscribtionID)
 
             ' Clears the known-flags for the license and registration fields after the new values
             ' are in place.
@@ -5127,7 +5127,7 @@ Public Class IReg
 
         Catch ex As Exception
 
-            MessageDisplay(ex.Message, "Register")
+            x0187(ex.Message, "Register")
         End Try
 
     End Sub
@@ -5250,7 +5250,7 @@ Public Class IReg
             Return ValueDefault
 
         Catch ex As Exception
-            MessageDisplay(ex.Message, "GetOverridingUserSetting")
+            x0187(ex.Message, "GetOverridingUserSetting")
             Return ValueDefault
 
         End Try
@@ -5276,7 +5276,7 @@ Public Class IReg
 
         Catch ex As Exception
 
-            MessageDisplay(ex.Message, "GetRegKeyValue")
+            x0187(ex.Message, "GetRegKeyValue")
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         End Try
@@ -5318,12 +5318,12 @@ Public Class IReg
             ' If we got here, it is an exception code error
             x0187("GetRegType > AppName", AppName)
             x0187("GetRegType > Section", Section)
-            MessageDisplay("GetRegType > Section not found!", "")
+            x0187("GetRegType > Section not found!", "")
 
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         Catch ex As Exception
-            MessageDisplay(ex.Message, "GetRegType")
+            x0187(ex.Message, "GetRegType")
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         End Try
@@ -5432,7 +5432,7 @@ Public Class IReg
             End Select
 
         Catch ex As Exception
-            MessageDisplay(ex.Message, "MaybeUpdated")
+            x0187(ex.Message, "MaybeUpdated")
             Return False
         End Try
 
@@ -5464,7 +5464,7 @@ Public Class IReg
             GetTimeIsUp = DateDiff(DateInterval.Second, GeneralTimer, Now) > MaxTime
 
         Catch ex As Exception
-            MessageDisplay(ex.Message, "GetTimeIsUp")
+            x0187(ex.Message, "GetTimeIsUp")
             Return False
 
         End Try

@@ -45,7 +45,7 @@ Module InspectorControl
             Dim DraftsFolderPath As String = ""
             ' When x0383 is Nothing, neither the inline parent nor the folder checks are used, and
             ' the inline state is left as it was.
-            If Not Inspector_Curr_MyItem.x0383 Is Nothing Then
+            If Not Inspector_Curr_MyItem.OLMail Is Nothing Then
                 strBreak = strBreak & "1"
                 If PublicValues.pInlineResponse Then   ' <== MUST come before the IsReply test
                     Try
@@ -63,10 +63,10 @@ Module InspectorControl
                         PublicValues.pInlineResponse = False
                         PublicValues.pInlineParent = Nothing
                     End Try
-                ElseIf Not Inspector_Curr_MyItem.x0383.Parent Is Nothing Then
+                ElseIf Not Inspector_Curr_MyItem.OLMail.Parent Is Nothing Then
                     strBreak = strBreak & "2"
                     Try
-                        ItemFolderPath = Inspector_Curr_MyItem.x0383.Parent.FolderPath
+                        ItemFolderPath = Inspector_Curr_MyItem.OLMail.Parent.FolderPath
                         strBreak = strBreak & "3"
                     Catch ex As Exception
                     End Try

@@ -1184,7 +1184,7 @@ Module Legacy
             If m_Overslaan Then Return ""
             If m_ErrorLogFile Is Nothing And Melding <> "" Then
                 If m_LogFileName = "" Then m_LogFileName =
-                    MailToFilePad.GetLogDir() & "MailToFile_Legacy " & Day(Now) & "-" & Month(Now) & " " &
+                    MailToFilePad.GetLogDir() & "MailToFile_Legacy " & DateAndTime.Day(Now) & "-" & Month(Now) & " " &
                     Hour(Now).ToString(New String("0"c, 2)) & "-" & Minute(Now).ToString(New String("0"c, 2)) & "-" & Second(Now).ToString(New String("0"c, 2)) & ".log"
                 m_ErrorLogFile = My.Computer.FileSystem.OpenTextFileWriter(m_LogFileName, True)
             End If

@@ -45,7 +45,7 @@ Module M2FLib
         Try
 
             ' Older Outlook versions go straight to the standard dialog.
-            If PublicValues.Outlookversie < 6 Then
+            If PublicValues.GetOLVersionShort() < 6 Then
                 'Execute old FolderBrowserDialog
                 Return OldBrowser(ParentObject, BrowserObject, InitialPath, DialogCaption)
             End If
@@ -57,7 +57,7 @@ Module M2FLib
             If ParentObject Is Nothing Then
                 ' Without an owner form, the dialog is parented to Outlook's active explorer
                 ' window.
-                ParentHandle = CType(InteropForms.GetSafeExplorerHandle(PublicValues.m_App.Application.ActiveExplorer()), System.IntPtr)
+                ParentHandle = CType(InteropForms.GetSafeExplorerHandle(PublicValues.x0747.Application.ActiveExplorer()), System.IntPtr)
             Else
                 ParentHandle = ParentObject.Handle
             End If
@@ -441,7 +441,7 @@ Module M2FLib
             'Om-en-nabij ISO8601, maar we gebruiken de vorm YYYYMMDDHHMMSS
             GetFolderDateGeneral = Year(folderInfo).ToString(New String("0", 4)) &
                                     Month(folderInfo).ToString(New String("0", 2)) &
-                                    Day(folderInfo).ToString(New String("0", 2)) &
+                                    DateAndTime.Day(folderInfo).ToString(New String("0", 2)) &
                                     Hour(folderInfo).ToString(New String("0", 2)) &
                                     Minute(folderInfo).ToString(New String("0", 2)) &
                                     Second(folderInfo).ToString(New String("0", 2))
@@ -680,7 +680,7 @@ Module M2FLib
             ' supplied default.
             Using rkDokumente As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKeyName, True)
                 tmpString = rkDokumente.GetValue(ValueName, KeyValue).ToString
-                PublicValues.ShowVariable("ReadingPaneCompose (inline replies)", tmpString)
+                PublicValues.x0190("ReadingPaneCompose (inline replies)", tmpString)
                 Return tmpString
             End Using
         Catch
@@ -691,7 +691,7 @@ Module M2FLib
         Try
             ' SkipReadingPaneCompose set to "true" leaves both keys untouched.
             If GetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "SkipReadingPaneCompose", "false", Nothing).ToLower = "true" Then Exit Sub
-            PublicValues.ShowVariable("Reading pane compose key", ReadingPaneComposeKey())
+            PublicValues.x0190("Reading pane compose key", ReadingPaneComposeKey())
             If SetRegistryKeyValue(RegistryHive.CurrentUser, ReadingPaneComposeKey(), "DisableReadingPaneCompose", 1, RegistryValueKind.DWord) Then
                 PublicValues.x0189("DisableReadingPaneCompose set to 1 (inline replies = OFF)", CLogger.LogCommandType.StandardLog_Command)
             Else
@@ -830,12 +830,12 @@ Module M2FLib
     End Sub
     Friend Function MakeShortcut(ByVal scPath As String, ByVal scName As String, ByVal scTarget As String, Optional IsFolder As Boolean = False) As Boolean
         Try
-            PublicValues.CommandStartStop("MakeShortcut", True)
+            PublicValues.x0188("MakeShortcut", True)
 
-            ShowVariable("scPath", scPath)
-            ShowVariable("scName", scName)
-            ShowVariable("scTarget", scTarget)
-            ShowVariable("IsFolder", IsFolder.ToString())
+            x0190("scPath", scPath)
+            x0190("scName", scName)
+            x0190("scTarget", scTarget)
+            x0190("IsFolder", IsFolder.ToString())
 
             scName = ClearUnicodeChars(scName)
 
@@ -869,12 +869,12 @@ Module M2FLib
             ' The .lnk target always ends in a backslash. The SharePoint branch above stores its
             ' target unchanged.
             link.TargetPath = GoodPath(scTarget)
-            ShowVariable("myLink.TargetPath", link.TargetPath)
+            x0190("myLink.TargetPath", link.TargetPath)
             link.Save()
 
             Try
-                ShowVariable("Link file", linkfile)
-                ShowVariable("Link file exists", File.Exists(linkfile).ToString())
+                x0190("Link file", linkfile)
+                x0190("Link file exists", File.Exists(linkfile).ToString())
             Catch
                 'ignore
             End Try
@@ -884,7 +884,7 @@ Module M2FLib
             x0187(ex.Message, "")
             MakeShortcut = False
         Finally
-            PublicValues.CommandStartStop("MakeShortcut", False)
+            PublicValues.x0188("MakeShortcut", False)
         End Try
     End Function
     Friend Function ClearUnicodeChars(ByVal sInput As String) As String

@@ -98,7 +98,7 @@ Module M2FMain
         ' resolved, and the meta is collected. The nag is computed before Interact so the dialog
         ' can show it, and the mail counter is only checked after a confirmed save.
         Try
-            PublicValues.PerfCount("Mail2File", True)
+            PublicValues.x0188("Mail2File", True)
             'Start with an empty FCMeta, ready for saving
             FCMeta.FCOutput.Save = False
             ' EmptyFCMeta below sets Cancel back to False. An exception before that point returns
@@ -143,7 +143,7 @@ Module M2FMain
             x0187(ex2.Message, "")
             Return FCMeta
         Finally
-            PublicValues.PerfCount("Mail2File", False)
+            PublicValues.x0188("Mail2File", False)
         End Try
     End Function
 
@@ -261,7 +261,7 @@ Module M2FMain
                           Optional ByRef InitMailCounter As Boolean = False) As mcInterface.NagScreen
         Dim NagDue As Boolean
         Try
-            PerfCount("Reclame", True)
+            x0188("Reclame", True)
             Dim i As Integer
             Dim r As Short
             Dim Ntz As New mcInterface.NagScreen
@@ -409,7 +409,7 @@ Module M2FMain
             x0187(ex.Message, "")
             Return New mcInterface.NagScreen
         Finally
-            PerfCount("Reclame", False)
+            x0188("Reclame", False)
         End Try
     End Function
 
@@ -502,7 +502,7 @@ Module M2FMain
 
     Public Function DefaultAccountInfo() As String
         Try
-            PerfCount("DefaultAccountInfo", True)
+            x0188("DefaultAccountInfo", True)
             ' The first result is cached for the whole session, including the UserName fallback
             ' used when no default account is listed yet.
             If m_WaardeBekend Then Return m_AccInfo
@@ -521,7 +521,7 @@ Module M2FMain
             x0187(ex.Message, "")
             Return FCBewaar.UserName
         Finally
-            PublicValues.PerfCount("DefaultAccountInfo: [" & m_AccInfo & "]", False)
+            PublicValues.x0188("DefaultAccountInfo: [" & m_AccInfo & "]", False)
         End Try
     End Function
 #End Region
@@ -630,7 +630,7 @@ Module M2FMain
     'Display a list of all known Stores and Mail Accounts 
     Public Sub LogAllStoresAndAccounts()
         Try
-            PerfCount("LogAllStoresAndAccounts", True)
+            x0188("LogAllStoresAndAccounts", True)
             Dim NewActStore As ActiveStore
             Dim NewAccount As ActiveAccount
             Dim RAcc As RDOAccount
@@ -1003,7 +1003,7 @@ Module M2FMain
             x0189("----------------------------------------------------", CLogger.LogCommandType.StandardLog_Command)
             x0190("REG.ActionOnSend", REG.ActionOnSend.ToString)
             x0190("ContainsIMAPAccOrStore", ContainsIMAPAccOrStore.ToString)
-            x0190("x0760", UseMapi.ToString)
+            x0190("x0760", x0760.ToString)
             x0190("Add_M2F_Pst", TempStore.ToString)
 
             ' Removed only after the loop, so the store collection is not changed while it is
@@ -1020,7 +1020,7 @@ Module M2FMain
         Catch ex As Exception
             x0187(ex.Message, "")
         Finally
-            PerfCount("LogAllStoresAndAccounts", False)
+            x0188("LogAllStoresAndAccounts", False)
         End Try
     End Sub
 
@@ -1860,7 +1860,7 @@ Module M2FMain
             End Try
             If ItemStore Is Nothing Then
                 If m2fObject.Parent Is Nothing Then
-                    PerfTimer.Value("m2fObject.Parent Is Nothing [BlackListed Object]", "True")
+                    x0190("m2fObject.Parent Is Nothing [BlackListed Object]", "True")
                     Return False
                 Else
                     Return BlackListedStores.Contains(m2fObject.Parent.StoreID.GetHashCode.ToString)

@@ -67,8 +67,8 @@ Module M2FMetaBewaar
                             If EMail IsNot Nothing Then
                                 EMail.RemoveAtts = .RemoveAttachments
                                 'Check for "MailToFileAttachments.html":
-                                For i As Integer = EMail.OlMailRef.Attachments.Count To 1 Step -1
-                                    If (StrComp(EMail.OlMailRef.Attachments(i).FileName, "MailToFileAttachments.html", CompareMethod.Text) = 0) Then
+                                For i As Integer = EMail.OLMail.Attachments.Count To 1 Step -1
+                                    If (StrComp(EMail.OLMail.Attachments(i).FileName, "MailToFileAttachments.html", CompareMethod.Text) = 0) Then
                                         MsgBox(LanReg.LAN().ResString(52, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
                                         Exit Sub
                                     End If
@@ -125,8 +125,8 @@ Module M2FMetaBewaar
 
                     DeleteAllUserProps(EMail)
 
-                    If EMail.OlMailRef IsNot Nothing Then
-                        DeleteAllOutlookMailProps(EMail.OlMailRef)
+                    If EMail.OLMail IsNot Nothing Then
+                        DeleteAllOutlookMailProps(EMail.OLMail)
 
                     End If
 

@@ -273,9 +273,9 @@ Module ManyToFile
                                 ' file, the item stays in Outlook.
                                 If oEmail2F.RemoveFromOL Then
                                     If FileFound(MsgFile) Then
-                                        If Not oEmail2F.x0383 Is Nothing Then
+                                        If Not oEmail2F.OLMail Is Nothing Then
                                             Try
-                                                oEmail2F.x0383.Delete()
+                                                oEmail2F.OLMail.Delete()
                                             Catch ex As Exception
                                                 ' niets
                                             End Try
@@ -455,8 +455,8 @@ L0:
         Try
             Try
                 ' false possitives due to timezones. Code appears to be healthy, situation at the time of writing not.
-                If OLM2FItem.x0383.SentOn <= Now.AddDays(1) Then
-                    Return Format(OLM2FItem.x0383.SentOn, "yyyyMMdd")
+                If OLM2FItem.OLMail.SentOn <= Now.AddDays(1) Then
+                    Return Format(OLM2FItem.OLMail.SentOn, "yyyyMMdd")
                 End If
             Catch ex As Exception
             End Try
@@ -468,7 +468,7 @@ L0:
             Catch ex As Exception
             End Try
             Try
-                Return Format(OLM2FItem.x0383.ReceivedTime, "yyyyMMdd")
+                Return Format(OLM2FItem.OLMail.ReceivedTime, "yyyyMMdd")
             Catch ex As Exception
             End Try
             Try
@@ -476,7 +476,7 @@ L0:
             Catch ex As Exception
             End Try
             Try
-                Return Format(CObj(OLM2FItem.x0383).CreatedTime, "yyyyMMdd")
+                Return Format(CObj(OLM2FItem.OLMail).CreatedTime, "yyyyMMdd")
             Catch ex As Exception
             End Try
             Return Format(Now, "yyyyHHmm")
@@ -511,7 +511,7 @@ L0:
                 If m_ErrorLogFile = "" Then
                     ' The name holds day and month unpadded, then hour, minute and second padded
                     ' to two digits, as "D-M HH-mm-ss".
-                    m_ErrorLogFile = MailToFilePad.GetLogDir() & LogName & " " & Day(Now).ToString & "-" & Month(Now).ToString & " " & Hour(Now).ToString(New String("0"c, 2)) & "-" & Minute(Now).ToString(New String("0"c, 2)) & "-" & Second(Now).ToString(New String("0"c, 2)) & ".log"
+                    m_ErrorLogFile = MailToFilePad.GetLogDir() & LogName & " " & DateAndTime.Day(Now).ToString & "-" & Month(Now).ToString & " " & Hour(Now).ToString(New String("0"c, 2)) & "-" & Minute(Now).ToString(New String("0"c, 2)) & "-" & Second(Now).ToString(New String("0"c, 2)) & ".log"
                 End If
                 m_ErrorLogManyToF = My.Computer.FileSystem.OpenTextFileWriter(m_ErrorLogFile, True)
             End If
@@ -537,7 +537,7 @@ L99:
         Return False
     End Function
 
-    Friend Function InitMeta(ByVal SaveAtts As Boolean, ByVal CStyle As PublicValues.x0778, ByVal CurrDir As String) As mcInterface.FCMeta
+    Friend Function InitMeta(ByVal SaveAtts As Boolean, ByVal CStyle As PublicValues.x0778, Optional ByVal CurrDir As String = "") As mcInterface.FCMeta
         Dim Meta As mcInterface.FCMeta = Nothing
 
         Meta.ItemSending = False

@@ -77,7 +77,7 @@ Friend Module MenuBarMgr
             ' The license check runs each time the spec is built, with ShowPopup set to False. The
             ' tooltip therefore reflects the license state when the menu is built, not when the
             ' button is later hovered.
-            If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
+            If M2FLib.MailToFileLicense(False) = 8 Then
                 .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
                 .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
@@ -99,7 +99,7 @@ Friend Module MenuBarMgr
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption   'D
             ' This is the same license-dependent tooltip as on the File-menu button. Keep the
             ' three MailToFile specs in step.
-            If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
+            If M2FLib.MailToFileLicense(False) = 8 Then
                 .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
                 .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
@@ -117,7 +117,7 @@ Friend Module MenuBarMgr
             .PictureIndex = 100                'E
             .Ranking = 4              ' './ Volgorde in menubalk 
             .Style = Microsoft.Office.Core.MsoButtonStyle.msoButtonIconAndCaption   'D
-            If M2FLib.MailToFileLicense(ShowPopup:=False) = 8 Then
+            If M2FLib.MailToFileLicense(False) = 8 Then
                 .Tooltip = LanReg.LAN.ResString(114, ILang.ResStringType.RSCaptions) '"Maak een correspondentie-item"
             Else
                 .Tooltip = LanReg.LAN.ResString(80, ILang.ResStringType.RSCaptions) '"Kijk hoe je sneller e-maildossiers maakt"
@@ -289,7 +289,7 @@ Friend Module MenuBarMgr
             End If
             M2FMenCaption = S
         Catch ex As Exception
-            PublicValues.ShowError(ex.Message, "M2FMenCaption")
+            PublicValues.x0187(ex.Message, "M2FMenCaption")
             M2FMenCaption = M2FMenDefaultCaption
         End Try
     End Function

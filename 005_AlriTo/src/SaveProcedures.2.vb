@@ -444,7 +444,7 @@ Partial Module SaveProcedures
                     sHtmlFileNameWithPath = CreateHtmlFileForAttachments(AttFullnames, MyCurrentMAD.FilePath)
 
                     'MailItem By Reference because of AttachmentExtra
-                    If MailItem Is Nothing Then MailItem = EMail.MailObject
+                    If MailItem Is Nothing Then MailItem = EMail.OriginalOLItem
                     ' MailItem is late-bound (Object), so Attachments and Count are resolved at
                     ' run time.
                     If Meta.FCCommon.RemoveAttachments And MailItem.attachments.count > 0 Then

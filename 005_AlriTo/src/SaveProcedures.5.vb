@@ -52,7 +52,7 @@ Partial Module SaveProcedures
             Dim SF As String
 
             With M2FItem
-                If M2FItem.Status = M2F_Mail.M2F_MailStatus.Outgoing Then
+                If M2FItem.MailStatus = M2F_Mail.M2F_MailStatus.Outgoing Then
                     SF = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, REG().PrefixOutBeforeSubjectIDString, REG().PrefixOutBeforeSubjectValueDefault)
                 Else
                     SF = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, REG().PrefixInBeforeSubjectIDString, REG().PrefixInBeforeSubjectValueDefault)
@@ -293,7 +293,7 @@ Partial Module SaveProcedures
             Dim OK_Objectid As String = ""
             ' The entry id is taken before the inspector is closed, so the item can be fetched
             ' again below if M2FItem is no longer set.
-            If M2FItem.OLMailItem Is Nothing Then OK_Objectid = M2FItem.R_EntryID Else OK_Objectid = M2FItem.OLMailItem.EntryID
+            If M2FItem.OLMail Is Nothing Then OK_Objectid = M2FItem.R_EntryID Else OK_Objectid = M2FItem.OLMail.EntryID
 
             Dim Insp As Outlook.Inspector = GetInspector(M2FItem)
             If Insp Is Nothing Then
@@ -382,9 +382,9 @@ Partial Module SaveProcedures
                         DestFldr = GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail, StoreId, True)
                     Else
                         dbgstr &= "u"
-                        If Not M2FItem.OLMailItem Is Nothing Then
+                        If Not M2FItem.OLMail Is Nothing Then
                             'Normal
-                            DestFldr = M2FItem.OLMailItem.Parent
+                            DestFldr = M2FItem.OLMail.Parent
                         End If
                     End If
                 End If
@@ -463,8 +463,8 @@ Partial Module SaveProcedures
                         newSubject = .OutlookSubject
                         If newSubject <> .MySubject(False) Then
                             dbgstr &= "z"
-                            .OLMailItem.Subject = .MySubject(False)
-                            x0189("MailItem Subject Changed into '" & .OLMailItem.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            .OLMail.Subject = .MySubject(False)
+                            x0189("MailItem Subject Changed into '" & .OLMail.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                 End Select
 

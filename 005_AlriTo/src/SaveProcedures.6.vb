@@ -147,7 +147,7 @@ Partial Module SaveProcedures
             End If
             Return MyStoreID
         Catch ex As Exception
-            ErrR(ex.Message, "")
+            x0187(ex.Message, "")
             Return CheckStoreID_Err
         Finally
             LogHashCode("CheckStoreID (" & Result & ")", False)
@@ -277,7 +277,7 @@ ReturnError:
             AttList = Nothing
             Return EMail.MyAttachments
         Catch ex As Exception
-            ErrR(ex.Message, "")
+            x0187(ex.Message, "")
             ' On error the caller gets a new empty list, not EMail.MyAttachments.
             Return New List(Of M2F_Attachment)
         Finally
@@ -334,7 +334,7 @@ ReturnError:
             x0190("CalcSingleAttachment.Status", A1.Status.ToString)
             Return A1
         Catch ex As Exception
-            ErrR(ex.Message, "")
+            x0187(ex.Message, "")
             A1.Filename = ""
             A1.OriginalName = ""
             A1.Status = M2F_Attachment.AttachmentSaveIO.IOError
@@ -348,7 +348,7 @@ ReturnError:
             If M2FMail Is Nothing Then Return ""
             Return AddRecipientAddress(M2FMail, M2FMail.MyTo(False))
         Catch ex As Exception
-            ErrR(ex.Message, "GetToFormat")
+            x0187(ex.Message, "GetToFormat")
             Return ""
         End Try
     End Function
@@ -357,7 +357,7 @@ ReturnError:
             If EMail Is Nothing Then Return ""
             Return AddRecipientAddress(EMail, EMail.MyCC(False))
         Catch ex As Exception
-            ErrR(ex.Message, "GetCCFormat")
+            x0187(ex.Message, "GetCCFormat")
             Return ""
         End Try
     End Function
@@ -366,7 +366,7 @@ ReturnError:
             If EMail Is Nothing Then Return ""
             Return AddRecipientAddress(EMail, EMail.MyBCC(False))
         Catch ex As Exception
-            ErrR(ex.Message, "GetBCCFormat")
+            x0187(ex.Message, "GetBCCFormat")
             Return ""
         End Try
     End Function
@@ -434,7 +434,7 @@ ReturnError:
             End If
             Return CalcAddress
         Catch ex As Exception
-            ErrR(ex.Message, "AddRecipientAddress")
+            x0187(ex.Message, "AddRecipientAddress")
             Return RecipientName
         End Try
     End Function
@@ -449,7 +449,7 @@ ReturnError:
             End If
             Return naam2
         Catch ex As Exception
-            ErrR(ex.Message, "JoinM2F")
+            x0187(ex.Message, "JoinM2F")
             Return Naam
         End Try
     End Function
@@ -461,7 +461,7 @@ ReturnError:
             Dim result As String = Trim(Joined)
             Return result
         Catch ex As Exception
-            ErrR(ex.Message, "GetFromFormat")
+            x0187(ex.Message, "GetFromFormat")
             Return ""
         End Try
     End Function
@@ -487,7 +487,7 @@ ReturnError:
             x0190("GetAttachmentsFormat", Result)
             Return Result
         Catch ex As Exception
-            ErrR(ex.Message, "GetAttachmentsFormat")
+            x0187(ex.Message, "GetAttachmentsFormat")
             Return ""
         End Try
     End Function
@@ -522,7 +522,7 @@ ReturnError:
             End If
             Return S
         Catch ex As Exception
-            ErrR(ex.Message, "GetSenderName [M2F_Mail]")
+            x0187(ex.Message, "GetSenderName [M2F_Mail]")
             Return ""
         End Try
     End Function
@@ -552,7 +552,7 @@ ReturnError:
             x0190("Return Value", S)
             Return S
         Catch ex As Exception
-            ErrR(ex.Message, "")
+            x0187(ex.Message, "")
             Return ""
         Finally
             LogHashCode("GetSenderAddress", False)
@@ -565,7 +565,7 @@ ReturnError:
         ' With no name and no address, the result is common resource string 12. If that is empty,
         ' the current user's address is used.
         If Name Like "" And Address Like "" Then
-            If Name Like "" Then Name = GetLanguage().ResString(12, ILang.ResStringType.RSCommon, Nothing)
+            If Name Like "" Then Name = LAN().ResString(12, ILang.ResStringType.RSCommon, Nothing)
             If Name Like "" Then Name = EmailBewerkingen.GetSafeCurrentUser.Address
             Return Name
         ElseIf Name Like "" Then

@@ -130,7 +130,7 @@ Partial Module SaveProcedures
             signClose = EMail.Settings.SignClose
             Dim mPrefix As String
             mPrefix = ""
-            If EMail.MySelf(False) = M2F_Mail.M2F_MailStatus.Outgoing Then
+            If EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing Then
                 suffix += "b"
                 ' Like "" matches only an empty string, so the configured sign is used only when
                 ' no override is set.
@@ -311,7 +311,7 @@ Partial Module SaveProcedures
             ' A configured replacement name takes precedence over both sender and recipients.
             If Meta.FCCommon.NameMailChange And Meta.FCCommon.NameMailNew <> "" Then
                 myMail_To = myMsgFromPart & FilterName(Meta.FCCommon.NameMailNew)
-            ElseIf EMail.MySelf(False) = M2F_Mail.M2F_MailStatus.Outgoing Then
+            ElseIf EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing Then
                 suffix += "q"
                 myMail_To = myMsgFromPart & MyJoin(myRecips, ",")
             Else
@@ -365,7 +365,7 @@ Partial Module SaveProcedures
                 ' The sender/recipient part is rebuilt with a limit from min of a third of MaxLen
                 ' and its current length. A MaxLen of 90 gives 30.
                 MaxSndRcp = min(Int(MaxLen / 3), Len(myMail_To))
-                myMail_To = myMsgFromPart & ShrinkIt(EMail.MySender(False), myRecips, EMail.MySelf(False) = M2F_Mail.M2F_MailStatus.Outgoing, MaxSndRcp)
+                myMail_To = myMsgFromPart & ShrinkIt(EMail.MySender(False), myRecips, EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing, MaxSndRcp)
                 myMail_To = Replace(myMail_To, ";", ",")
                 myMail_To = FilterName(myMail_To)
                 myMail_To = signOpen & myMail_To & signClose

@@ -106,10 +106,10 @@ Partial Module SaveProcedures
             Dim FullNameCharNumber%
             NewFullName = FullName
 
-            TraceProcedure("SafeDeleteFile", True)
+            x0188("SafeDeleteFile", True)
             If Not File.Exists(FullName) Then
                 ' If Not file.exists(FullName), so file does NOT exist, so save
-                TraceValue("If Not file.exists(FullName), so file does NOT exist, so save", "True")
+                x0190("If Not file.exists(FullName), so file does NOT exist, so save", "True")
                 SafeDeleteFile = True
                 Exit Function
             End If
@@ -128,11 +128,11 @@ Partial Module SaveProcedures
             ' First look for earlier save files with different date/time
             NewFullName = Dir(FilePath & CurrBaseName & "*" & CurrType, FileAttribute.Normal)
             Do While NewFullName <> ""
-                TraceValue("FName", NewFullName)
+                x0190("FName", NewFullName)
                 MailID = DSO21Properties.GetCustomPropertyFromFile(FilePath & NewFullName, "MailID")
                 InternalID = DSO21Properties.GetCustomPropertyFromFile(FilePath & NewFullName, "InternalID")
-                TraceValue("MailID (from msg file)", MailID)
-                TraceValue("InternalID (from msg file)", InternalID)
+                x0190("MailID (from msg file)", MailID)
+                x0190("InternalID (from msg file)", InternalID)
                 ' One mail can have several attachments with equal basename (thus only different by the sign-part)
 
                 ' CurrSelect is the sign as used when a previous file with the existing name is found
@@ -187,14 +187,14 @@ Partial Module SaveProcedures
             x0187(ex.Message, "")
             SafeDeleteFile = False
         Finally
-            TraceProcedure("SafeDeleteFile", False)
+            x0188("SafeDeleteFile", False)
         End Try
     End Function
 
     Private Function ShrinkIt(Sender As String, Receivers As List(Of String), ByRef Outgoing As Boolean,
                               Optional ByRef MaxLen As Short = 10) As String
         Dim tmpErrorStr As String = "a"
-        TraceProcedure("ShrinkIt", True)
+        x0188("ShrinkIt", True)
         Try
             Dim SpacePos, ReceiversLength As Short, i As Integer, ShrinkState As EmailBewerkingen.Shrink
             Dim MoreReceivers As Boolean
@@ -259,9 +259,9 @@ Partial Module SaveProcedures
 
             tmpErrorStr = tmpErrorStr & "f"
 
-            TraceValue("Edit_ReceiversLength", ReceiversLength.ToString)
-            TraceValue("LBound(Edit_Receivers)", LBound(TmpStr, 1).ToString)
-            TraceValue("UBound(Edit_Receivers)", UBound(TmpStr, 1).ToString)
+            x0190("Edit_ReceiversLength", ReceiversLength.ToString)
+            x0190("LBound(Edit_Receivers)", LBound(TmpStr, 1).ToString)
+            x0190("UBound(Edit_Receivers)", UBound(TmpStr, 1).ToString)
             For i = LBound(TmpStr, 1) To UBound(TmpStr, 1)
                 If i - LBound(TmpStr, 1) <= UBound(TmpStr, 1) Then
                     TmpStr(i) = Receivers(i - LBound(TmpStr, 1))
@@ -368,7 +368,7 @@ Partial Module SaveProcedures
             End If
             Return Sender
         Finally
-            TraceProcedure("ShrinkIt", False)
+            x0188("ShrinkIt", False)
         End Try
     End Function
 

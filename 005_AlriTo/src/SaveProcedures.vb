@@ -55,7 +55,7 @@ Partial Module SaveProcedures
                 If Not pDirectSend Then
                     ' Unless sending directly, the sent copy goes to the temporary sent-items
                     ' folder for later filing.
-                    Mail.SaveSentMessageFolder = PublicValues.gM2FTempFolder.SentItems
+                    Mail.SaveSentMessageFolder = PublicValues.x0747.GetOLMailTempFolder()
                 End If
                 MerkerHash = MerkerHash & "5"
                 x0190("x0085.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)
@@ -104,7 +104,7 @@ Partial Module SaveProcedures
             Else
                 'Mail was saved in the mail-store, the normal way
                 ' - copy the modified data from the mail to meta
-                If pMerkel And (Mail.Status = M2F_Mail.M2F_MailStatus.Outgoing) Then
+                If pMerkel And (Mail.MailStatus = M2F_Mail.M2F_MailStatus.Outgoing) Then
                     Meta.FCCommon.RemoveAttachments = Mail.RemoveAtts
                     Meta.FCCommon.SaveAtt = Mail.SaveMailAtts
                     Meta.FCCommon.NameMailChange = Mail.ChangeName

@@ -379,7 +379,7 @@ Friend Module StringManipulations
             End If
 
         Catch ex As Exception
-            PublicValues.ErrorToString(ex.Message, "RemoveFromNew")
+            PublicValues.x0187(ex.Message, "RemoveFromNew")
             RemoveFromNew = Source
         End Try
 
@@ -443,7 +443,7 @@ Friend Module StringManipulations
 
             FilterName = SName
         Catch ex As Exception
-            PublicValues.ErrorToString(ex.Message, "FilterName")
+            PublicValues.x0187(ex.Message, "FilterName")
             Return SNameIn
         End Try
     End Function
@@ -470,7 +470,7 @@ Friend Module StringManipulations
 
             MyReplace = Postemp
         Catch ex As Exception
-            PublicValues.ErrorToString(ex.Message, "MyReplace")
+            PublicValues.x0187(ex.Message, "MyReplace")
             Return Source
         End Try
     End Function
@@ -519,7 +519,7 @@ Friend Module StringManipulations
             End If
             Return SW.Split({" "c})
         Catch ex As Exception
-            PublicValues.ErrorToString(ex.Message, "ReplaceInvalidWordASCII")
+            PublicValues.x0187(ex.Message, "ReplaceInvalidWordASCII")
             Return InitialValue.Split({" "c})
         End Try
 
@@ -687,7 +687,7 @@ Friend Module StringManipulations
 
             Return sPath
         Catch ex As Exception
-            PublicValues.ErrorToString(ex.Message, "GetShortenedPath")
+            PublicValues.x0187(ex.Message, "GetShortenedPath")
             Return sPath
         End Try
     End Function

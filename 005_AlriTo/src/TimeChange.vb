@@ -5,7 +5,7 @@ Friend Module TimeChange
     ''' </summary>
     Public Function DateToSortableString(ByRef InputDate As DateTime) As String
         DateToSortableString = Year(InputDate) & VoorloopVullen(Month(InputDate), 0, 2) &
-            VoorloopVullen(Day(InputDate), 0, 2) & VoorloopVullen(Hour(InputDate), 0, 2) &
+            VoorloopVullen(DateAndTime.Day(InputDate), 0, 2) & VoorloopVullen(Hour(InputDate), 0, 2) &
             VoorloopVullen(Minute(InputDate), 0, 2) & VoorloopVullen(Second(InputDate), 0, 2)
     End Function
     '

@@ -284,7 +284,7 @@ Module WindowAPICalls
             GetWindowHandle = hWnd
 
         Catch ex As Exception
-            ErrorR(ex.Message)
+            x0187(ex.Message)
             ' On an exception the handle found so far is returned, which may be 0.
             GetWindowHandle = hWnd
         Finally
@@ -325,7 +325,7 @@ Module WindowAPICalls
             Return 0
 
         Catch ex As Exception
-            ErrorR(ex.Message, "GetWindowHandle2")
+            x0187(ex.Message, "GetWindowHandle2")
             Return 0
         End Try
 
@@ -368,7 +368,7 @@ Module WindowAPICalls
 
 
         Catch ex As Exception
-            ErrorR(ex.Message, "GetWindowHandle3")
+            x0187(ex.Message, "GetWindowHandle3")
             Return Nothing
         Finally
             x0188("GetWindowHandle3", False)
@@ -392,7 +392,7 @@ Module WindowAPICalls
             Next
 
         Catch ex As Exception
-            ErrorR(ex.Message)
+            x0187(ex.Message)
         Finally
             x0188("ListOpenOLWindows", False)
         End Try
@@ -422,14 +422,14 @@ Module WindowAPICalls
                 x0189("=> Now activating window " & LogHandle(hWnd))
                 ' The Finally block always resets SkipAsyncLogging to False, even when this call
                 ' did not set it.
-                If SkipLogging Then SkipAsyncLogging = True
+                If SkipLogging Then x0669 = True
                 APIs.SetActiveWindow(hWnd)
             End If
 
         Catch ex As Exception
-            ErrorR(ex.Message, "ActivateWindow")
+            x0187(ex.Message, "ActivateWindow")
         Finally
-            SkipAsyncLogging = False
+            x0669 = False
         End Try
 
     End Sub
@@ -453,7 +453,7 @@ Module WindowAPICalls
 
 errhandler:
 
-        ErrorR(Err.Description, Err.Number)
+        x0187(Err.Description, Err.Number)
         Return False
 
     End Function
@@ -533,7 +533,7 @@ errhandler:
             Return "??"
 
         Catch ex As Exception
-            ErrorR(ex.Message, "GetWindowCaption2")
+            x0187(ex.Message, "GetWindowCaption2")
             Return "??"
         End Try
 

@@ -52,7 +52,7 @@ Public Class clsAutoArchive
             If m_WordTemplatesPath.Trim = "" Then
                 m_WordTemplatesPath = M2FLib.GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True, "\")
             End If
-            PublicValues.SetTraceValue("m_WordTemplatesPath", m_WordTemplatesPath)
+            PublicValues.x0190("m_WordTemplatesPath", m_WordTemplatesPath)
             'go thru the saved rules
             Try
                 m_OK = False
@@ -68,7 +68,7 @@ Public Class clsAutoArchive
                             ' Entries without exactly five fields are skipped, so they never reach
                             ' the grid.
                             If Elements.Count = 5 Then
-                                Row = New Object() {Elements(0), BasicFunctions.StrToBool(Elements(1)), Elements(2), Elements(3), Elements(4)}
+                                Row = New Object() {Elements(0), BasicFunctions.x0629(Elements(1)), Elements(2), Elements(3), Elements(4)}
                             Else
                                 Continue For
                             End If
@@ -95,7 +95,7 @@ Public Class clsAutoArchive
                 If CInt(sInterval) < 1 Then sInterval = "60"
                 NumericUpDown.Value = CInt(sInterval)
                 EnableRuleExecutionButtons()
-                If chkExecAtStartup.Checked Then PublicValues.OLEventHandlers.GetOLActiveIExplorers(False)(0).TimerStarted = True
+                If chkExecAtStartup.Checked Then PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
             Catch ex As Exception
                 PublicValues.x0187(ex.Message, "Initialize [Rows]")
             End Try
@@ -161,7 +161,7 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveStart_Click(sender As Object, e As EventArgs) Handles btnArchiveStart.Click
         Try
-            With PublicValues.OLEventHandlers.GetOLActiveIExplorers(False)(0)
+            With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
                 .ExecSingleRule = ""
                 .ExecRuleNr = -1
                 .TimerStarted = True
@@ -181,7 +181,7 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveStop_Click(sender As Object, e As EventArgs) Handles btnArchiveStop.Click
         Try
-            PublicValues.OLEventHandlers.GetOLActiveIExplorers(False)(0).TimerStarted = False
+            PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
             btnArchiveStop.Enabled = False
             btnArchiveStart.Enabled = True
             PublicValues.StartAutoArchive = False
@@ -193,9 +193,9 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveSelected_Click(sender As Object, e As EventArgs) Handles btnArchiveSelected.Click
         Try
-            btnArchiveStop.Enabled = PublicValues.OLEventHandlers.GetOLActiveIExplorers(False)(0).TimerStarted
+            btnArchiveStop.Enabled = PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted
             m_OK = True
-            With PublicValues.OLEventHandlers.GetOLActiveIExplorers(False)(0)
+            With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
                 ' MultiSelect is off, so at most one row is selected. With none selected this
                 ' throws and is only logged.
                 .ExecSingleRule = AutoArchive.GetArchiveRule(dgvRules.SelectedRows(0))
@@ -241,7 +241,7 @@ Public Class clsAutoArchive
                     ' Cell indexes follow the grid column order, which must match the rule field
                     ' order.
                     .OutlookFolder = CStr(ArchiveRule.Cells.Item(0).FormattedValue)
-                    .IncludeSubfolders = BasicFunctions.StrToBool(CStr(ArchiveRule.Cells.Item(1).FormattedValue))
+                    .IncludeSubfolders = BasicFunctions.x0629(CStr(ArchiveRule.Cells.Item(1).FormattedValue))
                     .RuleDocumentFolder = CStr(ArchiveRule.Cells.Item(2).FormattedValue)
                     .RuleDocumentName = CStr(ArchiveRule.Cells.Item(3).FormattedValue)
                     .ScheduledDayTime = CStr(ArchiveRule.Cells.Item(4).FormattedValue)

@@ -304,7 +304,7 @@ Public Class clsInfoScreen
         ' the method got, e.g. "FillCaptions (ab)" after a failure in stage c.
         Dim Stap As String = "a"
         Try
-            PublicValues.PerfMonTimer("FillCaptions", True)
+            PublicValues.x0188("FillCaptions", True)
 
             Dim Licensee As String = Trim(LanReg.LAN().ResString(70, ILang.ResStringType.RSCaptions, Nothing)) & " "
             Dim VersionInfo As String
@@ -417,7 +417,7 @@ Public Class clsInfoScreen
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "")
         Finally
-            PublicValues.PerfMonTimer("FillCaptions (" & Stap & ")", False)
+            PublicValues.x0188("FillCaptions (" & Stap & ")", False)
         End Try
     End Sub
 

@@ -247,7 +247,7 @@ Public Class clsManyToFileSP
             Return chkPeriod.Checked.ToString()
         End Get
         Set(value As String)
-            chkPeriod.Checked = StringToBoolean(value)
+            chkPeriod.Checked = x0629(value)
         End Set
     End Property
     ''' <summary>
@@ -508,7 +508,7 @@ Public Class clsManyToFileSP
                 End With
             End If
         Catch ex As Exception
-            ShowError(ex.Message, "FavsSub1")
+            x0187(ex.Message, "FavsSub1")
         End Try
     End Sub
 
@@ -534,7 +534,7 @@ Public Class clsManyToFileSP
                 End With
             End If
         Catch ex As Exception
-            ShowError(ex.Message, "FavsSub2")
+            x0187(ex.Message, "FavsSub2")
         End Try
     End Sub
 
@@ -542,7 +542,7 @@ Public Class clsManyToFileSP
         Try
             FillTextbox()
         Catch ex As Exception
-            ShowError(ex.Message, "favsSub2")
+            x0187(ex.Message, "favsSub2")
         End Try
 
     End Sub
@@ -554,7 +554,7 @@ Public Class clsManyToFileSP
             ' message is shown.
             txtDirectory.Text = favoritePath
         Catch ex As Exception
-            ShowError(ex.Message, "FillTextbox")
+            x0187(ex.Message, "FillTextbox")
         End Try
     End Sub
 

@@ -26,7 +26,7 @@ Public Class clsStatusScreen
             ' Reading Handle creates the window if needed; StatusToForeground uses this stored
             ' value.
             m_hWnd = Handle
-            PublicValues.WriteToStatusBox("m_hWnd", m_hWnd.ToString())
+            PublicValues.x0190("m_hWnd", m_hWnd.ToString())
             Return True
         Catch ex As Exception
             Return False

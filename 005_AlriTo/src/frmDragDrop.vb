@@ -430,7 +430,7 @@ Public Class frmDragDrop
             Dim bSaveAtts As Boolean = Me.chkSaveAtts.Checked
             ' Keeping the items in Outlook selects X0780Eml, otherwise X0779Single; chkSaveAtts is
             ' read separately as bSaveAtts.
-            Dim AttSeparate As PublicValues.M2FAttachmentFiles = CType(IIf(chkKeepInOL.Checked, PublicValues.M2FAttachmentFiles.X0780Eml, PublicValues.M2FAttachmentFiles.X0779Single), PublicValues.M2FAttachmentFiles)
+            Dim AttSeparate As PublicValues.x0778 = CType(IIf(chkKeepInOL.Checked, PublicValues.x0778.x0780, PublicValues.x0778.x0779), PublicValues.x0778)
             ' -1 means no per-drop limit; the in-loop check at the end of each pass only applies
             ' for values above zero.
             Dim strMaxMail As Integer = -1

@@ -918,7 +918,7 @@ Friend Class x0647
             End Try
             t &= "n"
 
-            Dim m_Location As String = ChangeItem.x0383.Parent.FolderPath
+            Dim m_Location As String = ChangeItem.OLMail.Parent.FolderPath
             Dim m_DraftsLocation As String = GetMAPIDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDrafts, ChangeItem.StoreIDOriginal, True).FolderPath
             x0190("Mail folderpath", m_Location)
             x0190("Drafts folderpath", m_DraftsLocation)
@@ -937,7 +937,7 @@ Friend Class x0647
 
             ' A mail that is still unread gets no prompt. So does one that HasUserProperty finds
             ' already carrying UserProp_ArchOK.
-            If ChangeItem.x0383.UnRead Then
+            If ChangeItem.OLMail.UnRead Then
                 t &= "q"
                 x0189("Unread dus wegwezen")
                 System.Windows.Forms.Application.DoEvents()
@@ -947,10 +947,10 @@ Friend Class x0647
                 x0189("(" & UserPrp_ArchOK & " already set)") : Exit Sub
             End If
             x0189("=> USER MSGBOX <=")
-            Dim iReply As MsgBoxResult = MsgBox(LAN().ResString(96, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.YesNoCancel, ChangeItem.x0383.Subject)
+            Dim iReply As MsgBoxResult = MsgBox(LAN().ResString(96, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.YesNoCancel, ChangeItem.OLMail.Subject)
             ' The entry ID is stored whatever the answer, so a second change for the same mail
             ' ends at the entry-ID check above instead of prompting again.
-            m_CI_EntryID = ChangeItem.x0383.EntryID
+            m_CI_EntryID = ChangeItem.OLMail.EntryID
             m_EntryID = m_CI_EntryID : '2 (to prevent from Twice!!!)
             ' Cancel and No both store UserProp_ArchOK: Cancel with an empty value, No with "!".
             ' The loop below only adds "t" to the trace when the property already exists.
