@@ -377,7 +377,7 @@ Module AddInCode
             End If
 
             If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
-            M2FLib.x0245()
+            M2FLib.DisableInlineReplies()
             M2FLib.HideTryNewOutlook()
 
             Dim tempFolder As MAPIFolder
@@ -935,7 +935,7 @@ Module AddInCode
                 ' against FileTitle & FileRef.
                 subjectMatches = fileText Like subject
 
-                receiversMatch = ReceiversMatch(saveInfo.Data.Receivers, receivers)
+                receiversMatch = AddInCode.ReceiversMatch(saveInfo.Data.Receivers, receivers)
                 x0190("x0413", subjectMatches)
                 x0190("x0414", receiversMatch)
                 If subjectMatches And receiversMatch Then
@@ -1229,7 +1229,7 @@ ErrorHandler:
             x0668.TimerReset()
             flow += "e"
 
-            hWnd = GetForegroundWindow()
+            hWnd = GetForegroundWindowHandle()
             flow += "f"
             x0190("GetForegroundWindow", LogHandle(hWnd))
             If hWnd <> 0 Then

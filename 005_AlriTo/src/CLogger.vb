@@ -11,7 +11,7 @@ Public Class CLogger
     End Enum
 
     Private m_Writer As StreamWriter
-    Private ReadOnly m_Timer As New Stopwatch
+    Private ReadOnly m_Timer As New System.Diagnostics.Stopwatch
     Private m_Depth As Integer = 0
     Private ReadOnly m_Lock As New Object
 

@@ -1117,7 +1117,7 @@ ErrHandler:
     ''' </summary>
     Private Sub MakeTemp(ByRef MsgFile As String)
         Try
-            Dim TempFilePath As String = MailToFilePad.GetTempFolder(False, False, "") & "m2f.tmp"
+            Dim TempFilePath As String = MailToFilePad.GetUserFolder(False, False, "") & "m2f.tmp"
             m_TempFile = MsgFile
             If System.IO.File.Exists(TempFilePath) Then System.IO.File.Delete(TempFilePath)
             System.IO.File.Copy(MsgFile, TempFilePath)

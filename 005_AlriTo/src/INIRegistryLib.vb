@@ -50,6 +50,8 @@ Module INIRegistryLib
         FileOpen_USER_SETTINGS
         UsersMailToFile_SETTINGS
         MailToFile_root
+        AlleVik_SETTINGS = MailToFile_SETTINGS
+        AlleVik_USER_SETTINGS = MailToFile_USER_SETTINGS
     End Enum
 
     ''' <summary>

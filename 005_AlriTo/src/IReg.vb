@@ -3751,7 +3751,7 @@ Public Class IReg
         Get
             ' The file name is appended directly to the result of GetPath, which therefore has to
             ' end with a path separator.
-            Return MailToFilePad.GetPath(False, False, "") & "MailToFile.mdb"
+            Return MailToFilePad.GetUserFolder(False, False, "") & "MailToFile.mdb"
         End Get
     End Property
 

@@ -388,7 +388,7 @@ Module InspectorControl
         Try
             PublicValues.x0188("PreviousActiveOLWindow", True)
             ' Test whether "PreviousActiveOLWindow" is indeed an Outlook window
-            PreviousWindow = CType(APIs.GetForegroundWindow(), Integer)
+            PreviousWindow = CType(ObvoTor.APIs.GetForegroundWindow(), Integer)
             MyResult = PublicValues.OLHandles().InHandles(PreviousWindow)
             PreviousWindowCaption = WindowAPICalls.GetWindowCaption(PreviousWindow)
             PublicValues.x0190("PreviousWindow", PreviousWindow.ToString & " [" & PreviousWindowCaption & "]")

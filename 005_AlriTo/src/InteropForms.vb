@@ -1666,7 +1666,7 @@ Err_Handler:
    ''' </summary>
    Private Sub SetForegroundWindowSafe(ByRef hWnd As Integer)
       On Error GoTo Err_Handler
-      APICalls.SetForegroundWindow(hWnd)
+      ObvoTor.APIs.SetForegroundWindow(hWnd)
       Exit Sub
 Err_Handler:
       PublicValues.x0668.ErrorR(Err.Description, Err.Number)

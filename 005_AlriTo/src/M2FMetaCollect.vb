@@ -841,7 +841,7 @@ Module M2FMetaCollect
     End Function
     Friend Function GetM2FShortcutFolder() As String
         Try
-            Dim DefaultDir As String = MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue())
+            Dim DefaultDir As String = MailToFilePad.GetUserFolder(False, True, MailToFilePad.GetSendDirValue())
             DefaultDir = GoodPath(DefaultDir, True, "\") & "Shortcuts\"
             If My.Computer.FileSystem.DirectoryExists(DefaultDir) = False Then
                 Try
@@ -884,7 +884,7 @@ Module M2FMetaCollect
                     PublicValues.x0187(ex.Message, "Create directory '" & DefaultDir & "'")
                     ' This fallback folder is not created here. If it does not exist, the check
                     ' after UNC conversion returns "".
-                    DefaultDir = GoodPath(MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue()), True, "\") & "Tmp\"
+                    DefaultDir = GoodPath(MailToFilePad.GetUserFolder(False, True, MailToFilePad.GetSendDirValue()), True, "\") & "Tmp\"
                 End Try
             End If
 
@@ -917,7 +917,7 @@ Module M2FMetaCollect
 
         Try
             PubDir = GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), True, "\") & "MailToFile\SavedFiles\"
-            ShoDir = MailToFilePad.GetAppData(False, True, MailToFilePad.GetSendDirValue())
+            ShoDir = MailToFilePad.GetUserFolder(False, True, MailToFilePad.GetSendDirValue())
             ShoDir = GoodPath(ShoDir, True, "\") & "SavedFiles\"
 
             If Directory.Exists(PubDir) Then

@@ -12,7 +12,10 @@ Namespace Global.ObvoTor
         Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
         End Function
         <DllImport("user32.dll")>
-        Public Function GetForegroundWindow() As Integer
+        Public Function GetForegroundWindow() As IntPtr
+        End Function
+        <DllImport("user32.dll")>
+        Public Function SetForegroundWindow(ByVal hWnd As Integer) As Boolean
         End Function
         <DllImport("user32.dll", CharSet:=CharSet.Auto)>
         Public Function GetWindowText(ByVal hWnd As Integer, ByVal lpString As StringBuilder, ByVal nMaxCount As Integer) As Integer

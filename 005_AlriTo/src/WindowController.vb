@@ -9,6 +9,6 @@ Module WindowController
 	
 	Public Function GetForegroundHandle() As Integer
 		' The window handle is narrowed from IntPtr to a 32-bit Integer before it is returned.
-		GetForegroundHandle = APIs.GetForegroundWindow.ToInt32
+		GetForegroundHandle = ObvoTor.APIs.GetForegroundWindow.ToInt32
 	End Function
 End Module

@@ -184,7 +184,7 @@ Public Class clsInfoScreen
                 ' The path is concatenated directly, so GetLogDirectory must return a trailing
                 ' separator. The old log is deleted so that the append-mode writer below starts an
                 ' empty file.
-                Dim fi As FileInfo = New FileInfo(MailToFilePad.GetLogDirectory(False, False, "") + "XmlInfo.log")
+                Dim fi As FileInfo = New FileInfo(MailToFilePad.GetUserFolder(False, False, "") + "XmlInfo.log")
 
                 If (fi.Exists) Then
                     fi.Delete()

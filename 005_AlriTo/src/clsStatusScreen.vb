@@ -104,7 +104,7 @@ Public Class clsStatusScreen
         ' 2.
         If CLng((Now() - m_StatusUpdatedDateTime).TotalSeconds) > 1 Then
             If Not m_Activated Then
-                APICalls.SetForegroundWindow(Me.m_hWnd)
+                ObvoTor.APIs.SetForegroundWindow(Me.m_hWnd)
                 m_StatusUpdatedDateTime = Now()
                 m_Activated = True
             End If

@@ -405,7 +405,7 @@ Friend Class x0647
             x0189("OLMainScreenSaveAsFile_Click vanuit Explorer " & GetExplorerInfo(m_ExplorerID))
             x0190("x0747.GetActiveExplorer", x0747.GetActiveExplorer.ToString)
             If Not EindDatumBereikt() Then AddInCode.x0271()
-            x0189("Foregroundwindow after x0271 = " & GetForegroundWindow().ToString())
+            x0189("Foregroundwindow after x0271 = " & GetForegroundWindowHandle().ToString())
         Catch ex As Exception
             x0187(ex.Message)
         Finally
