@@ -93,6 +93,14 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Public Event ItemSend As ApplicationEvents_11_ItemSendEventHandler
 
+        ''' <summary>The Outlook that runs on this machine (the one made last), for the objects that
+        ''' reach it without being handed it.</summary>
+        Friend Shared Property Running As Application
+
+        Public Sub New()
+            Running = Me
+        End Sub
+
         Public ReadOnly Property Session As [NameSpace]
             Get
                 If m_Session Is Nothing Then m_Session = New [NameSpace](Me)
