@@ -248,7 +248,7 @@ Friend Module Conversions
     End Function
 
 
-    Private Function JoinList(ByVal AList As List(Of String), ByVal Separator As String) As String
+    Friend Function JoinList(ByVal AList As List(Of String), ByVal Separator As String) As String
         Try
 
             Dim S As String = ""

@@ -932,7 +932,7 @@ ErrHandler:
                 End If
                 ' Runs after the reassignment above: the title is replaced by the derived name
                 ' whenever the cleaned title differs from it, ignoring case.
-                If StrComp(Trim(StringManipulations.FilterFileASCII(SaveProcedures.FixTitle(Props.DP_Title))), Bestandsnaam, CompareMethod.Text) Then Props.DP_Title = Bestandsnaam
+                If StrComp(Trim(StringManipulations.FilterFileASCII(StringManipulations.FilterName(Props.DP_Title))), Bestandsnaam, CompareMethod.Text) Then Props.DP_Title = Bestandsnaam
                 ' Still empty only when title, subject and derived name are all empty. The text
                 ' before the first marker found, tried in this order, is used, so Offer SENT_TO x
                 ' gives Offer.

@@ -145,7 +145,7 @@ Module EFLibrary
         Dim nLoc As Integer
 
         ' Locate the first example of the "null" character.
-        nLoc = InStr(OriginalString, Chr$(0))
+        nLoc = InStr(OriginalString, Chr(0))
 
         ' If found then return the string to the left of
         ' the null character; otherwise you've been passed

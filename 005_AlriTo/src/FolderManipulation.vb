@@ -155,7 +155,7 @@ Module FolderManipulation
     End Function
     Friend Function getMAPI() As Outlook.NameSpace
         Try
-            Return thisAddIn.Application.GetNamespace("MAPI")
+            Return x0747.Application.GetNamespace("MAPI")
         Catch ex As Exception
             x0187(ex.Message, "GetMAPI")
             Return Nothing
@@ -199,7 +199,7 @@ Module FolderManipulation
                 End If
             End If
             ' The outcome is logged only once, and not before LogEnable exists.
-            If Not bRDOSessionPosted AndAlso LogEnable IsNot Nothing Then
+            If Not bRDOSessionPosted AndAlso x0668 IsNot Nothing Then
                 sk &= "f"
                 If m_RDOSess Is Nothing Then
                     x0187("RDOSession NOT succeeded!")

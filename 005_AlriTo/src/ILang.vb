@@ -46,7 +46,7 @@ Public Class ILang
 		End Get
 	End Property
 
-	Public ReadOnly Property ResString(ByVal Nr As Short, ByVal ResType As ResStringType, Optional ByVal Tokens As Object = Nothing) As String
+	Public ReadOnly Property ResString(ByVal Nr As Short, Optional ByVal ResType As ResStringType = ResStringType.RSCaptions, Optional ByVal Tokens As Object = Nothing) As String
 		Get
 			ResString = GetResString(m_CurrentLanguage, Nr, ResType, Tokens)
 		End Get

@@ -582,9 +582,9 @@ Module INIRegistryLib
             Dim SectionName = ""
             ' A RegKey outside these three cases returns "".
             Select Case M2FSection
-                Case RegKey.Settings : SectionName = REG().StrRegSection
-                Case RegKey.User_Settings : SectionName = REG().StrRegUserSection
-                Case RegKey.Email_Info : SectionName = REG().StrRegInfoSection
+                Case IReg.RegKey.Settings : SectionName = REG().StrRegSection
+                Case IReg.RegKey.User_Settings : SectionName = REG().StrRegUserSection
+                Case IReg.RegKey.Email_Info : SectionName = REG().StrRegInfoSection
             End Select
 
             Return SectionName

@@ -2154,7 +2154,7 @@ Public Class IReg
         Get
             ' The text comes from the language resources, so the default follows the resource
             ' language in effect when SubForPathIn is first read. That property caches the result.
-            Return LanReg.LAN.ResString(RSConstants(), 28)
+            Return LanReg.LAN.ResString(28, ILang.ResStringType.RSConstants)
         End Get
     End Property
     Public ReadOnly Property SubForPathOutIDString() As String
@@ -2164,7 +2164,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property SubForPathOutValueDefault() As String
         Get
-            Return LanReg.LAN.ResString(RSConstants(), 29)
+            Return LanReg.LAN.ResString(29, ILang.ResStringType.RSConstants)
         End Get
     End Property
 
@@ -2324,7 +2324,7 @@ Public Class IReg
         Get
             ' Label defaults come from the caption resources and follow the language in effect
             ' when first read.
-            Return LanReg.LAN.ResString(RSCaptions(), 100)
+            Return LanReg.LAN.ResString(100, ILang.ResStringType.RSCaptions)
         End Get
     End Property
     Public ReadOnly Property LblKlPrIDString() As String
@@ -2334,7 +2334,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property LblKlPrValueDefault() As String
         Get
-            Return LanReg.LAN.ResString(RSCaptions(), 99)
+            Return LanReg.LAN.ResString(99, ILang.ResStringType.RSCaptions)
         End Get
     End Property
     Public ReadOnly Property LblFldrIDString() As String
@@ -2344,7 +2344,7 @@ Public Class IReg
     End Property
     Public ReadOnly Property LblFldrValueDefault() As String
         Get
-            Return LanReg.LAN.ResString(RSCaptions(), 101)
+            Return LanReg.LAN.ResString(101, ILang.ResStringType.RSCaptions)
         End Get
     End Property
 

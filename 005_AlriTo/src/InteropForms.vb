@@ -439,7 +439,7 @@ Err_Handler:
             End If
 
             ' Waarden
-            .x0175 = REG.x0175
+            .BestandsNaamTaal = REG.ShowLanguage
 
             ' Hoofddialoog
             If Not pSharepoint Then
@@ -450,7 +450,7 @@ Err_Handler:
                .cboSaveScreenValues = Options.ConfigKey2DisplayString(REG.ConfigKeyValue1) & ";" & Options.ConfigKey2DisplayString(REG.ConfigKeyValue3) & ";" & Options.ConfigKey2DisplayString(REG.ConfigKeyValue2) & ";" & Options.ConfigKey2DisplayString(REG.ConfigKeyValue5)
             End If
 
-            If REG.x0175 Then
+            If REG.ShowLanguage Then
                ' The list order must follow the numeric Language values, because the index is
                ' taken straight from LanReg.x0488.Language.
                .cboLanguageValues = "NL;EN;DE;FR;PL"
@@ -1163,7 +1163,7 @@ Err_Handler:
             End If
             Meta.FCOutput.Save = .valSaveMail
             Meta.FCOutput.SaveParent = .valSaveParent
-            Meta.FCOutput.x0429 = .x0429
+            Meta.FCOutput.x0429 = .DontSave
             Meta.FCOutput.Cancel = .Cancel
 
             x0190("Meta.FCCommon.AttMailPath", Meta.FCCommon.AttMailPath)

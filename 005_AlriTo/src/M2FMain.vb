@@ -22,6 +22,7 @@ Module M2FMain
         AlreadySent = 0
         NormalSent = 1
         BackupSent = 2
+        NotSending = AlreadySent ' an item that is filed, not sent
     End Enum
 
 #Region "Nag screen"
@@ -130,7 +131,7 @@ Module M2FMain
             FCMeta.FCInput.Nag = Reclame(CheckExtraFuncties:=True)
             x0189("Meta screen owner is: " & Handle.ToString, CLogger.LogCommandType.StandardLog_Command)
             Interact(FCMeta, (EMail Is Nothing))
-            PerfTimer.TimerReset()
+            x0668.TimerReset()
             Bewaar(FCMeta, Selectie, EMail, tmpParent)
 
             If FCMeta.FCOutput.Save Then
@@ -653,7 +654,7 @@ Module M2FMain
             GetTmpSavedir()
             ' RDO store objects
             RStorecount = RDO_S().Stores.Count
-            Outlookstorecount = AddInInstance.OLApplication.Session.Stores.Count
+            Outlookstorecount = x0747.Application.Session.Stores.Count
 
 
             x0190("RDO_S.Stores.Count", RStorecount.ToString)

@@ -57,12 +57,12 @@ Module M2FMetaBewaar
 
                 'Add Property to archived Item:
                 With Meta.FCCommon
-                    If .AllEmails Then
+                    If .x0590 Then
                         M2FMetaCollect.SetSaveInOLValue(Conversions.BoolToLong(Meta.FCCommon.SaveInOL))
                         M2FMetaCollect.SetSaveAttValue(Meta.FCCommon.SaveAtt)
                     End If
                     If pMerkel Then
-                        If .AllEmails Then
+                        If .x0590 Then
 
                             If EMail IsNot Nothing Then
                                 EMail.RemoveAtts = .RemoveAttachments
@@ -163,7 +163,7 @@ Module M2FMetaBewaar
 
                     DeleteAllUserProps(EMail)
                     EMail.Save(False, False)
-                    AddInCode.Done(EMail, Nothing)
+                    AddInCode.x0288(EMail, Nothing)
 
                 End If
 

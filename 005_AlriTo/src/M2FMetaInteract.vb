@@ -40,7 +40,7 @@ Module M2FMetaInteract
 				' whatever the answer.
 				INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "DateTimeWarning", "True", Microsoft.Win32.RegistryValueKind.String)
 				' No is the default button, and only a No answer stops the filing.
-				Return MsgBox(LanReg.LAN().ResString(204, ILang.ResStringType.RSMsgBoxes, s1, vbCrLf) & vbCrLf & vbCrLf &
+				Return MsgBox(LanReg.LAN().ResString(204, ILang.ResStringType.RSMsgBoxes, New String() {s1, vbCrLf}) & vbCrLf & vbCrLf &
 							  LanReg.LAN().ResString(203, ILang.ResStringType.RSMsgBoxes), vbYesNo + vbDefaultButton2 + vbQuestion _
 							  , "MailToFile") = MsgBoxResult.No
             Else

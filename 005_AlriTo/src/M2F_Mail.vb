@@ -200,6 +200,7 @@ Public Class M2F_Mail
         Dim FromFormat As String
         Dim Extension As String
         Dim Prefix As String
+        Dim AttSupPart As String ' the suffix that makes the name unique, before the extension
     End Structure
 
     Friend Structure SaveInfo_Data
@@ -374,7 +375,7 @@ Public Class M2F_Mail
             ' Saving is skipped when DontSave is set, the item is blacklisted, or SkipCopyAndSave
             ' is on. pSkipSave suppresses just the Save call. A failed save is logged and Make
             ' carries on.
-            If Not DontSave And Not M2FMain.BlackListed(olObject) And Not AddInCode.SkipCopyAndSave Then
+            If Not DontSave And Not M2FMain.BlackListed(olObject) And Not AddInCode.x0307 Then
                 Try
                     lFlow &= "b"
                     x0189("> Saving Object", CLogger.LogCommandType.StandardLog_Command)
@@ -446,7 +447,7 @@ Public Class M2F_Mail
 
             ' Only an existing stored item sets m_MakeCopy. m_RDOItemOriginal and m_RDOItem both
             ' come from the same item, and CopyToTempStore later replaces only m_RDOItem.
-            If Not m_IsNewItem And Not m_IsMsgFile And Not AddInCode.SkipCopyAndSave Then
+            If Not m_IsNewItem And Not m_IsMsgFile And Not AddInCode.x0307 Then
                 Try
                     lFlow &= "g"
                     Me.m_RDOItemOriginal = RDO_S.GetRDOObjectFromOutlookObject(olObject)
@@ -3457,7 +3458,7 @@ Public Class M2F_Mail
                         Flow &= "i"
                         Call x0189("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
 
-                        If Not FileSystemManipulation.ForceRemoveReadOnly(FullName) Then
+                        If Not FileSystemManipulation.x0154(FullName) Then
                             Flow &= "j"
                             Call x0189("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
                         End If

@@ -136,7 +136,7 @@ Module Options
 
             ' The language is applied only when REG().x0175 is set. Changing it also marks the
             ' configuration key as changed.
-            If REG().x0175 Then
+            If REG().ShowLanguage Then
                 KKey = KKey & "q"
                 If LAN.Language <> CbLanguageListIndex Then
                     KKey = KKey & "r"

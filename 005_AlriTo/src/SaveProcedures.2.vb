@@ -275,7 +275,7 @@ Partial Module SaveProcedures
                 ' own destination starts with "https" are left to the upload above.
                 For Each att As M2F_Attachment In attachdestinations
                     If att.Status = M2F_Attachment.AttachmentSaveIO.IOSaved Then
-                        If Not att.Status = M2F_Attachment.AttachmentSaveIO.NONE Then
+                        If Not att.Status = M2F_Attachment.AttachmentSaveIO.IODont Then
                             If Not att.DestinationPath.StartsWith("https") Then
                                 Dim AttSourcePath As String = att.FullName
                                 Dim AttDestinationPath As String = M2FLib.GoodPath(att.DestinationPath, True, "\") & att.Filename

@@ -221,7 +221,7 @@ Partial Module SaveProcedures
     ''' </summary>
     Private Function IsEmptySaveIOArray(ByRef SaveAsArray() As M2F_Attachment.AttachmentSaveIO) As Boolean
         On Error GoTo IsEmpty
-        Dim temp As String = SaveAsArray(LBound(SaveAsArray)).Path
+        Dim temp As String = SaveAsArray(LBound(SaveAsArray)).ToString
         IsEmptySaveIOArray = False
         Exit Function
 IsEmpty:

@@ -90,7 +90,7 @@ Partial Module SaveProcedures
                 .FileName = ConstructFileName(EMail, SaveAsOption.saoMSG, Meta, fldrNr)
                 startTask &= "d"
 
-                AddInCode.ShowSaveStatus(EMail, "1")
+                AddInCode.x0303(EMail, "1")
 
                 CheckAttachments(EMail)
                 ' Only real attachments, or ones whose inline state is unknown or failed, are
@@ -127,7 +127,7 @@ Partial Module SaveProcedures
                     End If
                 Next
 
-                AddInCode.ShowSaveStatus(EMail, "2")
+                AddInCode.x0303(EMail, "2")
 
                 'Doubles verwijderen
                 If Not PublicValues.SkipAttachments Then
@@ -154,13 +154,13 @@ Partial Module SaveProcedures
                     Next
                 End If
 
-                AddInCode.ShowSaveStatus(EMail, "3")
+                AddInCode.x0303(EMail, "3")
 
                 ' Path length budget. If the longest target folder plus the base name length
                 ' exceeds 240, the name is cut to what remains. Example: a 210-character folder
                 ' with a base of 60 gives 270, so FNbase becomes 30. A budget below 45 is only
                 ' logged.
-                FNbase = InteropForms.LeftLen()
+                FNbase = LanReg.REG.MaxSubLength
                 FnfL = Len(.FilePath)
                 If INIRegistryLib.M2FRegSetting("AttachmentFolders", False) Then
                     startTask &= "f"
@@ -180,7 +180,7 @@ Partial Module SaveProcedures
                 End If
                 extN = 1
 
-                AddInCode.ShowSaveStatus(EMail, "4")
+                AddInCode.x0303(EMail, "4")
 
                 '21-01-2020
                 If Not PublicValues.SkipAttachments Then
@@ -218,7 +218,7 @@ Partial Module SaveProcedures
                     Next
                 End If
 
-                AddInCode.ShowSaveStatus(EMail, "5")
+                AddInCode.x0303(EMail, "5")
 
                 ' Attachments go to the parent attachment folder first, then the mail attachment
                 ' folder, then the mail's own folder. The trailing backslash is needed because
@@ -364,7 +364,7 @@ Partial Module SaveProcedures
                                                 backupLnkPath = fullPathAndName
                                                 backupPath = fullPathAndName
                                                 If ItemSaved And System.IO.File.Exists(fullPathAndName) And backupPath <> "" Then
-                                                    LnkFileName = M2FMetaCollect.GetSavedFilesFolder()
+                                                    LnkFileName = M2FMetaCollect.GetSavedFilesDir()
                                                     If LnkFileName = "" Then
                                                         PublicValues.x0187("SERIOUS ERROR: Cannot find or create SavedFiles folder", "")
                                                         ' Without a SavedFiles folder, the rest of this
@@ -411,7 +411,7 @@ Partial Module SaveProcedures
                     End If 'Att is not Nothing
                 Next n
 
-                AddInCode.ShowSaveStatus(EMail, "6")
+                AddInCode.x0303(EMail, "6")
 
                 ' Embedded-item saves stop here, so the outer mail's save, move and counters run
                 ' only once.
@@ -434,7 +434,7 @@ Partial Module SaveProcedures
                     DbRef = Conversions.TPBIToStr(.Reference(False, ""))
                 End If
 
-                AddInCode.ShowSaveStatus(EMail, "7")
+                AddInCode.x0303(EMail, "7")
 
                 'Replaced zip attachment
                 For i = .MyAttachments.Count - 1 To 0 Step -1
@@ -454,7 +454,7 @@ Partial Module SaveProcedures
                     End If
                 Next
 
-                AddInCode.ShowSaveStatus(EMail, "8")
+                AddInCode.x0303(EMail, "8")
 
                 ' A mail whose attachments were replaced is saved again, so the written .msg holds
                 ' the zips.
@@ -489,7 +489,7 @@ Partial Module SaveProcedures
                         PublicValues.x0190("FullName (2)", fullPathAndName)
                         If IncementChar > 0 Then
                             fnData = .FileName
-                            fnData.Suffix = "_#" & IncementChar
+                            fnData.AttSupPart = "_#" & IncementChar
                             .FileName = fnData
                         End If
                     End If
@@ -595,7 +595,7 @@ Partial Module SaveProcedures
                                     PublicValues.x0190("FullName (7)", fullPathAndName)
                                     If FnfMsgL <> "" Then
                                         fnData = .FileName
-                                        fnData.Suffix &= FnfMsgL
+                                        fnData.AttSupPart &= FnfMsgL
                                         .FileName = fnData
                                         Add2RecoveryList(fullPathAndName, .FilePath & GetFileName(EMail, ""))
                                         CheckRecoveryList()
@@ -657,7 +657,7 @@ Partial Module SaveProcedures
 
                                     ' The box is shown only while the logger is on. Otherwise the
                                     ' failure is only logged, under code -778.
-                                    If PublicValues.Logger.LoggerOn Then
+                                    If PublicValues.x0668?.LoggerOn Then
                                         PublicValues.StScr.Verberg()
                                         PublicValues.x0187("Item not saved. User message: " & msgtext, -777)
                                         If Not PublicValues.SilentMode Then
@@ -759,7 +759,7 @@ Partial Module SaveProcedures
                             If System.IO.File.Exists(savedIn) Then
                                 PublicValues.x0190("file.exists(" & savedIn & ")", "True")
                                 PublicValues.x0190("EMail.OLItemIsNotNothing 3", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
-                                AddInCode.ShowSaveStatus(EMail, "4")
+                                AddInCode.x0303(EMail, "4")
                                 Dim OutMail As Object = Nothing
                                 ' The move is tried twice. The error box appears only when both
                                 ' attempts fail and SaveUnread is off.
@@ -786,7 +786,7 @@ Partial Module SaveProcedures
                                         End If
                                     End If
                                 End If
-                                AddInCode.ShowSaveStatus(EMail, "5")
+                                AddInCode.x0303(EMail, "5")
                             Else
                                 PublicValues.x0190("file.exists(" & savedIn & ")", "FALSE!")
                             End If
@@ -803,7 +803,7 @@ Partial Module SaveProcedures
                     ' The shortcut is named after the file in backupPath. Its target is that
                     ' folder, or for a .msg file the folder of the path just written.
                     If ItemSaved And System.IO.File.Exists(fullPathAndName) And backupPath <> "" Then
-                        LnkFileName = M2FMetaCollect.GetSavedFilesFolder()
+                        LnkFileName = M2FMetaCollect.GetSavedFilesDir()
                         TestDir = backupPath
                         Dim slash As String = M2FLib.GetSlashChar(fullPathAndName)
                         If TestDir.EndsWith(slash) Then
@@ -860,7 +860,7 @@ Partial Module SaveProcedures
                     ' Delete old links if needed
                     Dim linkfolder As New DirectoryInfo(LnkFileName)
                     Dim sortedlist As New List(Of String)
-                    LnkFileName = M2FMetaCollect.GetSavedFilesFolder()
+                    LnkFileName = M2FMetaCollect.GetSavedFilesDir()
                     If LnkFileName <> "" Then
                         For Each link As System.IO.FileInfo In linkfolder.GetFiles("*.lnk")
                             sortedlist.Add(link.LastWriteTime.ToString("yyyyMMddHHmmss") & link.FullName)

@@ -417,7 +417,7 @@ Partial Module SaveProcedures
                 End If
 
                 dbgstr &= "x"
-                .AddUserProperty(UserProp_MailToFile_Info, Outlook.OlUserPropertyType.olText, ">]")
+                .AddUserProperty(UserProp_AlleVik_Info, Outlook.OlUserPropertyType.olText, ">]")
                 .AddUserProperty(UserProp_ArchDD, Outlook.OlUserPropertyType.olDateTime, Now())
 
                 Try

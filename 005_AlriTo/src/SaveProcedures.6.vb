@@ -89,7 +89,7 @@ Partial Module SaveProcedures
                 Dim MyStores As String = ""
                 ' The folder walk is skipped for mail in the default folder, so that mail falls
                 ' through to the default store.
-                If Not StrComp(f.FolderPath, MyOutlook.DefaultFolder.FolderPath, vbTextCompare) = 0 Then
+                If Not StrComp(f.FolderPath, GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).FolderPath, vbTextCompare) = 0 Then
                     Result &= "h"
                     For i = 0 To M2FMain.MyStores.Count - 1
                         MyStores = MyStores & M2FMain.MyStores(i).StoreName & ";"
@@ -182,7 +182,7 @@ ReturnError:
         Return GetOLStoreFolder
     End Function
     Private Function GetInspector(ByRef EMail As M2F_Mail) As Outlook.Inspector
-        Return AddInCode.GetMailInspector(EMail)
+        Return AddInCode.x0268(EMail)
     End Function
     Public Function GetExt(ByRef sao As SaveAsOption) As String
         Select Case sao

@@ -156,7 +156,7 @@ Partial Module SaveProcedures
                 suffix += "e"
                 EMail.FileTitle = RemoveFromNew(EMail.FileTitle, " >]")
                 EMail.FileTitle = RemoveFromNew(EMail.FileTitle, ">]")
-                myMsgSrcFil = FixTitle(EMail.FileTitle)
+                myMsgSrcFil = FilterName(EMail.FileTitle)
             End If
             If EMail.FileRef <> "" Then
                 Dim x As Integer
@@ -313,7 +313,7 @@ Partial Module SaveProcedures
                 myMail_To = myMsgFromPart & FilterName(Meta.FCCommon.NameMailNew)
             ElseIf EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing Then
                 suffix += "q"
-                myMail_To = myMsgFromPart & MyJoin(myRecips, ",")
+                myMail_To = myMsgFromPart & Conversions.JoinList(myRecips, ",")
             Else
                 myMail_To = myMsgFromPart & EMail.MySender(False)
             End If

@@ -338,7 +338,7 @@ Partial Module SaveProcedures
             For i = UBound(TmpStr, 1) To LBound(TmpStr, 1) Step -1
                 If TmpStr(i) Like "" Then
                     If UBound(TmpStr, 1) = 1 Then
-                        TmpStr(1) = Lang().ResString(12, ILang.ResStringType.RSCommon, Nothing)
+                        TmpStr(1) = LAN().ResString(12, ILang.ResStringType.RSCommon, Nothing)
                     Else
                         ReDim Preserve TmpStr(UBound(TmpStr, 1) - 1)
                         MoreReceivers = True

@@ -289,7 +289,7 @@ Failure:
     End Function
 #End Region
 #Region "R"
-    Public Function RenameFileToMsg(ByRef FullName As String, Optional ByRef CancelLegacy As Boolean = False) As Boolean
+    Public Function RenameFileToMsg(ByRef FullName As String, Optional ByRef CancelLegacy As Boolean = False, Optional ByVal AllowCancel As Boolean = True) As Boolean
         ' rename file from .m2f to .msg for recovery
         Dim RestoredDirNameS As String = FullName
         Try
@@ -330,13 +330,13 @@ Failure:
                 ' CancelLegacy is only written when cancelling is allowed and ContinueLegacy is
                 ' off; otherwise it keeps the caller's value.
                 If AllowCancel Then
-                    CancelLegacy = MsgBox(ResStrings.
+                    CancelLegacy = MsgBox(LAN.
                         ResString(45,
                         ILang.ResStringType.RSErrors,
                         RestoredDirNameS) & vbCrLf & LAN.ResString(37, ILang.ResStringType.RSCommon, Nothing), vbCritical +
                         vbOKCancel, "MailToFile") = MsgBoxResult.Cancel
                 Else
-                    MsgBox(ResStrings.
+                    MsgBox(LAN.
                         ResString(45,
                         ILang.ResStringType.RSErrors,
                         RestoredDirNameS), vbCritical + vbOKCancel, "MailToFile")

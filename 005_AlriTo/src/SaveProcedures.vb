@@ -26,7 +26,7 @@ Partial Module SaveProcedures
                 Return False
             End If
             x0190("x0085.ItemSending", Mail.ItemSending.ToString)
-            TraceMail(Mail, "1")
+            AddInCode.x0303(Mail, "1")
 
             LogRecipients(Mail, " 1")
 
@@ -100,7 +100,7 @@ Partial Module SaveProcedures
                 Result = True
 
                 LogRecipients(Mail, " 2")
-                TraceMail(Mail, "2")
+                AddInCode.x0303(Mail, "2")
             Else
                 'Mail was saved in the mail-store, the normal way
                 ' - copy the modified data from the mail to meta

@@ -631,11 +631,11 @@ Friend Module StringManipulations
             p2 = ""
             MaxDirss = MaxDirs
 
-            If sx.StartsWith(FileDirLib.GetDrive(sx, True) & ":\") Then
-                p1 = FileDirLib.GetDrive(sx, True) & ":\"
+            If sx.StartsWith(FileDirLib.GetDriveLetter(sx, True) & ":\") Then
+                p1 = FileDirLib.GetDriveLetter(sx, True) & ":\"
 
                 If sx <> p1 Then
-                    sx = M2FLib.BackDir(sx, False, "\")
+                    sx = M2FLib.GoodPath(sx, False, "\")
                 End If
 
                 p2 = p1
@@ -660,7 +660,7 @@ Friend Module StringManipulations
 
             'If the path is an https address, do the same as above
             If sx.Length > "https://".Length Then
-                sx = M2FLib.BackDir(sx, False, "\")
+                sx = M2FLib.GoodPath(sx, False, "\")
 
                 DirSep = "/"
                 p1 = "https://"
@@ -680,7 +680,7 @@ Friend Module StringManipulations
 
                 p2 = sx.Substring(p1.Length)
                 p2 = p2.Substring(0, p2.IndexOf(DirSep))
-                p2 = M2FLib.BackDir(p1 & p2, True, "\")
+                p2 = M2FLib.GoodPath(p1 & p2, True, "\")
 
                 Return p2 & "..." & ShowAmpersand(sDir)
             End If

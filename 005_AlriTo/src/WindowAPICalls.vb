@@ -559,7 +559,7 @@ errhandler:
     Public Sub LogParentDescription(ByRef hWndChild As Integer)
 
         ' Nothing is queried when logging is off.
-        If Not LogStream Is Nothing Then
+        If Not x0668 Is Nothing Then
             Dim LogText As String = "Parent van MailToFile window = "
 
             Dim hWnd As Integer = GetParent(hWndChild)

@@ -246,7 +246,7 @@ Public Class clsInfoScreen
         Dim frmLicInfo As New clsLicenseInfo
         ' The path is stored before the existence check, so it is recorded even when the file is
         ' missing.
-        PublicValues.UserProp.Value("LicenseFile", m_LicFormFile)
+        PublicValues.x0190("LicenseFile", m_LicFormFile)
 
         If (Not FileIO.FileSystem.FileExists(m_LicFormFile)) Then
             MsgBox(m_LicenseFileNotFoundErrMsg, MsgBoxStyle.Exclamation, "MailToFile")

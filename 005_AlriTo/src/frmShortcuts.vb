@@ -60,7 +60,7 @@ Friend Class frmShortcuts
 
         ' The extension is appended below once it is known which file exists; .lnk is checked
         ' first, so if both exist only the .lnk is deleted.
-        strShortcut = M2FLib.Folder(m_scFolderFavs, True, "\") & strShortcut
+        strShortcut = M2FLib.GoodPath(m_scFolderFavs, True, "\") & strShortcut
         Try
             ' Delete shortcut: .lnk is outlook, .SPLink is Sharepoint
             If Not IO.File.Exists(strShortcut & ".lnk") Then
@@ -174,7 +174,7 @@ Friend Class frmShortcuts
             btnAdd.Enabled = (m_scFullPath <> "")
             txtName.Enabled = (m_scFullPath <> "")
             lblPrompt.Enabled = (m_scFullPath <> "")
-            lblFolder.Text = M2FLib.Folder(m_scFullPath, True, "\")
+            lblFolder.Text = M2FLib.GoodPath(m_scFullPath, True, "\")
         End Set
     End Property
     ''' <summary>

@@ -26,6 +26,7 @@ Public Class mcInterface
         Public NameParentNew As String
         Public RemoveAttachments As Boolean
         Public PrintParent As Boolean
+        Public ShowPrintOption As Boolean ' the filing dialog offers printing
         Public IsDemo As Boolean 'banner nodig?
         Public IsEasy As Boolean 'IsEasy
         '// Private Types C.xxx MailToFileCrateXXX
