@@ -176,6 +176,7 @@ Namespace Microsoft.Office.Interop.Access.Dao
     End Class
 
     Public Class Fields
+        Implements IEnumerable(Of Field)
         Private ReadOnly m_Recordset As Recordset
         Friend Sub New(ByVal Recordset As Recordset)
             m_Recordset = Recordset
@@ -198,6 +199,12 @@ Namespace Microsoft.Office.Interop.Access.Dao
                 Return New Field(m_Recordset, Ordinal)
             End Get
         End Property
+        Public Function GetEnumerator() As IEnumerator(Of Field) Implements IEnumerable(Of Field).GetEnumerator
+            Return Enumerable.Range(0, Count).Select(Function(i) New Field(m_Recordset, i)).GetEnumerator()
+        End Function
+        Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
     End Class
 
     Public Class Field

@@ -109,9 +109,20 @@ Namespace Microsoft.Office.Core
                 Return 0
             End Get
         End Property
+        Default Public ReadOnly Property Item(ByVal Index As Object) As COMAddIn
+            Get
+                Throw New IndexOutOfRangeException()
+            End Get
+        End Property
         Public Function GetEnumerator() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
             Return New List(Of Object)().GetEnumerator()
         End Function
+    End Class
+
+    Public Class COMAddIn
+        Public ReadOnly Property Description As String = ""
+        Public ReadOnly Property ProgId As String = ""
+        Public Property Connect As Boolean
     End Class
 End Namespace
 

@@ -5,6 +5,7 @@
 ' folders' ItemAdd/ItemChange/ItemRemove events as Outlook does. A folder can be filled from .eml
 ' files (MimeKit reads them); Session.OpenSharedItem reads a .msg file (MsgReader).
 Imports System.Runtime.InteropServices
+Imports System.Text.RegularExpressions
 
 Namespace Microsoft.Office.Interop.Outlook
     Public Enum OlDefaultFolders
@@ -189,7 +190,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Dim UserName As String = Environment.UserName
             Dim Address As String = UserName & "@" & Environment.MachineName.ToLower() & ".local"
             m_Store = New Store(Me, Address)
-            m_CurrentUser = New Recipient(UserName, Address, OlMailRecipientType.olOriginator)
+            m_CurrentUser = New Recipient(UserName, Address, OlMailRecipientType.olOriginator, UserName)
             m_Accounts = New Accounts()
             m_Accounts.Add(New Account(Address, UserName, m_Store))
         End Sub
@@ -606,11 +607,28 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
+        Private m_Next As Integer
+
         Public ReadOnly Property Count As Integer
             Get
                 Return m_Members.Count
             End Get
         End Property
+
+        ''' <summary>Recurring items are single items here: nothing to expand.</summary>
+        Public Property IncludeRecurrences As Boolean
+
+        Public Function GetFirst() As Object
+            m_Next = 0
+            Return GetNext()
+        End Function
+
+        Public Function GetNext() As Object
+            Dim Current As List(Of OutlookItem) = Stored
+            If m_Next >= Current.Count Then Return Nothing
+            m_Next += 1
+            Return Current(m_Next - 1)
+        End Function
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As Object
             Get
@@ -618,12 +636,40 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
-        ''' <summary>The items whose property has the value: a filter of the form "[Name]=value".</summary>
+        ''' <summary>The items that meet a filter of conditions "[Property] op value" joined by AND
+        ''' (op one of = &lt;&gt; &lt; &gt; &lt;= &gt;=; dates as text in the user's format).</summary>
         Public Function Restrict(ByVal Filter As String) As Items
-            Dim Parts() As String = Filter.Split("="c)
-            Dim PropName As String = Parts(0).Trim().Trim("["c, "]"c)
-            Dim Wanted As String = Parts(1).Trim().Trim("'"c, """"c)
-            Return New Items(m_Folder, Function(i) m_Filter(i) AndAlso String.Equals(CStr(CallByName(i, PropName, CallType.Get)), Wanted, StringComparison.OrdinalIgnoreCase))
+            Dim Conditions As New List(Of Func(Of OutlookItem, Boolean))
+            For Each Part As String In Regex.Split(Filter, "\s+AND\s+", RegexOptions.IgnoreCase)
+                Dim M As Match = Regex.Match(Part.Trim(), "^\[(\w+)\]\s*(<=|>=|<>|=|<|>)\s*(.*)$")
+                If Not M.Success Then Throw New COMException("Cannot parse condition. Error at """ & Part & """.")
+                Dim PropName As String = M.Groups(1).Value
+                Dim Op As String = M.Groups(2).Value
+                Dim Wanted As String = M.Groups(3).Value.Trim().Trim("'"c, """"c)
+                Conditions.Add(Function(i) Compares(CallByName(i, PropName, CallType.Get), Op, Wanted))
+            Next
+            Return New Items(m_Folder, Function(i) m_Filter(i) AndAlso Conditions.All(Function(c) c(i)))
+        End Function
+
+        Private Shared Function Compares(ByVal Value As Object, ByVal Op As String, ByVal Wanted As String) As Boolean
+            Dim Order As Integer
+            If TypeOf Value Is Date Then
+                Order = CDate(Value).CompareTo(Date.Parse(Wanted))
+            ElseIf TypeOf Value Is Boolean Then
+                Order = CBool(Value).CompareTo(Boolean.Parse(Wanted))
+            ElseIf IsNumeric(Value) AndAlso IsNumeric(Wanted) Then
+                Order = CDbl(Value).CompareTo(CDbl(Wanted))
+            Else
+                Order = String.Compare(CStr(Value), Wanted, StringComparison.OrdinalIgnoreCase)
+            End If
+            Select Case Op
+                Case "=" : Return Order = 0
+                Case "<>" : Return Order <> 0
+                Case "<" : Return Order < 0
+                Case ">" : Return Order > 0
+                Case "<=" : Return Order <= 0
+                Case Else : Return Order >= 0
+            End Select
         End Function
 
         ''' <summary>Orders the items by a date or text property, e.g. "[ReceivedTime]".</summary>

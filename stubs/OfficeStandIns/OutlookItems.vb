@@ -376,18 +376,12 @@ Namespace Microsoft.Office.Interop.Outlook
         End Sub
     End Class
 
+    ''' <summary>An address; the Redemption stand-in's AddressEntry gives its members.</summary>
     Public Class AddressEntry
-        Friend Sub New(ByVal Name As String, ByVal Address As String)
-            Me.Name = Name
-            Me.Address = Address
+        Inherits Redemption.AddressEntry
+        Friend Sub New(ByVal Name As String, ByVal Address As String, Optional ByVal NTAccountName As String = "")
+            MyBase.New(Name, Address, NTAccountName)
         End Sub
-        Public ReadOnly Property Name As String
-        Public ReadOnly Property Address As String
-        Public ReadOnly Property Type As String
-            Get
-                Return "SMTP"
-            End Get
-        End Property
         Public ReadOnly Property PropertyAccessor As PropertyAccessor
             Get
                 Return New PropertyAccessor(New Dictionary(Of Integer, Object))
@@ -396,15 +390,18 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Recipient
-        Friend Sub New(ByVal Name As String, ByVal Address As String, ByVal Type As OlMailRecipientType)
-            AddressEntry = New AddressEntry(If(Name = "", Address, Name), Address)
+        Friend Sub New(ByVal Name As String, ByVal Address As String, ByVal Type As OlMailRecipientType, Optional ByVal NTAccountName As String = "")
+            AddressEntry = New AddressEntry(If(Name = "", Address, Name), Address, NTAccountName)
             Me.Type = Type
         End Sub
         Public ReadOnly Property AddressEntry As AddressEntry
-        Public ReadOnly Property Name As String
+        Public Property Name As String
             Get
                 Return AddressEntry.Name
             End Get
+            Set(ByVal value As String)
+                AddressEntry.Name = value
+            End Set
         End Property
         Public ReadOnly Property Address As String
             Get
@@ -507,7 +504,9 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class UserProperty
-        Friend Sub New(ByVal Name As String, ByVal Type As OlUserPropertyType)
+        Private ReadOnly m_Owner As UserProperties
+        Friend Sub New(ByVal Owner As UserProperties, ByVal Name As String, ByVal Type As OlUserPropertyType)
+            m_Owner = Owner
             Me.Name = Name
             Me.Type = Type
             Select Case Type
@@ -520,6 +519,9 @@ Namespace Microsoft.Office.Interop.Outlook
         Public ReadOnly Property Name As String
         Public ReadOnly Property Type As OlUserPropertyType
         Public Property Value As Object
+        Public Sub Delete()
+            m_Owner.List.Remove(Me)
+        End Sub
     End Class
 
     Public Class UserProperties
@@ -540,7 +542,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Overloads Function Add(ByVal Name As String, ByVal Type As OlUserPropertyType, Optional ByVal AddToFolderFields As Object = Nothing, Optional ByVal DisplayFormat As Object = Nothing) As UserProperty
             Dim Existing As UserProperty = Find(Name)
             If Existing IsNot Nothing Then Return Existing
-            Dim P As New UserProperty(Name, Type)
+            Dim P As New UserProperty(Me, Name, Type)
             List.Add(P)
             Return P
         End Function

@@ -325,7 +325,12 @@ Namespace Redemption
     End Class
 
     ''' <summary>A mail: an item of the Outlook stand-in's store, or one read from (and saved to) a .msg file.</summary>
+    Public Interface IRDOMail
+        Sub SaveAs(ByVal Path As String, Optional ByVal Type As Object = Nothing)
+    End Interface
+
     Public Class RDOMail
+        Implements IRDOMail
         Private ReadOnly m_RDO As RDOSession
         Friend ReadOnly Item As OutlookItem
         Private ReadOnly m_FileName As String
@@ -465,16 +470,17 @@ Namespace Redemption
         End Property
         Public ReadOnly Property Recipients As RDORecipients
             Get
-                Return New RDORecipients(Item.Recipients.Select(Function(r) New RDORecipient(r)).ToList())
+                Return New RDORecipients(m_RDO, Item.Recipients.Select(Function(r) New RDORecipient(r)).ToList())
             End Get
         End Property
         ''' <summary>The reply-to addresses: none of their own here.</summary>
         Public ReadOnly Property ReplyRecipients As RDORecipients
             Get
-                Return New RDORecipients(New List(Of RDORecipient))
+                Return New RDORecipients(m_RDO, New List(Of RDORecipient))
             End Get
         End Property
-        Public ReadOnly Property Attachments As RDOAttachments
+        ''' <summary>The attachments (an RDOAttachments; typed loosely, as the code tries it as Outlook's too).</summary>
+        Public ReadOnly Property Attachments As Object
             Get
                 Return New RDOAttachments(Item)
             End Get
@@ -500,13 +506,18 @@ Namespace Redemption
                 Return m_RDO.Accounts.List.FirstOrDefault()
             End Get
         End Property
-        Public Property SaveSentMessageFolder As RDOFolder
+        ''' <summary>The folder the mail goes to when sent: an RDOFolder; set from an RDOFolder or an Outlook folder.</summary>
+        Public Property SaveSentMessageFolder As Object
             Get
                 If Item.SaveSentMessageFolder Is Nothing Then Return Nothing
                 Return New RDOFolder(m_RDO, CType(Item.SaveSentMessageFolder, Folder))
             End Get
-            Set(ByVal value As RDOFolder)
-                Item.SaveSentMessageFolder = If(value Is Nothing, Nothing, value.Folder)
+            Set(ByVal value As Object)
+                If TypeOf value Is RDOFolder Then
+                    Item.SaveSentMessageFolder = CType(value, RDOFolder).Folder
+                Else
+                    Item.SaveSentMessageFolder = CType(value, MAPIFolder)
+                End If
             End Set
         End Property
 
@@ -520,7 +531,7 @@ Namespace Redemption
         End Sub
 
         ''' <summary>Writes the item as a .msg file (olMSG / olMSGUnicode, through MsgKit), text, or HTML.</summary>
-        Public Sub SaveAs(ByVal Path As String, Optional ByVal Type As Object = Nothing)
+        Public Sub SaveAs(ByVal Path As String, Optional ByVal Type As Object = Nothing) Implements IRDOMail.SaveAs
             Item.SaveAs(Path, Type)
         End Sub
 
@@ -550,12 +561,28 @@ Namespace Redemption
     End Class
 
     Public Class AddressEntry
-        Friend Sub New(ByVal Name As String, ByVal Address As String)
+        Private Const PR_SMTP_ADDRESS As Integer = &H39FE001F
+        Private ReadOnly m_NTAccountName As String
+        Friend Sub New(ByVal Name As String, ByVal Address As String, Optional ByVal NTAccountName As String = "")
             Me.Name = Name
             Me.Address = Address
+            m_NTAccountName = NTAccountName
         End Sub
-        Public ReadOnly Property Name As String
+        Public Property Name As String
         Public ReadOnly Property Address As String
+        ''' <summary>The Windows account of the entry: known for the current user only.</summary>
+        Public ReadOnly Property NTAccountName As String
+            Get
+                Return m_NTAccountName
+            End Get
+        End Property
+        ''' <summary>A MAPI property of the entry: its SMTP address (PR_SMTP_ADDRESS, Unicode or ANSI); Nothing for others.</summary>
+        Default Public ReadOnly Property Item(ByVal PropTag As Object) As Object
+            Get
+                If (CInt(PropTag) And &HFFFF0000) = (PR_SMTP_ADDRESS And &HFFFF0000) Then Return Address
+                Return Nothing
+            End Get
+        End Property
         Public ReadOnly Property SMTPAddress As String
             Get
                 Return Address
@@ -580,10 +607,13 @@ Namespace Redemption
             Type = Source.Type
         End Sub
         Public ReadOnly Property AddressEntry As AddressEntry
-        Public ReadOnly Property Name As String
+        Public Property Name As String
             Get
                 Return AddressEntry.Name
             End Get
+            Set(ByVal value As String)
+                AddressEntry.Name = value
+            End Set
         End Property
         Public ReadOnly Property Address As String
             Get
@@ -600,9 +630,15 @@ Namespace Redemption
 
     Public Class RDORecipients
         Inherits ComCollection(Of RDORecipient)
-        Friend Sub New(ByVal List As List(Of RDORecipient))
+        Friend Sub New(ByVal Session As RDOSession, ByVal List As List(Of RDORecipient))
             MyBase.New(List)
+            Me.Session = Session
         End Sub
+        Public ReadOnly Property Session As RDOSession
+        ''' <summary>True when every recipient has an e-mail address.</summary>
+        Public Function ResolveAll() As Boolean
+            Return List.All(Function(r) r.Address.Contains("@"))
+        End Function
     End Class
 
     Public Class RDOAttachment
@@ -650,6 +686,15 @@ Namespace Redemption
         End Property
         Public Sub SaveAsFile(ByVal Path As String)
             m_Attachment.SaveAsFile(Path)
+        End Sub
+        ''' <summary>The content as text, one character a byte.</summary>
+        Public ReadOnly Property AsText As String
+            Get
+                Return Text.Encoding.GetEncoding(28591).GetString(m_Attachment.Data)
+            End Get
+        End Property
+        Public Sub Delete()
+            m_Item.Attachments.List.Remove(m_Attachment)
         End Sub
     End Class
 
