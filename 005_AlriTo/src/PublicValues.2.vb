@@ -60,3 +60,17 @@ Partial Module PublicValues
         Return If(Environment.Is64BitProcess, "64", "32")
     End Function
 End Module
+
+Partial Module PublicValues
+    ''' <summary>This add-in is MailToFile (MTF); the numbering of mails is not part of it.</summary>
+    Friend Const MTF As Boolean = True
+
+    ''' <summary>Named captions; their texts are not in the string tables, so each reads as nothing.</summary>
+    Friend NotInheritable Class Captions
+        Friend Shared ReadOnly Property RecDocLibMess As String
+            Get
+                Return If(My.Resources.ResourceManager.GetString("RecDocLibMess"), "")
+            End Get
+        End Property
+    End Class
+End Module

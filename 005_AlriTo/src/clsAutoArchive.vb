@@ -81,7 +81,7 @@ Public Class clsAutoArchive
                 Next
                 ' m_Settings must be loaded before the checkboxes are set, because their
                 ' CheckedChanged handlers rebuild it from its current value.
-                m_Settings = AutoArchive.GetArchiveSettings()
+                m_Settings = AutoArchive.x0534()
                 ' The first character is the startup switch and the second is run-again. A value
                 ' shorter than two characters throws here, and the rest of this block is skipped.
                 chkExecAtStartup.Checked = m_Settings.Substring(0, 1) = "1"
@@ -198,7 +198,7 @@ Public Class clsAutoArchive
             With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
                 ' MultiSelect is off, so at most one row is selected. With none selected this
                 ' throws and is only logged.
-                .ExecSingleRule = AutoArchive.GetArchiveRule(dgvRules.SelectedRows(0))
+                .ExecSingleRule = AutoArchive.x0533(dgvRules.SelectedRows(0))
                 .ExecRuleNr = CType(dgvRules.SelectedRows(0), DataGridViewRow).Index
                 ' The dialog stays open when immediate execution does not start.
                 If .StartExecutionNow() Then
@@ -232,8 +232,8 @@ Public Class clsAutoArchive
                 If AddRule Then
                     .OutlookFolder = ""
                     .IncludeSubfolders = False
-                    .RuleDocumentFolder = ""
-                    .RuleDocumentName = ""
+                    .RuleDocFolder = ""
+                    .RuleDocName = ""
                     ' A new rule defaults to the current time, e.g. "@09:05".
                     .ScheduledDayTime = "@" & Now.Hour.ToString("00") & ":" & Now.Minute.ToString("00")
                 Else
@@ -242,17 +242,17 @@ Public Class clsAutoArchive
                     ' order.
                     .OutlookFolder = CStr(ArchiveRule.Cells.Item(0).FormattedValue)
                     .IncludeSubfolders = BasicFunctions.x0629(CStr(ArchiveRule.Cells.Item(1).FormattedValue))
-                    .RuleDocumentFolder = CStr(ArchiveRule.Cells.Item(2).FormattedValue)
-                    .RuleDocumentName = CStr(ArchiveRule.Cells.Item(3).FormattedValue)
+                    .RuleDocFolder = CStr(ArchiveRule.Cells.Item(2).FormattedValue)
+                    .RuleDocName = CStr(ArchiveRule.Cells.Item(3).FormattedValue)
                     .ScheduledDayTime = CStr(ArchiveRule.Cells.Item(4).FormattedValue)
                     ' The text is captured before editing so it can be found and replaced in
                     ' m_ArchiveRules afterwards.
-                    CurrentRule = AutoArchive.GetArchiveRule(ArchiveRule)
+                    CurrentRule = AutoArchive.x0533(ArchiveRule)
                 End If
                 .ShowDialog(frmAutoArchive)
                 If .Save Then
-                    Dim Row() As Object = New Object() {.OutlookFolder, .IncludeSubfolders, .RuleDocumentFolder, .RuleDocumentName, .ScheduledDayTime}
-                    NewRule = AutoArchive.GetArchiveRule(Row)
+                    Dim Row() As Object = New Object() {.OutlookFolder, .IncludeSubfolders, .RuleDocFolder, .RuleDocName, .ScheduledDayTime}
+                    NewRule = AutoArchive.x0533(Row)
                     If AddRule Then
                         dgvRules.Rows.Add(Row)
                         ' A separator is added only between rules, never in front of the first.
@@ -357,7 +357,7 @@ Public Class clsAutoArchive
                 ArchiveExecuted = ArchiveExecuted.PadRight(100, "0")
             End If
             For Each Rule As DataGridViewRow In dgvRules.SelectedRows
-                DeletedRule = AutoArchive.GetArchiveRule(Rule)
+                DeletedRule = AutoArchive.x0533(Rule)
                 RuleNumber = Rule.Index
                 ' RuleNumber is read before Remove because a row's Index becomes -1 once it leaves
                 ' the grid.

@@ -370,7 +370,7 @@ Public Class clsManyToFileSP
                     'SharePoint connection string
                     'Check
                     If spFile = "" Then
-                        MsgBox(Global.PublicValues.Captions.RecDocLibMess, MsgBoxStyle.Exclamation, "MailToFile")
+                        MsgBox(PublicValues.Captions.RecDocLibMess, MsgBoxStyle.Exclamation, "MailToFile")
                         cboFavsSub1.Focus()
                         Exit Sub
                     End If

@@ -1,0 +1,29 @@
+Imports Microsoft.Office.Interop.Access.Dao
+
+Partial Friend Class CDatabase
+    ''' <summary>
+    ''' Adds an empty record to TableName and returns the value that the database gave its
+    ''' IDColumn (an AutoNumber); "" when the database is closed or the add fails.
+    ''' </summary>
+    Public Function AddERecord(TableName As String, IDColumn As String) As String
+        Dim rs As Recordset = Nothing
+        Try
+            x0188("AddERecord", True)
+            If Not IsOpen Then
+                x0190("Me.IsOpen", "False")
+                Return ""
+            End If
+            rs = DBObj.OpenRecordset(TableName)
+            rs.AddNew()
+            rs.Update()
+            rs.Bookmark = rs.LastModified
+            Return CStr(rs.Fields(IDColumn).Value)
+        Catch ex As Exception
+            x0187(ex.Message, "AddERecord")
+            Return ""
+        Finally
+            If rs IsNot Nothing Then rs.Close()
+            x0188("AddERecord", False)
+        End Try
+    End Function
+End Class
