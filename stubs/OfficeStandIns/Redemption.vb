@@ -719,7 +719,7 @@ Namespace Redemption
             DeliveryStore = Source.DeliveryStore
             Name = Source.DisplayName
             SMTPAddress = Source.SmtpAddress
-            CurrentUser = New AddressEntry(Source.UserName, Source.SmtpAddress)
+            CurrentUser = New AddressEntry(Source.UserName, Source.SmtpAddress, Source.UserName)
         End Sub
         Public ReadOnly Property Name As String
         Public ReadOnly Property SMTPAddress As String
