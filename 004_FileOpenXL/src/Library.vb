@@ -377,6 +377,11 @@ Module Library
     Friend Function GetDir(ByVal Input As String, Optional ByVal EndingBackSlash As Boolean = True) As String
         'Alleen voor lokale paths en unc-paden
         Dim DirName As String = Input
+        ' Under Mono the root drive is "/", and its paths are kept as "/dir\sub", which the file
+        ' calls read as "/dir/sub". The "/" that Mono puts in the paths it hands back become "\".
+        If DirName.StartsWith("Computer\/") Then DirName = DirName.Substring("Computer\".Length)
+        If DirName.StartsWith("/") Then DirName = "/" & DirName.Substring(1).Replace("/", "\").TrimStart("\"c).Replace("\\", "\")
+        If DirName = "/" Then Return DirName
         If DirName = "" Then
             Return ""
         ElseIf DirName.Length = 1 Then   ' C of B of \

@@ -35,7 +35,7 @@ Module LocalNetwork
         Try
             c = False
             If DrivesAndPaths Is Nothing OrElse DrivesAndPaths.Count = 0 Then
-                Logger.Error_("Argument 'DrivesAndPaths' is Empty or Nothing!!")
+                Logger.Error_("CheckDrives", "Argument 'DrivesAndPaths' is Empty or Nothing!!")
                 Return False
             End If
             For Each PathName In DrivesAndPaths

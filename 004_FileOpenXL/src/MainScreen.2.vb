@@ -19,17 +19,15 @@ Partial Public Class MainScreen
 
     Private CheckSubdirs As Boolean
 
-    Friend _Shortcuts As ShortcutList
-    Private _DSList As DatasetList
+    Friend _Shortcuts As New ShortcutList
+    Private _DSList As New DatasetList
     Private _DataFilter As DataTable
     Private _FindForm As Find
     Private _FindText As String
     Private _FindTextPos As Integer
     Private _PreviousDirectoriesText As String
-    Private _BusyExporting As Boolean
     Private _ArrowPressed As Boolean
     Private _SelectSkipped As Boolean
-    Private _MoveFocus As Boolean
     Private _ActiveControl As Control
 
     Private _brwLostFocus As DateTime
@@ -50,7 +48,7 @@ Partial Public Class MainScreen
     ''' A click on the column that is already sorted ascending makes it descending. Any other click
     ''' sorts ascending, and the old column's glyph is cleared first.
     ''' </summary>
-    Private Sub dgvMsgData_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvMsgData_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvMsgData.ColumnHeaderMouseClick
         Try
             ' Header clicks do nothing while an export runs. Right clicks leave the sort
             ' unchanged.
@@ -94,11 +92,11 @@ Partial Public Class MainScreen
     End Sub
 #End Region
 
-    Private Sub tsmiExit_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiExit_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
     End Sub
 
-    Private Sub MainScreen_Shown(sender As Object, e As EventArgs)
+    Private Sub MainScreen_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' The About and Info dialogs set this flag while they are open.
         If _SkipActivateMainscreen Then Exit Sub
         Try
@@ -116,14 +114,14 @@ Partial Public Class MainScreen
     ''' <summary>
     ''' A failure in any step skips all the steps after it, including SaveSettings.
     ''' </summary>
-    Private Sub Form_Closing(sender As Object, e As CancelEventArgs)
+    Private Sub Form_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Try
             Logger.Log("Form_Closing..")
 
             CheckFolderBrowser(True)
 
             DestroyReaders()
-            RemoveFormProp(Handle)
+            Try : RemoveFormProp(Handle) : Catch : End Try
             _FindForm = Nothing
             DestroyOLApp()
 
@@ -170,7 +168,7 @@ Partial Public Class MainScreen
 
 #Region "Menu command buttons"
     Private ad As FOSplashScreen
-    Private Sub AboutFileOpenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AboutFileOpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutFileOpenXmlToolStripMenuItem.Click
         Try
             ' The About screen is built once and reused on every later open.
             If ad Is Nothing Then
@@ -201,7 +199,7 @@ Partial Public Class MainScreen
 
 #Region "Combobox and text events"
 
-    Private Sub tscbDirectories_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub tscbDirectories_KeyUp(sender As Object, e As KeyEventArgs) Handles tscbDirectories.KeyUp
         Try
             ' This marks combo navigation for the duration of the handler. Finally clears it, even
             ' on error.
@@ -219,7 +217,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub tscbDirectories_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub tscbDirectories_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tscbDirectories.SelectedIndexChanged
         Try
             ' _SkipEvent lets code set the combo without navigating.
             If _SkipEvent Then Exit Sub
@@ -231,7 +229,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub tscbShortcuts_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub tscbShortcuts_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tscbShortcuts.SelectedIndexChanged
         Dim Dir As String
         Try
             If tscbShortcuts.Text = "" Then Exit Sub
@@ -254,14 +252,14 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub WebsiteToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub WebsiteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HelpToolStripMenuItem.Click
         ShellExec(SupportSite(), "")
     End Sub
 
 #End Region
 
 
-    Private Sub tsmiFind_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiFind_Click(sender As Object, e As EventArgs) Handles tsmiFind.Click
         FindMsgs(tv.SelectedNode)
     End Sub
 
@@ -270,14 +268,14 @@ Partial Public Class MainScreen
     End Sub
 
 #Region "Contextmenu click events"
-    Private Sub RefreshContextMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RefreshContextMenuItem_Click(sender As Object, e As EventArgs) Handles RefreshContextMenuItem.Click
         tsmiRefresh_Click(sender, e)
     End Sub
-    Private Sub FindContextMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub FindContextMenuItem_Click(sender As Object, e As EventArgs) Handles FindContextMenuItem.Click
         FindMsgs(tv.SelectedNode)
     End Sub
 
-    Private Sub OpenFolderContextMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub OpenFolderContextMenuItem_Click(sender As Object, e As EventArgs) Handles OpenFolderContextMenuItem.Click
         Try
             Dim Dir As String = GetDir(OpenFolderContextMenuItem.Tag.ToString, True)
             If Dir = "" Then Exit Sub
@@ -312,7 +310,7 @@ Partial Public Class MainScreen
 
 #Region "TreeView events"
 
-    Private Sub tv_BeforeExpand(sender As Object, e As TreeViewCancelEventArgs)
+    Private Sub tv_BeforeExpand(sender As Object, e As TreeViewCancelEventArgs) Handles tv.BeforeExpand
         Dim NodePath As String = Node2Path(e.Node, False, True)
         Try
             _Interrupt = False
@@ -332,7 +330,7 @@ Partial Public Class MainScreen
                 For Each str As String In col
                     ' Only the part after the last backslash is shown. The blank child gives each
                     ' subfolder an expand sign until it is opened.
-                    If str <> "" Then nodes.Add(str.Substring(str.LastIndexOf("\") + 1)).Nodes.Add("")
+                    If str <> "" Then nodes.Add(str.Substring(str.LastIndexOfAny({"\"c, "/"c}) + 1)).Nodes.Add("")
                 Next
             End If
         Catch ex As Exception
@@ -342,7 +340,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub tv_AfterSelect(sender As Object, e As TreeViewEventArgs)
+    Private Sub tv_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles tv.AfterSelect
         ' These letters are logged in Finally to show how far the handler got. A full run logs
         ' "acdefg". A skipped arrow-key selection logs "ab". A run with _SkipEvent set logs
         ' "acefg".
@@ -373,7 +371,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub tv_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub tv_MouseDown(sender As Object, e As MouseEventArgs) Handles tv.MouseDown
         Logger.Log("tv_MouseDown")
         Try
             If _BusyExporting Then Exit Sub
@@ -411,7 +409,7 @@ Partial Public Class MainScreen
 #End Region
 
 #Region "Contextmenu MsgData events"
-    Private Sub context2OpenFolder_Click(sender As Object, e As EventArgs)
+    Private Sub context2OpenFolder_Click(sender As Object, e As EventArgs) Handles context2OpenFolder.Click
         Dim col As List(Of String) = context2OpenFolder.Tag
         If Not col Is Nothing Then
             Dim Dir As String
@@ -456,11 +454,11 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub context2OpenMsgfile_Click(sender As Object, e As EventArgs)
+    Private Sub context2OpenMsgfile_Click(sender As Object, e As EventArgs) Handles context2OpenMsgfile.Click
         OpenMsgFiles()
     End Sub
 
-    Private Sub context2Info_Click(sender As Object, e As EventArgs)
+    Private Sub context2Info_Click(sender As Object, e As EventArgs) Handles context2Info.Click
         Try
             ' The form is created once and reused. The main screen position is captured only at
             ' that point.
@@ -551,7 +549,7 @@ Partial Public Class MainScreen
 
 
 #Region "dgvMsgData events"
-    Private Sub dgvMsgData_GotFocus(sender As Object, e As EventArgs)
+    Private Sub dgvMsgData_GotFocus(sender As Object, e As EventArgs) Handles dgvMsgData.GotFocus
         Try
             If _BusyExporting Then Exit Sub
             Logger.Log("dgvMsgData_GotFocus")
@@ -575,7 +573,7 @@ Partial Public Class MainScreen
     End Sub
 
 
-    Private Sub dgvMsgData_LostFocus(sender As Object, e As EventArgs)
+    Private Sub dgvMsgData_LostFocus(sender As Object, e As EventArgs) Handles dgvMsgData.LostFocus
         Try
             If _BusyExporting Then Exit Sub
             Logger.Log("dgvMsgData_LostFocus")
@@ -607,7 +605,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub dgvMsgData_MouseHover(sender As Object, e As EventArgs)
+    Private Sub dgvMsgData_MouseHover(sender As Object, e As EventArgs) Handles dgvMsgData.MouseHover
         Try
             If Me.Cursor = Cursors.Default Then dgvMsgData.Cursor = Cursors.Default
         Catch ex As Exception
@@ -615,7 +613,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub tsmiFindText_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiFindText_Click(sender As Object, e As EventArgs) Handles tsmiFindText.Click
         If dgvMsgData.RowCount = 0 Then Exit Sub
         Dim s As String = ""
         Dim st As Integer
@@ -661,7 +659,7 @@ Partial Public Class MainScreen
         End If
     End Sub
 
-    Private Sub tsmiRefresh_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiRefresh_Click(sender As Object, e As EventArgs) Handles tsmiRefresh.Click
         ' The root node only rebuilds the drive list.
         If tv.SelectedNode Is tv.Nodes(0) Then
             AddDrives()

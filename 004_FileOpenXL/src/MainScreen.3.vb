@@ -7,7 +7,7 @@ Partial Public Class MainScreen
     Inherits System.Windows.Forms.Form
 
 #Region "Main"
-    Private EditValues As List(Of Boolean)
+    Private EditValues As New List(Of Boolean)
     Private _ShowErrors As Boolean
     Friend WithEvents tsmiOpen As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lblAttachments As System.Windows.Forms.Label
@@ -256,23 +256,23 @@ Partial Public Class MainScreen
         End Try
     End Function
 
-    Private Sub tsmiOpen_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiOpen_Click(sender As Object, e As EventArgs) Handles tsmiOpen.Click
         OpenMsgFiles()
     End Sub
-    Private Sub tsmiMove_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiMove_Click(sender As Object, e As EventArgs) Handles tsmiMove.Click, context2EditMove.Click
         RunFileEditCommand(False)
     End Sub
-    Private Sub tsmiCopy_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiCopy_Click(sender As Object, e As EventArgs) Handles tsmiCopy.Click, context2EditCopy.Click
         RunFileEditCommand(True)
     End Sub
-    Private Sub tsmiDelete_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiDelete_Click(sender As Object, e As EventArgs) Handles tsmiDelete.Click, context2EditDelete.Click
         If dgvMsgData.Focused Then
             RunFileEditDeleteCommand()
         ElseIf tscbDirectories.Focused Then
             tscbDirectories.Text = ""
         End If
     End Sub
-    Private Sub tsmiRename_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiRename_Click(sender As Object, e As EventArgs) Handles tsmiRename.Click, context2EditRename.Click
         If dgvMsgData.Focused Then
             RunFileEditRenameCommand()
         End If

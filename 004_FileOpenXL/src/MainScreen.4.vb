@@ -4,7 +4,7 @@ Partial Public Class MainScreen
     ''' <summary>
     ''' Order matters: RemapDir uses the first drive whose UNC path matches.
     ''' </summary>
-    Private _VisibleDrives As List(Of MyDriveInfo)
+    Private _VisibleDrives As New List(Of MyDriveInfo)
     Private _RemapNetwork As Boolean
 
     Private fldBrowser As FolderBrowserDialog
@@ -89,7 +89,7 @@ Partial Public Class MainScreen
         Dim RetVal As New List(Of String)
         If DirectoryName = "" Then Return RetVal
         '-------------------------------
-        Dim dirs() As String = DirectoryName.Split(Chr(92))
+        Dim dirs() As String = GetDir(DirectoryName, False).Replace("/", "/\").Split(Chr(92))
         If dirs.Length > 0 Then
             If Not dirs(0) = "" Then
                 RetVal.Add(GetDir(dirs(0), True))

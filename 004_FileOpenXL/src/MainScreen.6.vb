@@ -21,7 +21,7 @@ Partial Public Class MainScreen
     ''' Collects the non-empty messages that MsgLib.ReadSingleFile returns while folders are
     ''' scanned.
     ''' </summary>
-    Private _RoamingFiles As List(Of String)
+    Private _RoamingFiles As New List(Of String)
 
 
 #End Region
@@ -545,7 +545,7 @@ Partial Public Class MainScreen
             If DirInfo.Contains("|") Or SplitAnyway Then
                 parts = DirInfo.Split("|".ToCharArray)
             Else
-                parts = Directory.GetDirectories(DirInfo)
+                parts = Directory.GetDirectories(DirInfo).Select(Function(d) GetDir(d, False)).ToArray
             End If
 
             For Each spart As String In parts

@@ -10,9 +10,9 @@ Partial Public Class MainScreen
     Private _FirstDisplayedScrollingRowIndex As Integer
     Private _CurrentRowIndex As Integer
 
-    Private _SelectedRowKeys As List(Of String)
+    Private _SelectedRowKeys As New List(Of String)
 
-    Private _FirstTime2 As Boolean
+    Private _FirstTime2 As Boolean = True
 
     Private Function SwitchFromTo(ByVal MyTable As DataTable) As DataTable
         Try
@@ -141,7 +141,7 @@ Partial Public Class MainScreen
 
             ' Only the first row's folder is compared, so all rows are assumed to share one
             ' folder.
-            If FName.DirectoryName.ToLower = FolderName.ToLower Then Return Table
+            If GetDir(FName.DirectoryName, False).ToLower = FolderName.ToLower Then Return Table
             tsStatusLabel.Text = My.Resources.CorrectingFolder & " " & FolderName
             FName = Nothing
             For i As Integer = 0 To Table.Rows.Count - 1
@@ -399,7 +399,7 @@ Partial Public Class MainScreen
     End Sub
 
 
-    Private Sub tv_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub tv_KeyDown(sender As Object, e As KeyEventArgs) Handles tv.KeyDown
         Dim KeyValue As String = Chr(e.KeyValue)
         _ViaDirCombo = False
         _ViaTreeview = True
@@ -422,7 +422,7 @@ Partial Public Class MainScreen
         End If
     End Sub
 
-    Private Sub tv_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub tv_KeyUp(sender As Object, e As KeyEventArgs) Handles tv.KeyUp
         Try
             _ViaTreeview = True
             _ViaDirCombo = False
@@ -493,7 +493,7 @@ Partial Public Class MainScreen
             XDoc = GZipXml2XDoc(XmlFile.FullName)
             ' An element without the attribute throws here, which makes the method return False.
             Dim qSub = From qMess As XElement In XDoc.Root.Elements(XName.Get("MailItem", ""))
-                Where qMess.Attributes(XmlAttributeId).Value = sMsg
+                Where qMess.Element(XmlAttributeId).Value.EndsWith("\" & sMsg)
 
             Dim GotOne As Boolean = False
             ' Every matching element is removed, and the file is rewritten only if at least one

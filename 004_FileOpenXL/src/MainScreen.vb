@@ -45,7 +45,7 @@ Partial Public Class MainScreen
 
 #Region " MainScreen "
 
-    Private Sub MainScreen_Load(sender As Object, e As System.EventArgs)
+    Private Sub MainScreen_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         Try
             Cursor = Cursors.WaitCursor
             ' Only the first argument is read, and it is taken as the form's left position. A
@@ -57,7 +57,7 @@ Partial Public Class MainScreen
                     Me.Left = CInt(sArgument)
                 End If
             End If
-            Dim ret As Integer = Library.SetFormProp(Handle)
+            Dim ret As Integer : Try : ret = Library.SetFormProp(Handle) : Catch : End Try
             SetLanguage(RegModule.MyLanguage(True))
             _sScreen = New FOSplashScreen
 
@@ -134,7 +134,7 @@ Partial Public Class MainScreen
 
 #Region "_Paint"
 
-    Private Sub MainScreen_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub MainScreen_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         'Activate MainScreen after initialisation
         Dim sTest As String = "a"
         Try
@@ -182,7 +182,7 @@ Partial Public Class MainScreen
 #Region "DataGridView"
 
 #Region "Build columns"
-    Private Sub dgvMsgData_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs)
+    Private Sub dgvMsgData_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgvMsgData.CellFormatting
         Try
             e.Value = FormatCell(dgvMsgData.Columns.Item(e.ColumnIndex).Name, e.Value, False)
         Catch ex As Exception
@@ -192,7 +192,7 @@ Partial Public Class MainScreen
 #End Region
 
 #Region "RowEnter"
-    Private Sub dgvMsgData_RowEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMsgData_RowEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMsgData.RowEnter
         Try
             ' While an export runs, grid events are ignored so the preview and status line are
             ' left alone.
@@ -210,7 +210,7 @@ Partial Public Class MainScreen
 
 #End Region
 
-    Private Sub dgvMsgData_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub dgvMsgData_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles dgvMsgData.KeyDown
         Try
             If _BusyExporting Then Exit Sub
             Library.Logger.Value("e.KeyCode", e.KeyCode.ToString)
@@ -234,7 +234,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub dgvMsgData_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub dgvMsgData_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles dgvMsgData.MouseDown
         If _BusyExporting Then Exit Sub
         If e.Button <> MouseButtons.Right Then Exit Sub
         Try
@@ -266,7 +266,7 @@ Partial Public Class MainScreen
 
 #Region "Rows Added / Removed."
 
-    Private Sub dgvMsgData_RowsAdded(sender As Object, e As System.Windows.Forms.DataGridViewRowsAddedEventArgs)
+    Private Sub dgvMsgData_RowsAdded(sender As Object, e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles dgvMsgData.RowsAdded
         Try
             ' Runs before the _SkipEvent check, so the find controls follow every row addition.
             EnableDisableFindText(True)
@@ -286,7 +286,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 
-    Private Sub dgvMsgData_RowsRemoved(sender As Object, e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvMsgData_RowsRemoved(sender As Object, e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvMsgData.RowsRemoved
         Try
             If dgvMsgData.Rows.Count = 0 Then
                 ' An empty grid must not keep showing the last removed message.
@@ -301,7 +301,7 @@ Partial Public Class MainScreen
 
 #End Region
 
-    Private Sub dgvMsgData_SelectionChanged(sender As Object, e As System.EventArgs)
+    Private Sub dgvMsgData_SelectionChanged(sender As Object, e As System.EventArgs) Handles dgvMsgData.SelectionChanged
         Try
             If _BusyExporting Then Exit Sub
             EnableDisableEditMenu(False)
@@ -321,19 +321,19 @@ Partial Public Class MainScreen
 
     End Sub
 
-    Private Sub dgvMsgData_ColumnDisplayIndexChanged(sender As Object, e As System.Windows.Forms.DataGridViewColumnEventArgs)
+    Private Sub dgvMsgData_ColumnDisplayIndexChanged(sender As Object, e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles dgvMsgData.ColumnDisplayIndexChanged
         ' While _SkipEvent is set, column moves are not recorded as layout changes.
         If _SkipEvent Then Exit Sub
         ' Moves of hidden columns do not mark the layout as changed.
         If e.Column.Visible Then _DisplayIndexChanged = True
     End Sub
 
-    Private Sub dgvMsgData_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+    Private Sub dgvMsgData_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles dgvMsgData.DataBindingComplete
         ' Each rebind resets the grid's selection, so it is restored here.
         RestoreRowSelection()
     End Sub
 
-    Private Sub dgvMsgData_CellMouseDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgvMsgData_CellMouseDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvMsgData.CellMouseDoubleClick
         If _BusyExporting Then Exit Sub
         Try
             ' _SkipDblClick swallows exactly one double-click. It is reset in Finally whether or
@@ -345,7 +345,7 @@ Partial Public Class MainScreen
         End Try
     End Sub
 #End Region
-    Private Sub dgvMsgData_ColumnAdded(sender As Object, e As DataGridViewColumnEventArgs)
+    Private Sub dgvMsgData_ColumnAdded(sender As Object, e As DataGridViewColumnEventArgs) Handles dgvMsgData.ColumnAdded
         Try
             ' Programmatic mode stops header clicks from sorting on their own, so sorting stays
             ' under the code's control.

@@ -7,6 +7,8 @@ Module XmlLibrary
 
     Friend Const MailToFileXmlMail_File As String = "mailtofileindex.xml.gz"
     Friend Const MailToFileXmlDir_File As String = "mailtofiledir.xml.gz"
+    ''' <summary>The element of an index's MailItem that names its mail file.</summary>
+    Friend Const XmlAttributeId As String = "mi_MsgFile"
 
     ''' <summary>
     ''' Writes one grid row's properties and attachments to a .m2fxml file beside the mail file.
