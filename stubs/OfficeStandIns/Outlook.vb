@@ -331,6 +331,10 @@ Namespace Microsoft.Office.Interop.Outlook
             Throw New COMException("The folder does not exist.")
         End Function
 
+        Friend Function IsDefaultFolder(ByVal Folder As Folder) As Boolean
+            Return m_Defaults.ContainsValue(Folder)
+        End Function
+
         Friend Function FindFolder(ByVal EntryID As String) As Folder
             Return m_Root.AllFolders().FirstOrDefault(Function(f) f.EntryID = EntryID)
         End Function
@@ -405,7 +409,7 @@ Namespace Microsoft.Office.Interop.Outlook
     ''' <summary>A folder of the store. Folder and MAPIFolder are one object here.</summary>
     Public Class MAPIFolder
         Private ReadOnly m_Store As Store
-        Private ReadOnly m_Parent As Folder
+        Private m_Parent As Folder
         Private ReadOnly m_SubFolders As New List(Of Folder)
         Private m_Items As Items
         Friend ReadOnly Stored As New List(Of OutlookItem)
@@ -486,8 +490,15 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
+        ''' <summary>Moves the folder into Deleted Items; there it is removed for good.</summary>
         Public Sub Delete()
-            If m_Parent IsNot Nothing Then m_Parent.m_SubFolders.Remove(CType(Me, Folder))
+            If m_Parent Is Nothing Then Throw New COMException("A store's top folder can't be deleted.")
+            Dim Bin As Folder = CType(m_Store.GetDefaultFolder(OlDefaultFolders.olFolderDeletedItems), Folder)
+            If m_Store.IsDefaultFolder(CType(Me, Folder)) Then Throw New COMException("A default folder can't be deleted.")
+            m_Parent.m_SubFolders.Remove(CType(Me, Folder))
+            If Bin.AllFolders().Contains(m_Parent) Then Return
+            m_Parent = Bin
+            Bin.m_SubFolders.Add(CType(Me, Folder))
         End Sub
 
         Friend Function AddFolder(ByVal FolderName As String) As Folder
