@@ -716,6 +716,7 @@ Namespace Redemption
         Private ReadOnly m_RDO As RDOSession
         Friend Sub New(ByVal RDO As RDOSession, ByVal Source As Account)
             m_RDO = RDO
+            ID = RDO.Session.Accounts.List.IndexOf(Source) + 1
             DeliveryStore = Source.DeliveryStore
             Name = Source.DisplayName
             SMTPAddress = Source.SmtpAddress
@@ -724,11 +725,8 @@ Namespace Redemption
         Public ReadOnly Property Name As String
         Public ReadOnly Property SMTPAddress As String
         Public ReadOnly Property CurrentUser As AddressEntry
+        ''' <summary>The account's number in the profile, from 1.</summary>
         Public ReadOnly Property ID As Integer
-            Get
-                Return m_RDO.Accounts.List.IndexOf(Me) + 1
-            End Get
-        End Property
         Public Overridable ReadOnly Property AccountType As rdoAccountType
             Get
                 Return rdoAccountType.atPOP3
