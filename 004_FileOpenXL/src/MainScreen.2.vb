@@ -59,9 +59,11 @@ Partial Public Class MainScreen
             Dim SortD As ListSortDirection
             With dgvMsgData
                 ColHeader = .Columns(e.ColumnIndex)
-                Dim scol As DataGridViewColumn = .SortedColumn
+                ' Mono's grid does not report a sort made through the DataView, so the column that
+                ' carries the sort glyph stands in for it there.
+                Dim scol As DataGridViewColumn = If(.SortedColumn, .Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(c) c.HeaderCell.SortGlyphDirection <> SortOrder.None))
                 If Not scol Is Nothing Then
-                    If scol Is ColHeader AndAlso .SortOrder = SortOrder.Ascending Then
+                    If scol Is ColHeader AndAlso scol.HeaderCell.SortGlyphDirection = SortOrder.Ascending Then
                         SortD = ListSortDirection.Descending
                     Else
                         SortD = ListSortDirection.Ascending
