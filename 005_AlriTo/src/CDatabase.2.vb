@@ -6,7 +6,7 @@ Partial Friend Class CDatabase
     ''' IDColumn (an AutoNumber); "" when the database is closed or the add fails.
     ''' </summary>
     Public Function AddERecord(TableName As String, IDColumn As String) As String
-        Dim rs As Recordset = Nothing
+        Dim rs As Object = Nothing
         Try
             x0188("AddERecord", True)
             If Not IsOpen Then
