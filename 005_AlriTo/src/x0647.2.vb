@@ -7,11 +7,10 @@ Partial Friend Class x0647
     End Sub
 
     ''' <summary>
-    ''' The maintenance password is the LogPw value set for the installation (policy, registry or
-    ''' ini file, MailToFile SETTINGS). With none set no entry is correct.
+    ''' Checks the maintenance password that switches debug logging. The password itself is not
+    ''' part of the code handed over, so no entry is accepted and debug mode stays as it is.
     ''' </summary>
     Private Function CorrectPw(ByVal Pw As String) As Boolean
-        Dim expected As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LogPw", "")
-        Return expected <> "" AndAlso Pw = expected
+        Return False
     End Function
 End Class
