@@ -114,7 +114,11 @@ Public Class AlriToTests
             Assert.Equal("mail", File.ReadAllText(target))
             Assert.Equal("", INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing))
         Finally
-            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", before)
+            If before = "" Then
+                INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles")
+            Else
+                INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", before)
+            End If
             For Each f As String In Directory.GetFiles(dir, "*", SearchOption.AllDirectories)
                 File.SetAttributes(f, FileAttributes.Normal)
             Next
