@@ -28,6 +28,7 @@ Public Class AlriToTests
         Assert.Contains("x0668 switched on!", text)
         Assert.Matches("START SaveXml\r?\n.*VALUE\s+Subject = 'Offer'\r?\n.*ERROR\s+\[SaveXml\] disk full\r?\n.*END\s+SaveXml", text)
         Assert.Contains("Closing logfile, this time inside test", text)
+        File.Delete(logFile)
     End Sub
 
     <Fact>
@@ -44,6 +45,7 @@ Public Class AlriToTests
         Dim text As String = File.ReadAllText(logFile)
         Assert.DoesNotContain("while muted", text)
         Assert.Contains("after muting", text)
+        File.Delete(logFile)
     End Sub
 
     <Fact>
