@@ -210,6 +210,8 @@ Friend Class DatasetList
 
     Friend Function RemoveDSRow(ByVal DirName As String, ByVal FullName As String) As DataRow
         Try
+            ' The path as the rows hold it (Mono hands back its file paths with "/").
+            FullName = GetDir(FullName, False)
             Dim DSTemplate As New M2FDataset(GetDir(DirName, False))
             DSTemplate.DataSetName = GetDir(DirName, False)
             Dim found As Integer

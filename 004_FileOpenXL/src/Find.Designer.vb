@@ -36,6 +36,7 @@ Partial Class Find
         Me.lblBCC = New System.Windows.Forms.Label()
         Me.txtBCC = New System.Windows.Forms.TextBox()
         Me.lblAttachments = New System.Windows.Forms.Label()
+        Me.pnlAttachments = New System.Windows.Forms.Panel()
         Me.rbAttAll = New System.Windows.Forms.RadioButton()
         Me.rbAttWith = New System.Windows.Forms.RadioButton()
         Me.rbAttWithout = New System.Windows.Forms.RadioButton()
@@ -207,31 +208,38 @@ Partial Class Find
         Me.lblAttachments.TabIndex = 18
         Me.lblAttachments.Text = "Attachments:"
         '
+        'pnlAttachments
+        '
+        Me.pnlAttachments.Location = New System.Drawing.Point(110, 208)
+        Me.pnlAttachments.Name = "pnlAttachments"
+        Me.pnlAttachments.Size = New System.Drawing.Size(232, 26)
+        Me.pnlAttachments.TabIndex = 19
+        '
         'rbAttAll
         '
         Me.rbAttAll.AutoSize = True
-        Me.rbAttAll.Location = New System.Drawing.Point(110, 210)
+        Me.rbAttAll.Location = New System.Drawing.Point(0, 2)
         Me.rbAttAll.Name = "rbAttAll"
         Me.rbAttAll.Size = New System.Drawing.Size(60, 22)
-        Me.rbAttAll.TabIndex = 19
+        Me.rbAttAll.TabIndex = 20
         Me.rbAttAll.Text = "All"
         '
         'rbAttWith
         '
         Me.rbAttWith.AutoSize = True
-        Me.rbAttWith.Location = New System.Drawing.Point(175, 210)
+        Me.rbAttWith.Location = New System.Drawing.Point(65, 2)
         Me.rbAttWith.Name = "rbAttWith"
         Me.rbAttWith.Size = New System.Drawing.Size(70, 22)
-        Me.rbAttWith.TabIndex = 20
+        Me.rbAttWith.TabIndex = 21
         Me.rbAttWith.Text = "With"
         '
         'rbAttWithout
         '
         Me.rbAttWithout.AutoSize = True
-        Me.rbAttWithout.Location = New System.Drawing.Point(250, 210)
+        Me.rbAttWithout.Location = New System.Drawing.Point(140, 2)
         Me.rbAttWithout.Name = "rbAttWithout"
         Me.rbAttWithout.Size = New System.Drawing.Size(90, 22)
-        Me.rbAttWithout.TabIndex = 21
+        Me.rbAttWithout.TabIndex = 22
         Me.rbAttWithout.Text = "Without"
         '
         'txtAttachNames
@@ -239,7 +247,7 @@ Partial Class Find
         Me.txtAttachNames.Location = New System.Drawing.Point(345, 210)
         Me.txtAttachNames.Name = "txtAttachNames"
         Me.txtAttachNames.Size = New System.Drawing.Size(255, 22)
-        Me.txtAttachNames.TabIndex = 22
+        Me.txtAttachNames.TabIndex = 23
         '
         'chkBetween
         '
@@ -247,7 +255,7 @@ Partial Class Find
         Me.chkBetween.Location = New System.Drawing.Point(12, 240)
         Me.chkBetween.Name = "chkBetween"
         Me.chkBetween.Size = New System.Drawing.Size(95, 22)
-        Me.chkBetween.TabIndex = 23
+        Me.chkBetween.TabIndex = 24
         Me.chkBetween.Text = "Between"
         '
         'dtpFrom
@@ -256,7 +264,7 @@ Partial Class Find
         Me.dtpFrom.Location = New System.Drawing.Point(110, 240)
         Me.dtpFrom.Name = "dtpFrom"
         Me.dtpFrom.Size = New System.Drawing.Size(200, 22)
-        Me.dtpFrom.TabIndex = 24
+        Me.dtpFrom.TabIndex = 25
         '
         'dtpTill
         '
@@ -264,14 +272,14 @@ Partial Class Find
         Me.dtpTill.Location = New System.Drawing.Point(325, 240)
         Me.dtpTill.Name = "dtpTill"
         Me.dtpTill.Size = New System.Drawing.Size(200, 22)
-        Me.dtpTill.TabIndex = 25
+        Me.dtpTill.TabIndex = 26
         '
         'lblDirectory
         '
         Me.lblDirectory.Location = New System.Drawing.Point(12, 271)
         Me.lblDirectory.Name = "lblDirectory"
         Me.lblDirectory.Size = New System.Drawing.Size(90, 20)
-        Me.lblDirectory.TabIndex = 26
+        Me.lblDirectory.TabIndex = 27
         Me.lblDirectory.Text = "Folder:"
         '
         'txtDirectory
@@ -279,14 +287,14 @@ Partial Class Find
         Me.txtDirectory.Location = New System.Drawing.Point(110, 268)
         Me.txtDirectory.Name = "txtDirectory"
         Me.txtDirectory.Size = New System.Drawing.Size(400, 22)
-        Me.txtDirectory.TabIndex = 27
+        Me.txtDirectory.TabIndex = 28
         '
         'btnBrowse
         '
         Me.btnBrowse.Location = New System.Drawing.Point(515, 267)
         Me.btnBrowse.Name = "btnBrowse"
         Me.btnBrowse.Size = New System.Drawing.Size(40, 24)
-        Me.btnBrowse.TabIndex = 28
+        Me.btnBrowse.TabIndex = 29
         Me.btnBrowse.Text = "..."
         '
         'chkSubdirs
@@ -295,7 +303,7 @@ Partial Class Find
         Me.chkSubdirs.Location = New System.Drawing.Point(110, 296)
         Me.chkSubdirs.Name = "chkSubdirs"
         Me.chkSubdirs.Size = New System.Drawing.Size(120, 22)
-        Me.chkSubdirs.TabIndex = 29
+        Me.chkSubdirs.TabIndex = 30
         Me.chkSubdirs.Text = "Subfolders"
         '
         'chkReread
@@ -304,7 +312,7 @@ Partial Class Find
         Me.chkReread.Location = New System.Drawing.Point(235, 296)
         Me.chkReread.Name = "chkReread"
         Me.chkReread.Size = New System.Drawing.Size(180, 22)
-        Me.chkReread.TabIndex = 30
+        Me.chkReread.TabIndex = 31
         Me.chkReread.Text = "Read again from disk"
         '
         'chkExcel
@@ -313,7 +321,7 @@ Partial Class Find
         Me.chkExcel.Location = New System.Drawing.Point(420, 296)
         Me.chkExcel.Name = "chkExcel"
         Me.chkExcel.Size = New System.Drawing.Size(100, 22)
-        Me.chkExcel.TabIndex = 31
+        Me.chkExcel.TabIndex = 32
         Me.chkExcel.Text = "Excel"
         '
         'btnOK
@@ -321,7 +329,7 @@ Partial Class Find
         Me.btnOK.Location = New System.Drawing.Point(440, 332)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(75, 26)
-        Me.btnOK.TabIndex = 32
+        Me.btnOK.TabIndex = 33
         Me.btnOK.Text = "OK"
         Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         '
@@ -330,7 +338,7 @@ Partial Class Find
         Me.btnCancel.Location = New System.Drawing.Point(525, 332)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(75, 26)
-        Me.btnCancel.TabIndex = 33
+        Me.btnCancel.TabIndex = 34
         Me.btnCancel.Text = "Cancel"
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
@@ -360,9 +368,10 @@ Partial Class Find
         Me.Controls.Add(Me.lblBCC)
         Me.Controls.Add(Me.txtBCC)
         Me.Controls.Add(Me.lblAttachments)
-        Me.Controls.Add(Me.rbAttAll)
-        Me.Controls.Add(Me.rbAttWith)
-        Me.Controls.Add(Me.rbAttWithout)
+        Me.Controls.Add(Me.pnlAttachments)
+        Me.pnlAttachments.Controls.Add(Me.rbAttAll)
+        Me.pnlAttachments.Controls.Add(Me.rbAttWith)
+        Me.pnlAttachments.Controls.Add(Me.rbAttWithout)
         Me.Controls.Add(Me.txtAttachNames)
         Me.Controls.Add(Me.chkBetween)
         Me.Controls.Add(Me.dtpFrom)
@@ -405,6 +414,7 @@ Partial Class Find
     Friend WithEvents lblBCC As System.Windows.Forms.Label
     Friend WithEvents txtBCC As System.Windows.Forms.TextBox
     Friend WithEvents lblAttachments As System.Windows.Forms.Label
+    Friend WithEvents pnlAttachments As System.Windows.Forms.Panel
     Friend WithEvents rbAttAll As System.Windows.Forms.RadioButton
     Friend WithEvents rbAttWith As System.Windows.Forms.RadioButton
     Friend WithEvents rbAttWithout As System.Windows.Forms.RadioButton

@@ -9,7 +9,7 @@ Public Class Find
     Private Sub Find_Load(sender As Object, e As EventArgs) Handles Me.Load
         Text = My.Resources.FindCaption
         If cboCondition.Items.Count = 0 Then
-            cboCondition.Items.AddRange({My.Resources.FindCond1, My.Resources.FindCond2, My.Resources.FindCond3})
+            cboCondition.Items.AddRange({My.Resources.FindCond1 & "", My.Resources.FindCond2 & "", My.Resources.FindCond3 & ""})
             cboCondition.SelectedIndex = 0
             rbAllFields.Checked = True
             rbAttAll.Checked = True

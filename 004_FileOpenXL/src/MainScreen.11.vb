@@ -44,6 +44,19 @@ Partial Public Class MainScreen
 #Region "Reading"
 
     ''' <summary>
+    ''' Removes grid row Index together with the mail's row in the bound table. Mono's grid, asked to
+    ''' remove a bound row itself, drops the last row from the screen and none from the table.
+    ''' </summary>
+    Private Sub RemoveGridRow(Index As Integer)
+        Dim Bound As DataRowView = TryCast(dgvMsgData.Rows(Index).DataBoundItem, DataRowView)
+        If Bound Is Nothing Then
+            dgvMsgData.Rows.RemoveAt(Index)
+        Else
+            Bound.Row.Table.Rows.Remove(Bound.Row)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Adds one mail read from disk as a row of DT, laid out as MakeNewDataTable makes it. A mail
     ''' whose properties could not be read (no FullName) is left out.
     ''' </summary>
@@ -167,6 +180,81 @@ Partial Public Class MainScreen
     Private Function SearchSubject(r As DataRow) As Boolean
         Return ContainsWords(r, AddFields("mi_Title", "mi_Subject"), SearchWords, _Search.Criteria.CTCondition)
     End Function
+
+#End Region
+
+#Region "Filter and HTML view"
+
+    ''' <summary>
+    ''' Shows only the listed mails that hold every word asked for (in subject, addresses, body or
+    ''' attachment names). Each filter starts from the rows listed before the first one; an empty
+    ''' answer shows them all again.
+    ''' </summary>
+    Private Sub FilterDataToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FilterDataToolStripMenuItem.Click
+        Dim Listed As DataTable = TryCast(dgvMsgData.DataSource, DataTable)
+        If Listed Is Nothing Then Exit Sub
+        Dim Words As String
+        Using Box As New MyInputBox
+            Box.Prompt = My.Resources.EnterWords
+            Box.Title = FilterDataToolStripMenuItem.Text.Replace("&", "")
+            If Box.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Words = Box.txtInput.Text.Trim
+        End Using
+        If _DataFilter Is Nothing Then _DataFilter = Listed.Copy
+        Dim AllWords As Search.ConditionType
+        AllWords.Cond_And = True
+        Dim Fields As List(Of String) = AddFields("mi_Title", "mi_Subject", "mi_From", "mi_To", "mi_CC", "mi_BCC", "mi_Body", "mi_Attachments", "mi_DBRef")
+        Dim Shown As DataTable = _DataFilter.Clone
+        For Each Row As DataRow In _DataFilter.Rows
+            If Words = "" OrElse ContainsWords(Row, Fields, Words, AllWords) Then Shown.ImportRow(Row)
+        Next
+        If Words = "" Then _DataFilter = Nothing
+        SetDgvDataSource(Shown, False)
+        tsStatusLabel.Text = dgvMsgData.Rows.Count.ToString & " " & My.Resources.ShowRows
+    End Sub
+
+    ''' <summary>
+    ''' Switches the body view between the mail's HTML and its text, keeps the choice in the user
+    ''' settings and shows the selected mail again. The Outlook session that reads the HTML is made
+    ''' when the view is first switched on; when that fails, the view stays off.
+    ''' </summary>
+    Private Sub DisplayHTMLToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DisplayHTMLToolStripMenuItem.Click
+        pDisplayHTML = Not pDisplayHTML
+        If pDisplayHTML AndAlso OLApp() Is Nothing Then OLApp(True)
+        DisplayHTMLToolStripMenuItem.Checked = pDisplayHTML
+        INIRegistryLib.SetValue(INIRegistryLib.RegType.FileOpen_USER_SETTINGS, "DisplayHTML", pDisplayHTML.ToString)
+        If Not pDisplayHTML Then brwHTMLBody.Visible = False
+        If dgvMsgData.CurrentRow IsNot Nothing Then DisplaySingleRow(dgvMsgData.CurrentRow.Index)
+    End Sub
+
+    Private Sub brwHTMLBody_GotFocus(sender As Object, e As EventArgs) Handles brwHTMLBody.GotFocus
+        _ActiveControl = brwHTMLBody
+        EnableDisableFindText(dgvMsgData.Rows.Count > 0)
+    End Sub
+
+    Private Sub brwHTMLBody_LostFocus(sender As Object, e As EventArgs) Handles brwHTMLBody.LostFocus
+        ' dgvMsgData_LostFocus compares against this time.
+        _brwLostFocus = Now
+    End Sub
+
+    ''' <summary>
+    ''' The mail is loaded as about:blank. A link clicked in it opens outside the viewer, as in the
+    ''' text view, and the mail stays shown.
+    ''' </summary>
+    Private Sub brwHTMLBody_Navigating(sender As Object, e As WebBrowserNavigatingEventArgs) Handles brwHTMLBody.Navigating
+        If e.Url Is Nothing OrElse e.Url.Scheme = "about" Then Exit Sub
+        e.Cancel = True
+        Try
+            If IsBrowsableLink(e.Url) Then Process.Start(e.Url.ToString)
+        Catch ex As Exception
+            Logger.Error_("brwHTMLBody_Navigating", ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>The text view and the HTML view share one place: the text shows when the HTML does not.</summary>
+    Private Sub brwHTMLBody_VisibleChanged(sender As Object, e As EventArgs) Handles brwHTMLBody.VisibleChanged
+        rtbBody.Visible = Not brwHTMLBody.Visible
+    End Sub
 
 #End Region
 

@@ -401,7 +401,7 @@ Partial Public Class MainScreen
                         Case MsgBoxResult.Yes
                             'Delete record and reload data
                             RemoveXmlData(Fn)
-                            dgvMsgData.Rows.RemoveAt(Item.Index)
+                            RemoveGridRow(Item.Index)
                             dgvMsgData.Refresh()
                             SetDataGridViewIndexes()
                         Case MsgBoxResult.Cancel

@@ -363,7 +363,8 @@ Partial Public Class MainScreen
         ' Search mode is read back from the window title. This stays True only while the title
         ' contains the SearchResults resource text, which DisplaySearchResults adds unless
         ' ExportText replaces it. A title set by DisplayScreenHeader makes it False.
-        Return Me.Text.ToLower.Contains(My.Resources.SearchResults.ToLower)
+        ' Without that text (the string table's texts are left out here) no title shows it.
+        Return My.Resources.SearchResults <> "" AndAlso Me.Text.ToLower.Contains(My.Resources.SearchResults.ToLower)
     End Function
 
     Private Sub DisplayScreenHeader(Optional OverridingText As String = "")

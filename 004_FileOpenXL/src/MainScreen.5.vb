@@ -236,7 +236,7 @@ Partial Public Class MainScreen
                     ' lower indexes still pending valid. For example, with rows 2 and 5 queued,
                     ' row 5 goes first and row 2 still points at the same row.
                     For i = rowsToRemove.Count - 1 To 0 Step -1
-                        .Rows.RemoveAt(rowsToRemove(i))
+                        RemoveGridRow(rowsToRemove(i))
                     Next
                 End With
             End If
@@ -492,7 +492,7 @@ Partial Public Class MainScreen
             Next
             rowsToRemove.Sort()
             For i = rowsToRemove.Count - 1 To 0 Step -1
-                dgvMsgData.Rows.RemoveAt(rowsToRemove(i))
+                RemoveGridRow(rowsToRemove(i))
                 RemoveXmlData(filesToRemove(i))
             Next
             dgvMsgData.Refresh()

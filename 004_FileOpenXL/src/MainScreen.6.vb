@@ -610,7 +610,7 @@ Partial Public Class MainScreen
                 If Not SkipStatusText Then _
                     tsStatusLabel.Text = My.Resources.ReadingFolder & " " & fi.DirectoryName
                 Application.DoEvents()
-                m2fds = _DSList.GetDS(fi.DirectoryName)
+                m2fds = _DSList.GetDS(GetDir(fi.DirectoryName, False))
 
                 'timing on last write moment - if the DS file has been written after last read m2fds
                 If (m2fds Is Nothing) OrElse (FileDateTime(XmlFile) > m2fds.Moment) Then
@@ -660,7 +660,7 @@ Partial Public Class MainScreen
 
             ' The dataset is named after its folder. That is the same string ReadCompressedXml
             ' passes to _DSList.GetDS.
-            _DataSet.DataSetName = fi.DirectoryName
+            _DataSet.DataSetName = GetDir(fi.DirectoryName, False)
             Return _DataSet
 
         Catch ex As Exception

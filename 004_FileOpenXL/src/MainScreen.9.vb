@@ -479,6 +479,8 @@ Partial Public Class MainScreen
         Dim XmlFile As FileInfo
         Dim XDoc As XDocument
         Try
+            ' The path as the program writes it (Mono hands back its file paths with "/").
+            FullNameMsgXml = GetDir(FullNameMsgXml, False)
             ' With no backslash, Substring receives -1 and throws, and the Catch returns False. A
             ' backslash at position 0 leaves no folder part.
             Dim i As Integer = FullNameMsgXml.LastIndexOf("\")

@@ -11,7 +11,8 @@ Imports Xunit
 Public Class BrowseTests
     Implements IDisposable
 
-    Private ReadOnly Screen As New MainScreen
+    ''' <summary>The window the program starts with (its default instance, which the modules reach).</summary>
+    Private ReadOnly Screen As MainScreen = FileOpenXL.My.MyProject.Forms.MainScreen
 
     Public Sub New()
         NoCommandLine()
