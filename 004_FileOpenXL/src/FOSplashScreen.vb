@@ -94,6 +94,8 @@ Friend NotInheritable Class FOSplashScreen
 
     Private Sub FOSplashScreen_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         Logger.Log("FOSplashScreen_VisibleChanged wordt aangeroepen")
+        ' Hiding the about window ends its dialog; Mono's dialog loop needs the result set for that.
+        If Not Visible AndAlso Modal Then DialogResult = DialogResult.Cancel
 
     End Sub
 

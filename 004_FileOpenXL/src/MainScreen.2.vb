@@ -493,8 +493,8 @@ Partial Public Class MainScreen
                     FillTextboxWithColumnValue(.txtVersion, "mi_MailToFile")
                 End With
                 ' Falls back to NoSubject when the title is empty.
-                InfoFrm.Text = "Info - " & IIf(.Cells("mi_Title").FormattedValue.ToString = "",
-                                My.Resources.NoSubject, .Cells("mi_Title").FormattedValue).ToString
+                InfoFrm.Text = "Info - " & CStr(IIf(.Cells("mi_Title").FormattedValue.ToString = "",
+                                My.Resources.NoSubject, .Cells("mi_Title").FormattedValue))
 
                 _SkipActivateMainscreen = True
                 InfoFrm.ShowDialog(Me)

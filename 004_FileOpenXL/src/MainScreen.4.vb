@@ -392,7 +392,7 @@ Partial Public Class MainScreen
         Dim DirList As New List(Of String)
         '--------------------------
         context2Info.Enabled = CBool(SceneRows = 1)
-        context2OpenFolder.Text = IIf(SceneRows = 1, My.Resources.OpenContainingFolder, My.Resources.OpenContainingFolders).ToString
+        context2OpenFolder.Text = CStr(IIf(SceneRows = 1, My.Resources.OpenContainingFolder, My.Resources.OpenContainingFolders))
         '---------------------------------------------------------------------------------------------------------------------------------------
         Dim aDir As String
         Dim theLine As String
