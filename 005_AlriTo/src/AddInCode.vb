@@ -1982,22 +1982,22 @@ ErrorHandler:
 
                     If x0747.x0058.Explorers.Count > 0 Then
                         flow += "c"
-                        If x0059 IsNot Nothing Then
+                        If pRibbon IsNot Nothing Then
                             flow += "d"
                             x0189("Fixing Ribbon Menu Caption")
                             flow += "e"
                             Try
-                                x0059.ActivateTabMso("TabMail")
+                                pRibbon.ActivateTabMso("TabMail")
                             Catch
                             End Try
                             flow += "f"
                             Try
-                                x0059.InvalidateControl("M2F_More")
+                                pRibbon.InvalidateControl("M2F_More")
                             Catch
                             End Try
                             flow += "g"
-                            x0059.InvalidateControl("M2F_Open")
-                            x0059.InvalidateControl("M2F_Drop")
+                            pRibbon.InvalidateControl("M2F_Open")
+                            pRibbon.InvalidateControl("M2F_Drop")
                             System.Windows.Forms.Application.DoEvents()
                         Else : flow += "h"
                             x0189("x0059 is still Nothing!")

@@ -1,20 +1,72 @@
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' The add-in object (Globals.ThisAddIn, reached as PublicValues.x0747): only what the code needs
-''' to compile, holding the Outlook Application that the host hands in, the explorer and
-''' inspector wrappers, and the Outlook folders and item collections that the add-in keeps.
-''' Its start-up, shutdown and event wiring are not part of this file yet.
+''' The add-in class that Outlook loads, and the add-in object (Globals.ThisAddIn, reached as
+''' PublicValues.x0747): the Outlook Application that the host hands in, the explorer and inspector
+''' wrappers, and the Outlook folders and item collections that the add-in keeps. Startup runs
+''' AddInCode.x0273 and shutdown x0276; Outlook's events are joined here to their handlers.
 ''' </summary>
 Partial Public Class ThisAddIn
-    Friend Application As Outlook.Application
+    Inherits Microsoft.Office.Tools.Outlook.OutlookAddInBase
+
+    Friend WithEvents Application As Outlook.Application
     Private ReadOnly m_ActiveIExplorers As New List(Of x0647)
     Private ReadOnly m_ActiveIInspectors As New List(Of InspectorWrapper)
-    Private m_Explorers As Outlook.Explorers
-    Private m_Inspectors As Outlook.Inspectors
+    Private WithEvents m_Explorers As Outlook.Explorers
+    Private WithEvents m_Inspectors As Outlook.Inspectors
     Private m_MailTempFolder As Outlook.MAPIFolder
-    Private m_MailToArchiveItems As Outlook.Items
-    Private m_SentItems As Outlook.Items
+    Private WithEvents m_MailToArchiveItems As Outlook.Items
+    Private WithEvents m_SentItems As Outlook.Items
+
+    Public Sub New(ByVal Factory As Microsoft.Office.Tools.Outlook.Factory, ByVal ServiceProvider As IServiceProvider)
+        MyBase.New(Factory, ServiceProvider, "AddIn", "ThisAddIn")
+        Globals.Factory = Factory
+    End Sub
+
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        Application = GetHostItem(Of Outlook.Application)(GetType(Outlook.Application), "Application")
+        Globals.ThisAddIn = Me
+    End Sub
+
+    Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Startup
+        PublicValues.x0182()
+        AddInCode.x0273()
+    End Sub
+
+    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shutdown
+        AddInCode.x0276()
+    End Sub
+
+    Protected Overrides Function CreateRibbonExtensibilityObject() As Object
+        Return New RibbonM2F()
+    End Function
+
+    ''' <summary>The result of x0261 is the send's cancel flag.</summary>
+    Private Sub Application_ItemSend(ByVal Item As Object, ByRef Cancel As Boolean) Handles Application.ItemSend
+        Cancel = AddInCode.x0261(Item)
+    End Sub
+
+    Private Sub m_Inspectors_NewInspector(ByVal Inspector As Outlook.Inspector) Handles m_Inspectors.NewInspector
+        AddInCode.x0293(Inspector, InspectorControl.PreviousActiveOLWindow(), Application.Explorers.Count)
+    End Sub
+
+    Private Sub m_Explorers_NewExplorer(ByVal Explorer As Outlook.Explorer) Handles m_Explorers.NewExplorer
+        AddInCode.x0287(Explorer)
+    End Sub
+
+    Private Sub m_MailToArchiveItems_ItemAdd(ByVal Item As Object) Handles m_MailToArchiveItems.ItemAdd
+        AddInCode.x0290(Item)
+    End Sub
+
+    Private Sub m_MailToArchiveItems_ItemRemove() Handles m_MailToArchiveItems.ItemRemove
+        AddInCode.x0291()
+    End Sub
+
+    ''' <summary>DirectSend: the sent mails land in Sent Items, not in the temp folder.</summary>
+    Private Sub m_SentItems_ItemAdd(ByVal Item As Object) Handles m_SentItems.ItemAdd
+        AddInCode.x0290(Item)
+    End Sub
 
     ''' <summary>The Outlook application.</summary>
     Friend ReadOnly Property x0058 As Outlook.Application

@@ -188,15 +188,15 @@ Friend Class x0647
         End Set
     End Property
 
-    Private Sub OLFileMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLFileMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLFileMenuInfoMailToFile.Click
         InfoClick()
     End Sub
 
-    Private Sub OLInfoMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLInfoMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLInfoMenuInfoMailToFile.Click
         InfoClick()
     End Sub
 
-    Private Sub OLMenuRegister_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuRegister_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuRegister.Click
         Try
             ' With a major version below 5 on Outlook 16 or later, only a message is shown.
             ' ConfigKey is removed only after RunRegistrationScreenNET returns True.
@@ -212,7 +212,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLMaintenanceMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMaintenanceMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMaintenanceMenuInfoM2F.Click
         Static TooManyTimes As Boolean
         If TooManyTimes Then
             MsgBox(LAN().ResString(20, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
@@ -260,11 +260,11 @@ Friend Class x0647
         End If
     End Sub
 
-    Private Sub OLBackupMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLBackupMenuInfoM2F_Click(Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLBackupMenuInfoM2F.Click
         If Not RunBackupNET() Then MsgBox(LAN().ResString(52, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
     End Sub
 
-    Private Sub OLMainScreenFileOpen_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMainScreenFileOpen_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMainScreenFileOpen.Click
         Try
             ' A single IFileOpen is created on first use and reused by every later open.
             If FOInstances Is Nothing Then FOInstances = New List(Of IFileOpen)
@@ -399,7 +399,7 @@ Friend Class x0647
         End Try
     End Function
 
-    Private Sub OLMainScreenSaveAsFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMainScreenSaveAsFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMainScreenSaveAsFile.Click
         Try
             x0188("OLMainScreenSaveAsFile_Click", True)
             x0189("OLMainScreenSaveAsFile_Click vanuit Explorer " & GetExplorerInfo(m_ExplorerID))
@@ -414,11 +414,11 @@ Friend Class x0647
 
     End Sub
 
-    Private Sub OLMenuFileOpen_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuFileOpen_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuFileOpen.Click
         OLMainScreenFileOpen_Click(Ctrl, CancelDefault)
     End Sub
 
-    Private Sub OLMenuLegacy_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuLegacy_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuLegacy.Click
         Try
             '=============
             '= Outlook_Legacy
@@ -456,7 +456,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLMenuVeelToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuVeelToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuVeelToFile.Click
         Try
             '======================
             '= Outlook_ManyToFile
@@ -503,7 +503,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLMenuViewColumn_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuViewColumn_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuViewColumn.Click
         Try
             x0188("OLMenuViewColumn_Click", True)
             x0668.TimerReset()
@@ -524,7 +524,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLOptionsMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLOptionsMenuInfoMailToFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLOptionsMenuInfoMailToFile.Click
         Try
             '===================
             '= Outlook_Options
@@ -543,7 +543,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLOptionsMenuDragDrop_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLOptionsMenuDragDrop_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLOptionsMenuDragDrop.Click
         Try
             ' Places the window 10% across and 20% down the explorer. Example: Left 100, Width
             ' 1000, Top 50, Height 800 gives 200, 210.
@@ -556,7 +556,7 @@ Friend Class x0647
     Private m_GetHandle As Boolean = True
     Private m_Try As Integer = 1
     Private Const m_TryMax As Integer = 5
-    Private Sub ThisExplorer_Activate()
+    Private Sub ThisExplorer_Activate() Handles ThisExplorer.Activate
         Try
             ' Handle lookup stops once m_Hwnd is positive, whether set here or through hWnd, or
             ' after five failed activations (m_Try logged as 1 to 5). Ribbon enabling is tried on
@@ -645,7 +645,7 @@ Friend Class x0647
         OLOptionsMenuDragDrop_Click(Nothing, False)
     End Sub
 
-    Private Sub ThisExplorer_Close()
+    Private Sub ThisExplorer_Close() Handles ThisExplorer.Close
         Try
             m_Closing = True
             x0189("ThisExplorer.Close event triggered")
@@ -679,7 +679,7 @@ Friend Class x0647
         End Try
     End Sub
 
-    Private Sub OLMenuAutoArchive_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuAutoArchive_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuAutoArchive.Click
         RunAutoArchive()
     End Sub
 
@@ -736,13 +736,13 @@ Friend Class x0647
         End Try
     End Function
 
-    Private Sub OLAllInboxItems_ItemAdd(ByVal Item As Object)
+    Private Sub OLAllInboxItems_ItemAdd(ByVal Item As Object) Handles OLAllInboxItems.ItemAdd
         If pIxtetro Then
             x0189("OLAllInboxItems_ItemAdd")
         End If
     End Sub
 
-    Private Sub OLAllInboxItems_ItemChange(ByVal Item As Object)
+    Private Sub OLAllInboxItems_ItemChange(ByVal Item As Object) Handles OLAllInboxItems.ItemChange
         If pIxtetro Then
             Try
                 x0188("OLAllInboxItems_ItemChange", True)
@@ -767,17 +767,17 @@ Friend Class x0647
         End If
     End Sub
 
-    Private Sub OLAllInboxItems_ItemRemove()
+    Private Sub OLAllInboxItems_ItemRemove() Handles OLAllInboxItems.ItemRemove
         If pIxtetro Then x0189("OLAllInboxItems_ItemRemove")
     End Sub
 
-    Private Sub OLUnreadInboxItems_ItemAdd(ByVal Item As Object)
+    Private Sub OLUnreadInboxItems_ItemAdd(ByVal Item As Object) Handles OLUnreadInboxItems.ItemAdd
         If pIxtetro Then
             x0189("OLUnreadInboxItems_ItemAdd")
         End If
     End Sub
 
-    Private Sub OLUnreadInboxItems_ItemRemove()
+    Private Sub OLUnreadInboxItems_ItemRemove() Handles OLUnreadInboxItems.ItemRemove
         If pIxtetro Then
             If GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "SaveUnread", "").ToLower <> "true" Then Exit Sub
             Try
@@ -809,7 +809,7 @@ Friend Class x0647
         End If
     End Sub
 
-    Private Sub OLUnreadInboxItems_ItemChange(ByVal Item As Object)
+    Private Sub OLUnreadInboxItems_ItemChange(ByVal Item As Object) Handles OLUnreadInboxItems.ItemChange
 
         If pIxtetro Then
             If GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "SaveUnread", "").ToLower <> "true" Then Exit Sub
@@ -1001,7 +1001,7 @@ Friend Class x0647
     ''' reset to empty. A failure on one item is logged and the loop goes on. The closing message
     ''' depends on whether any item changed.
     ''' </summary>
-    Private Sub OLMenuRemoveEx_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub OLMenuRemoveEx_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuRemoveEx.Click
         Try
             x0188("OLMenuRemoveEx_Click", True)
             If x0747.x0058.ActiveExplorer.Selection.Count = 0 Then MsgBox(LAN().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub

@@ -174,7 +174,23 @@ Namespace Microsoft.Office.Tools.Outlook
         Protected Sub New()
         End Sub
 
+        Private ReadOnly m_ServiceProvider As IServiceProvider
+
         Protected Sub New(ByVal Factory As Factory, ByVal ServiceProvider As IServiceProvider, ByVal PrimaryCookie As String, ByVal Identifier As String)
+            m_ServiceProvider = ServiceProvider
+        End Sub
+
+        ''' <summary>The host's object of this type (its Application), from the service provider that the host handed in.</summary>
+        Protected Function GetHostItem(Of T)(ByVal Type As Type, ByVal Cookie As String) As T
+            Return CType(m_ServiceProvider.GetService(Type), T)
+        End Function
+
+        ''' <summary>Run once by the host after it made the add-in, before it asks for the ribbon and raises Startup.</summary>
+        Protected Overridable Sub Initialize()
+        End Sub
+
+        Public Sub RaiseInitialize()
+            Initialize()
         End Sub
 
         ''' <summary>The object whose GetCustomUI gives the ribbon XML; Nothing for no ribbon.</summary>
