@@ -255,6 +255,15 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub CopyMailsPutsTheSelectedFilesOnTheClipboard()
+        SelectRow("Report 3")
+        Using D As New Dialogs(Screen, Dialogs.Reply(DialogResult.OK))
+            Handler("tsmiCopyMails_Click")
+        End Using
+        Assert.Equal({Folder.Replace("\", "/") & "/Report 3 [R3].msg"}, DirectCast(Clipboard.GetData(DataFormats.FileDrop), String()))
+    End Sub
+
+    <Fact>
     Public Sub CopyPathPutsTheSelectedFileNamesOnTheClipboard()
         SelectRow("Report 3")
         Handler("context2CopyPath_Click")
