@@ -303,21 +303,29 @@ Public Class JobsTests
     End Sub
 
     <Fact>
-    Public Sub RenameWritesTheNewSubjectIntoTheMail()
-        SelectRow("Report 1")
-        Using D As New Dialogs(Screen, Sub(f)
-                                      DirectCast(f, TitleForm).txtSubject.Text = "Budget March"
-                                      f.DialogResult = DialogResult.OK
-                                  End Sub, Dialogs.Reply(DialogResult.OK))
-            Handler("tsmiRename_Click")
-        End Using
+    Public Sub RenameWritesTheNewSubjectIntoTheMailAndARecordForTheIndex()
+        Library.pSaveAsXml = True
+        Try
+            SelectRow("Report 1")
+            Using D As New Dialogs(Screen, Sub(f)
+                                              DirectCast(f, TitleForm).txtSubject.Text = "Budget March"
+                                              f.DialogResult = DialogResult.OK
+                                          End Sub, Dialogs.Reply(DialogResult.OK))
+                Handler("tsmiRename_Click")
+            End Using
+        Finally
+            Library.pSaveAsXml = False
+        End Try
         Dim Renamed As String = CStr(Screen.dgvMsgData.SelectedRows(0).Cells("mi_MsgFile").Value)
+        Assert.Equal(Folder & "\Budget March[R1].msg", Renamed)
         Assert.Equal("Budget March", CStr(Screen.dgvMsgData.SelectedRows(0).Cells("mi_Title").Value))
-        Assert.True(File.Exists(Renamed.Replace("\", "/")))
+        Assert.False(File.Exists(Folder.Replace("\", "/") & "/Report 1 [R1].msg"))
         Dim Props As New DSOFile.OleDocumentProperties
         Props.Open(Renamed, True)
         Assert.Equal("Budget March", Props.SummaryProperties.Title)
         Props.Close()
+        ' The record that the filing service reads to bring the index in step: new name, old name, subject.
+        Assert.Equal({Renamed, Folder & "\Report 1 [R1].msg", "Budget March"}, File.ReadAllLines(Folder.Replace("\", "/") & "/renamed.m2fxml"))
     End Sub
 
     <Fact>
