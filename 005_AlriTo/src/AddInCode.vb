@@ -216,7 +216,7 @@ Module AddInCode
             M2FLib.SetResiliencyEtc()
             x0189("Resiliency Etc set.")
             Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, x0778.x0780)
-            If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False)
+            If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False, OnlyInitialize:=True)
             x0299()
 
             For i As Integer = 1 To x0747.x0058.Explorers.Count
