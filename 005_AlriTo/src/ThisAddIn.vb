@@ -23,10 +23,6 @@ Partial Public Class ThisAddIn
         Globals.Factory = Factory
     End Sub
 
-    ''' <summary>An add-in object without a host's factory and services: its Application is set by the code that makes it.</summary>
-    Friend Sub New()
-    End Sub
-
     Protected Overrides Sub Initialize()
         MyBase.Initialize()
         Application = GetHostItem(Of Outlook.Application)(GetType(Outlook.Application), "Application")
