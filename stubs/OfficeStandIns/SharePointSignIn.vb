@@ -7,25 +7,25 @@ Imports Microsoft.SharePoint.Client
 ' be had here, so the token is empty and the client context goes to the site without one.
 ' Only the members that the add-in calls are given.
 
-Friend Class TokenHelper
-    Friend Shared ClientId As String = ""
-    Friend Shared ClientSecret As String = ""
-    Friend Const SharePointPrincipal As String = "00000003-0000-0ff1-ce00-000000000000"
+Public Class TokenHelper
+    Public Shared ClientId As String = ""
+    Public Shared ClientSecret As String = ""
+    Public Const SharePointPrincipal As String = "00000003-0000-0ff1-ce00-000000000000"
 
-    Friend Class AccessTokenResponse
-        Friend AccessToken As String = ""
+    Public Class AccessTokenResponse
+        Public AccessToken As String = ""
     End Class
 
     ''' <summary>The realm of the site: here always empty, as no sign-in service answers.</summary>
-    Friend Shared Function GetRealmFromTargetUrl(ByVal targetApplicationUri As Uri) As String
+    Public Shared Function GetRealmFromTargetUrl(ByVal targetApplicationUri As Uri) As String
         Return ""
     End Function
 
-    Friend Shared Function GetAppOnlyAccessToken(ByVal targetPrincipalName As String, ByVal targetHost As String, ByVal targetRealm As String) As AccessTokenResponse
+    Public Shared Function GetAppOnlyAccessToken(ByVal targetPrincipalName As String, ByVal targetHost As String, ByVal targetRealm As String) As AccessTokenResponse
         Return New AccessTokenResponse
     End Function
 
-    Friend Shared Function GetClientContextWithAccessToken(ByVal targetUrl As String, ByVal accessToken As String) As ClientContext
+    Public Shared Function GetClientContextWithAccessToken(ByVal targetUrl As String, ByVal accessToken As String) As ClientContext
         Return New ClientContext(targetUrl)
     End Function
 End Class
