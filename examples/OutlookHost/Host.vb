@@ -117,7 +117,8 @@ Public Class HostWindow
                     "Subject: " & Item.Subject & vbCrLf & vbCrLf & Item.Body
                 AddRibbonButtons(InspectorXml)
             Else
-                Controls.Add(m_Subject) : Controls.Add(m_To)
+                Controls.Add(m_Subject) : Controls.Add(New Label With {.Text = "Subject:", .Dock = DockStyle.Top, .AutoSize = True})
+                Controls.Add(m_To) : Controls.Add(New Label With {.Text = "To:", .Dock = DockStyle.Top, .AutoSize = True})
                 AddHostButton("Send", AddressOf SendClick)
             End If
             Text = m_Inspector.Caption
