@@ -35,8 +35,8 @@ Friend Module LanguageController
         ' with type value 500 and Nr 12 gives "str30512". Lang is widened to Integer here, so the
         ' product cannot overflow Short.
         Dim Resource As String = My.Resources.ResourceManager.GetString("str" & CStr(Lang * 10000 + CInt(ID.StringType) + ID.Nr))
-        ' If Resource Is Nothing -> no error
-        If Err.Number <> 0 Then Resource = ""
+        ' A missing resource gives Nothing without an error: it reads as an empty text.
+        If Err.Number <> 0 OrElse Resource Is Nothing Then Resource = ""
         Return Resource
     End Function
 #End Region
