@@ -124,6 +124,7 @@ Public Class HostWindow
             Text = m_Inspector.Caption
         End If
         Controls.Add(m_Bar)
+        AddHandler Shown, AddressOf WindowActivated
         AddHandler Activated, AddressOf WindowActivated
     End Sub
 

@@ -46,6 +46,9 @@ Public Class StartTests
                 "wrappers=" & wrappers.Count & "/" & (wrappers.Count > 0 AndAlso wrappers(0).ThisExplorer Is app.ActiveExplorer()),
                 "active=" & PublicValues.x0747.GetActiveExplorer(),
                 "ribbon=" & (PublicValues.pRibbon Is OutlookHost.Program.RibbonUI)}
+            ' The main window's activation has the loaded ribbon refresh the controls that depend on settings.
+            CType(app.ActiveExplorer(), OL.ExplorerWindow).RaiseActivate()
+            state.Add("invalidated=" & String.Join(",", OutlookHost.Program.RibbonUI.Invalidated))
             For Each xml As XDocument In {OutlookHost.Program.ExplorerXml, OutlookHost.Program.InspectorXml}
                 state.AddRange(xml.Descendants().Select(Function(e) CStr(e.Attribute("id"))).Where(Function(id) id IsNot Nothing))
             Next
@@ -92,7 +95,7 @@ Public Class StartTests
     Public Sub StartupRunsTheRibbonNamesItsControlsAndShutdownEndsTheLog()
         Dim session As HostSession = NewSession()
         Dim ids As String() = session.StartupState()
-        Assert.Equal({"wrappers=1/True", "active=0", "ribbon=True"}, ids.Take(3))
+        Assert.Equal({"wrappers=1/True", "active=0", "ribbon=True", "invalidated=M2F_More,M2F_Open,M2F_Drop"}, ids.Take(4))
         For Each id As String In s_ActionIds
             Assert.Contains(id, ids)
         Next
