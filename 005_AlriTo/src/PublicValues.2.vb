@@ -19,13 +19,26 @@ Partial Module PublicValues
     Public m_scBeingRunByMacro As Boolean = False
 
     ' Saving: the folder for attachments saved on their own, and what the last save left.
-    Public TmpSaveDir As String = ""
+    ''' <summary>The temp folder that saves go through: x0765, set at startup from GetTmpSavedir.</summary>
+    Public Property TmpSaveDir As String
+        Get
+            Return x0765
+        End Get
+        Set(ByVal value As String)
+            x0765 = value
+        End Set
+    End Property
     Public SkipAttachments As Boolean = False
     Public ProcessAllAttachments As Boolean = False
     Public LastSaveAsError As String = ""
     Public pm2fShowLog As Boolean = False
     Public pm2fNoFiles As Boolean = False
-    Public pUseM2FXMLFile As Boolean = False
+    ''' <summary>The .m2fxml index entries are written (the SaveXml setting, x0748), so they go with the saved mail.</summary>
+    Public ReadOnly Property pUseM2FXMLFile As Boolean
+        Get
+            Return x0748
+        End Get
+    End Property
     Public pSplitDB As Boolean = False
     Public pManualSave As Boolean = False
     Public pPhase4Move As Boolean = False
