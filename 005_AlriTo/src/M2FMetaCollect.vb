@@ -523,6 +523,8 @@ Module M2FMetaCollect
                 .IsDemo = (MailToFileLicense(False) = M2FKeyLevels.M2F_Demo_kl)
                 .IsEasy = (MailToFileLicense(False) = M2FKeyLevels.M2F_Easy_kl)
 
+                ' The mail itself is saved (SaveMailItem), as m2f.SaveAsMsgMail says; the dialog may turn it off.
+                .x0590 = True
                 .SaveAtt = GetSaveAttValue()
                 If (LanReg.REG.SaveParentAtts Like LanReg.REG.SaveParentAttsValueDefault) Then
                     .SaveAttParent = GetSaveAttValue()

@@ -5,9 +5,8 @@ Imports Xunit
 Imports OL = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Filing selected mails (issue: file the selected mails to a folder): the job through the example
-''' host and the add-in's own path, then the rules it rests on. The licence stays refused, so every
-''' step runs as the code runs it without one.
+''' Filing selected mails: the job through the example host and the add-in's own path, then the
+''' rules it rests on. The licence stays refused, so every step runs as the code runs it without one.
 ''' </summary>
 <Collection("Registry")>
 Public Class FilingTests
@@ -19,7 +18,7 @@ Public Class FilingTests
     End Function
 
     ''' <summary>Writes an .eml file: a plain mail, with a text attachment when one is named.</summary>
-    Friend Shared Function WriteEml(ByVal Dir As String, ByVal Subject As String, ByVal Sent As Date, Optional ByVal AttName As String = "") As String
+    Private Shared Sub WriteEml(ByVal Dir As String, ByVal Subject As String, ByVal Sent As Date, Optional ByVal AttName As String = "")
         Dim file As String = Path.Combine(Dir, Guid.NewGuid().ToString("N") & ".eml")
         Dim head As String = "From: Anna Jansen <anna@example.com>" & vbCrLf & "To: Bob Smit <bob@example.com>" & vbCrLf &
             "Subject: " & Subject & vbCrLf &
@@ -33,26 +32,11 @@ Public Class FilingTests
                 "--b1" & vbCrLf & "Content-Type: text/plain; name=""" & AttName & """" & vbCrLf &
                 "Content-Disposition: attachment; filename=""" & AttName & """" & vbCrLf & vbCrLf & "attached text" & vbCrLf & "--b1--" & vbCrLf)
         End If
-        Return file
-    End Function
-
-    ''' <summary>Answers the next form of type T that shows, from the message loop, with the given action.</summary>
-    Friend Shared Sub Answer(Of T As Form)(ByVal Action As Action(Of T))
-        Dim timer As New Timer() With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                   If f Is Nothing OrElse Not f.Visible Then Exit Sub
-                                   timer.Stop()
-                                   Action(f)
-                               End Sub
-        timer.Start()
     End Sub
 
     ''' <summary>Runs in a domain of its own (the add-in object is set once a domain): the host's Outlook and the add-in.</summary>
     Public Class HostSession
         Inherits MarshalByRefObject
-
-        Public LogFile As String
 
         Private ReadOnly m_Before As New Dictionary(Of String, String)
 
@@ -64,30 +48,69 @@ Public Class FilingTests
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair(0), pair(1))
             Next
             OutlookHost.Program.Start(EmlDir)
-            LogFile = PublicValues.x0668.FileName
         End Sub
 
-        ''' <summary>Selects the Inbox's mails with these subjects and presses the ribbon control; the filing dialog is answered through its controls.</summary>
-        Public Sub FileSelected(ByVal ControlId As String, ByVal Target As String, ByVal SaveAtt As Boolean, ByVal KeepInOutlook As Boolean, ByVal Subjects As String())
+        ''' <summary>
+        ''' Selects the mails with these subjects in the folder and presses the ribbon control. The filing
+        ''' dialog is answered through its controls as a user would (a disabled box, or the keep box when
+        ''' KeepInOutlook is Nothing, is left alone), a
+        ''' message box is closed. Returns what showed: "D" for the dialog, "M" for a message box.
+        ''' </summary>
+        Public Function Press(ByVal ControlId As String, ByVal Folder As OL.OlDefaultFolders, ByVal Subjects As String(),
+                              ByVal Target As String, ByVal SaveAtt As Boolean, ByVal KeepInOutlook As Boolean?) As String
             Dim expl As OL.ExplorerWindow = CType(OutlookHost.Program.App.ActiveExplorer, OL.ExplorerWindow)
-            expl.ClearSelection()
+            expl.CurrentFolder = OutlookHost.Program.App.Session.GetDefaultFolder(Folder)
             For Each item As Object In expl.CurrentFolder.Items
                 If Subjects.Contains(CStr(item.Subject)) Then expl.AddToSelection(item)
             Next
-            Answer(Of clsInteractor)(Sub(f)
-                                         f.cboSaveIn.Text = Target
-                                         f.chkSaveAtt.Checked = SaveAtt
-                                         f.chkSaveInOL.Checked = KeepInOutlook
-                                         f.btnSave.PerformClick()
-                                     End Sub)
+            m_Shown = ""
+            m_Target = Target : m_SaveAtt = SaveAtt : m_Keep = KeepInOutlook
+            Dim timer As New Timer() With {.Interval = 100}
+            AddHandler timer.Tick, AddressOf AnswerForms
+            timer.Start()
             Dim control As Xml.Linq.XElement = OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) CStr(c.Attribute("id")) = ControlId)
             OutlookHost.Program.Callback(control, "onAction", expl)
+            timer.Stop()
+            Return m_Shown
+        End Function
+
+        Private m_Shown, m_Target As String
+        Private m_SaveAtt As Boolean
+        Private m_Keep As Boolean?
+
+        Private Sub AnswerForms(ByVal sender As Object, ByVal e As EventArgs)
+            For Each f As Form In Application.OpenForms.OfType(Of Form)().ToList()
+                If Not f.Visible Then Continue For
+                Dim dialog As clsInteractor = TryCast(f, clsInteractor)
+                If dialog IsNot Nothing Then
+                    m_Shown &= "D"
+                    dialog.cboSaveIn.Text = m_Target
+                    If dialog.chkSaveAtt.Enabled Then dialog.chkSaveAtt.Checked = m_SaveAtt
+                    If dialog.chkSaveInOL.Enabled AndAlso m_Keep.HasValue Then dialog.chkSaveInOL.Checked = m_Keep.Value
+                    dialog.btnSave.PerformClick()
+                ElseIf f.GetType().Name.Contains("MessageBox") Then
+                    m_Shown &= "M"
+                    f.Close()
+                End If
+            Next
+        End Sub
+
+        ''' <summary>The Inbox's item with this subject: moved to another folder, or made an item of another kind.</summary>
+        Public Sub Change(ByVal Subject As String, ByVal Folder As OL.OlDefaultFolders, ByVal MessageClass As String)
+            Dim app As OL.Application = OutlookHost.Program.App
+            For Each item As Object In app.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items
+                If CStr(item.Subject) <> Subject Then Continue For
+                If MessageClass <> "" Then item.MessageClass = MessageClass
+                If Folder <> OL.OlDefaultFolders.olFolderInbox Then item.Move(app.Session.GetDefaultFolder(Folder))
+                Exit For
+            Next
         End Sub
 
         Public Function FolderCount(ByVal Folder As OL.OlDefaultFolders) As Integer
             Return OutlookHost.Program.App.Session.GetDefaultFolder(Folder).Items.Count
         End Function
 
+        ''' <summary>Outlook closes (the add-in's shutdown); the settings are put back.</summary>
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
             For Each pair As KeyValuePair(Of String, String) In m_Before
@@ -108,6 +131,10 @@ Public Class FilingTests
         Return session
     End Function
 
+    Private Shared Function FileNames(ByVal Dir As String) As String()
+        Return Directory.GetFiles(Dir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
+    End Function
+
     <Fact>
     Public Sub TwoSelectedMailsAreFiledAsMsgFilesWithAttachmentAndIndex()
         Dim dir As String = TempDir()
@@ -117,16 +144,18 @@ Public Class FilingTests
         Directory.CreateDirectory(target)
         WriteEml(mails, "Offer 2026", New Date(2026, 3, 4, 10, 20, 0), "prices.txt")
         WriteEml(mails, "Order: confirmed?", New Date(2026, 3, 5, 11, 0, 0))
-        Dim session As HostSession = NewSession(mails, "SaveXml=True")
-        session.FileSelected("M2F_M2F_Exp", target, True, False, {"Offer 2026", "Order: confirmed?"})
+        ' Emailbehoud 1: the dialog asks whether the mail stays in Outlook.
+        Dim session As HostSession = NewSession(mails, "SaveXml=True", "Emailbehoud=1")
+        Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Offer 2026", "Order: confirmed?"}, target, True, False))
         Dim inbox As Integer = session.FolderCount(OL.OlDefaultFolders.olFolderInbox)
         Dim deleted As Integer = session.FolderCount(OL.OlDefaultFolders.olFolderDeletedItems)
         session.Shutdown()
         Assert.Equal("0/2", inbox & "/" & deleted)
+
         Dim offer As String = "Offer 2026 [A][«anna@example.com][2026-03-04 10.20.00]"
         Dim order As String = "Order confirmed [«anna@example.com][2026-03-05 11.00.00]"
-        Dim files As String() = Directory.GetFiles(target).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
-        ' The index entries (.m2fxml) go with each mail; the attachment is renamed after the mail.
+        Dim files As String() = FileNames(target)
+        ' The index entries (.m2fxml) go with each mail; the attachment is named after the mail.
         Assert.Equal({offer & ".m2fxml", offer & ".msg", order & ".m2fxml", order & ".msg", "prices [«anna@example.com][2026-03-04 10.20.00].txt"}, files)
         Assert.Equal("attached text", File.ReadAllText(Path.Combine(target, files(4))).Trim())
         Using msg As New MsgReader.Outlook.Storage.Message(Path.Combine(target, offer & ".msg"))
@@ -141,6 +170,62 @@ Public Class FilingTests
         Assert.Contains("anna@example.com", CStr(props.CustomProperties("From").Value))
         props.Close()
         Assert.Contains("Order: confirmed?", File.ReadAllText(Path.Combine(target, order & ".m2fxml")))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub NamesFollowThePrefixSettingsLoseForbiddenCharactersAndCountUpOnAClash()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Re: a/b\c*d?", New Date(2026, 3, 4, 10, 20, 0))
+        WriteEml(mails, "Re: a/b\c*d?", New Date(2026, 3, 6, 9, 0, 0))
+        ' No date in the name but a date prefix: the two mails' names clash.
+        Dim session As HostSession = NewSession(mails, "DatumInBestandsnaam=False", "UsePrefix=True", "PrefixDate=yyyyMM")
+        Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Re: a/b\c*d?"}, target, False, True))
+        session.Shutdown()
+        Assert.Equal({"202603 Re a b c d [«anna@example.com].msg", "202603 Re a b c d [«anna@example.com]_#1.msg"}, FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub TheOutboxNothingSelectedAndAnItemThatIsNoMailAreRefused()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Waiting", New Date(2026, 3, 4, 10, 20, 0))
+        WriteEml(mails, "Contact card", New Date(2026, 3, 5, 10, 20, 0))
+        Dim session As HostSession = NewSession(mails)
+        session.Change("Waiting", OL.OlDefaultFolders.olFolderOutbox, "")
+        session.Change("Contact card", OL.OlDefaultFolders.olFolderInbox, "IPM.Contact")
+        Assert.Equal("M", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderOutbox, {"Waiting"}, target, False, True))
+        Assert.Equal("M", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {}, target, False, True))
+        Assert.Equal("M", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Contact card"}, target, False, True))
+        session.Shutdown()
+        Assert.Empty(FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub TheDialogStartsWithTheKeepChoiceThatEmailbehoudGives()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Keep me", New Date(2026, 3, 4, 10, 20, 0))
+        For Each choice As String In {"2", "4"}
+            Dim session As HostSession = NewSession(mails, "Emailbehoud=" & choice)
+            ' 2: keep the mail, 4: remove it; the user leaves the box as the dialog shows it.
+            Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Keep me"}, target, False, Nothing))
+            Dim kept As String = session.FolderCount(OL.OlDefaultFolders.olFolderInbox) & "/" & session.FolderCount(OL.OlDefaultFolders.olFolderDeletedItems)
+            session.Shutdown()
+            Assert.Equal(If(choice = "2", "1/0", "0/1"), kept)
+        Next
         Directory.Delete(dir, True)
     End Sub
 End Class
