@@ -1229,10 +1229,16 @@ ErrorHandler:
             x0668.TimerReset()
             flow += "e"
 
-            hWnd = GetForegroundWindowHandle()
+            Dim noUser32 As Boolean = False
+            Try
+                hWnd = GetForegroundWindowHandle()
+                x0190("GetForegroundWindow", LogHandle(hWnd))
+            Catch ex As Exception
+                ' Without user32 (Mono) the window of the mail being sent stands for the foreground one.
+                noUser32 = True : hWnd = InteropForms.GetSafeInspectorHandle(x0085.GetInspector, False) : subject = x0085.subject
+            End Try
             flow += "f"
-            x0190("GetForegroundWindow", LogHandle(hWnd))
-            If hWnd <> 0 Then
+            If hWnd <> 0 And Not noUser32 Then
                 flow += "g"
                 Dim foregroundTitle As String = WindowTitle(hWnd)
                 subject = x0085.subject

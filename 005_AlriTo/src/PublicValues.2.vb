@@ -75,8 +75,8 @@ Partial Module PublicValues
 End Module
 
 Partial Module PublicValues
-    ''' <summary>This add-in is MailToFile (MTF); the numbering of mails is not part of it.</summary>
-    Friend Const MTF As Boolean = True
+    ''' <summary>True only in the free version (MTF), which numbers no mails; this is not that version.</summary>
+    Friend Const MTF As Boolean = False
 
     ''' <summary>Named captions; their texts are not in the string tables, so each reads as nothing.</summary>
     Friend NotInheritable Class Captions

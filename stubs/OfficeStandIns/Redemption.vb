@@ -493,6 +493,8 @@ Namespace Redemption
         Public ReadOnly Property Parent As Object
             Get
                 If TypeOf Item.Parent Is Folder Then Return New RDOFolder(m_RDO, CType(Item.Parent, Folder))
+                ' A new mail not yet saved is already a message of the store's Drafts folder.
+                If m_FileName = "" AndAlso Not Item.Sent Then Return New RDOFolder(m_RDO, CType(m_RDO.Session.GetDefaultFolder(OlDefaultFolders.olFolderDrafts), Folder))
                 Return Nothing
             End Get
         End Property
