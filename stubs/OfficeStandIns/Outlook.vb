@@ -98,7 +98,9 @@ Namespace Microsoft.Office.Interop.Outlook
         ''' reach it without being handed it.</summary>
         Friend Shared Property Running As Application
 
+        ''' <summary>Outlook runs once: an Application made while one runs reaches the running one's session.</summary>
         Public Sub New()
+            If Running IsNot Nothing Then m_Session = Running.Session : Return
             Running = Me
         End Sub
 
@@ -264,9 +266,15 @@ Namespace Microsoft.Office.Interop.Outlook
             Return String.Equals(FirstEntryID, SecondEntryID, StringComparison.OrdinalIgnoreCase)
         End Function
 
-        ''' <summary>Outlook's folder picker; nothing is picked here, as when the user cancels.</summary>
+        ''' <summary>Outlook's folder picker: a list of the store's folders; Nothing when the user cancels.</summary>
         Public Function PickFolder() As MAPIFolder
-            Return Nothing
+            Dim Picker As New System.Windows.Forms.Form With {.Text = "Select Folder", .Name = "PickFolder", .Size = New System.Drawing.Size(400, 400), .StartPosition = System.Windows.Forms.FormStartPosition.CenterParent}
+            Dim List As New System.Windows.Forms.ListBox With {.Dock = System.Windows.Forms.DockStyle.Fill, .Name = "Folders"}
+            Dim OK As New System.Windows.Forms.Button With {.Text = "OK", .Dock = System.Windows.Forms.DockStyle.Bottom, .DialogResult = System.Windows.Forms.DialogResult.OK}
+            List.Items.AddRange(m_Store.Root.AllFolders().Skip(1).Select(Function(f) f.FolderPath).ToArray())
+            Picker.Controls.Add(List) : Picker.Controls.Add(OK) : Picker.AcceptButton = OK
+            If Picker.ShowDialog() <> System.Windows.Forms.DialogResult.OK OrElse List.SelectedIndex < 0 Then Return Nothing
+            Return m_Store.Root.AllFolders().Skip(1).ElementAt(List.SelectedIndex)
         End Function
 
         ''' <summary>The mail stored in a .msg file, read through MsgReader.</summary>

@@ -1,0 +1,185 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports AlriTo
+Imports Xunit
+Imports OL = Microsoft.Office.Interop.Outlook
+
+''' <summary>
+''' Many-to-file, the SharePoint target, legacy, auto-archive and the database records: each job
+''' from the example host through the add-in's own path, then the rules they rest on. The licence
+''' stays refused: its gate shows the reminder, and the tests start behind it.
+''' </summary>
+<Collection("Registry")>
+Public Class Jobs13Tests
+
+    ''' <summary>Runs in a domain of its own (the add-in object is set once a domain): the host's Outlook and the add-in.</summary>
+    Public Class Session
+        Inherits MarshalByRefObject
+
+        Private ReadOnly m_Before As New List(Of Tuple(Of INIRegistryLib.M2FRegType, String, String))
+
+        Public Sub Start(ByVal Dir As String, ByVal Settings As String())
+            For Each setting As String In Settings
+                Dim pair As String() = setting.Split({"="c}, 2)
+                Dim kind As INIRegistryLib.M2FRegType = INIRegistryLib.M2FRegType.MailToFile_SETTINGS
+                If pair(0).StartsWith("U:") Then kind = INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS : pair(0) = pair(0).Substring(2)
+                m_Before.Add(Tuple.Create(kind, pair(0), INIRegistryLib.GetM2FRegValue(kind, pair(0), Nothing, Nothing)))
+                INIRegistryLib.SetM2FRegValue(kind, pair(0), pair(1))
+            Next
+            OutlookHost.Program.Start(Dir)
+        End Sub
+
+        ''' <summary>Answers the next form of type T that shows, from the message loop.</summary>
+        Private Shared Sub Answer(Of T As Form)(ByVal Action As Action(Of T), Optional ByVal Name As String = Nothing)
+            Dim timer As New Timer() With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(o) Name Is Nothing OrElse o.Name = Name)
+                                       If f Is Nothing OrElse Not f.Visible Then Exit Sub
+                                       timer.Stop()
+                                       Try
+                                           Action(f)
+                                       Catch ex As Exception
+                                           Console.Error.WriteLine("ANSWER " & ex.ToString())
+                                       End Try
+                                   End Sub
+            timer.Start()
+        End Sub
+
+        Private Shared Function Ctl(ByVal Form As Form, ByVal Name As String) As Object
+            Return Form.Controls.Find(Name, True)(0)
+        End Function
+
+        ''' <summary>Makes Inbox subfolders holding copies of the Inbox mails: "Name:subject,subject".</summary>
+        Public Sub MakeFolders(ByVal ParamArray Specs As String())
+            Dim inbox As OL.MAPIFolder = OutlookHost.Program.App.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox)
+            For Each spec As String In Specs
+                Dim parts As String() = spec.Split(":"c)
+                Dim folder As OL.MAPIFolder = inbox
+                For Each name As String In parts(0).Split("\"c)
+                    Dim found As OL.MAPIFolder = Nothing
+                    For Each f As OL.MAPIFolder In folder.Folders
+                        If f.Name = name Then found = f
+                    Next
+                    folder = If(found, folder.Folders.Add(name))
+                Next
+                For Each subject As String In parts(1).Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+                    For Each item As Object In inbox.Items
+                        If item.Subject = subject Then item.Copy().Move(folder)
+                    Next
+                Next
+            Next
+        End Sub
+
+        Private m_Clicked As Boolean
+
+        ''' <summary>Clicks a control of the explorer's ribbon; the licence's reminder that it shows is closed.</summary>
+        Public Sub Click(ByVal Id As String)
+            Answer(Of Form)(Sub(f) f.Close())
+            OutlookHost.Program.Callback(OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) c.Attribute("id").Value = Id), "onAction", OutlookHost.Program.App.ActiveExplorer())
+        End Sub
+
+        ''' <summary>Many-to-file from the ribbon (the licence gate), then behind the gate: the dialog
+        ''' answered with the folder picked in Outlook's picker, the target and the options.</summary>
+        Public Function ManyToFile(ByVal Folder As String, ByVal Target As String, ByVal Subfolders As Boolean, ByVal Period As String, ByVal Range As String) As String
+            If Not m_Clicked Then Click("M2F_Many") : m_Clicked = True
+            Dim answered As String = ""
+            Answer(Of Form)(Sub(f As Object)
+                                         Answer(Of Form)(Sub(p)
+                                                             Dim list As ListBox = CType(p.Controls("Folders"), ListBox)
+                                                             list.SelectedItem = list.Items.Cast(Of String)().First(Function(s) s.EndsWith("\" & Folder))
+                                                             p.AcceptButton.PerformClick()
+                                                         End Sub, "PickFolder")
+                                         Ctl(f, "btnOutlookFolder").PerformClick()
+                                         f.WindowsFolderPath = Target
+                                         f.IncludeSubfolders = Subfolders
+                                         f.PeriodChecked = (Period <> "").ToString()
+                                         If Period <> "" Then f.PeriodDateFrom = Period.Split("-"c)(0) : f.PeriodDateTill = Period.Split("-"c)(1)
+                                         If Range <> "" Then f.RangeChecked = True : f.RangeStart = Range.Split("-"c)(0) : f.RangeEnd = Range.Split("-"c)(1)
+                                         answered = Ctl(f, "txtOutlookFolder").Text
+                                         Ctl(f, "btnOK").PerformClick()
+                                     End Sub, If(Target.StartsWith("https"), "clsManyToFileSP", "clsManyToFile"))
+            RunManyToFileNET()
+            Return answered
+        End Function
+
+        Public Sub Shutdown()
+            OutlookHost.Program.Shutdown()
+            For Each b In m_Before
+                If b.Item3 Is Nothing Then
+                    INIRegistryLib.DeleteM2FRegValue(b.Item1, b.Item2)
+                Else
+                    INIRegistryLib.SetM2FRegValue(b.Item1, b.Item2, b.Item3)
+                End If
+            Next
+        End Sub
+    End Class
+
+    Private Shared Function TempDir() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "alrito-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+    Private Shared Sub Eml(ByVal Dir As String, ByVal Subject As String, ByVal Day As String)
+        File.WriteAllText(Path.Combine(Dir, Subject & ".eml"), "From: Anna <anna@example.com>" & vbCrLf & "To: you@example.com" & vbCrLf &
+            "Subject: " & Subject & vbCrLf & "Date: " & Day & " 10:20:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & Subject & vbCrLf)
+    End Sub
+
+    Private Shared Function NewSession(ByVal Dir As String, ParamArray Settings As String()) As Session
+        Dim domain As AppDomain = AppDomain.CreateDomain("j13-" & Guid.NewGuid().ToString("N"), Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory})
+        Dim s As Session = CType(domain.CreateInstanceAndUnwrap(GetType(Session).Assembly.FullName, GetType(Session).FullName), Session)
+        s.Start(Dir, Settings)
+        Return s
+    End Function
+
+    Private Shared Function Files(ByVal Dir As String) As String
+        Return String.Join("|", Directory.GetFiles(Dir, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(Dir.Length + 1).Replace("\", "/")).OrderBy(Function(f) f, StringComparer.Ordinal))
+    End Function
+
+    <Fact>
+    Public Sub ManyToFileSavesAFolderTree()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim target As String = Path.Combine(dir, "out")
+        Directory.CreateDirectory(target)
+        Dim s As Session = NewSession(dir)
+        s.MakeFolders("Clients:Offer", "Clients\Acme:Order")
+        Dim picked As String = s.ManyToFile("Clients", target, True, "", "")
+        s.Shutdown()
+        Assert.EndsWith("\Inbox\Clients", picked)
+        Assert.Equal("Acme/Order [«anna@example.com][2026-03-04 10.20.00].msg|Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(target))
+    End Sub
+
+    <Fact>
+    Public Sub ManyToFileKeepsToPeriodRangeAndSubfolderChoice()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim s As Session = NewSession(dir, "ManyToFileRange=True")
+        s.MakeFolders("Clients:Offer,Order", "Clients\Acme:Offer,Order", "Clients\Beta:Offer,Order", "Clients\Zeta:Order")
+        For Each t As String In {"a", "b", "c"}
+            Directory.CreateDirectory(Path.Combine(dir, t))
+        Next
+        s.ManyToFile("Clients", Path.Combine(dir, "a"), True, "20260304-20260331", "")
+        s.ManyToFile("Clients", Path.Combine(dir, "b"), True, "", "B-Y")
+        s.ManyToFile("Clients", Path.Combine(dir, "c"), False, "", "")
+        s.Shutdown()
+        Assert.Equal("Acme/Order [«anna@example.com][2026-03-04 10.20.00].msg|Beta/Order [«anna@example.com][2026-03-04 10.20.00].msg|" &
+                     "Order [«anna@example.com][2026-03-04 10.20.00].msg|Zeta/Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(Path.Combine(dir, "a")))
+        Assert.Equal("Beta/Offer [«anna@example.com][2026-03-03 10.20.00].msg|Beta/Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(Path.Combine(dir, "b")))
+        Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(Path.Combine(dir, "c")))
+    End Sub
+
+    <Fact>
+    Public Sub ManyToFileUploadsToASharePointSite()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026")
+        Dim sites As String = Path.Combine(dir, "sites")
+        Directory.CreateDirectory(Path.Combine(sites, "sp.example", "sites", "team", "Docs"))
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", sites)
+        Dim s As Session = NewSession(dir, "M2FSP=True")
+        s.MakeFolders("Clients:Offer")
+        s.ManyToFile("Clients", "https://sp.example/sites/team/Docs/Mail", False, "", "")
+        s.Shutdown()
+        Assert.Equal("sp.example/sites/team/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(sites))
+    End Sub
+End Class
