@@ -702,7 +702,8 @@ Err_Handler:
 
                      ' Stap #500: Toon open Dialog
                      If Dlg.ShowDialog() = CommonFileDialogResult.Ok Then
-                        SelectedPath = Dlg.FileName()
+                        ' The path as Windows writes it: Mono's dialog hands it back with "/".
+                        SelectedPath = Dlg.FileName().Replace(IO.Path.DirectorySeparatorChar, "\"c)
                         DummyType = Dlg.SelectedFileTypeIndex - 1
                      End If
                   End Using

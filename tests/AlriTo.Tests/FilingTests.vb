@@ -54,7 +54,8 @@ Public Class FilingTests
         ''' Selects the mails with these subjects in the folder and presses the ribbon control. The filing
         ''' dialog is answered through its controls as a user would (a disabled box, or the keep box when
         ''' KeepInOutlook is Nothing, is left alone), a
-        ''' message box is closed. Returns what showed: "D" for the dialog, "M" for a message box.
+        ''' message box is closed. Returns what showed: "D" for the filing dialog, "S" for the simple
+        ''' Save-As dialog, "M" for a message box.
         ''' </summary>
         Public Function Press(ByVal ControlId As String, ByVal Folder As OL.OlDefaultFolders, ByVal Subjects As String(),
                               ByVal Target As String, ByVal SaveAtt As Boolean, ByVal KeepInOutlook As Boolean?) As String
@@ -88,6 +89,12 @@ Public Class FilingTests
                     If dialog.chkSaveAtt.Enabled Then dialog.chkSaveAtt.Checked = m_SaveAtt
                     If dialog.chkSaveInOL.Enabled AndAlso m_Keep.HasValue Then dialog.chkSaveInOL.Checked = m_Keep.Value
                     dialog.btnSave.PerformClick()
+                ElseIf f.Text = "Save As" Then
+                    ' The simple Save-As dialog: the file name it offers, in the target folder.
+                    m_Shown &= "S"
+                    Dim name As Control = f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(".msg"))
+                    name.Text = Path.Combine(m_Target, name.Text)
+                    f.Controls.OfType(Of Button)().First(Function(c) c.Text = "Save").PerformClick()
                 ElseIf f.GetType().Name.Contains("MessageBox") Then
                     m_Shown &= "M"
                     f.Close()
@@ -187,6 +194,21 @@ Public Class FilingTests
         Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Re: a/b\c*d?"}, target, False, True))
         session.Shutdown()
         Assert.Equal({"202603 Re a b c d [«anna@example.com].msg", "202603 Re a b c d [«anna@example.com]_#1.msg"}, FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub WithConfigKeySaveAsTheSimpleSaveAsDialogFilesTheMail()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Keep me", New Date(2026, 3, 4, 10, 20, 0))
+        Dim session As HostSession = NewSession(mails, "ConfigKey=SaveAs")
+        Assert.Equal("S", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Keep me"}, target, False, Nothing))
+        session.Shutdown()
+        Assert.Equal({"Keep me [«anna@example.com][2026-03-04 10.20.00].msg"}, FileNames(target))
         Directory.Delete(dir, True)
     End Sub
 
