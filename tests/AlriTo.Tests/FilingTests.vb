@@ -47,8 +47,16 @@ Public Class FilingTests
                 m_Before(pair(0)) = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair(0), Nothing, Nothing)
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair(0), pair(1))
             Next
+            m_MRU = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MRUFolderList", Nothing, Nothing)
             OutlookHost.Program.Start(EmlDir)
         End Sub
+
+        Private m_MRU As String
+
+        ''' <summary>The recent-folder list that the filing dialog offers.</summary>
+        Public Function RecentFolders() As String
+            Return INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MRUFolderList", "", Nothing)
+        End Function
 
         ''' <summary>
         ''' Selects the mails with these subjects in the folder and presses the ribbon control. The filing
@@ -117,9 +125,14 @@ Public Class FilingTests
             Return OutlookHost.Program.App.Session.GetDefaultFolder(Folder).Items.Count
         End Function
 
-        ''' <summary>Outlook closes (the add-in's shutdown); the settings are put back.</summary>
+        ''' <summary>Outlook closes (the add-in's shutdown); the settings and the recent-folder list are put back.</summary>
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
+            If m_MRU Is Nothing Then
+                INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MRUFolderList")
+            Else
+                INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MRUFolderList", m_MRU)
+            End If
             For Each pair As KeyValuePair(Of String, String) In m_Before
                 If pair.Value Is Nothing Then
                     INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair.Key)
@@ -156,7 +169,9 @@ Public Class FilingTests
         Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Offer 2026", "Order: confirmed?"}, target, True, False))
         Dim inbox As Integer = session.FolderCount(OL.OlDefaultFolders.olFolderInbox)
         Dim deleted As Integer = session.FolderCount(OL.OlDefaultFolders.olFolderDeletedItems)
+        Dim recent As String = session.RecentFolders()
         session.Shutdown()
+        Assert.StartsWith(target & "\|", recent)
         Assert.Equal("0/2", inbox & "/" & deleted)
 
         Dim offer As String = "Offer 2026 [A][«anna@example.com][2026-03-04 10.20.00]"
