@@ -102,6 +102,26 @@ Public Class Jobs13Tests
             Return answered
         End Function
 
+        ''' <summary>Saves the Inbox mails as .msg files under plain names (filed long ago).</summary>
+        Public Sub SaveInbox(ByVal Dir As String)
+            Dim n As Integer = 0
+            For Each item As Object In OutlookHost.Program.App.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items
+                n += 1
+                item.SaveAs(Path.Combine(Dir, "mail" & n & ".msg"))
+            Next
+        End Sub
+
+        ''' <summary>Legacy from the ribbon (the licence gate), then behind the gate: the dialog answered with the folder.</summary>
+        Public Sub Legacy(ByVal Folder As String, ByVal Subdirs As Boolean)
+            Click("M2F_Leg")
+            Answer(Of clsLecagy)(Sub(f)
+                                     f.txtDirectory.Text = Folder
+                                     f.Subdirs = Subdirs
+                                     f.btnOK.PerformClick()
+                                 End Sub)
+            RunLegacyNET()
+        End Sub
+
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
             For Each b In m_Before
@@ -181,5 +201,22 @@ Public Class Jobs13Tests
         s.ManyToFile("Clients", "https://sp.example/sites/team/Docs/Mail", False, "", "")
         s.Shutdown()
         Assert.Equal("sp.example/sites/team/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(sites))
+    End Sub
+
+    <Fact>
+    Public Sub LegacyRenamesAndIndexesFiledMails()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim filed As String = Path.Combine(dir, "filed")
+        Directory.CreateDirectory(Path.Combine(filed, "old"))
+        Dim s As Session = NewSession(dir, "SaveXml=True")
+        s.SaveInbox(filed)
+        s.SaveInbox(Path.Combine(filed, "old"))
+        s.Legacy(filed, True)
+        s.Shutdown()
+        Dim names As String = "mail1 [»you@example.com][2026-03-04 10.20.00].msg|mail2 [»you@example.com][2026-03-03 10.20.00].msg"
+        Assert.Equal("Subdirs.m2fxml|legacy.m2fxml|" & names & "|old/Subdirs.m2fxml|old/legacy.m2fxml|" & names.Replace("mail", "old/mail"), Files(filed))
+        Assert.Contains("<mi_Subject>Offer</mi_Subject>", File.ReadAllText(Path.Combine(filed, "old", "legacy.m2fxml")))
+        Assert.Contains("<Subdir>", File.ReadAllText(Path.Combine(filed, "Subdirs.m2fxml")))
     End Sub
 End Class
