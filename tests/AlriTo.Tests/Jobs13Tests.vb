@@ -122,6 +122,30 @@ Public Class Jobs13Tests
             RunLegacyNET()
         End Sub
 
+        ''' <summary>The store's root path, as rules name it.</summary>
+        Public Function StoreRoot() As String
+            Return OutlookHost.Program.App.Session.DefaultStore.GetRootFolder().FolderPath
+        End Function
+
+        ''' <summary>Auto-archive from the ribbon: the rules window, its first rule run at once, then closed.</summary>
+        Public Function AutoArchive() As String
+            Dim rows As Integer = -1
+            Answer(Of clsAutoArchive)(Sub(f)
+                                          rows = f.dgvRules.Rows.Count
+                                          f.dgvRules.Rows(0).Selected = True
+                                          f.btnArchiveSelected.PerformClick()
+                                          If f.Visible Then f.btnSaveClose.PerformClick()
+                                      End Sub)
+            Click("M2F_AutoArchive")
+            Dim left As New List(Of String)
+            For Each f As OL.MAPIFolder In OutlookHost.Program.App.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Folders
+                For Each item As Object In f.Items
+                    left.Add(f.Name & "/" & item.Subject)
+                Next
+            Next
+            Return rows & " " & INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 3) & " " & String.Join(",", left)
+        End Function
+
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
             For Each b In m_Before
@@ -218,5 +242,38 @@ Public Class Jobs13Tests
         Assert.Equal("Subdirs.m2fxml|legacy.m2fxml|" & names & "|old/Subdirs.m2fxml|old/legacy.m2fxml|" & names.Replace("mail", "old/mail"), Files(filed))
         Assert.Contains("<mi_Subject>Offer</mi_Subject>", File.ReadAllText(Path.Combine(filed, "old", "legacy.m2fxml")))
         Assert.Contains("<Subdir>", File.ReadAllText(Path.Combine(filed, "Subdirs.m2fxml")))
+    End Sub
+    ''' <summary>A rule document: one table, a header row, then rows of eight cells.</summary>
+    Private Shared Sub RuleDocument(ByVal FileName As String, ParamArray Rows As String()())
+        Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Create(FileName, DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
+            Dim table As New DocumentFormat.OpenXml.Wordprocessing.Table()
+            For Each cells As String() In {New String() {"Nr", "Name", "Subject", "To", "From", "Attachment", "Save in", "Keep"}}.Concat(Rows)
+                Dim row As New DocumentFormat.OpenXml.Wordprocessing.TableRow()
+                For Each text As String In cells
+                    row.Append(New DocumentFormat.OpenXml.Wordprocessing.TableCell(New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text(text)))))
+                Next
+                table.Append(row)
+            Next
+            doc.AddMainDocumentPart().Document = New DocumentFormat.OpenXml.Wordprocessing.Document(New DocumentFormat.OpenXml.Wordprocessing.Body(table))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoArchiveRunsARuleOfItsDocument()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim offers As String = Path.Combine(dir, "offers")
+        Dim all As String = Path.Combine(dir, "all")
+        Directory.CreateDirectory(offers) : Directory.CreateDirectory(all)
+        RuleDocument(Path.Combine(dir, "rules.docx"), {"1", "Offers", "offer", "", "anna", "", offers, "no"}, {"2", "Skipped", "", "", "", "", "", ""}, {"3", "Orders", "order", "", "", "", all, "yes"})
+        Dim s As Session = NewSession(dir, "AA_Executed=")
+        s.MakeFolders("Clients:Offer,Order")
+        INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules", s.StoreRoot() & "\Inbox\Clients*False*" & dir & "*rules.docx*Always@00:00")
+        Dim result As String = s.AutoArchive()
+        s.Shutdown()
+        INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules")
+        Assert.Equal("1 100 Clients/Offer", result)
+        Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(offers))
+        Assert.Equal("Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
     End Sub
 End Class
