@@ -1,7 +1,8 @@
 ' Stand-in for DAO (Microsoft.Office.Interop.Access.Dao: DBEngine, Database, Recordset, Fields),
 ' which can't be had here. It works on a real database file through Microsoft.Data.Sqlite: a
 ' recordset holds the rows of its query; Edit, setting field values and Update write the changed
-' values of the current row back to the table (or view) that the query reads.
+' values of the current row back to the table (or view) that the query reads; AddNew and Update
+' insert a row.
 Imports System.Data
 Imports Microsoft.Data.Sqlite
 
@@ -142,9 +143,63 @@ Namespace Microsoft.Office.Interop.Access.Dao
             m_Original = CurrentRow.ItemArray
         End Sub
 
+        Private m_Adding As Boolean
+        Private m_LastModified As Object
+
+        ''' <summary>Starts a new record at the end; Update inserts it.</summary>
+        Public Sub AddNew()
+            m_Table.Rows.Add(m_Table.NewRow())
+            m_Position = m_Table.Rows.Count - 1
+            m_Adding = True
+        End Sub
+
+        ''' <summary>The bookmark of the record added or changed last.</summary>
+        Public ReadOnly Property LastModified As Object
+            Get
+                Return m_LastModified
+            End Get
+        End Property
+
+        ''' <summary>The current record's place; setting it makes that record current.</summary>
+        Public Property Bookmark As Object
+            Get
+                Return m_Position
+            End Get
+            Set(ByVal value As Object)
+                m_Position = CInt(value)
+            End Set
+        End Property
+
+        ' Inserts the added row with the values that were set, then reads it back as the table holds it
+        ' (an AutoNumber column gets its value).
+        Private Sub Insert()
+            Dim Row As DataRow = CurrentRow
+            Using Command As New SqliteCommand() With {.Connection = m_Connection}
+                Dim Names As New List(Of String)
+                For i As Integer = 0 To m_Table.Columns.Count - 1
+                    If Row(i) IsNot DBNull.Value Then
+                        Names.Add("[" & m_Table.Columns(i).ColumnName & "]")
+                        Command.Parameters.AddWithValue("@v" & Names.Count, Row(i))
+                    End If
+                Next
+                Command.CommandText = "INSERT INTO " & SourceName() & If(Names.Count = 0, " DEFAULT VALUES", " (" & String.Join(", ", Names) & ") VALUES (" & String.Join(", ", Enumerable.Range(1, Names.Count).Select(Function(i) "@v" & i)) & ")") & "; SELECT * FROM " & SourceName() & " WHERE rowid = last_insert_rowid()"
+                Using Reader As SqliteDataReader = Command.ExecuteReader()
+                    If Reader.Read() Then
+                        For i As Integer = 0 To Reader.FieldCount - 1
+                            If m_Table.Columns.Contains(Reader.GetName(i)) Then Row(Reader.GetName(i)) = Reader.GetValue(i)
+                        Next
+                    End If
+                End Using
+            End Using
+            m_Adding = False
+            m_LastModified = m_Position
+        End Sub
+
         ''' <summary>Writes the changed fields of the current row to the table or view that the query reads.</summary>
         Public Sub Update()
+            If m_Adding Then Insert() : Return
             If m_Original Is Nothing Then Throw New InvalidOperationException("Update without Edit.")
+            m_LastModified = m_Position
             Dim Row As DataRow = CurrentRow
             Using Command As New SqliteCommand() With {.Connection = m_Connection}
                 Dim Sets As New List(Of String)

@@ -276,4 +276,44 @@ Public Class Jobs13Tests
         Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(offers))
         Assert.Equal("Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
     End Sub
+    ''' <summary>The rows of the reference database's table, one "field=value;..." line each.</summary>
+    Private Shared Function Records(ByVal DbFile As String) As String
+        Dim rows As New List(Of String)
+        Using c As New Microsoft.Data.Sqlite.SqliteConnection("Data Source=" & DbFile)
+            c.Open()
+            Using cmd As New Microsoft.Data.Sqlite.SqliteCommand("SELECT Volgnummer, PostInUit, Geadresseerde, emailadres, Betreft, Archief, SoortDocument FROM TblDocGeg", c)
+                Using r = cmd.ExecuteReader()
+                    While r.Read()
+                        rows.Add(String.Join(";", Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetName(i) & "=" & r.GetValue(i).ToString())))
+                    End While
+                End Using
+            End Using
+        End Using
+        Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
+        Return String.Join(vbLf, rows)
+    End Function
+
+    <Fact>
+    Public Sub FilingWithTheDatabaseStoresTheReference()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026")
+        Dim db As String = Path.Combine(dir, "reference.db")
+        Using c As New Microsoft.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            c.Open()
+            Using cmd As New Microsoft.Data.Sqlite.SqliteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferenceDatabase.sql")), c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
+        Dim target As String = Path.Combine(dir, "out")
+        Directory.CreateDirectory(target)
+        Dim s As Session = NewSession(dir, "GebruikDataBase=True", "DataBaseLocatie=" & db, "TimeOut=1")
+        s.MakeFolders("Clients:Offer")
+        s.ManyToFile("Clients", target, False, "", "")
+        s.Shutdown()
+        ' The reference: the year and the record's number. The request for the outside service (.m2fdbr) stays: none answered.
+        Dim name As String = "Offer Ref .26.1 [«anna@example.com][2026-03-03 10.20.00].msg"
+        Assert.Matches("^" & Text.RegularExpressions.Regex.Escape(name) & "\|m2fdb_\w+_\d{17}\.m2fdbr$", Files(target))
+        Assert.Equal("Volgnummer=1;PostInUit=i;Geadresseerde=anna@example.com;emailadres=anna@example.com;Betreft=Offer;Archief=" & target & "\" & name & ";SoortDocument=Email", Records(db))
+    End Sub
 End Class
