@@ -219,11 +219,13 @@ Public Class Jobs13Tests
         Eml(dir, "Offer", "Tue, 3 Mar 2026")
         Dim sites As String = Path.Combine(dir, "sites")
         Directory.CreateDirectory(Path.Combine(sites, "sp.example", "sites", "team", "Docs"))
+        Dim before As String = Environment.GetEnvironmentVariable("SHAREPOINT_SITES")
         Environment.SetEnvironmentVariable("SHAREPOINT_SITES", sites)
         Dim s As Session = NewSession(dir, "M2FSP=True")
         s.MakeFolders("Clients:Offer")
         s.ManyToFile("Clients", "https://sp.example/sites/team/Docs/Mail", False, "", "")
         s.Shutdown()
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", before)
         Assert.Equal("sp.example/sites/team/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(sites))
     End Sub
 
@@ -315,5 +317,41 @@ Public Class Jobs13Tests
         Dim name As String = "Offer Ref .26.1 [«anna@example.com][2026-03-03 10.20.00].msg"
         Assert.Matches("^" & Text.RegularExpressions.Regex.Escape(name) & "\|m2fdb_\w+_\d{17}\.m2fdbr$", Files(target))
         Assert.Equal("Volgnummer=1;PostInUit=i;Geadresseerde=anna@example.com;emailadres=anna@example.com;Betreft=Offer;Archief=" & target & "\" & name & ";SoortDocument=Email", Records(db))
+    End Sub
+    <Fact>
+    Public Sub ArchiveRulesAreParsedAndScheduled()
+        Dim rules As List(Of AutoArchive.RuleType) = AutoArchive.x0527("\\store\Inbox\Clients*True*C:\Rules*archive.docx*Monday@08:30|no fields|\\store\Inbox*False*C:\Rules*a.docx*Daily")
+        Assert.Equal(1, rules.Count)
+        Assert.Equal("\\store\Inbox\Clients|True|C:\Rules|archive.docx|Monday|08:30", String.Join("|", rules(0).OutlookFolder, rules(0).SubFolders, rules(0).x0545, rules(0).x0546, rules(0).x0547, rules(0).x0548))
+        Assert.Equal("store", AutoArchive.x0537(rules(0).OutlookFolder))
+        Assert.Equal("", AutoArchive.x0537("Inbox"))
+
+        Dim before As String = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Nothing, Nothing)
+        Try
+            Dim rule = Function(schedule As String) AutoArchive.x0527("\\s\Inbox*False*d*n.docx*" & schedule)(0)
+            Dim today As String = Now.DayOfWeek.ToString()
+            Dim tomorrow As String = Now.AddDays(1).DayOfWeek.ToString()
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "")
+            Assert.Equal("True True False False False", String.Join(" ", AutoArchive.x0528(rule("Always@00:00"), 0), AutoArchive.x0528(rule(today & "@00:01"), 0),
+                AutoArchive.x0528(rule(tomorrow & "@00:01"), 0), AutoArchive.x0528(rule("Daily@00:00"), 0), AutoArchive.x0528(rule("Someday@00:01"), 0)))
+            ' A rule that ran today waits for tomorrow; the record starts again on another day.
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Now.Day.ToString("00") & "01".PadRight(100, "0"c))
+            Assert.Equal("True False", AutoArchive.x0528(rule("Always@00:00"), 0) & " " & AutoArchive.x0528(rule("Always@00:00"), 1))
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Now.AddDays(1).Day.ToString("00") & "1".PadRight(100, "1"c))
+            Assert.True(AutoArchive.x0528(rule("Always@00:00"), 0))
+            Assert.Equal(Now.Day.ToString("00") & "".PadRight(100, "0"c), INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", ""))
+        Finally
+            If before Is Nothing Then INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed") Else INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", before)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SharePointLinksAreTakenApart()
+        Dim site As String = "", list As String = "", folders As String = ""
+        Assert.Equal("https://sp.example/sites/team/Docs/Mail/2026", SharepointManager.DisassembleSPLink("https://sp.example/sites/team/Docs/Mail/2026/", site, list, folders))
+        Assert.Equal("https://sp.example/sites/team|Docs|Mail|2026", String.Join("|", site, list, folders))
+        SharepointManager.DisassembleSPLink("https://sp.example/Docs/Mail", site, list, folders)
+        Assert.Equal("https://sp.example|Docs|Mail", String.Join("|", site, list, folders))
+        Assert.Equal("", SharepointManager.DisassembleSPLink("C:\Mail\Docs", site, list, folders))
     End Sub
 End Class
