@@ -119,6 +119,9 @@ Module Update
                              Optional ByVal LimitedLogging As Boolean = False)
 
         Dim ProcessStep As String = "a"
+        ' The log is muted around the reads below and unmuted only for their result: the caller's
+        ' state comes back at the end.
+        Dim LoggingMuted As Boolean = x0669
         Try
             Dim MessageInfo As String = ""
             Dim MessageName As String = ""
@@ -268,7 +271,7 @@ Module Update
         Catch ex As Exception
             x0187(ex.Message, "")
         Finally
-            If LimitedLogging Then x0669 = False
+            x0669 = LoggingMuted
             x0188($"GetUpdateInfo ({ProcessStep})", False)
         End Try
     End Sub
