@@ -323,9 +323,7 @@ Public Class clsInfoScreen
             End If
 
             ' Capitalises only the first letter of resource 117, e.g. "LICENSE" becomes "License".
-            ' An empty resource string makes Substring throw, which the Catch below logs, leaving
-            ' the labels unchanged.
-            Licensee = Licensee + vbNewLine & LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower() & " >> " & LanReg.REG().LicenseString(M2FRoutines.M2FLicense.TMailToFileLicense.NotSet)
+            Licensee = Licensee + vbNewLine & Strings.Left(LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing), 1) & Mid(LanReg.LAN().ResString(117, ILang.ResStringType.RSCaptions, Nothing), 2).ToLower() & " >> " & LanReg.REG().LicenseString(M2FRoutines.M2FLicense.TMailToFileLicense.NotSet)
 
             If (M2FLib.LicenseHasEndDate()) Then
                 ' Resource 30 is used when the expiry date is still in the future, otherwise

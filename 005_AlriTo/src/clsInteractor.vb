@@ -2937,7 +2937,7 @@ ByVal XmlFile As String) As DataSet
                 .scDeleteCaption = LanReg.LAN.ResString(52, ILang.ResStringType.RSMsgBoxes, Nothing)
                 ' Only the first letter of the caption keeps its case. For example, "CLOSE"
                 ' becomes "Close".
-                .scCloseCaption = LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(0, 1) & LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing).Substring(1).ToLower
+                .scCloseCaption = Strings.Left(LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing), 1) & Mid(LanReg.LAN.ResString(69, ILang.ResStringType.RSCaptions, Nothing), 2).ToLower
                 .scPrompt = m_ShortcutPrompt
                 .scDeleteQuestion = m_ShortcutDelete
 
