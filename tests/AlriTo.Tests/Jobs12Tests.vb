@@ -95,6 +95,21 @@ Public Class Jobs12Tests
             f.Close()
         End Sub
 
+        ''' <summary>Makes a shortcut to the folder in the add-in's shortcut folder, picks it in the drag-and-drop window's list, and gives the folder that the window then shows.</summary>
+        Public Function PickShortcut(ByVal Folder As String) As String
+            M2FLib.MakeShortcut(M2FMetaCollect.GetShortcutFolder, "J12 target", Folder, True)
+            Try
+                Press(OutlookHost.Program.ExplorerXml, "M2F_Drop", OutlookHost.Program.App.ActiveExplorer)
+                Dim f As frmDragDrop = Application.OpenForms.OfType(Of frmDragDrop)().First()
+                f.drpShortcuts.SelectedItem = "J12 target"
+                Dim shown As String = f.cboSaveIn.Text
+                f.Close()
+                Return shown
+            Finally
+                File.Delete(M2FLib.GoodPath(M2FMetaCollect.GetShortcutFolder, True, "/") & "J12 target.lnk")
+            End Try
+        End Function
+
         ''' <summary>The item counts of Inbox, Drafts, Sent Items, Deleted Items and every MailToFile_temp folder.</summary>
         Public Function Folders() As String
             Dim s As New List(Of String)
@@ -198,7 +213,7 @@ Public Class Jobs12Tests
         Assert.Matches("^Quote 9 \[»anna@example.com\]\[[-0-9 .]+\]\.msg$", Filed(dir))
     End Sub
 
-    ''' <summary>A drop with "keep" ticked leaves the mails in Outlook; a drop from Deleted Items never deletes.</summary>
+    ''' <summary>A drop with "keep" ticked leaves the mails in Outlook; a drop from Deleted Items never deletes; a shortcut picked in the window's list aims it at its folder.</summary>
     <Fact>
     Public Sub DropKeepsTheMailsWhenAskedAndNeverDeletesFromDeletedItems()
         Dim dir As String = Nothing
@@ -210,6 +225,7 @@ Public Class Jobs12Tests
         s.Drop(OL.OlDefaultFolders.olFolderInbox, Path.Combine(dir, "Filed", "Second"), False)
         s.Drop(OL.OlDefaultFolders.olFolderDeletedItems, Path.Combine(dir, "Filed", "Third"), False)
         Assert.Equal("Inbox=0,Drafts=0,Sent Items=0,Deleted Items=1", s.Folders())
+        Assert.Equal(Path.Combine(dir, "Filed", "Third"), s.PickShortcut(Path.Combine(dir, "Filed", "Third")).TrimEnd("\"c, "/"c))
         s.Shutdown()
         For Each sub_ As String In {"", "Second", "Third"}
             Assert.Single(Directory.GetFiles(Path.Combine(dir, "Filed", sub_), "Order 5 *.msg"))
