@@ -192,6 +192,12 @@ Public Class FilingTests
         Assert.Contains("anna@example.com", CStr(props.CustomProperties("From").Value))
         props.Close()
         Assert.Contains("Order: confirmed?", File.ReadAllText(Path.Combine(target, order & ".m2fxml")))
+        ' A shortcut to each saved file goes to the saved-files folder.
+        For Each saved As String In {offer & ".msg", order & ".msg", files(4)}
+            Dim link As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "MailToFile", "SavedFiles", saved & ".lnk")
+            Assert.True(File.Exists(link), link)
+            File.Delete(link)
+        Next
         Directory.Delete(dir, True)
     End Sub
 
