@@ -98,6 +98,8 @@ Public Class HostWindow
         If m_Explorer IsNot Nothing Then
             m_List.Columns.Add("Subject", 400) : m_List.Columns.Add("From", 250) : m_List.Columns.Add("Received", 150)
             AddHandler m_List.SelectedIndexChanged, AddressOf ListSelectionChanged
+            ' Outlook hands a drag of the selected mails on as text: their subjects.
+            AddHandler m_List.ItemDrag, Sub() m_List.DoDragDrop(String.Join(vbCrLf, m_List.SelectedItems.Cast(Of ListViewItem).Select(Function(r) r.Text)), DragDropEffects.Copy Or DragDropEffects.Move)
             Controls.Add(m_List)
             AddHostButton("Open", AddressOf OpenClick)
             AddHostButton("New mail", AddressOf NewMailClick)
