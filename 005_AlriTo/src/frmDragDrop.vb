@@ -711,7 +711,7 @@ Public Class frmDragDrop
 
             Dim strShortcutFile As String = M2FLib.GoodPath(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
             If System.IO.File.Exists(strShortcutFile) Then
-                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.GetFilePart(strShortcutFile), True, "\")
+                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.ResolveShortcutFolder(strShortcutFile), True, "\")
                 Exit Sub
             End If
 
@@ -719,7 +719,7 @@ Public Class frmDragDrop
 
             strShortcutFile = M2FLib.GoodPath(strAddOn, True, "\") + drpShortcuts.Text + ".lnk"
             If System.IO.File.Exists(strShortcutFile) Then
-                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.GetFilePart(strShortcutFile), True, "\")
+                cboSaveIn.Text = M2FLib.GoodPath(M2FLib.ResolveShortcutFolder(strShortcutFile), True, "\")
                 Exit Sub
             End If
 
