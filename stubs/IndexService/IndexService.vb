@@ -52,8 +52,7 @@ Module IndexService
         Dim files As List(Of String) = Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).ToList()
         Dim done As New List(Of String)
         Dim special As String() = {"legacy.m2fxml", "renamed.m2fxml", "subdirs.m2fxml", "dirdate.m2fxml"}
-        ' Entries: "x.m2fxml" and numbered ones such as "x.m2fxml_1".
-        Dim entries As List(Of String) = files.Where(Function(f) Text.RegularExpressions.Regex.IsMatch(f, "\.m2fxml(_\d+)?$", Text.RegularExpressions.RegexOptions.IgnoreCase) AndAlso Not special.Contains(f.ToLower())).ToList()
+        Dim entries As List(Of String) = files.Where(Function(f) f.ToLower().EndsWith(".m2fxml") AndAlso Not special.Contains(f.ToLower())).ToList()
         Dim indexPath As String = Path.Combine(Folder, IndexFile)
         Dim legacy As String = files.FirstOrDefault(Function(f) f.ToLower() = "legacy.m2fxml")
         Dim renamed As String = files.FirstOrDefault(Function(f) f.ToLower() = "renamed.m2fxml")
