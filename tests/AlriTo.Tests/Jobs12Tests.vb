@@ -18,7 +18,7 @@ Public Class Jobs12Tests
         Private ReadOnly m_Before As New Dictionary(Of String, String)
         Private m_Last As OL.MailItem
 
-        ''' <summary>Sets the add-in's settings (name=value) through its own functions, then starts Outlook and the add-in.</summary>
+        ''' <summary>Starts Outlook and the add-in with these settings (name=value), set through the add-in's own functions.</summary>
         Public Sub Start(ByVal Dir As String, ByVal Settings As String())
             For Each setting As String In Settings
                 Dim pair As String() = setting.Split("="c)
@@ -26,6 +26,14 @@ Public Class Jobs12Tests
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair(0), pair(1))
             Next
             OutlookHost.Program.Start(Dir)
+            ' The add-in has read its settings: they are put back at once, so that no test leaves them behind.
+            For Each pair As KeyValuePair(Of String, String) In m_Before
+                If pair.Value Is Nothing Then
+                    INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair.Key)
+                Else
+                    INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair.Key, pair.Value)
+                End If
+            Next
         End Sub
 
         ''' <summary>Answers the next filing dialog from the message loop: saves to the target, or cancels when it is empty.</summary>
@@ -125,13 +133,6 @@ Public Class Jobs12Tests
 
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
-            For Each pair As KeyValuePair(Of String, String) In m_Before
-                If pair.Value Is Nothing Then
-                    INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair.Key)
-                Else
-                    INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, pair.Key, pair.Value)
-                End If
-            Next
         End Sub
     End Class
 
