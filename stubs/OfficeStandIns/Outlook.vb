@@ -790,8 +790,9 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class ViewField
+        ''' <summary>A field named by a user-defined property takes its schema name in the public-strings property set.</summary>
         Friend Sub New(ByVal Name As String)
-            ViewXMLSchemaName = Name
+            ViewXMLSchemaName = If(Name.Contains(":"), Name, "http://schemas.microsoft.com/mapi/string/{00020329-0000-0000-C000-000000000046}/" & Uri.EscapeDataString(Name))
             ColumnFormat = New ColumnFormat() With {.Label = Name}
         End Sub
         Public ReadOnly Property ViewXMLSchemaName As String
