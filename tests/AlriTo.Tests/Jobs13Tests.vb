@@ -146,6 +146,19 @@ Public Class Jobs13Tests
             Return rows & " " & INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 3) & " " & String.Join(",", left)
         End Function
 
+        ''' <summary>Auto-archive's timer, started from the rules window: its ticks run for a while, then it stops.</summary>
+        Public Function ArchiveTimer() As String
+            Answer(Of clsAutoArchive)(Sub(f) f.btnArchiveStart.PerformClick())
+            Click("M2F_AutoArchive")
+            Dim until As Date = Now.AddSeconds(3)
+            Do While Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
+            Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 2)
+        End Function
+
         Public Sub Shutdown()
             OutlookHost.Program.Shutdown()
             For Each b In m_Before
@@ -278,6 +291,24 @@ Public Class Jobs13Tests
         Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(offers))
         Assert.Equal("Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
     End Sub
+    <Fact>
+    Public Sub AutoArchiveTimerRunsTheDueRules()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim all As String = Path.Combine(dir, "all")
+        Directory.CreateDirectory(all)
+        RuleDocument(Path.Combine(dir, "rules.docx"), {"1", "All", "", "", "", "", all, "no"})
+        Dim s As Session = NewSession(dir, "AutoArchive=True", "AA_Interval=0.01", "AA_Executed=")
+        s.MakeFolders("Clients:Offer,Order")
+        INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules", s.StoreRoot() & "\Inbox\Clients*False*" & dir & "*rules.docx*Always@00:00|" & s.StoreRoot() & "\Inbox*False*" & dir & "*rules.docx*Daily@00:00")
+        Dim flags As String = s.ArchiveTimer()
+        s.Shutdown()
+        INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules")
+        ' The first rule ran once (its flag stops later ticks); the second is never due (00:00).
+        Assert.Equal("10", flags)
+        Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
+    End Sub
+
     ''' <summary>The rows of the reference database's table, one "field=value;..." line each.</summary>
     Private Shared Function Records(ByVal DbFile As String) As String
         Dim rows As New List(Of String)
