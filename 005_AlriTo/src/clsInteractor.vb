@@ -2930,6 +2930,7 @@ ByVal XmlFile As String) As DataSet
             With MyForm
                 .Changed = False
                 .DeletedShortcuts.Clear()
+                .AddedShortcuts.Clear()
                 .scCaption = m_ShortcutCaption
                 .scFolderCaption = LanReg.LAN.ResString(252, ILang.ResStringType.RSCaptions, Nothing)
                 .scAddCaption = LanReg.LAN.ResString(54, ILang.ResStringType.RSMsgBoxes, Nothing)
