@@ -67,44 +67,8 @@ Namespace Shell32
 
     Public Class ShellLinkObject
         Inherits LnkFile
-        Implements IShellLinkDual
         Friend Sub New(ByVal FullName As String)
             MyBase.New(FullName)
-        End Sub
-        Public Property Path As String Implements IShellLinkDual.Path
-            Get
-                Return TargetPath
-            End Get
-            Set(value As String)
-                TargetPath = value
-            End Set
-        End Property
-        Public Overloads Property Description As String Implements IShellLinkDual.Description
-            Get
-                Return MyBase.Description
-            End Get
-            Set(value As String)
-                MyBase.Description = value
-            End Set
-        End Property
-        Public Overloads Property WorkingDirectory As String Implements IShellLinkDual.WorkingDirectory
-            Get
-                Return MyBase.WorkingDirectory
-            End Get
-            Set(value As String)
-                MyBase.WorkingDirectory = value
-            End Set
-        End Property
-        Public Overloads Property Arguments As String Implements IShellLinkDual.Arguments
-            Get
-                Return MyBase.Arguments
-            End Get
-            Set(value As String)
-                MyBase.Arguments = value
-            End Set
-        End Property
-        Public Overloads Sub Save(Optional ByVal vWhere As Object = Nothing) Implements IShellLinkDual.Save
-            MyBase.Save(If(vWhere Is Nothing, "", CStr(vWhere)))
         End Sub
     End Class
 End Namespace
@@ -127,44 +91,8 @@ Namespace IWshRuntimeLibrary
 
     Public Class WshShortcut
         Inherits LnkFile
-        Implements IWshShortcut
         Friend Sub New(ByVal FullName As String)
             MyBase.New(FullName)
-        End Sub
-        Public Overloads Property TargetPath As String Implements IWshShortcut.TargetPath
-            Get
-                Return MyBase.TargetPath
-            End Get
-            Set(value As String)
-                MyBase.TargetPath = value
-            End Set
-        End Property
-        Public Overloads Property Arguments As String Implements IWshShortcut.Arguments
-            Get
-                Return MyBase.Arguments
-            End Get
-            Set(value As String)
-                MyBase.Arguments = value
-            End Set
-        End Property
-        Public Overloads Property Description As String Implements IWshShortcut.Description
-            Get
-                Return MyBase.Description
-            End Get
-            Set(value As String)
-                MyBase.Description = value
-            End Set
-        End Property
-        Public Overloads Property WorkingDirectory As String Implements IWshShortcut.WorkingDirectory
-            Get
-                Return MyBase.WorkingDirectory
-            End Get
-            Set(value As String)
-                MyBase.WorkingDirectory = value
-            End Set
-        End Property
-        Public Overloads Sub Save() Implements IWshShortcut.Save
-            MyBase.Save("")
         End Sub
     End Class
 End Namespace
@@ -175,16 +103,27 @@ End Namespace
 ''' existing file is read when the object is made; Save writes it back.
 ''' </summary>
 Public Class LnkFile
+    Implements Shell32.IShellLinkDual, IWshRuntimeLibrary.IWshShortcut
     Private Shared ReadOnly LinkClsid As New Guid("00021401-0000-0000-C000-000000000046")
     Private Const HasLinkInfo As Integer = &H2, HasName As Integer = &H4, HasWorkingDir As Integer = &H10
     Private Const HasArguments As Integer = &H20, IsUnicode As Integer = &H80, HasTargetIDList As Integer = &H1
     Private Const HasRelativePath As Integer = &H8, HasIconLocation As Integer = &H40
 
     Private ReadOnly m_FullName As String
-    Public Property TargetPath As String = ""
-    Public Property Description As String = ""
-    Public Property WorkingDirectory As String = ""
-    Public Property Arguments As String = ""
+    Public Property TargetPath As String = "" Implements IWshRuntimeLibrary.IWshShortcut.TargetPath
+    Public Property Description As String = "" Implements Shell32.IShellLinkDual.Description, IWshRuntimeLibrary.IWshShortcut.Description
+    Public Property WorkingDirectory As String = "" Implements Shell32.IShellLinkDual.WorkingDirectory, IWshRuntimeLibrary.IWshShortcut.WorkingDirectory
+    Public Property Arguments As String = "" Implements Shell32.IShellLinkDual.Arguments, IWshRuntimeLibrary.IWshShortcut.Arguments
+
+    ''' <summary>The target, as the shell's link object names it.</summary>
+    Public Property Path As String Implements Shell32.IShellLinkDual.Path
+        Get
+            Return TargetPath
+        End Get
+        Set(value As String)
+            TargetPath = value
+        End Set
+    End Property
 
     Public Sub New(ByVal FullName As String)
         m_FullName = FullName
@@ -234,8 +173,13 @@ Public Class LnkFile
         Return If(Unicode, Encoding.Unicode, Encoding.Default).GetString(Data, Offset, Ends - Offset)
     End Function
 
-    ''' <summary>Writes the shortcut to Where, or to the file it was made for when Where is empty.</summary>
-    Public Sub Save(ByVal Where As String)
+    Private Sub SaveHere() Implements IWshRuntimeLibrary.IWshShortcut.Save
+        Save()
+    End Sub
+
+    ''' <summary>Writes the shortcut to vWhere, or to the file it was made for when none is given.</summary>
+    Public Sub Save(Optional ByVal vWhere As Object = Nothing) Implements Shell32.IShellLinkDual.Save
+        Dim Where As String = If(vWhere Is Nothing, "", CStr(vWhere))
         If Where = "" Then Where = m_FullName
         Dim Flags As Integer = HasLinkInfo Or IsUnicode
         If Description <> "" Then Flags = Flags Or HasName
