@@ -42,7 +42,7 @@ Partial Module PublicValues
     Public pSplitDB As Boolean = False
     Public pManualSave As Boolean = False
     Public pPhase4Move As Boolean = False
-    Public pIxtetro As Boolean = False
+    Public pIxtetro As Boolean = INIRegistryLib.M2FRegSetting("MarkNotArchivedEmail", False)
     Public LOGFINDMAIL As Boolean = False
     Public LegacyMode As Boolean = False
     Public ResaveMode As Boolean = False

@@ -69,7 +69,10 @@ Public Class Jobs14Tests
             For Each a As String In Answers
                 m_Answers.Enqueue(a)
             Next
-            OutlookHost.Program.Callback(OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) c.Attribute("id").Value = Id), "onAction", OutlookHost.Program.App.ActiveExplorer())
+            Dim control = OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) c.Attribute("id").Value = Id)
+            ' A hidden button can't be clicked.
+            If Not CBool(If(OutlookHost.Program.Callback(control, "getVisible", OutlookHost.Program.App.ActiveExplorer()), True)) Then Throw New InvalidOperationException(Id & " is hidden")
+            OutlookHost.Program.Callback(control, "onAction", OutlookHost.Program.App.ActiveExplorer())
             m_Answers.Clear()
         End Sub
 
@@ -242,7 +245,7 @@ Public Class Jobs14Tests
 
     <Fact>
     Public Sub RemoveMarkClearsOnlyTheNotArchivedMark()
-        Dim s As Session = NewSession(TempDir())
+        Dim s As Session = NewSession(TempDir(), "MarkNotArchivedEmail=true")
         ' "!" is the not-archived mark (No at the save-on-read prompt); other values stay.
         Dim marks As String = s.RemoveMarks("!", "x")
         s.Shutdown()

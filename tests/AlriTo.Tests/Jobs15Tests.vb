@@ -19,7 +19,7 @@ Public Class Jobs15Tests
         Private ReadOnly m_Steps As New Queue(Of Tuple(Of String, Action(Of Form)))
         Public Shown As New List(Of String)
 
-        Public Sub Start(ByVal Dir As String, ByVal Ixtetro As Boolean, ByVal Settings As String())
+        Public Sub Start(ByVal Dir As String, ByVal Settings As String())
             Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:18714/")
             For Each setting As String In Settings.Concat({"ConfigKeyChanged=", "DefaultDirectory1=", "U:MRUFolderList="})
                 Dim pair As String() = setting.Split({"="c}, 2)
@@ -28,9 +28,6 @@ Public Class Jobs15Tests
                 m_Before.Add(Tuple.Create(kind, pair(0), INIRegistryLib.GetM2FRegValue(kind, pair(0), Nothing, Nothing)))
                 If pair(1) <> "" Then INIRegistryLib.SetM2FRegValue(kind, pair(0), pair(1))
             Next
-            ' The edition flag that nothing in the program sets: raised in this test's own domain only,
-            ' so that the save-on-read path behind it can be reached.
-            PublicValues.pIxtetro = Ixtetro
             OutlookHost.Program.Start(Dir)
             Dim timer As New Timer() With {.Interval = 100}
             AddHandler timer.Tick, AddressOf Answer
@@ -157,12 +154,12 @@ Public Class Jobs15Tests
         End Sub
     End Class
 
-    Private Shared Function NewSession(ByVal Dir As String, ByVal Ixtetro As Boolean, ParamArray Settings As String()) As Session
+    Private Shared Function NewSession(ByVal Dir As String, ParamArray Settings As String()) As Session
         File.WriteAllText(Path.Combine(Dir, "Offer.eml"), "From: Anna <anna@example.com>" & vbCrLf & "To: you@example.com" & vbCrLf &
             "Subject: Offer" & vbCrLf & "Date: Tue, 3 Mar 2026 10:20:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Prices" & vbCrLf)
         Dim domain As AppDomain = AppDomain.CreateDomain("j15-" & Guid.NewGuid().ToString("N"), Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory})
         Dim s As Session = CType(domain.CreateInstanceAndUnwrap(GetType(Session).Assembly.FullName, GetType(Session).FullName), Session)
-        s.Start(Dir, Ixtetro, Settings)
+        s.Start(Dir, Settings)
         Return s
     End Function
 
@@ -176,7 +173,7 @@ Public Class Jobs15Tests
     Public Sub ShortcutAddedInTheShortcutDialogIsAFavouriteUntilDeleted()
         Dim dir As String = TempDir()
         Dim target As String = Path.Combine(dir, "Filed")
-        Dim s As Session = NewSession(dir, False)
+        Dim s As Session = NewSession(dir)
         Dim seen As String = s.Shortcut("Offer", target, "J15 fav")
         s.Shutdown()
         Assert.Equal("button True, added True, favourite True, picked  " & target & ", deleted True, favourite False", seen)
@@ -185,7 +182,7 @@ Public Class Jobs15Tests
     <Fact>
     Public Sub MarkingAnUnreadInboxMailReadAsksAndYesFilesIt()
         Dim dir As String = TempDir()
-        Dim s As Session = NewSession(dir, True, "SaveUnread=true")
+        Dim s As Session = NewSession(dir, "MarkNotArchivedEmail=true", "SaveUnread=true")
         Dim seen As String = s.MarkRead("Offer", Path.Combine(dir, "Filed"))
         s.Shutdown()
         Assert.Equal("True MessageBoxForm,clsInteractor", seen)
