@@ -90,6 +90,11 @@ Public Class HostWindow
     Private ReadOnly m_Subject As New TextBox With {.Dock = DockStyle.Top}
     Private ReadOnly m_Body As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ScrollBars = ScrollBars.Vertical}
     Private ReadOnly m_Buttons As New Dictionary(Of Button, XElement)
+    ''' <summary>The items of the folder shown: the list follows them.</summary>
+    Private WithEvents m_Items As Outlook.Items
+    Private m_Filling As Boolean
+    ''' <summary>The mail selected alone (shown in Outlook's reading pane).</summary>
+    Private m_Reading As Object
 
     Public Sub New(ByVal Explorer As Outlook.Explorer, ByVal Inspector As Outlook.Inspector)
         m_Explorer = TryCast(Explorer, Outlook.ExplorerWindow)
@@ -124,6 +129,8 @@ Public Class HostWindow
                 AddHostButton("Send", AddressOf SendClick)
             End If
             Text = m_Inspector.Caption
+            ' The window closes with its inspector, also when the add-in closes that.
+            AddHandler m_Inspector.Closing, AddressOf InspectorClosed
         End If
         Controls.Add(m_Bar)
         AddHandler Shown, AddressOf WindowActivated
@@ -178,14 +185,19 @@ Public Class HostWindow
         UpdateRibbonButtons()
     End Sub
 
-    Private Sub ShowItems()
+    Private Sub ShowItems() Handles m_Items.ItemAdd, m_Items.ItemRemove
         If m_Explorer Is Nothing Then Return
         Text = m_Explorer.Caption
+        m_Items = m_Explorer.CurrentFolder.Items
+        m_Filling = True
         m_List.Items.Clear()
-        For Each Item As Object In m_Explorer.CurrentFolder.Items
+        For Each Item As Object In m_Items
             Dim Row As New ListViewItem(New String() {Item.Subject, Item.SenderName, If(Item.Sent, Item.ReceivedTime.ToString(), "")}) With {.Tag = Item}
-            m_List.Items.Add(Row)
+            m_List.Items.Add(Row).Selected = m_Explorer.Selection.Contains(Item)
         Next
+        m_Filling = False
+        ' Mails that left the folder leave the selection.
+        If m_List.SelectedItems.Count <> m_Explorer.Selection.Count Then ListSelectionChanged(Nothing, Nothing)
     End Sub
 
     Private Sub FolderChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -194,16 +206,24 @@ Public Class HostWindow
     End Sub
 
     Private Sub ListSelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If m_Filling Then Return
         m_Explorer.ClearSelection()
         For Each Row As ListViewItem In m_List.SelectedItems
             m_Explorer.AddToSelection(Row.Tag)
         Next
+        ' As Outlook does, the mail read in the list is marked read when the selection leaves it.
+        Dim Read As Object = m_Reading
+        If Read IsNot Nothing AndAlso sender Is m_List AndAlso Not m_Explorer.Selection.Contains(Read) Then BeginInvoke(New MethodInvoker(Sub() Read.UnRead = False))
+        m_Reading = If(m_List.SelectedItems.Count = 1, m_List.SelectedItems(0).Tag, Nothing)
     End Sub
 
     Private Sub OpenClick(ByVal sender As Object, ByVal e As EventArgs)
         If m_List.SelectedItems.Count = 0 Then Return
-        m_List.SelectedItems(0).Tag.Display()
+        Dim Item As Object = m_List.SelectedItems(0).Tag
+        Item.Display()
         Call New HostWindow(Nothing, App.ActiveInspector()).Show()
+        ' The opened mail is marked read, as Outlook does.
+        Item.UnRead = False
     End Sub
 
     Private Sub NewMailClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -225,8 +245,13 @@ Public Class HostWindow
         If m_Explorer IsNot Nothing Then
             Shutdown()
         ElseIf App.Inspectors.OfType(Of Outlook.InspectorWindow)().Contains(m_Inspector) Then
+            RemoveHandler m_Inspector.Closing, AddressOf InspectorClosed
             m_Inspector.Close(Outlook.OlInspectorClose.olDiscard)
         End If
+    End Sub
+
+    Private Sub InspectorClosed()
+        Close()
     End Sub
 
     Private Sub ListFolders()
