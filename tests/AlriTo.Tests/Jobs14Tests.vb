@@ -268,18 +268,23 @@ Public Class Jobs14Tests
 
     <Fact>
     Public Sub UpdateCheckReadsTheVersionFromTheServerAndNoUpdatesStopsIt()
-        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & RepoPath("stubs/UpdateServer/bin/Debug/UpdateServer.exe") & """ " & ProxyPort & " """ & RepoPath("stubs/UpdateServer/www") & """") With {.UseShellExecute = False})
+        ' The certificate for the update hosts: made and trusted in the run's HOME by .ci/run.
+        Dim pfx As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "update.pfx")
+        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & RepoPath("stubs/UpdateServer/bin/Debug/UpdateServer.exe") & """ " & ProxyPort & " """ & RepoPath("stubs/UpdateServer/www") & """ """ & pfx & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Try
             Threading.Thread.Sleep(1500)
             Dim s As Session = NewSession(TempDir(), "U:NoUpdates=true")
             Dim checked As String = s.UpdateCheck()
             s.Shutdown()
-            ' NoUpdates stops the check at start-up; the https host can't answer here (no certificate).
+            ' NoUpdates stops the check at start-up; the maintenance entry's check reads https and the http mirror.
             Assert.StartsWith("True ", checked)
             Assert.Contains("RetInfo from http://www.mirror.example/ = '1.0.0", checked)
-            Assert.Contains("RetInfo from https://www.updates.example/ = ''", checked)
+            Assert.Contains("RetInfo from https://www.updates.example/ = '1.0.0", checked)
+            Assert.Contains("Version = '1.0.0'", checked)
         Finally
             server.Kill()
         End Try
+        ' Four reads, all the maintenance entry's: none at start-up.
+        Assert.Equal(4, Split(server.StandardOutput.ReadToEnd(), " GET ").Length - 1)
     End Sub
 End Class
