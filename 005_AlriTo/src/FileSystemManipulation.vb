@@ -1058,7 +1058,8 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
             ExistingDir = InputPath
             tStep = tStep & "b"
-            tParts = ExistingDir.Split("\"c)
+            ' A path from the root "/" is split at "/" as well as at "\".
+            tParts = ExistingDir.Split(If(ExistingDir.StartsWith("/"), "/\", "\").ToCharArray())
             tStep = tStep & "c"
             ' For a local path tPath becomes the root, such as "P:\". The drive is checked again
             ' only when that root does not exist.

@@ -1859,9 +1859,9 @@ Err_Handler:
             WillBePathNET = True
          Else
             ' #200: Eerst inhoud pad
-            If Not (FullPath.StartsWith("\\") Or FullPath.Contains(":\")) Then
+            If Not (FullPath.StartsWith("\\") Or FullPath.Contains(":\") Or FullPath.StartsWith("/")) Then
                ' Example: "Offers\Acme" becomes the My Documents path followed by "Offers\Acme".
-               ' Only UNC paths and paths containing ":\" count as absolute.
+               ' Only UNC paths, paths containing ":\" and paths from the root "/" count as absolute.
                FullPath = M2FLib.GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), True) & FullPath
             End If
 

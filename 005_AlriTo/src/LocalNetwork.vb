@@ -236,11 +236,13 @@ Module LocalNetwork
 
     ''' <summary>
     ''' The trailing separator is removed first, then everything from the first backslash onward.
-    ''' For example, "H:\Mail\In" becomes "H:". A path without a backslash is returned whole.
+    ''' For example, "H:\Mail\In" becomes "H:". A path from "/" has the root "/". Any other path
+    ''' without a backslash is returned whole.
     ''' </summary>
     Friend Function RootPath(ByVal FullPath As String) As String
         Try
             Dim MyPath As String = M2FLib.GoodPath(FullPath, False, "\")
+            If MyPath.StartsWith("/") Then Return "/"
             If MyPath.Contains("\") Then
                 MyPath = MyPath.Substring(0, MyPath.IndexOf("\"))
             End If
