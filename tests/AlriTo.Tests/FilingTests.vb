@@ -88,15 +88,18 @@ Public Class FilingTests
         Private m_Keep As Boolean?
 
         Private Sub AnswerForms(ByVal sender As Object, ByVal e As EventArgs)
-            For Each f As Form In Application.OpenForms.OfType(Of Form)().ToList()
-                If Not f.Visible Then Continue For
+            Dim forms As List(Of Form) = Application.OpenForms.OfType(Of Form)().Where(Function(x) x.Visible).ToList()
+            For Each f As Form In forms
                 Dim dialog As clsInteractor = TryCast(f, clsInteractor)
                 If dialog IsNot Nothing Then
+                    ' The dialog waits while a message box of its own is up; still open after its answer, it is closed.
+                    If forms.Any(Function(x) x.GetType().Name.Contains("MessageBox")) Then Continue For
+                    If m_Shown.Contains("D") Then dialog.Close() : Continue For
                     m_Shown &= "D"
                     dialog.cboSaveIn.Text = m_Target
                     If dialog.chkSaveAtt.Enabled Then dialog.chkSaveAtt.Checked = m_SaveAtt
                     If dialog.chkSaveInOL.Enabled AndAlso m_Keep.HasValue Then dialog.chkSaveInOL.Checked = m_Keep.Value
-                    dialog.btnSave.PerformClick()
+                    dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.btnSave.PerformClick))
                 ElseIf f.Text = "Save As" Then
                     ' The simple Save-As dialog: the file name it offers, in the target folder.
                     m_Shown &= "S"
@@ -104,8 +107,10 @@ Public Class FilingTests
                     name.Text = Path.Combine(m_Target, name.Text)
                     f.Controls.OfType(Of Button)().First(Function(c) c.Text = "Save").PerformClick()
                 ElseIf f.GetType().Name.Contains("MessageBox") Then
+                    ' A question is answered Yes; any other box is closed.
                     m_Shown &= "M"
-                    f.Close()
+                    Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                    If yes Is Nothing Then f.Close() Else yes.PerformClick()
                 End If
             Next
         End Sub
@@ -198,6 +203,22 @@ Public Class FilingTests
             Assert.True(File.Exists(link), link)
             File.Delete(link)
         Next
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub AFolderFromTheRootThatDoesNotExistYetIsMadeAndTheMailFiledThere()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Directory.CreateDirectory(mails)
+        WriteEml(mails, "Keep me", New Date(2026, 3, 4, 10, 20, 0))
+        ' A path from "/": the dialog asks whether to make the missing folders, and is answered Yes.
+        Dim target As String = dir & "/filed/new"
+        Dim session As HostSession = NewSession(mails, "Emailbehoud=2")
+        Dim shown As String = session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Keep me"}, target, False, Nothing)
+        session.Shutdown()
+        Assert.Equal("DM", shown)
+        Assert.Equal({"Keep me [«anna@example.com][2026-03-04 10.20.00].msg"}, FileNames(target))
         Directory.Delete(dir, True)
     End Sub
 
