@@ -83,6 +83,9 @@ Partial Public Class MainScreen
                 ' The sort is applied to the bound DataTable's DefaultView. dgvColInfo keeps the
                 ' column name and "A"/"D" so the same string can be rebuilt from them.
                 DirectCast(.DataSource, DataTable).DefaultView.Sort = GetSortString(ColHeader.Name, dgvColInfo.SortDirection)
+                ' Mono's grid raises no DataBindingComplete for the re-sorted view, so the saved
+                ' selection is put back here (under Windows that event has put it back already).
+                RestoreRowSelection()
             End With
         Catch ex As Exception
             Logger.Error_("dgvMsgData_ColumnHeaderMouseClick", ex.Message)

@@ -152,9 +152,9 @@ Partial Public Class MainScreen
                 If mS2.Exists Then
                     ErrLocation &= "s"
                     Dim MoveOK As Boolean = True
-                    'force creation and lock, so Outlook doesn't reopen.
+                    'take the file's lock (fails while another program holds it), leaving its content, so Outlook doesn't reopen.
                     Try
-                        mS2.Create.Close()
+                        mS2.Open(IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Close()
                     Catch ex As Exception
                     End Try
                     Try

@@ -263,8 +263,10 @@ Partial Public Class MainScreen
                     _FirstTime2 = False
                 End If
                 Dim DisplayOrder As List(Of String) = dgvColInfo.DisplayOrderColumns
+                ' Each shown column takes every second place: Mono sorts all columns by DisplayIndex
+                ' (ties in any order), and the place taken then never holds a column set before.
                 For i As Integer = 0 To DisplayOrder.Count - 1
-                    .Columns(DisplayOrder.Item(i)).DisplayIndex = i
+                    .Columns(DisplayOrder.Item(i)).DisplayIndex = 2 * i
                 Next
                 If dgvColInfo.SortDirection = "D" Then
                     .Columns(dgvColInfo.SortColumn).HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.Descending
@@ -400,7 +402,7 @@ Partial Public Class MainScreen
 
 
     Private Sub tv_KeyDown(sender As Object, e As KeyEventArgs) Handles tv.KeyDown
-        Dim KeyValue As String = Chr(e.KeyValue)
+        Dim KeyValue As String = Chr(e.KeyCode)
         _ViaDirCombo = False
         _ViaTreeview = True
         Logger.Value("e.KeyValue (KeyDown)", e.KeyValue.ToString & " " & KeyValue)
@@ -426,7 +428,7 @@ Partial Public Class MainScreen
         Try
             _ViaTreeview = True
             _ViaDirCombo = False
-            Logger.Value("e.KeyValue (KeyUp)", e.KeyValue.ToString & " " & Chr(e.KeyValue))
+            Logger.Value("e.KeyValue (KeyUp)", e.KeyValue.ToString & " " & Chr(e.KeyCode))
             _ArrowPressed = False
             ' A selection recorded in _SelectSkipped is carried out once on key release, unless
             ' events are being skipped.

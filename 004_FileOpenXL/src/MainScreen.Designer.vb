@@ -404,7 +404,6 @@ Partial Class MainScreen
         'dgvMsgData
         '
         Me.dgvMsgData.AutoGenerateColumns = False
-        Me.dgvMsgData.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.mi_MsgFile, Me.mi_MailID, Me.mi_Title, Me.mi_Subject, Me.mi_From, Me.mi_To, Me.mi_CC, Me.mi_BCC, Me.mi_MailToFile, Me.mi_InOut, Me.mi_OutlookVersion, Me.mi_WindowsVersion, Me.mi_Attachments, Me.mi_DBRef, Me.mi_Database, Me.mi_Body, Me.mi_Conversation, Me.mi_Location, Me.mi_MsgName, Me.mi_HTMLBody})
         Me.dgvMsgData.AllowUserToAddRows = False
         Me.dgvMsgData.AllowUserToDeleteRows = False
         Me.dgvMsgData.AllowUserToOrderColumns = True
@@ -580,6 +579,8 @@ Partial Class MainScreen
         Me.mi_HTMLBody.HeaderText = "mi_HTMLBody"
         Me.mi_HTMLBody.Name = "mi_HTMLBody"
         Me.mi_HTMLBody.ReadOnly = True
+        ' The columns are added once they carry their names, so ColumnAdded finds each by its name.
+        Me.dgvMsgData.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.mi_MsgFile, Me.mi_MailID, Me.mi_Title, Me.mi_Subject, Me.mi_From, Me.mi_To, Me.mi_CC, Me.mi_BCC, Me.mi_MailToFile, Me.mi_InOut, Me.mi_OutlookVersion, Me.mi_WindowsVersion, Me.mi_Attachments, Me.mi_DBRef, Me.mi_Database, Me.mi_Body, Me.mi_Conversation, Me.mi_Location, Me.mi_MsgName, Me.mi_HTMLBody})
         '
         'ContextMenuStrip1
         '

@@ -99,12 +99,27 @@ Public Class BrowseTests
         Dim Row As DataGridViewRow = Screen.dgvMsgData.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("mi_Title").Value) = "Report 2")
         Run(Screen, "DisplaySingleRow", Row.Index)
         Assert.Equal("Body of report 2", Screen.rtbBody.Text)
-        Dim TitleColumn As Integer = Screen.dgvMsgData.Columns("mi_Title").Index
-        Dim Click As New DataGridViewCellMouseEventArgs(TitleColumn, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Run(Screen, "dgvMsgData_ColumnHeaderMouseClick", Nothing, Click)
+        Dim Title As DataGridViewColumn = Screen.dgvMsgData.Columns("mi_Title")
+        Dim Click As New DataGridViewCellMouseEventArgs(Title.Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        ' The grid is clicked as the user clicks it, so what it does by itself takes part.
+        Dim Selected As String = CStr(Screen.dgvMsgData.Rows(0).Cells("mi_Title").Value)
+        Screen.dgvMsgData.Rows(0).Selected = True
+        Run(Screen.dgvMsgData, "OnColumnHeaderMouseClick", Click)
         Assert.Equal({"Report 1", "Report 2", "Report 3"}, GridColumn("mi_Title"))
-        Run(Screen, "dgvMsgData_ColumnHeaderMouseClick", Nothing, Click)
+        Assert.Equal({Selected}, Screen.dgvMsgData.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("mi_Title").Value)))
+        Assert.Equal({Title}, Screen.dgvMsgData.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.HeaderCell.SortGlyphDirection <> SortOrder.None))
+        Run(Screen.dgvMsgData, "OnColumnHeaderMouseClick", Click)
         Assert.Equal({"Report 3", "Report 2", "Report 1"}, GridColumn("mi_Title"))
+    End Sub
+
+    <Fact>
+    Public Sub KeysWithShiftOrCtrlInTheTreeLeaveTheProgramRunning()
+        Screen.tv.Focus()
+        For Each Key As Keys In {Keys.Shift Or Keys.F5, Keys.Control Or Keys.T}
+            Run(Screen.tv, "OnKeyDown", New KeyEventArgs(Key))
+            Run(Screen.tv, "OnKeyUp", New KeyEventArgs(Key))
+        Next
+        Assert.True(Screen.Visible)
     End Sub
 
     <Fact>

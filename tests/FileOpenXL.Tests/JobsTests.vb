@@ -276,10 +276,12 @@ Public Class JobsTests
         Library.pSaveAsXml = True
         Try
             SelectRow("Report 1")
+            Dim Bytes() As Byte = File.ReadAllBytes(Folder.Replace("\", "/") & "/Report 1 [R1].msg")
             Using D As New Dialogs(Screen, Dialogs.PickFolder(Target))
                 Handler("tsmiCopy_Click")
             End Using
-            Assert.True(File.Exists(Target.Replace("\", "/") & "/Report 1 [R1].msg"))
+            Assert.Equal(Bytes, File.ReadAllBytes(Folder.Replace("\", "/") & "/Report 1 [R1].msg"))
+            Assert.Equal(Bytes, File.ReadAllBytes(Target.Replace("\", "/") & "/Report 1 [R1].msg"))
             Dim Record As XElement = XDocument.Load(Target.Replace("\", "/") & "/Report 1 [R1].m2fxml").Root
             Assert.Equal("Report 1", Record.Element("mi_Title").Value)
             Assert.Equal(Target & "\Report 1 [R1].msg", Library.GetDir(Record.Element("mi_MsgFile").Value, False))
@@ -294,11 +296,12 @@ Public Class JobsTests
         WriteMsg(Plain, "Note [N1].msg", New Mail With {.Subject = "Note", .From = "a@example.org", .To = "b@example.org"})
         Open(Plain)
         SelectRow("Note")
+        Dim Bytes() As Byte = File.ReadAllBytes(Plain.Replace("\", "/") & "/Note [N1].msg")
         Using D As New Dialogs(Screen, Dialogs.PickFolder(Target))
             Handler("tsmiMove_Click")
         End Using
         Assert.False(File.Exists(Plain.Replace("\", "/") & "/Note [N1].msg"))
-        Assert.True(File.Exists(Target.Replace("\", "/") & "/Note [N1].msg"))
+        Assert.Equal(Bytes, File.ReadAllBytes(Target.Replace("\", "/") & "/Note [N1].msg"))
         Assert.Empty(Titles())
     End Sub
 
@@ -422,16 +425,27 @@ Public Class JobsTests
         BrowseTests.Run(First, "SelectPath")
         First.SplitContainer1.SplitterDistance = 222
         First.dgvMsgData.Columns("mi_Title").Width = 333
+        ' The user drags the Attachments column to the front.
+        First.dgvMsgData.Columns("mi_Attachments").DisplayIndex = 0
+        Dim Order As String = ShownOrder(First)
         First.Close()
-        Using Again As MainScreen = FileOpenXL.My.MyProject.Forms.MainScreen
-            Again.Show()
-            Application.DoEvents()
-            Assert.Equal(222, Again.SplitContainer1.SplitterDistance)
-            BrowseTests.Run(Again, "SetDirectoriesText", Folder)
-            BrowseTests.Run(Again, "SelectPath")
-            Assert.Equal(333, Again.dgvMsgData.Columns("mi_Title").Width)
-        End Using
+        For Each Start As Integer In {1, 2}
+            Using Again As MainScreen = FileOpenXL.My.MyProject.Forms.MainScreen
+                Again.Show()
+                Application.DoEvents()
+                Assert.Equal(222, Again.SplitContainer1.SplitterDistance)
+                BrowseTests.Run(Again, "SetDirectoriesText", Folder)
+                BrowseTests.Run(Again, "SelectPath")
+                Assert.Equal(333, Again.dgvMsgData.Columns("mi_Title").Width)
+                Assert.Equal(Order, ShownOrder(Again))
+                Again.Close()
+            End Using
+        Next
     End Sub
+
+    Private Shared Function ShownOrder(ByVal Shown As MainScreen) As String
+        Return String.Join(",", Shown.dgvMsgData.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.Name))
+    End Function
 End Class
 
 Friend Class Cleanup
