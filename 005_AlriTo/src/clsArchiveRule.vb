@@ -315,13 +315,15 @@ Public Class clsArchiveRule
         dlgFileOpen.Title = "Select existing Rule Document"
         dlgFileOpen.InitialDirectory = m_WordDocsLastPath
         If dlgFileOpen.ShowDialog(Me.Handle.ToInt32) = Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogResult.Ok Then
+          ' The path as Windows writes it: Mono's dialog hands it back with "/".
+          Dim FileName As String = dlgFileOpen.FileNames(0).Replace(IO.Path.DirectorySeparatorChar, "\"c)
           ' Setting the text fires TextChanged, which refreshes Save and Open before the folder
           ' and name fields are updated.
-          txtRuleDoc.Text = dlgFileOpen.FileNames(0)
+          txtRuleDoc.Text = FileName
           ' Here the folder has no trailing backslash: "C:\Rules\A.docx" gives "C:\Rules". The
           ' comparison with AA_DocsLast below sees that form.
-          m_RuleDocFolder = dlgFileOpen.FileNames(0).Substring(0, dlgFileOpen.FileNames(0).LastIndexOf("\"))
-          m_RuleDocName = dlgFileOpen.FileNames(0).Substring(dlgFileOpen.FileNames(0).LastIndexOf("\") + 1)
+          m_RuleDocFolder = FileName.Substring(0, FileName.LastIndexOf("\"))
+          m_RuleDocName = FileName.Substring(FileName.LastIndexOf("\") + 1)
           If m_RuleDocFolder <> m_WordDocsLastPath Then
             m_WordDocsLastPath = m_RuleDocFolder
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_DocsLast", m_WordDocsLastPath, Microsoft.Win32.RegistryValueKind.String)

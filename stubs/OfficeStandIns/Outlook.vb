@@ -268,10 +268,16 @@ Namespace Microsoft.Office.Interop.Outlook
 
         ''' <summary>Outlook's folder picker: a list of the store's folders; Nothing when the user cancels.</summary>
         Public Function PickFolder() As MAPIFolder
-            Dim Picker As New System.Windows.Forms.Form With {.Text = "Select Folder", .Name = "PickFolder", .Size = New System.Drawing.Size(400, 400), .StartPosition = System.Windows.Forms.FormStartPosition.CenterParent}
+            Return Pick("", "Select Folder")
+        End Function
+
+        ''' <summary>The folder picker, opening at the folder of the path given.</summary>
+        Friend Function Pick(ByVal Start As String, ByVal Caption As String) As Folder
+            Dim Picker As New System.Windows.Forms.Form With {.Text = Caption, .Name = "PickFolder", .Size = New System.Drawing.Size(400, 400), .StartPosition = System.Windows.Forms.FormStartPosition.CenterParent}
             Dim List As New System.Windows.Forms.ListBox With {.Dock = System.Windows.Forms.DockStyle.Fill, .Name = "Folders"}
             Dim OK As New System.Windows.Forms.Button With {.Text = "OK", .Dock = System.Windows.Forms.DockStyle.Bottom, .DialogResult = System.Windows.Forms.DialogResult.OK}
             List.Items.AddRange(m_Store.Root.AllFolders().Skip(1).Select(Function(f) f.FolderPath).ToArray())
+            List.SelectedIndex = List.Items.IndexOf(Start)
             Picker.Controls.Add(List) : Picker.Controls.Add(OK) : Picker.AcceptButton = OK
             If Picker.ShowDialog() <> System.Windows.Forms.DialogResult.OK OrElse List.SelectedIndex < 0 Then Return Nothing
             Return m_Store.Root.AllFolders().Skip(1).ElementAt(List.SelectedIndex)
@@ -395,8 +401,14 @@ Namespace Microsoft.Office.Interop.Outlook
                 Return List.Count
             End Get
         End Property
+        ''' <summary>The item by number (1-based) or by name.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Object) As T
             Get
+                If TypeOf Index Is String Then
+                    Dim Found As T = List.FirstOrDefault(Function(o) String.Equals(CObj(o).Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
+                    If CObj(Found) Is Nothing Then Throw New COMException("The item could not be found.")
+                    Return Found
+                End If
                 Return List(CInt(Index) - 1)
             End Get
         End Property

@@ -175,9 +175,10 @@ Namespace Redemption
             Return New RDOMail(Me, Item, FileName)
         End Function
 
-        ''' <summary>Redemption's folder picker; nothing is picked here, as when the user cancels.</summary>
-        Public Function PickFolder() As RDOFolder
-            Return Nothing
+        ''' <summary>Redemption's folder picker (Outlook's), opening at the folder of the path given; Nothing when the user cancels.</summary>
+        Public Function PickFolder(Optional ByVal FolderPath As Object = Nothing, Optional ByVal Caption As String = "") As RDOFolder
+            Dim Picked As Folder = Session.Pick(If(FolderPath, "").ToString(), If(Caption = "", "Select Folder", Caption))
+            Return If(Picked Is Nothing, Nothing, New RDOFolder(Me, Picked))
         End Function
     End Class
 
@@ -317,9 +318,29 @@ Namespace Redemption
                 Return New ComCollection(Of RDOMail)(Folder.Stored.Select(Function(i) New RDOMail(m_RDO, i)).ToList())
             End Get
         End Property
-        Public ReadOnly Property Folders As ComCollection(Of RDOFolder)
+        Public ReadOnly Property Folders As RDOFolders
             Get
-                Return New ComCollection(Of RDOFolder)(Folder.Folders.Select(Function(f) New RDOFolder(m_RDO, f)).ToList())
+                Return New RDOFolders(m_RDO, Folder)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>A folder's subfolders: by number, by name, or by the path of any folder below it.</summary>
+    Public Class RDOFolders
+        Inherits ComCollection(Of RDOFolder)
+        Private ReadOnly m_RDO As RDOSession
+        Private ReadOnly m_Owner As Folder
+        Friend Sub New(ByVal RDO As RDOSession, ByVal Owner As Folder)
+            MyBase.New(Owner.Folders.Select(Function(f) New RDOFolder(RDO, f)).ToList())
+            m_RDO = RDO
+            m_Owner = Owner
+        End Sub
+        Default Public Shadows ReadOnly Property Item(ByVal Index As Object) As RDOFolder
+            Get
+                If Not (TypeOf Index Is String AndAlso CStr(Index).StartsWith("\\")) Then Return MyBase.Item(Index)
+                Dim Found As Folder = m_Owner.AllFolders().Skip(1).FirstOrDefault(Function(f) String.Equals(f.FolderPath, CStr(Index), StringComparison.OrdinalIgnoreCase))
+                If Found Is Nothing Then Throw New COMException("The folder could not be found.")
+                Return New RDOFolder(m_RDO, Found)
             End Get
         End Property
     End Class

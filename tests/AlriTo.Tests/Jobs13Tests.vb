@@ -33,7 +33,7 @@ Public Class Jobs13Tests
         Private Shared Sub Answer(Of T As Form)(ByVal Action As Action(Of T), Optional ByVal Name As String = Nothing)
             Dim timer As New Timer() With {.Interval = 200}
             AddHandler timer.Tick, Sub()
-                                       Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(o) Name Is Nothing OrElse o.Name = Name)
+                                       Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(o) Name Is Nothing OrElse o.Name = Name OrElse o.Text = Name)
                                        If f Is Nothing OrElse Not f.Visible Then Exit Sub
                                        timer.Stop()
                                        Try
@@ -146,9 +146,35 @@ Public Class Jobs13Tests
             Return rows & " " & INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 3) & " " & String.Join(",", left)
         End Function
 
-        ''' <summary>Auto-archive's timer, started from the rules window: its ticks run for a while, then it stops.</summary>
-        Public Function ArchiveTimer() As String
-            Answer(Of clsAutoArchive)(Sub(f) f.btnArchiveStart.PerformClick())
+        ''' <summary>Auto-archive's timer, started from the rules window (after a rule added in the rule dialog, when
+        ''' a folder is given: picked in the picker, the rule document browsed to, always): its ticks run for a while, then it stops.</summary>
+        Public Function ArchiveTimer(Optional ByVal Folder As String = Nothing, Optional ByVal Doc As String = Nothing) As String
+            ' A message box (a fault) is closed, so the run goes on to its result.
+            Dim boxes As New Timer() With {.Interval = 300}
+            AddHandler boxes.Tick, Sub() Application.OpenForms.OfType(Of Form)().Where(Function(o) o.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(o) o.Close())
+            boxes.Start()
+            Answer(Of clsAutoArchive)(Sub(f)
+                                          If Folder IsNot Nothing Then
+                                              Answer(Of clsArchiveRule)(Sub(r)
+                                                                            Answer(Of Form)(Sub(p)
+                                                                                                Dim list As ListBox = CType(p.Controls("Folders"), ListBox)
+                                                                                                list.SelectedItem = list.Items.Cast(Of String)().First(Function(x) x.EndsWith("\" & Folder))
+                                                                                                p.AcceptButton.PerformClick()
+                                                                                            End Sub, "PickFolder")
+                                                                            r.btnOutlookFolder.PerformClick()
+                                                                            Answer(Of Form)(Sub(d)
+                                                                                                d.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = Doc
+                                                                                                d.AcceptButton.PerformClick()
+                                                                                            End Sub, "Select existing Rule Document")
+                                                                            r.btnSelectRuleDoc.PerformClick()
+                                                                            r.cboScheduleDays.Text = "Always"
+                                                                            r.btnSave.PerformClick()
+                                                                            If r.Visible Then r.btnCancel.PerformClick()
+                                                                        End Sub)
+                                              f.btnRulesAdd.PerformClick()
+                                          End If
+                                          f.btnArchiveStart.PerformClick()
+                                      End Sub)
             Click("M2F_AutoArchive")
             Dim until As Date = Now.AddSeconds(3)
             Do While Now < until
@@ -156,7 +182,12 @@ Public Class Jobs13Tests
                 Threading.Thread.Sleep(20)
             Loop
             PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
+            boxes.Stop()
             Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 2)
+        End Function
+
+        Public Function Setting(ByVal Name As String) As String
+            Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, Name, "")
         End Function
 
         Public Sub Shutdown()
@@ -305,6 +336,24 @@ Public Class Jobs13Tests
         s.Shutdown()
         INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules")
         ' The first rule ran once (its flag stops later ticks); the second is never due (00:00).
+        Assert.Equal("10", flags)
+        Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
+    End Sub
+
+    <Fact>
+    Public Sub AutoArchiveRuleMadeInTheRuleDialogRunsOnTheTimer()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026") : Eml(dir, "Order", "Wed, 4 Mar 2026")
+        Dim all As String = Path.Combine(dir, "all")
+        Directory.CreateDirectory(all)
+        RuleDocument(Path.Combine(dir, "rules.docx"), {"1", "All", "", "", "", "", all, "no"})
+        Dim s As Session = NewSession(dir, "AutoArchive=True", "AA_Interval=0.01", "AA_Executed=", "AA_Rules=")
+        s.MakeFolders("Clients:Offer,Order")
+        Dim flags As String = s.ArchiveTimer("Clients", Path.Combine(dir, "rules.docx"))
+        Dim rules As String = s.Setting("AA_Rules")
+        Dim root As String = s.StoreRoot()
+        s.Shutdown()
+        Assert.Equal(root & "\Inbox\Clients*False*" & dir.Replace("/", "\") & "*rules.docx*Always@", rules)
         Assert.Equal("10", flags)
         Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
     End Sub
