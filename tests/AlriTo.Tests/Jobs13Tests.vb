@@ -33,7 +33,7 @@ Public Class Jobs13Tests
         Private Shared Sub Answer(Of T As Form)(ByVal Action As Action(Of T), Optional ByVal Name As String = Nothing)
             Dim timer As New Timer() With {.Interval = 200}
             AddHandler timer.Tick, Sub()
-                                       Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(o) Name Is Nothing OrElse o.Name = Name OrElse o.Text = Name)
+                                       Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(o) Name Is Nothing OrElse o.Name = Name)
                                        If f Is Nothing OrElse Not f.Visible Then Exit Sub
                                        timer.Stop()
                                        Try
@@ -162,10 +162,11 @@ Public Class Jobs13Tests
                                                                                                 p.AcceptButton.PerformClick()
                                                                                             End Sub, "PickFolder")
                                                                             r.btnOutlookFolder.PerformClick()
+                                                                            ' Mono's open dialog is the one form without a name: the document's path typed, Open.
                                                                             Answer(Of Form)(Sub(d)
                                                                                                 d.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = Doc
                                                                                                 d.AcceptButton.PerformClick()
-                                                                                            End Sub, "Select existing Rule Document")
+                                                                                            End Sub, "")
                                                                             r.btnSelectRuleDoc.PerformClick()
                                                                             r.cboScheduleDays.Text = "Always"
                                                                             r.btnSave.PerformClick()
@@ -183,7 +184,7 @@ Public Class Jobs13Tests
             Loop
             PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
             boxes.Stop()
-            Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").Substring(2, 2)
+            Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").PadRight(4).Substring(2, 2)
         End Function
 
         Public Function Setting(ByVal Name As String) As String
