@@ -116,7 +116,7 @@ Partial Class clsArchiveRule
     '
     Me.cboScheduleDays.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
     Me.cboScheduleDays.FormattingEnabled = True
-    Me.cboScheduleDays.Items.AddRange(New Object() {"", "Always", "Daily", "Weekdays", "Weekend days", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday"})
+    Me.cboScheduleDays.Items.AddRange(New Object() {"", "Always", "Daily", "Weekdays", "Weekend Days", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday"})
     Me.cboScheduleDays.Location = New System.Drawing.Point(15, 36)
     Me.cboScheduleDays.Name = "cboScheduleDays"
     Me.cboScheduleDays.Size = New System.Drawing.Size(201, 21)
