@@ -96,9 +96,10 @@ Namespace Redemption
             m_Session = Nothing
         End Sub
 
+        ''' <summary>Outlook counts a session that is not connected to an Exchange server as offline.</summary>
         Public ReadOnly Property Offline As Boolean
             Get
-                Return False
+                Return ExchangeConnectionMode = 0
             End Get
         End Property
 

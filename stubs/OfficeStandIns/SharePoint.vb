@@ -149,7 +149,9 @@ Namespace Microsoft.SharePoint.Client
         Public Function GetByUrl(ByVal Url As String) As Folder
             Return New Folder(m_Context, Path.Combine(m_Parent.LocalPath, Url))
         End Function
+        ''' <summary>Makes the subfolder; as the server does, it refuses one whose parent is missing.</summary>
         Public Function Add(ByVal Url As String) As Folder
+            If Not Directory.Exists(m_Parent.LocalPath) Then Throw New ServerException("File Not Found.")
             Dim NewFolder As Folder = GetByUrl(Url)
             Directory.CreateDirectory(NewFolder.LocalPath)
             Return NewFolder

@@ -78,8 +78,18 @@ Public Class Jobs13Tests
             OutlookHost.Program.Callback(OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) c.Attribute("id").Value = Id), "onAction", OutlookHost.Program.App.ActiveExplorer())
         End Sub
 
-        ''' <summary>Many-to-file from the ribbon (the licence gate), then behind the gate: the dialog
-        ''' answered with the folder picked in Outlook's picker, the target and the options.</summary>
+        Private m_Messages As String = ""
+
+        ''' <summary>The captions of the message boxes that showed during many-to-file, each closed.</summary>
+        Public ReadOnly Property Messages As String
+            Get
+                Return m_Messages
+            End Get
+        End Property
+
+        ''' <summary>Many-to-file from the ribbon (the licence gate), then behind the gate as the click goes
+        ''' on (only on an offline session): the dialog answered with the folder picked in Outlook's
+        ''' picker, the target and the options; message boxes are closed.</summary>
         Public Function ManyToFile(ByVal Folder As String, ByVal Target As String, ByVal Subfolders As Boolean, ByVal Period As String, ByVal Range As String) As String
             If Not m_Clicked Then Click("M2F_Many") : m_Clicked = True
             Dim answered As String = ""
@@ -98,7 +108,16 @@ Public Class Jobs13Tests
                                          answered = Ctl(f, "txtOutlookFolder").Text
                                          Ctl(f, "btnOK").PerformClick()
                                      End Sub, If(Target.StartsWith("https"), "clsManyToFileSP", "clsManyToFile"))
-            RunManyToFileNET()
+            Dim boxes As New Timer() With {.Interval = 200}
+            AddHandler boxes.Tick, Sub()
+                                       For Each m As Form In Application.OpenForms.OfType(Of Form)().Where(Function(o) o.Visible AndAlso o.GetType().Name = "MessageBoxForm").ToList()
+                                           m_Messages &= m.Text & ";"
+                                           m.Close()
+                                       Next
+                                   End Sub
+            boxes.Start()
+            If IsOffline() Then RunManyToFileNET()
+            boxes.Stop()
             Return answered
         End Function
 
@@ -240,6 +259,25 @@ Public Class Jobs13Tests
         s.Shutdown()
         Environment.SetEnvironmentVariable("SHAREPOINT_SITES", before)
         Assert.Equal("sp.example/sites/team/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(sites))
+    End Sub
+
+    <Fact>
+    Public Sub ManyToFileToAMissingLibraryFailsToUpload()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026")
+        Dim sites As String = Path.Combine(dir, "sites")
+        Directory.CreateDirectory(Path.Combine(sites, "sp.example", "sites", "team"))
+        Dim before As String = Environment.GetEnvironmentVariable("SHAREPOINT_SITES")
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", sites)
+        Dim s As Session = NewSession(dir, "M2FSP=True")
+        s.MakeFolders("Clients:Offer")
+        s.ManyToFile("Clients", "https://sp.example/sites/team/NoSuchLib/Mail", False, "", "")
+        Dim shown As String = s.Messages
+        s.Shutdown()
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", before)
+        ' The add-in's upload-failed message; the server made no library.
+        Assert.Equal("MailToFile;", shown)
+        Assert.Equal({"team"}, Directory.GetDirectories(Path.Combine(sites, "sp.example", "sites"), "*", SearchOption.AllDirectories).Select(Function(d) Path.GetFileName(d)))
     End Sub
 
     <Fact>
