@@ -805,7 +805,7 @@ Partial Module SaveProcedures
                     If ItemSaved And System.IO.File.Exists(fullPathAndName) And backupPath <> "" Then
                         LnkFileName = M2FMetaCollect.GetSavedFilesDir()
                         TestDir = backupPath
-                        Dim slash As String = M2FLib.GetSlashChar(fullPathAndName)
+                        Dim slash As String = M2FLib.GetSlashChar(backupPath)
                         If TestDir.EndsWith(slash) Then
                             TestDir = TestDir.Substring(0, TestDir.Length - 1)
                         End If

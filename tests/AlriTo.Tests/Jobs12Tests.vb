@@ -184,6 +184,24 @@ Public Class Jobs12Tests
         Assert.Equal("Order 3 [«anna@example.com][2026-03-03 10.20.00].msg|Order 4 [«anna@example.com][2026-03-03 10.20.00].msg", Filed(dir))
     End Sub
 
+    <Fact>
+    Public Sub DroppingOnASharePointSiteUploadsAndLeavesItsLink()
+        Dim dir As String = Nothing
+        Dim s As Session = NewSession(dir, {"Order 5"}, "ActieBijSend=False")
+        Directory.CreateDirectory(Path.Combine(dir, "sites", "sp.example", "sites", "team", "Docs"))
+        Dim before As String = Environment.GetEnvironmentVariable("SHAREPOINT_SITES")
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", Path.Combine(dir, "sites"))
+        s.Drop(OL.OlDefaultFolders.olFolderInbox, "https://sp.example/sites/team/Docs/Mail", True)
+        s.Shutdown()
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", before)
+        Dim name As String = "Order 5 [«anna@example.com][2026-03-03 10.20.00].msg"
+        Assert.True(File.Exists(Path.Combine(dir, "sites", "sp.example", "sites", "team", "Docs", "Mail", name)))
+        ' The link in the saved-files folder is named after the uploaded mail and leads to its folder.
+        Dim link As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "MailToFile", "SavedFiles", name & ".SPLink")
+        Assert.Equal("https://sp.example/sites/team/Docs/Mail", If(File.Exists(link), File.ReadAllText(link), "no link"))
+        File.Delete(link)
+    End Sub
+
     ''' <summary>Cancel in the dialog cancels the send; a sent mail whose filing Outlook didn't see is recorded
     ''' in EMAIL_INFO and filed at the next start, which removes the record.</summary>
     <Fact>
