@@ -289,9 +289,8 @@ Class MailSave
 
                 Dim SubDirList As String() = System.IO.Directory.GetDirectories(_Directory, "*.*", SearchOption.TopDirectoryOnly)
                 For Each SubDir As String In SubDirList
-                    ' This strips the parent path so only the subfolder name is stored, which
-                    ' relies on GetDirectories returning paths that start with _Directory.
-                    SubDir = SubDir.Substring(_Directory.Length)
+                    ' Only the subfolder name is stored (Mono joins it to the parent with "/").
+                    SubDir = System.IO.Path.GetFileName(SubDir)
                     _XmlWriter.WriteElementString("Subdir", SubDir)
                 Next
             Else

@@ -1085,8 +1085,8 @@ Public Class ExternalFunctions
             ' The result holds full paths separated by "|" with no trailing separator. An
             ' error gives "" with LastError set.
             For Each sFile As String In System.IO.Directory.GetFiles(sTmp, FileMask)
-                ' The path as Windows writes it: Mono joins the name with "/".
-                sFiles += sFile.Replace(System.IO.Path.DirectorySeparatorChar, "\"c) + "|"
+                ' The path as Windows writes it, one "\" between folder and name (Mono joins with "/").
+                sFiles += sTmp + System.IO.Path.GetFileName(sFile) + "|"
             Next
             If sFiles.Length > 0 AndAlso sFiles.EndsWith("|"c) Then sFiles = sFiles.Substring(0, sFiles.Length - 1)
             Return sFiles
@@ -1105,7 +1105,7 @@ Public Class ExternalFunctions
             ' "*.*" matches every folder name. The result holds full paths separated by "|"
             ' with no trailing separator.
             For Each sFile As String In System.IO.Directory.GetDirectories(sTmp, "*.*", SearchOption.TopDirectoryOnly)
-                sDirectories += sFile.Replace(System.IO.Path.DirectorySeparatorChar, "\"c) + "|"
+                sDirectories += sTmp + System.IO.Path.GetFileName(sFile) + "|"
             Next
             If sDirectories.Length > 0 AndAlso sDirectories.EndsWith("|"c) Then sDirectories = sDirectories.Substring(0, sDirectories.Length - 1)
             Return sDirectories

@@ -1,7 +1,7 @@
 ' Part of the Outlook and Redemption stand-ins: moving mail between the stand-in's items and files.
 ' .msg files are read through MsgReader and written through MsgKit; .eml files are read through
 ' MimeKit. Only what the items hold is carried: subject, bodies, sender, recipients, dates,
-' importance, the internet message id and the attachments.
+' importance, the receiving name, the internet message id and the attachments.
 Imports Microsoft.Office.Interop.Outlook
 
 Friend Module MsgFiles
@@ -25,6 +25,7 @@ Friend Module MsgFiles
             If Msg.SentOn.HasValue Then Item.SentOn = Msg.SentOn.Value.LocalDateTime : Item.Sent = True
             If Msg.ReceivedOn.HasValue Then Item.ReceivedTime = Msg.ReceivedOn.Value.LocalDateTime
             If Msg.Importance.HasValue Then Item.Importance = CType(CInt(Msg.Importance.Value), OlImportance)
+            Item.ReceivedByName = If(CStr(Msg.GetMapiProperty("0040")), "")
             Dim MessageId As Object = Msg.GetMapiProperty("1035")
             If MessageId IsNot Nothing Then Item.MapiProperties(PR_INTERNET_MESSAGE_ID) = MessageId
             For Each A As Object In Msg.Attachments
@@ -57,6 +58,9 @@ Friend Module MsgFiles
         AddRecipients(Item, Mime.To, OlMailRecipientType.olTo)
         AddRecipients(Item, Mime.Cc, OlMailRecipientType.olCC)
         AddRecipients(Item, Mime.Bcc, OlMailRecipientType.olBCC)
+        ' Received by the mail's recipient, by name as the transport stamps it.
+        Dim ReceivedBy As MimeKit.MailboxAddress = Mime.To.Mailboxes.FirstOrDefault()
+        If ReceivedBy IsNot Nothing Then Item.ReceivedByName = If(ReceivedBy.Name <> "", ReceivedBy.Name, ReceivedBy.Address)
         Item.Sent = True
         Item.SentOn = Mime.Date.LocalDateTime
         Item.ReceivedTime = Mime.Date.LocalDateTime
@@ -100,6 +104,7 @@ Friend Module MsgFiles
             If Item.SentOn.Year < 4501 Then Mail.SentOn = Item.SentOn.ToUniversalTime()
             If Item.ReceivedTime.Year < 4501 Then Mail.ReceivedOn = Item.ReceivedTime.ToUniversalTime()
             Mail.Importance = CType(CInt(Item.Importance), MsgKit.Enums.MessageImportance)
+            If Item.ReceivedByName <> "" Then Mail.Receiving = New MsgKit.Receiving("", Item.ReceivedByName)
             Dim MessageId As Object = Nothing
             If Item.MapiProperties.TryGetValue(PR_INTERNET_MESSAGE_ID, MessageId) Then Mail.InternetMessageId = CStr(MessageId)
             For Each A As Attachment In Item.Attachments

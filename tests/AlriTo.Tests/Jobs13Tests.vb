@@ -113,7 +113,7 @@ Public Class Jobs13Tests
 
         ''' <summary>Legacy from the ribbon (the licence gate), then behind the gate: the dialog answered with the folder.</summary>
         Public Sub Legacy(ByVal Folder As String, ByVal Subdirs As Boolean)
-            Click("M2F_Leg")
+            If Not m_Clicked Then Click("M2F_Leg") : m_Clicked = True
             Answer(Of clsLecagy)(Sub(f)
                                      f.txtDirectory.Text = Folder
                                      f.Subdirs = Subdirs
@@ -252,11 +252,15 @@ Public Class Jobs13Tests
         s.SaveInbox(filed)
         s.SaveInbox(Path.Combine(filed, "old"))
         s.Legacy(filed, True)
+        Dim first As String = Files(filed)
+        s.Legacy(filed, True)
         s.Shutdown()
-        Dim names As String = "mail1 [»you@example.com][2026-03-04 10.20.00].msg|mail2 [»you@example.com][2026-03-03 10.20.00].msg"
-        Assert.Equal("Subdirs.m2fxml|legacy.m2fxml|" & names & "|old/Subdirs.m2fxml|old/legacy.m2fxml|" & names.Replace("mail", "old/mail"), Files(filed))
-        Assert.Contains("<mi_Subject>Offer</mi_Subject>", File.ReadAllText(Path.Combine(filed, "old", "legacy.m2fxml")))
-        Assert.Contains("<Subdir>", File.ReadAllText(Path.Combine(filed, "Subdirs.m2fxml")))
+        Dim names As String = "mail1 [«anna@example.com][2026-03-04 10.20.00].msg|mail2 [«anna@example.com][2026-03-03 10.20.00].msg"
+        Assert.Equal("Subdirs.m2fxml|legacy.m2fxml|" & names & "|old/Subdirs.m2fxml|old/legacy.m2fxml|" & names.Replace("mail", "old/mail"), first)
+        Assert.Equal(first, Files(filed))
+        Assert.Contains("<mi_Subject>Offer</mi_Subject>", File.ReadAllText(Path.Combine(filed, "legacy.m2fxml")))
+        Assert.Contains("<mi_InOut>In</mi_InOut>", File.ReadAllText(Path.Combine(filed, "old", "legacy.m2fxml")))
+        Assert.Contains("<Subdir>old</Subdir>", File.ReadAllText(Path.Combine(filed, "Subdirs.m2fxml")))
     End Sub
     ''' <summary>A rule document: one table, a header row, then rows of eight cells.</summary>
     Private Shared Sub RuleDocument(ByVal FileName As String, ParamArray Rows As String()())
