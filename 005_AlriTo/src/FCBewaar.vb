@@ -976,7 +976,7 @@ Fouttest:
             ' it is kept.
             If System.IO.File.Exists(m2f.FilePath & SaveProcedures.GetFileName(EMail, "")) Then
                 x &= "j"
-                LanReg.REG().DeleteUserSetting(LanReg.REG().StrRegAppName, LanReg.REG().StrRegInfoSection, sSubj)
+                INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO, sSubj)
             ElseIf m2f.FilePath.StartsWith("https") Then
                 x &= "m"
                 x0189("File not found using File.Exist but https, and so assuming it exists on Sharepoint", CLogger.LogCommandType.StandardLog_Command)

@@ -5201,7 +5201,6 @@ Public Class IReg
             If Key Like "" Then
                 Exit Sub
             End If
-            INIRegistryLib.DeleteM2FRegValue(GetRegType(AppName, Section), Key)
             Exit Sub
 
         End If
@@ -5212,7 +5211,6 @@ Public Class IReg
         If Key Like "" Then
             Exit Sub
         End If
-        INIRegistryLib.DeleteM2FRegValue(GetRegType(AppName, Section), Key)
 
     End Sub
 

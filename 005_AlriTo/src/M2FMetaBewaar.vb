@@ -157,7 +157,7 @@ Module M2FMetaBewaar
                         ' The read returns StrRegDefReply when no value is stored, so only an
                         ' existing entry is deleted.
                         If Not (REG().GetUserSetting(REG().StrRegAppName, REG().StrRegInfoSection, strEMailIdentifier, StrRegDefReply) Like StrRegDefReply) Then
-                            REG().DeleteUserSetting(REG().StrRegAppName, REG().StrRegInfoSection, strEMailIdentifier)
+                            INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO, strEMailIdentifier)
                         End If
                     End If
 
