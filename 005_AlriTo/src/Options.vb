@@ -12,8 +12,8 @@ Module Options
     Private Const cOnlyDateTimeChars As String = "dmsyMH"
 
     Private REGFixed As Boolean
-    Public Function SaveOptions(ByRef CbSaveScreenText As String, ByRef CbActionOnSendListIndex As Short, ByRef CbSaveInOLText As String, ByRef CbInitialSelectionListIndex As Short, ByRef CbDateFirstListIndex As Short, ByRef CbJolietOpslagEnabled As Boolean,
- ByRef CbJolietOpslagListIndex As Short, ByRef CbAttApartText As String, ByRef CbRenameAttachmentsListIndex As Short, ByRef TxtDatePrefixText As String, ByRef CbLanguageListIndex As Short, ByRef DefDir1 As String, ByRef DefDir2 As String, ByRef DefDir3 As String, ByRef ShortcutDir As String) As String
+    Public Function SaveOptions(ByRef CbSaveScreenListIndex As Short, ByRef CbActionOnSendListIndex As Short, ByRef CbSaveInOLListIndex As Short, ByRef CbInitialSelectionListIndex As Short, ByRef CbDateFirstListIndex As Short, ByRef CbJolietOpslagEnabled As Boolean,
+ ByRef CbJolietOpslagListIndex As Short, ByRef CbAttApartListIndex As Short, ByRef CbRenameAttachmentsListIndex As Short, ByRef TxtDatePrefixText As String, ByRef CbLanguageListIndex As Short, ByRef DefDir1 As String, ByRef DefDir2 As String, ByRef DefDir3 As String, ByRef ShortcutDir As String) As String
         Dim oldConfig_Key As String
         Dim newConfig_Key As String
         Const Key As String = "SaveOptions: "
@@ -26,7 +26,7 @@ Module Options
         Try
             PublicValues.x0188("SaveOptions", True)
             oldConfig_Key = REG().ConfigKey
-            newConfig_Key = DisplayString2ConfigKey(CbSaveScreenText)
+            newConfig_Key = DisplayString2ConfigKey(CbSaveScreenListIndex)
             REG().ConfigKey = newConfig_Key
             ' Compared with CompareMethod.Text, so a change only in letter case does not count as
             ' a changed key. The language check further down can still set the flag.
@@ -38,13 +38,13 @@ Module Options
             ' giving -1, is also True.
             REG().ActionOnSend = CBool(1 - CbActionOnSendListIndex)
             KKey = KKey & "b"
-            If StrComp(CbSaveInOLText, LAN.ResString(16, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then ' Map instellingen
+            If CbSaveInOLListIndex = 0 Then ' Map instellingen
                 KKey = KKey & "c"
                 REG().Behouden = REG().BehoudenValue3
-            ElseIf StrComp(CbSaveInOLText, LAN.ResString(17, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf CbSaveInOLListIndex = 1 Then
                 KKey = KKey & "d"
                 REG().Behouden = REG().BehoudenValue2
-            ElseIf StrComp(CbSaveInOLText, LAN.ResString(18, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf CbSaveInOLListIndex = 2 Then
                 KKey = KKey & "e"
                 REG().Behouden = REG().BehoudenValue1
             Else
@@ -83,13 +83,13 @@ Module Options
                 End If
             End If
 
-            If StrComp(CbAttApartText, LAN.ResString(22, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            If CbAttApartListIndex = 0 Then
                 KKey = KKey & "k"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue1
-            ElseIf StrComp(CbAttApartText, LAN.ResString(23, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf CbAttApartListIndex = 1 Then
                 KKey = KKey & "l"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue2
-            ElseIf StrComp(CbAttApartText, LAN.ResString(24, ILang.ResStringType.RSConstants), CompareMethod.Text) = 0 Then
+            ElseIf CbAttApartListIndex = 2 Then
                 KKey = KKey & "m"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValue3
             Else
@@ -205,21 +205,19 @@ Module Options
     End Sub
 
     ''' <summary>
-    ''' Must stay the exact inverse of ConfigKey2DisplayString. Display 35 maps to Value3 and 36 to
-    ''' Value2, not in numeric order. Unknown text gives "", which SaveOptions stores as the key.
+    ''' Takes the entry's position in the order RunOptionsScreenNET fills the list: Value1, Value3,
+    ''' Value2, then Value4 (Value5 with SharePoint). No entry gives "", stored as the key.
     ''' </summary>
-    Private Function DisplayString2ConfigKey(ByVal dispStr As String) As String
-        Select Case dispStr
-            Case LAN.ResString(34, ILang.ResStringType.RSConstants) '"Standaard"
+    Private Function DisplayString2ConfigKey(ByVal Index As Short) As String
+        Select Case Index
+            Case 0 '"Standaard"
                 DisplayString2ConfigKey = REG().ConfigKeyValue1
-            Case LAN.ResString(35, ILang.ResStringType.RSConstants) '"Windows Verkenner"
+            Case 1 '"Windows Verkenner"
                 DisplayString2ConfigKey = REG().ConfigKeyValue3
-            Case LAN.ResString(36, ILang.ResStringType.RSConstants) '"Classificeer"
+            Case 2 '"Classificeer"
                 DisplayString2ConfigKey = REG().ConfigKeyValue2
-            Case "MailToFile Smart"
-                DisplayString2ConfigKey = REG().ConfigKeyValue4
-            Case "MailToFile Sharepoint"
-                DisplayString2ConfigKey = REG().ConfigKeyValue5
+            Case 3
+                DisplayString2ConfigKey = If(PublicValues.pSharepoint, REG().ConfigKeyValue5, REG().ConfigKeyValue4)
             Case Else
                 DisplayString2ConfigKey = ""
         End Select
@@ -273,7 +271,7 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Must stay the exact inverse of DisplayString2ConfigKey. An unknown key gives "".
+    ''' An unknown key gives "".
     ''' </summary>
     Public Function ConfigKey2DisplayString(configKey As String) As String
         Select Case configKey

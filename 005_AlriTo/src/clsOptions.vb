@@ -26,13 +26,12 @@ Public Class clsOptions
         Try
             If CheckValues() Then
                 ' SaveOptions returns error text that replaces any earlier message. The form
-                ' closes only after a save attempt that did not throw. Some combos pass their Text
-                ' and others their SelectedIndex, so display strings must match what SaveOptions
-                ' expects.
-                Me.m_ErrorMsg = Options.SaveOptions(Me.cboSaveScreen.Text, _
-                                    Me.cboActionOnSend.SelectedIndex, Me.cboSaveInOL.Text, Me.cboInitialSelection.SelectedIndex,
+                ' closes only after a save attempt that did not throw. Every combo passes its
+                ' SelectedIndex, so the order of each list must match what SaveOptions expects.
+                Me.m_ErrorMsg = Options.SaveOptions(Me.cboSaveScreen.SelectedIndex, _
+                                    Me.cboActionOnSend.SelectedIndex, Me.cboSaveInOL.SelectedIndex, Me.cboInitialSelection.SelectedIndex,
                                     Me.cboDateFirst.SelectedIndex, Me.cboJolietStorage.Enabled, Me.cboJolietStorage.SelectedIndex,
-                                    Me.cboAttachSeparate.Text, Me.cboRenameAttachments.SelectedIndex, Me.txtDatePrefix.Text, Me.cboLanguage.SelectedIndex,
+                                    Me.cboAttachSeparate.SelectedIndex, Me.cboRenameAttachments.SelectedIndex, Me.txtDatePrefix.Text, Me.cboLanguage.SelectedIndex,
                                     Me.txtSavePath1.Text, Me.txtSavePath2.Text, Me.txtSavePath3.Text, Me.txtSavePathShortcuts.Text)
                 Me.Close()
             End If

@@ -40,8 +40,9 @@ Public Class Jobs14Tests
 
         ''' <summary>
         ''' Answers the open dialog with the next script "Type:step;step": Type is part of the form's class
-        ''' name (* any); a step "name=text" sets a control's text, "name" clicks the control or the button
-        ''' so labelled, "=text" sets the first text box, "close" closes it. The form's type and labels go to Answered.
+        ''' name (* any); a step "name=text" sets a control's text, "name#n" picks a list's entry n, "name" clicks
+        ''' the control or the button so labelled, "=text" sets the first text box, "close" closes it. The form's
+        ''' type and labels go to Answered.
         ''' </summary>
         Private Sub AnswerNext(ByVal sender As Object, ByVal e As EventArgs)
             If m_Answers.Count = 0 Then Exit Sub
@@ -51,12 +52,18 @@ Public Class Jobs14Tests
             m_Answers.Dequeue()
             Answered.Add(f.GetType().Name & "[" & String.Join("|", All(f).OfType(Of Label)().Select(Function(l) l.Text).Where(Function(t) t <> "")) & "]")
             For Each [step] As String In script(1).Split(";"c)
-                Dim pair As String() = [step].Split({"="c}, 2)
+                Dim pair As String() = [step].Split({"="c, "#"c}, 2)
                 If [step] = "close" Then f.Close() : Continue For
                 Dim c As Control = If(pair(0) = "", All(f).OfType(Of TextBox)().First(),
                     All(f).FirstOrDefault(Function(o) o.Name = pair(0) OrElse (TypeOf o Is Button AndAlso o.Text.Replace("&", "") = pair(0))))
                 ' A click opens the next dialog: it runs after this tick, so the timer goes on answering.
-                If pair.Length = 2 Then c.Text = pair(1) Else f.BeginInvoke(New MethodInvoker(Sub() CType(c, Object).PerformClick()))
+                If pair.Length = 1 Then
+                    f.BeginInvoke(New MethodInvoker(Sub() CType(c, Object).PerformClick()))
+                ElseIf [step](pair(0).Length) = "#"c Then
+                    CType(c, ComboBox).SelectedIndex = CInt(pair(1))
+                Else
+                    c.Text = pair(1)
+                End If
             Next
         End Sub
 
@@ -75,6 +82,15 @@ Public Class Jobs14Tests
 
         Public Function Setting(ByVal Name As String, Optional ByVal User As Boolean = False) As String
             Return INIRegistryLib.GetM2FRegINIValue(If(User, INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, INIRegistryLib.M2FRegType.MailToFile_SETTINGS), Name, "")
+        End Function
+
+        ''' <summary>Selects the Inbox's mails, as for a ribbon button; gives how many it holds.</summary>
+        Public Function SelectInbox() As Integer
+            Dim explorer As OL.Explorer = OutlookHost.Program.App.ActiveExplorer()
+            For Each item As Object In explorer.CurrentFolder.Items
+                CType(explorer, Object).AddToSelection(item)
+            Next
+            Return explorer.CurrentFolder.Items.Count
         End Function
 
         Public Function RootKlPr() As String
@@ -157,6 +173,41 @@ Public Class Jobs14Tests
         s.Shutdown()
         Assert.Equal(dir, saved)
         Assert.Equal(dir, read)
+    End Sub
+
+    ''' <summary>Options saved, Outlook started again on them, Options cancelled, then OK after a change undone: all stays saved.</summary>
+    <Fact>
+    Public Sub OptionsSavedStayThroughARestartACancelAndAnOkWithTheChangeUndone()
+        Dim dir As String = TempDir()
+        Dim keys As String() = {"DefaultDirectory1", "DefaultDirectory2", "InitialSelection", "UsePrefix", "PrefixDate", "HernoemAttachments"}
+        Dim s As Session = NewSession(dir, keys.Select(Function(k) k & "=").ToArray())
+        s.Click("M2F_Options", "clsOptions:txtSavePath1=" & dir & ";txtSavePath2=" & dir & ";cboInitialSelection#3;cboDateFirst#2;txtDatePrefix=yyyy;cboRenameAttachments#1;btnOK")
+        Dim saved As String() = keys.Select(Function(k) k & "=" & s.Setting(k)).ToArray()
+        s.Shutdown()
+        s = NewSession(dir, saved)
+        s.Click("M2F_Options", "clsOptions:btnCancel")
+        s.Click("M2F_Options", "clsOptions:txtDatePrefix=yyyyMM;txtDatePrefix=yyyy;btnOK")
+        Dim kept As String() = keys.Select(Function(k) k & "=" & s.Setting(k)).ToArray()
+        s.Shutdown()
+        Assert.DoesNotContain(saved, Function(v) v.EndsWith("="))
+        Assert.Equal(saved, kept)
+    End Sub
+
+    ''' <summary>The second "keep in Outlook" entry saves its own Emailbehoud (2, keep), and the next filing keeps the mails.</summary>
+    <Fact>
+    Public Sub EachKeepInOutlookEntrySavesItsOwnValueWhichFilingFollows()
+        Dim dir As String = TempDir()
+        Dim s As Session = NewSession(dir, "Emailbehoud=4")
+        Try
+            s.Click("M2F_Options", "clsOptions:cboSaveInOL#1;btnOK")
+            Assert.Equal("2", s.Setting("Emailbehoud"))
+            s.SelectInbox()
+            s.Click("M2F_M2F_Exp", "clsInteractor:cboSaveIn=" & dir & ";btnSave")
+            Assert.Equal(2, s.SelectInbox())
+        Finally
+            s.Shutdown()
+        End Try
+        Assert.Equal(2, Directory.GetFiles(dir, "*.msg").Length)
     End Sub
 
     <Fact>
