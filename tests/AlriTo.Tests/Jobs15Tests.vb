@@ -74,7 +74,7 @@ Public Class Jobs15Tests
         End Function
 
         ''' <summary>
-        ''' Options' OK (the filing dialog of the full screen, kept for the demo period), then the filing dialog
+        ''' Options' OK on the first save-screen entry (the full filing dialog, kept for the demo period), then the filing dialog
         ''' on the mail: its shortcut button adds a shortcut to the target by name in frmShortcuts, the
         ''' favourites list it and picking it fills the folder, then it is deleted again. Returns what was seen.
         ''' </summary>
@@ -85,6 +85,7 @@ Public Class Jobs15Tests
             ' OK is enabled by a change.
             [Step]("clsOptions", Sub(f)
                                      f.Controls.Find("txtSavePath1", True)(0).Text = Target
+                                     CType(f.Controls.Find("cboSaveScreen", True)(0), ComboBox).SelectedIndex = 0
                                      Click(f, "btnOK")
                                  End Sub)
             Press("M2F_Options")
