@@ -598,11 +598,11 @@ Namespace Microsoft.Office.Interop.Outlook
         End Function
     End Class
 
-    ''' <summary>The items selected in an explorer.</summary>
+    ''' <summary>The items selected in an explorer when it was asked: it stays as it is when the selection or the folder changes.</summary>
     Public Class Selection
         Inherits ComCollection(Of Object)
-        Friend Sub New()
-            MyBase.New(New List(Of Object))
+        Friend Sub New(ByVal Items As List(Of Object))
+            MyBase.New(New List(Of Object)(Items))
         End Sub
     End Class
 
@@ -635,7 +635,7 @@ Namespace Microsoft.Office.Interop.Outlook
     Public Class ExplorerWindow
         Implements Explorer
         Private ReadOnly m_Application As Application
-        Private ReadOnly m_Selection As New Selection()
+        Private ReadOnly m_Selection As New List(Of Object)
         Private ReadOnly m_CommandBars As New Microsoft.Office.Core.CommandBars()
         Private m_CurrentFolder As MAPIFolder
         Public Event Activate As ExplorerEvents_10_ActivateEventHandler Implements ExplorerEvents_10_Event.Activate
@@ -653,7 +653,7 @@ Namespace Microsoft.Office.Interop.Outlook
         End Property
         Public ReadOnly Property Selection As Selection Implements Explorer.Selection
             Get
-                Return m_Selection
+                Return New Selection(m_Selection)
             End Get
         End Property
         Public Property CurrentFolder As MAPIFolder Implements Explorer.CurrentFolder
@@ -690,7 +690,7 @@ Namespace Microsoft.Office.Interop.Outlook
             RaiseEvent SelectionChange()
         End Sub
         Public Sub ClearSelection()
-            m_Selection.List.Clear()
+            m_Selection.Clear()
             RaiseEvent SelectionChange()
         End Sub
         Public Sub RaiseActivate()

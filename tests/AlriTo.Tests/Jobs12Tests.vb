@@ -17,6 +17,7 @@ Public Class Jobs12Tests
 
         Private ReadOnly m_Before As New Dictionary(Of String, String)
         Private m_Last As OL.MailItem
+        Private m_Window As Form
 
         ''' <summary>Starts Outlook and the add-in with these settings (name=value), set through the add-in's own functions.</summary>
         Public Sub Start(ByVal Dir As String, ByVal Settings As String())
@@ -83,7 +84,8 @@ Public Class Jobs12Tests
             Press(OutlookHost.Program.InspectorXml, "M2F_M2F_Insp", app.ActiveInspector())
         End Sub
 
-        ''' <summary>Selects the folder's mails, opens the drag-and-drop window, sets its folder and "keep" box, and drops on it.</summary>
+        ''' <summary>Selects the folder's mails, shows them in the host's main window (its list follows the folder), opens the
+        ''' drag-and-drop window, sets its folder and "keep" box, and drops on it.</summary>
         Public Sub Drop(ByVal Folder As OL.OlDefaultFolders, ByVal Target As String, ByVal Keep As Boolean)
             Dim expl As OL.ExplorerWindow = CType(OutlookHost.Program.App.ActiveExplorer, OL.ExplorerWindow)
             expl.CurrentFolder = OutlookHost.Program.App.Session.GetDefaultFolder(Folder)
@@ -91,6 +93,7 @@ Public Class Jobs12Tests
             For Each item As Object In expl.CurrentFolder.Items
                 expl.AddToSelection(item)
             Next
+            If m_Window Is Nothing Then m_Window = New OutlookHost.HostWindow(expl, Nothing) : m_Window.Show()
             Press(OutlookHost.Program.ExplorerXml, "M2F_Drop", expl)
             Dim f As frmDragDrop = Application.OpenForms.OfType(Of frmDragDrop)().First()
             f.cboSaveIn.Text = Target
@@ -131,8 +134,9 @@ Public Class Jobs12Tests
             Return String.Join(",", s)
         End Function
 
+        ''' <summary>Outlook's end: its main window closed, where a drop showed it.</summary>
         Public Sub Shutdown()
-            OutlookHost.Program.Shutdown()
+            If m_Window IsNot Nothing Then m_Window.Close() Else OutlookHost.Program.Shutdown()
         End Sub
     End Class
 
