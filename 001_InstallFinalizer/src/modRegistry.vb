@@ -126,19 +126,19 @@ Module modRegistry
         Try
             Select Case rHive
                 Case RegistryHive.ClassesRoot
-                    If SectionName <> "" Then My.Computer.Registry.ClassesRoot.CreateSubKey(SectionName)
+                    If SectionName <> "" Then CloseKey(My.Computer.Registry.ClassesRoot.CreateSubKey(SectionName))
                     Return "HKEY_CLASSES_ROOT"
                 Case RegistryHive.CurrentConfig
-                    If SectionName <> "" Then My.Computer.Registry.CurrentConfig.CreateSubKey(SectionName)
+                    If SectionName <> "" Then CloseKey(My.Computer.Registry.CurrentConfig.CreateSubKey(SectionName))
                     Return "HKEY_CURRENT_CONFIG"
                 Case RegistryHive.CurrentUser
-                    If SectionName <> "" Then My.Computer.Registry.CurrentUser.CreateSubKey(SectionName)
+                    If SectionName <> "" Then CloseKey(My.Computer.Registry.CurrentUser.CreateSubKey(SectionName))
                     Return "HKEY_CURRENT_USER"
                 Case RegistryHive.LocalMachine
-                    If SectionName <> "" Then My.Computer.Registry.LocalMachine.CreateSubKey(SectionName)
+                    If SectionName <> "" Then CloseKey(My.Computer.Registry.LocalMachine.CreateSubKey(SectionName))
                     Return "HKEY_LOCAL_MACHINE"
                 Case RegistryHive.Users
-                    If SectionName <> "" Then My.Computer.Registry.Users.CreateSubKey(SectionName)
+                    If SectionName <> "" Then CloseKey(My.Computer.Registry.Users.CreateSubKey(SectionName))
                     Return "HKEY_USERS"
                 Case Else
                     Return ""
@@ -149,6 +149,9 @@ Module modRegistry
         End Try
 
     End Function
+    Private Sub CloseKey(ByVal rk As RegistryKey)
+        If Not rk Is Nothing Then rk.Close()
+    End Sub
     ''' <summary>
     ''' KeyName is the subkey path and KeyValue the value name. The "-x" sentinel skips DeleteValue
     ''' when the value is missing, because DeleteValue would throw.
@@ -518,7 +521,7 @@ Module modRegistry
         Try
             rkx = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey), Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
             If Not rkx Is Nothing Then
-                If rkx.GetValue(KeyName, "-x") <> "-x" Then
+                If Not rkx.GetValue(KeyName) Is Nothing Then
                     rkx.DeleteValue(KeyName)
                 End If
             End If
@@ -537,10 +540,11 @@ Module modRegistry
     ''' </summary>
     Friend Function M2FRegHasValues(RegKey As M2FRegType) As Boolean
         Try
-            Dim rkx As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey), Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
-            If rkx Is Nothing Then Return False
+            Using rkx As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey), Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+                If rkx Is Nothing Then Return False
 
-            Return rkx.ValueCount > 0
+                Return rkx.ValueCount > 0
+            End Using
 
         Catch ex As Exception
             Return False
