@@ -85,6 +85,7 @@ Friend Class App_Logger
     End Function
 
     Private Sub Start(FullName As String)
+        ShutDown()
         _Indent = 0
         _On = True
         _Writer = New IO.StreamWriter(FullName)
@@ -93,6 +94,7 @@ Friend Class App_Logger
     End Sub
 
     Friend Sub ShutDown()
+        _On = False
         If _Writer Is Nothing Then Exit Sub
         _Writer.WriteLine(_A() & "END LOGGER")
         _Writer.Flush()
