@@ -1,6 +1,6 @@
 Friend Class ColumnInfo
 
-    Private Const _DefaultDisplayIndices As String = "0134256"                  ' Default DisplayIndex of each visible column
+    Private Const _DefaultDisplayIndices As String = "0124356"                  ' Default DisplayIndex of each visible column
     ''' <summary>
     ''' The default widths match, in OrderIndex order, the widths given to the seven visible columns
     ''' in New.
@@ -120,8 +120,8 @@ Friend Class ColumnInfo
                 Dim i As Integer
                 Dim ColumnInfoItems() As String = _ColumnWidths.Split(";".ToCharArray)
 
-                ' With six visible columns, every string that passes the check has seven items and
-                ' is rejected here. Only _ErrorMsg changes and the widths stay as they were.
+                ' With six visible columns, the seven-item default used for a failed check is
+                ' rejected here. Only _ErrorMsg changes and the widths stay as they were.
                 If ColumnInfoItems.Length <> _DisplayOrderColumns.Count Then
                     _ErrorMsg = "Invalid ColumnWidths: " & _ColumnWidths
                     Exit Property
@@ -247,16 +247,17 @@ Friend Class ColumnInfo
     End Property
 
     Private Sub CheckDisplayIndices(ByRef m_DisplayIndices As String)
-        ' A seven-character string containing every digit 0 to 6 is a permutation of them, for
-        ' example "6543210". Anything else falls back to the default.
-        If m_DisplayIndices.Length <> 7 Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
+        ' A string with one character per visible column, containing every digit from 0 to the
+        ' column count minus one, is a permutation of them, for example "6543210". Anything else
+        ' falls back to the default.
+        If m_DisplayIndices.Length <> _DisplayOrderColumns.Count Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("0") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("1") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("2") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("3") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("4") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If Not m_DisplayIndices.Contains("5") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
-        If Not m_DisplayIndices.Contains("6") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
+        If _DisplayOrderColumns.Count > 6 AndAlso Not m_DisplayIndices.Contains("6") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If m_DisplayIndices.Contains("7") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If m_DisplayIndices.Contains("8") Then m_DisplayIndices = _DefaultDisplayIndices : Exit Sub
         If m_DisplayIndices.Contains("9") Then m_DisplayIndices = _DefaultDisplayIndices
@@ -264,9 +265,9 @@ Friend Class ColumnInfo
 
     Private Sub CheckColumnWidths(ByRef m_ColumnWidths As String)
         If m_ColumnWidths = "" Then m_ColumnWidths = _DefaultColumnWidths : Exit Sub
-        ' Six semicolons mean seven items, for example "120;270;200;200;60;60;60". "120;270" has
-        ' one and falls back to the default. The items themselves are not checked to be numbers.
-        If (m_ColumnWidths.Length - m_ColumnWidths.Replace(";", "").Length) <> 6 Then m_ColumnWidths = _DefaultColumnWidths : Exit Sub
+        ' One semicolon fewer than the visible columns, for example "120;270;200;200;60;60;60" for
+        ' seven. "120;270" has one and falls back to the default. The items themselves are not checked to be numbers.
+        If (m_ColumnWidths.Length - m_ColumnWidths.Replace(";", "").Length) <> _DisplayOrderColumns.Count - 1 Then m_ColumnWidths = _DefaultColumnWidths : Exit Sub
     End Sub
 
     '_DisplayOrderColumns stores the visible columns with their name, OrderIndex, DisplayIndex and width
