@@ -45,7 +45,7 @@ Friend Class DatasetList
                         ' Column 19 of MsgArray holds the file name. A row whose path ends with a
                         ' backslash and that name is replaced, so at most one row per file name is
                         ' kept. Any failure here is swallowed.
-                        If dRow.ItemArray(0).ToString.ToLower.EndsWith("\" & MsgArray(19)) Then
+                        If dRow.ItemArray(0).ToString.ToLower.EndsWith("\" & MsgArray(19).ToString.ToLower) Then
                             dRow.Delete()
                             ' Leave the loop right after Delete. Deleting a row still in the Added
                             ' state takes it out of Rows, which would break the running For Each.
@@ -108,6 +108,8 @@ Friend Class DatasetList
         Try
             If _DatasetList.Count = 0 Then Exit Sub
             FullnameOld = RenameExtension(FullnameOld, "msg")
+            ' The path as the rows hold it (Mono hands back its file paths with "/").
+            FullnameOld = GetDir(FullnameOld, False)
             ' The directory is the text before the last backslash. With no backslash, LastIndexOf
             ' gives -1, Substring throws, and the Catch below ends the call silently.
             Dim DirName As String = FullnameOld.Substring(0, FullnameOld.LastIndexOf("\"))
@@ -121,9 +123,9 @@ Friend Class DatasetList
                 Dim MsgNameNew = FullnameNew.Substring(FullnameNew.LastIndexOf("\") + 1)
                 Dim dRow As DataRow
                 For Each dRow In _DatasetList(found).Tables(0).Rows
-                    If dRow.ItemArray("mi_MsgFile").ToString.ToLower = FullnameOld.ToLower Then
-                        dRow.ItemArray("mi_MsgFile") = FullnameNew
-                        dRow.ItemArray("mi_MsgName") = MsgNameNew
+                    If dRow("mi_MsgFile").ToString.ToLower = FullnameOld.ToLower Then
+                        dRow("mi_MsgFile") = FullnameNew
+                        dRow("mi_MsgName") = MsgNameNew
                         Exit Sub
                     End If
                 Next
@@ -223,9 +225,10 @@ Friend Class DatasetList
                     Dim dRow As DataRow
                     For Each dRow In _DatasetList(found).Tables(0).Rows
                         If dRow.ItemArray(0).ToString.ToLower = FullName.ToLower Then                   ' Case-insensitive comparison
-                            ' Row refers to the same object as dRow, not a copy. After Delete the
-                            ' row's current values can no longer be read.
-                            Dim Row As DataRow = dRow
+                            ' Row is a detached copy of dRow's values, so it can still be read
+                            ' after dRow is deleted.
+                            Dim Row As DataRow = dRow.Table.NewRow()
+                            Row.ItemArray = dRow.ItemArray
                             dRow.Delete()
                             Return Row
                         End If
