@@ -278,6 +278,9 @@ Class GetProperties21
                 For i As Integer = bodycontentList.Count - 1 To 0 Step -1
                     m_Body += bodycontentList(i)
                 Next
+                For i As Integer = htmlbodycontentList.Count - 1 To 0 Step -1
+                    m_HTMLBody += htmlbodycontentList(i)
+                Next
             End If
             ' On success the file is held open only for the length of this call.
             If Library.PropReader() IsNot Nothing Then
@@ -289,6 +292,7 @@ Class GetProperties21
             ' The message has the form "HResult: text" and is also written to the log.
             m_ErrorMsg = ex.HResult.ToString & ": " & ex.Message()
             Logger.Error_("ReadProperties", m_ErrorMsg)
+            If PropReader() IsNot Nothing Then PropReader().Close(False)
             Return False
         Finally
             ' Dropping both references keeps no property objects of this file alive between calls.
