@@ -29,12 +29,12 @@ Friend Class INIReader
         If _INIFile = "" Then Return False
         If Not FileSystem.FileExists(_INIFile) Then Return False
 
-        Dim objReader As StreamReader
+        Dim objReader As StreamReader = Nothing
         Dim strLine As String
         Dim strSection As String = ""
         Try
             objReader = New StreamReader(_INIFile)
-            Do
+            Do Until objReader.EndOfStream
                 strLine = objReader.ReadLine.Trim
                 If strLine <> "" Then
                     If strLine.Substring(0, 1) = "[" Then
@@ -64,10 +64,11 @@ Friend Class INIReader
                         End If
                     End If
                 End If
-            Loop Until objReader.EndOfStream
+            Loop
             objReader.Close()
             Return True
         Catch ex As Exception
+            If objReader IsNot Nothing Then objReader.Close()
             Logger.Error_("INIReader.Read", ex.Message)
             Return False
         End Try
