@@ -27,10 +27,9 @@ Module INIRegistryLib
       ' the policy types, so policy values only ever come from the registry.
       If GetPolicyValue Then RegKey = RegType.MailToFile_Policy_SETTINGS
       'Read a value from the registry or ini file for KeyName. If not exists then use defaultvalue
-      Dim s As String = GetRegValue(RegKey, KeyName, DefaultValue)
-      ' When the registry has no value and DefaultValue is not empty, GetRegValue returns
-      ' DefaultValue, so the INI file is only read when DefaultValue is empty or the registry
-      ' value is an empty string.
+      Dim s As String = GetRegValue(RegKey, KeyName, "")
+      ' GetRegValue is given an empty default, so the INI file is read whenever the registry has
+      ' no value or the registry value is an empty string.
       If s <> "" Then
         If s = DefaultValue Then DelRegKey(RegKey, KeyName)
         Return s
@@ -78,12 +77,13 @@ Module INIRegistryLib
   End Function
   Friend Function GetNoDrives() As Integer
     Try
-      Dim MyKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer")
-      If MyKey Is Nothing Then
-        Return 0
-      End If
-      ' A missing key, a missing value or any error gives 0.
-      Return CInt(MyKey.GetValue("NoDrives", 0))
+      Using MyKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer")
+        If MyKey Is Nothing Then
+          Return 0
+        End If
+        ' A missing key, a missing value or any error gives 0.
+        Return CInt(MyKey.GetValue("NoDrives", 0))
+      End Using
     Catch ex As Exception
       Return 0
     End Try
@@ -92,7 +92,7 @@ Module INIRegistryLib
     Dim KDR As RegistryKey = Nothing
     Dim s As String = DefaultValue
     Try
-      KDR = Registry.Users.OpenSubKey(".DEFAULT\\Software\\MailToFile", RegistryKeyPermissionCheck.ReadWriteSubTree)
+      KDR = Registry.Users.OpenSubKey(".DEFAULT\\Software\\MailToFile", RegistryKeyPermissionCheck.ReadSubTree)
       If KDR Is Nothing Then
         Return DefaultValue
       Else
@@ -368,7 +368,10 @@ Module INIRegistryLib
     Try
       ' If the USER_SETTINGS key is missing, OpenSubKey returns Nothing and GetValue throws. The
       ' outer Catch logs that.
-      Dim s As Object = Registry.CurrentUser.OpenSubKey(GetSubKey(RegType.MailToFile_USER_SETTINGS), True).GetValue("MRUFolderList")
+      Dim s As Object
+      Using MRUKey As RegistryKey = Registry.CurrentUser.OpenSubKey(GetSubKey(RegType.MailToFile_USER_SETTINGS), True)
+        s = MRUKey.GetValue("MRUFolderList")
+      End Using
       If s Is Nothing Then Exit Sub
       ' The MRU list is one string with entries separated by "|". Blank entries, network paths and
       ' URLs are skipped.
