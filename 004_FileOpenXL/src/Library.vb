@@ -124,8 +124,8 @@ Module Library
             sei.lpFile = FileName
             If Hidden Then sei.nShow = SW_HIDE Else sei.nShow = SW_MAXIMIZE
             seiResult = ShellExecuteEx(sei)
-            rc = CLng(seiResult)
-            If Not (rc = 0 Or rc = -1) Then
+            rc = sei.hInstApp.ToInt64
+            If Not seiResult Then
                 ' The text is kept for GetLastShellExecError until the next failure overwrites it.
                 _lastSEError = ShellExecError(rc)
                 Return False
@@ -635,9 +635,8 @@ Module Library
             ' Every failure is returned as text wrapped in "<|...|>" rather than thrown, so
             ' callers must test for that marker.
             If MaxLen = 0 Then Return CustProps.Item(PropName).Value.ToString
-            ' A value shorter than MaxLen makes Substring throw, and that comes back as the
-            ' "<|message|>" text.
-            Return CustProps.Item(PropName).Value.ToString.Substring(0, MaxLen).Replace(vbLf, "").Replace(vbCr, "").Trim
+            ' A value shorter than MaxLen is returned whole.
+            Return CustProps.Item(PropName).Value.ToString.Substring(0, MinVal(MaxLen, CustProps.Item(PropName).Value.ToString.Length)).Replace(vbLf, "").Replace(vbCr, "").Trim
         Catch ex As Exception
             Return "<|" & ex.Message & "|>"
         Finally
@@ -717,9 +716,10 @@ Module Library
                 StartFileNamePos = MsgFInfo.Name.IndexOf("[")
             Else
                 StartFileNamePos = MsgFInfo.Name.IndexOf(" Ref ")
-                If StartFileNamePos = 0 Then StartFileNamePos = MsgFInfo.Name.IndexOf("[")
+                ' Without " Ref " in the name, the tail starts at "[" as when there is no DBRef.
+                If StartFileNamePos <= 0 Then DBRef = "" : StartFileNamePos = MsgFInfo.Name.IndexOf("[")
             End If
-            If StartFileNamePos = 0 Then
+            If StartFileNamePos <= 0 Then
                 ErrMsg = "Unexpected filename: " & MsgFInfo.Name
                 Return ""
             End If
@@ -863,6 +863,7 @@ Module Library
                         End While
                     End If
                     GlobalResult = OpResult
+                    Return GlobalResult
                 End If
                 Logger.Log("Deleting TargetFile...")
                 loopCount = 0
@@ -983,7 +984,7 @@ Module Library
                 If WorkString.ToLower.StartsWith("clock$.") Then
                     TempString = WorkString
                     WorkString = WorkString.Substring(0, 6) & "_"
-                    If TempString.Length > 7 Then WorkString = WorkString & WorkString & TempString.Substring(7)
+                    If TempString.Length > 7 Then WorkString = WorkString & TempString.Substring(7)
                 End If
             End If
             Return WorkString
@@ -1106,6 +1107,7 @@ Module Library
         NetProc.Start()
         Dim NetOutput As String = NetProc.StandardOutput.ReadToEnd()
         NetProc.WaitForExit()
+        NetProc.Dispose()
         ' Only a line starting with the literal text "Remote name" is used. Without one, Nothing
         ' is returned.
         For Each OutputLine As String In Split(NetOutput, vbCrLf)
