@@ -342,7 +342,7 @@ Module LocalNetwork
     End Function
 
     ''' <summary>
-    ''' A missing directory goes to CheckDrives, which may remap its drive before answering.
+    ''' A missing directory goes to CheckDrives, which may remap its drive, and is then checked again.
     ''' </summary>
     Friend Function foDirectoryExists(DirName As String) As Boolean
         Try
@@ -350,7 +350,7 @@ Module LocalNetwork
                 Return True
             Else
                 Dim drvs As List(Of String) = DriveList(DirName)
-                Return CheckDrives(drvs)
+                Return CheckDrives(drvs) AndAlso FileIO.FileSystem.DirectoryExists(DirName)
             End If
         Catch ex As Exception
             Logger.Error_("foDirectoryExists", ex.Message)
