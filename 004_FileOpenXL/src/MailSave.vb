@@ -343,6 +343,10 @@ Class MailSave
             Return True
         Catch ex As Exception
             If Not KeepErrorMsg Then _ErrorMsg = "CloseXmlWriter: " & ex.Message
+            Try
+                If _XmlWriter IsNot Nothing Then _XmlWriter.Close()
+            Catch
+            End Try
             Return False
         Finally
             _XmlWriter = Nothing
