@@ -143,9 +143,8 @@ Partial Public Class MainScreen
         Dim MyDir As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         Dim Logline As String
         Dim rightNow As Date = Now
-        ' The separator between minutes and seconds is missing, and nothing separates the time
-        ' from Line. At 09:05:12 the entry starts "09:0512".
-        Logline = rightNow.Hour.ToString("00") & ":" & rightNow.Minute.ToString("00") & rightNow.Second.ToString("00")
+        ' A space separates the time from Line. At 09:05:12 the entry starts "09:05:12 ".
+        Logline = rightNow.Hour.ToString("00") & ":" & rightNow.Minute.ToString("00") & ":" & rightNow.Second.ToString("00") & " "
         Logline = Logline & Line
         ' A new file gets a yyyyMMdd date line before the first entry. Write errors are swallowed
         ' in both branches.
