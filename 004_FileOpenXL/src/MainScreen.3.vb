@@ -126,6 +126,7 @@ Partial Public Class MainScreen
         ' The culture is captured before the Try so that Finally always restores it, whichever way
         ' the export ends.
         Dim OldCulture As System.Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+        Dim xlApp As Object = Nothing
         Try
             If MsgBox(My.Resources.Export, MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 Exit Sub
@@ -143,7 +144,7 @@ Partial Public Class MainScreen
             Dim CellContents As String
             'change culture temporarely to en-US:
             Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-            Dim xlApp As Object = CreateObject("Excel.Application")
+            xlApp = CreateObject("Excel.Application")
             Dim xlWorkB As Object = xlApp.Workbooks.Add
             Dim xlWorkS As Object = xlWorkB.Worksheets
             Dim xlRange As Object = xlWorkB.Worksheets.Item(1).Range("A1")
@@ -181,8 +182,8 @@ Partial Public Class MainScreen
                         Select Case SelectedColumns.Item(ColIdx)
                             Case "mi_MailID"
                                 ' A mi_MailID value shorter than 19 characters makes Substring
-                                ' throw; the outer Catch then ends the whole export, leaving the
-                                ' rows written so far in a workbook that is never made visible.
+                                ' throw; the outer Catch then ends the whole export and shows the
+                                ' workbook with the rows written so far.
                                 AllOK += SetXlValue(SelectedColumns.Item(ColIdx), xlRange, ExcelRow, ExcelCol, CellContents.Substring(0, 19))
                             Case "mi_DBRef"
                                 ' A leading apostrophe makes Excel store the value as text, so it
@@ -214,7 +215,7 @@ Partial Public Class MainScreen
                 End If
             Next
             tsStatusLabel.Text = My.Resources.Ready
-            ' Excel stays hidden while it is being filled and is shown only after the last row.
+            ' Excel stays hidden while it is being filled and is shown after the last row or a failure.
             xlApp.Visible = True
             ActivateProcess("excel")
             Me.ShowInTaskbar = True
@@ -228,6 +229,12 @@ Partial Public Class MainScreen
             End If
         Catch ex As Exception
             Logger.Error_("tsBtnExcel_Click", ex.Message)
+            If xlApp IsNot Nothing Then
+                Try
+                    xlApp.Visible = True
+                Catch
+                End Try
+            End If
             Me.Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Critical, My.Application.Info.ProductName)
         Finally
