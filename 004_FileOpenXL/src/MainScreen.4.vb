@@ -66,7 +66,7 @@ Partial Public Class MainScreen
                     If NetworkPath.Length >= uncDir.Length Then
                         ' The first drive whose UNC prefix matches wins, so the order of
                         ' _VisibleDrives decides the result.
-                        If NetworkPath.Substring(0, uncDir.Length).ToLower = uncDir.ToLower Then
+                        If NetworkPath.Substring(0, uncDir.Length).ToLower = uncDir.ToLower AndAlso (NetworkPath.Length = uncDir.Length OrElse NetworkPath(uncDir.Length) = "\"c) Then
                             ' The character right after the prefix is skipped. With a prefix of 10
                             ' characters, "<prefix>\docs\a" becomes DrvName & "docs\a". A path
                             ' exactly equal to the prefix makes Substring throw, and the catch
@@ -619,7 +619,7 @@ Partial Public Class MainScreen
             Dim Plist As Process() = Process.GetProcesses
             For Each pr In Plist
                 If pr.ProcessName.ToLower.ToLower = ProcessName.ToLower Then
-                    SetActiveWindow(pr.Handle)
+                    SetActiveWindow(pr.MainWindowHandle)
                 End If
             Next
         Catch ex As Exception
@@ -633,7 +633,7 @@ Partial Public Class MainScreen
         Dim TheHeight As Single = 0
         Dim SFont As Font = dgvMsgData.RowHeadersDefaultCellStyle.Font
         '----------------------------------------
-        Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
+        Using g As Graphics = Graphics.FromHwnd(Me.Handle)
         With dgvMsgData
             For i = 0 To .Columns.Count - 1
                 Dim aText As String = .Columns(i).HeaderText
@@ -646,6 +646,7 @@ Partial Public Class MainScreen
                 End If
             Next
         End With
+        End Using
         Return dgvMsgData.ColumnHeadersHeight
     End Function
 
