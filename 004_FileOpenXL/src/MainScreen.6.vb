@@ -442,7 +442,7 @@ Partial Public Class MainScreen
             ' The file path must be longer than the folder prefix, or it cannot lie inside it.
             If Cell.Length <= SubdirLower.Length Then Return False
 
-            If Cell.Substring(0, Cell.LastIndexOf("\")) <> SubdirPath Then
+            If String.Equals(Cell.Substring(0, Cell.LastIndexOf("\")), GetDir(SubdirPath, False), StringComparison.OrdinalIgnoreCase) Then
                 Cell = GetDir(SubdirPath, False) & Cell.Substring(Cell.LastIndexOf("\"))
             End If
 
@@ -665,7 +665,7 @@ Partial Public Class MainScreen
 
         Catch ex As Exception
             Logger.Error_("Decompress", ex.Message)
-            Return Nothing
+            Throw
         End Try
 
     End Function
