@@ -365,7 +365,7 @@ Partial Public Class MainScreen
     End Sub
 
     Private Sub RenewSubdirs(ByVal DirName As String)
-        Dim SubXmlWriter As XmlWriter
+        Dim SubXmlWriter As XmlWriter = Nothing
         Try
             Dim SubdirsXml As String = GetDir(DirName, True) & "Subdirs.m2fxml"
             Dim SubdirsTmp As String = GetDir(DirName, True) & "Subdirs.m2ftmp"
@@ -396,6 +396,7 @@ Partial Public Class MainScreen
         Catch e As Exception
             Logger.Error_("RenewSubdirs", e.Message)
         Finally
+            If SubXmlWriter IsNot Nothing Then SubXmlWriter.Close()
             SubXmlWriter = Nothing
         End Try
     End Sub
@@ -510,7 +511,7 @@ Partial Public Class MainScreen
                     GotOne = True
                 End If
             Next
-            If GotOne Then CloseAndSave(XDoc, XmlFile.FullName)
+            If GotOne AndAlso Not CloseAndSave(XDoc, XmlFile.FullName) Then Return False
             Return True
         Catch
             Return False
@@ -545,15 +546,17 @@ Partial Public Class MainScreen
             ' Bewaar de index-file
             If XDoc Is Nothing Then Return True
 
-            ' File.Create cannot overwrite a file marked hidden, so the old index is deleted first
-            ' and the new one is hidden again after writing.
-            If File.Exists(ZipFile) Then File.Delete(ZipFile)
+            ' File.Create cannot overwrite a file marked hidden, so the new index is written under
+            ' a temporary name, the old index is deleted, and the new one is renamed and hidden.
             Dim Buffer = XDocToByteArray(XDoc)
-            Using XFile As FileStream = File.Create(ZipFile)
+            Dim TmpFile As String = ZipFile & ".tmp"
+            Using XFile As FileStream = File.Create(TmpFile)
                 Using ZipStream As New Compression.GZipStream(XFile, Compression.CompressionMode.Compress)
                     ZipStream.Write(Buffer, 0, Buffer.Length)
                 End Using
             End Using
+            If File.Exists(ZipFile) Then File.Delete(ZipFile)
+            File.Move(TmpFile, ZipFile)
             MakeFileHidden(ZipFile)
             Return True
         Catch
