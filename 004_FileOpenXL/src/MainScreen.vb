@@ -339,7 +339,9 @@ Partial Public Class MainScreen
             ' _SkipDblClick swallows exactly one double-click. It is reset in Finally whether or
             ' not files were opened.
             If Not _SkipDblClick Then OpenMsgFiles()
-        Catch
+        Catch ex As Exception
+            Library.Logger.Error_("dgvMsgData_CellMouseDoubleClick", ex.Message)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             _SkipDblClick = False
         End Try
