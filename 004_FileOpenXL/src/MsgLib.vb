@@ -202,7 +202,7 @@ Module MsgLib
             If FullName.ToString = "" Then
                 Return Nothing
             Else
-                Dim R As New Object
+                Dim R As New List(Of Object)(New Object(19) {})
                 With R
                     .Item(0) = FullName
                     .item(1) = rowSource.ItemArray(1)
@@ -225,7 +225,7 @@ Module MsgLib
                     .item(18) = rowSource.ItemArray(18)
                     .item(19) = rowSource.ItemArray(19)
                 End With
-                Return R
+                Return R.ToArray
             End If
         Catch ex As Exception
             Logger.Error_("ReadSingleFile (copy from source)", ex.Message)
@@ -242,9 +242,10 @@ Module MsgLib
         Try
             Dim NewFullName = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + FullName.Substring(FullName.LastIndexOf("\"))
             My.Computer.FileSystem.CopyFile(FullName, NewFullName, True)
-            _Props.ReadProperties(NewFullName)
+            Dim Found As Boolean = _Props.ReadProperties(NewFullName)
             FullNameCopy = NewFullName
-            Return True
+            If Not Found Then RemoveFileCopy(NewFullName)
+            Return Found
         Catch ex As Exception
             Logger.Error_("ReadFileCopy", ex.Message)
             Return False
@@ -416,7 +417,7 @@ Module MsgLib
                         If Not MsgItem.Body Is Nothing AndAlso MsgItem.Body.ToLower.Contains(lSearchString) Then bFoundText = True
                         If Not bFoundText Then bFoundText = MeetsCondition(MsgItem.Body, lSearchString, Criteria.CTCondition)
                     End If
-                    If Not bFoundText AndAlso Not MsgItem.Ref Is Nothing AndAlso MsgItem.Ref.Contains(lSearchString) Then bFoundText = True
+                    If Not bFoundText AndAlso Not MsgItem.Ref Is Nothing AndAlso MsgItem.Ref.ToLower.Contains(lSearchString) Then bFoundText = True
                     '
                     If Not bFoundText AndAlso Criteria.CTAllFields Then
                         bFoundText = MeetsCondition(MsgItem.Attachments, lSearchString, Criteria.CTCondition)
@@ -478,7 +479,7 @@ Module MsgLib
             Return lSearchableString.Contains(lSearchString)
         Else
             ' separate words in SearchText with any space chars in between and build an array of words
-            lArray = lSearchString.Split(" ".ToCharArray)
+            lArray = lSearchString.Split(" ".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
             ' if one word in lArray only
             If lArray.Length = 1 Then
                 Return lSearchableString.Contains(lSearchString)
