@@ -132,8 +132,8 @@ Module XmlLibrary
     End Function 'SaveAsXml
 
     ''' <summary>
-    ''' Removes code points 0 to 8 and 14 to 31, and keeps 9 to 13 (tab, line feed, vertical tab,
-    ''' form feed, carriage return). Nothing or empty input gives "", and on an error the input is
+    ''' Removes code points 0 to 8, 11, 12 and 14 to 31, and keeps 9, 10 and 13 (tab, line feed,
+    ''' carriage return). Nothing or empty input gives "", and on an error the input is
     ''' returned unchanged.
     ''' </summary>
     Private Function RemoveUnwantedControlChars(Input As String) As String
@@ -144,6 +144,7 @@ Module XmlLibrary
             For Ctrl As Integer = 0 To 8
                 strInput = strInput.Replace(Chr(Ctrl), "")
             Next
+            strInput = strInput.Replace(Chr(11), "").Replace(Chr(12), "")
             For Ctrl As Integer = 14 To 31
                 strInput = strInput.Replace(Chr(Ctrl), "")
             Next
@@ -206,8 +207,9 @@ Module XmlLibrary
                         ' - ../mailtofile/message.msg > copied to ../mailtofile.bak and table updated
                         ' - User decides to reset mailtofile folder, so file must now be here! (not copied back!)
                         ' - After move table is updated to new folder! (not attached if unchanged, so savefileasxml fails)
+                        Dim sOldValue As String = .Value
                         .Value = MailDirectory & .Value.Substring(.Value.LastIndexOf("\") + 1)
-                        sChanged = "Replacing '" & d.Value & "' with '" & .Value & "'"
+                        sChanged = "Replacing '" & sOldValue & "' with '" & .Value & "'"
                         d.ReplaceWith(d)
                         fChanged = True
                     End With
