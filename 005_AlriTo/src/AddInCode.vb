@@ -1039,7 +1039,7 @@ ErrorHandler:
 
     Private Function ReceiversMatch(ByVal Recv1 As String(), ByVal receivers As List(Of String)) As Boolean
         Try
-            If UBound(Recv1) - LBound(Recv1) <> receivers.Count Then Return False
+            If UBound(Recv1) - LBound(Recv1) + 1 <> receivers.Count Then Return False
             Dim listIndex As Int32 = 0
 
             For i As Integer = LBound(Recv1) To UBound(Recv1)
@@ -1140,7 +1140,7 @@ ErrorHandler:
             Else
                 If x0426 IsNot Nothing Then
                     flow += "h"
-                    If MyCompareEntryIDs(TryCast(x0426, M2F_Mail).SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
+                    If MyCompareEntryIDs(x0426.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
                         flow += "i"
                         x0190("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
                         Try
@@ -1271,7 +1271,7 @@ ErrorHandler:
             End If
             flow += "k"
             x0190("x0439", otherWindow.ToString)
-            If AutoArchive.x0539 = False Then Return True
+            If AutoArchive.x0539 = False Then Return False
             If True = IsMeetingItem(x0085) Then
                 flow += "l" : Return False
             End If
@@ -1311,7 +1311,7 @@ ErrorHandler:
                     Try
                         flow += "t"
                         x0747.GetOLMailTempFolder(False, AllocFolder2("MailToFile_temp",
-                                    GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail, pM2FDefaultStoreID, False)))
+                                    GetMAPIDefaultFolder(OlDefaultFolders.olFolderDrafts, pM2FDefaultStoreID, False)))
                         flow += "u"
                         pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
                         x0190("pM2FTempRegistered (after registering)", pM2FTempRegistered.ToString)
