@@ -225,6 +225,7 @@ Module AutoArchive
 
     Private Function ExecuteRule(ByVal rule As RuleType, Optional showMessages As Boolean = True) As Boolean
         Dim Document As Word.Document = Nothing
+        Dim WordApp As Word.Application = Nothing
 
         Try
             PublicValues.x0188("x0530", True)
@@ -265,7 +266,8 @@ Module AutoArchive
                 Return False
             End If
 
-            Document = New Word.Application().Documents.Open(RuleDoc, [ReadOnly]:=True) 'Document from path/file
+            WordApp = New Word.Application()
+            Document = WordApp.Documents.Open(RuleDoc, [ReadOnly]:=True) 'Document from path/file
             ' Only the first table of the rule document is read. Its first row is a header and is
             ' skipped.
             Dim table As Word.Table = Document.Tables(1)
@@ -308,12 +310,14 @@ Module AutoArchive
             Return True
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "")
-            MsgBox(ex.Message, vbCritical + vbOKOnly, x0540)
+            If showMessages Then MsgBox(ex.Message, vbCritical + vbOKOnly, x0540)
             Return False
         Finally
             ' The document is closed without saving, also when a row failed.
             If Document IsNot Nothing Then Document.Close(False)
             Document = Nothing
+            If WordApp IsNot Nothing Then WordApp.Quit(False)
+            WordApp = Nothing
 
             PublicValues.x0188("x0530", False)
         End Try
@@ -599,7 +603,11 @@ Module AutoArchive
             Dim r_Folder As RDOFolder
             Try
                 ' Any failure in this lookup is reported as folder not found.
-                r_Folder = _store.GetDefaultFolder(rdoDefaultFolders.olFolderInbox).Parent.Folders(OutlookFolder)
+                Dim folderParts() As String = OutlookFolder.Substring(2).Split("\"c)
+                r_Folder = CType(_store.GetDefaultFolder(rdoDefaultFolders.olFolderInbox).Parent, RDOFolder)
+                For i As Integer = 1 To folderParts.Length - 1
+                    r_Folder = r_Folder.Folders(folderParts(i))
+                Next
             Catch
                 PublicValues.x0189("Could not find default folder " & rdoDefaultFolders.olFolderInbox.ToString, CLogger.LogCommandType.StandardLog_Command)
                 If showMessages = True Then MsgBox("Outlook folder not found in Store " & _foldername, vbExclamation + vbOKOnly, "MailToFile")

@@ -26,6 +26,9 @@ Namespace Microsoft.Office.Interop.Word
                 Return m_Documents
             End Get
         End Property
+        ''' <summary>Nothing runs behind this stand-in, so quitting has nothing to end.</summary>
+        Public Sub Quit(Optional ByVal SaveChanges As Object = Nothing)
+        End Sub
     End Class
 
     Public Class Documents
