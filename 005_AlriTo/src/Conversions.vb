@@ -125,14 +125,20 @@ Friend Module Conversions
             tbpi = Nothing
 
             If Info Like "" Then Exit Function
+            ' Only with the year option on (GebruikJaar):
             ' Expects a 3-character prefix, such as "24." from DBRefToTPBIm2f. With a suffix,
             ' "24.123u" (length 7) gives "24.", Mid(4, 3) = "123" and "u".
-            tbpi.VoorloopRef = Microsoft.VisualBasic.Left(Info, 3)
+            Dim s As Integer = 1
+            If REG.GebruikJaar Then
+                tbpi.VoorloopRef = Microsoft.VisualBasic.Left(Info, 3) : s = 4
+            Else
+                tbpi.VoorloopRef = ""
+            End If
             If REG.GebruikAchterRef Then
-                tbpi.Referentie = Mid(Info, 4, Microsoft.VisualBasic.Len(Info) - 4)
+                tbpi.Referentie = Mid(Info, s, Microsoft.VisualBasic.Len(Info) - s)
                 tbpi.AchterRef = Microsoft.VisualBasic.Right(Info, 1)
             Else
-                tbpi.Referentie = Mid(Info, 4)
+                tbpi.Referentie = Mid(Info, s)
                 tbpi.AchterRef = ""
             End If
             StrToTPBI_M2F = tbpi
@@ -371,8 +377,8 @@ Friend Module Conversions
             If IsDate(SI_myString(6)) Then SI_Return.Data.SI_DateTime = CDate(SI_myString(6))
             SI_Return.ItemSending = CBool(SI_myString(7))
             SI_Return.NewMail = CBool(SI_myString(8))
-            For I As Integer = 0 To 6
-                SI_Return.SaveAsOptions(I) = CInt(SaveAsOptions(I - LBound(SaveAsOptions)))
+            For I As Integer = 0 To min(6, UBound(SaveAsOptions) - LBound(SaveAsOptions))
+                SI_Return.SaveAsOptions(I) = BoolToLong(CBool(SaveAsOptions(I - LBound(SaveAsOptions))))
             Next
             For I As Integer = LBound(SI_Return.AttachmentIO) To UBound(SI_Return.AttachmentIO)
                 SI_Return.AttachmentIO(I) = StrToAttachIO(AttDelimStr(I))
