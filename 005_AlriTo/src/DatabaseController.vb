@@ -49,7 +49,7 @@ Module DatabaseController
 			Else
 				HuidigeStatus( M2FOpenDataBase( EMail, "" ) )
 			End If
-			If( HuidigeStatus() = DBStatus.DBError ) Then
+			If( HuidigeStatus() = DBStatus.DBError OrElse CM2FDB Is Nothing ) Then
 				UpdateDBRecord = False
 				Exit Function
 			End If
@@ -82,10 +82,10 @@ Module DatabaseController
 				x += "c"
 
 				' An empty DatumDocument is filled from the mail date. The stored time is checked
-				' against the mail only when it prints like Date.MinValue.
+				' against the mail only when it does not print like Date.MinValue.
 				If (.Fields("DatumDocument").Value.ToString() <> "") Then
 					x += "d"
-					If (.Fields("DatumDocument").Value.ToString() = Date.MinValue.ToString) Then
+					If (.Fields("DatumDocument").Value.ToString() <> Date.MinValue.ToString) Then
 						x += "e"
 						If (CompareTimes(.Fields("DatumDocument").Value, EMailDate(EMail)) = False) Then
 							x += "f"
@@ -314,6 +314,7 @@ Module DatabaseController
 
 					x += "s"
 					.Close
+					MyRec = Nothing
 					x += "t"
 
 				End With
@@ -328,7 +329,10 @@ Module DatabaseController
 			PublicValues.x0187( ex.Message, "UpdateRefRecord (" & x & ")" )
 			UpdateRefRecord = False
 		Finally
-			MyRec = Nothing
+			If (MyRec Is Nothing) = False Then
+				MyRec.Close
+				MyRec = Nothing
+			End If
 		End Try
 
 	End Function
@@ -510,7 +514,9 @@ Module DatabaseController
 					If (CM2FDB.DBPath <> DBFile) Then
 						x0189("CM2FDB.DBPath <> DBFile", CLogger.LogCommandType.StandardLog_Command)
 						x += "g"
+						Dim OudeDB As CDatabase = CM2FDB
 						CM2FDB = Nothing
+						OudeDB.CloseDB()
 					End If
 				Catch ex As Exception
 					x0187(ex.Message, "deel3")
