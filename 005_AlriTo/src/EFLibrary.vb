@@ -225,6 +225,10 @@ Module EFLibrary
             Return True
         Catch ex As Exception
             If xmlWrt IsNot Nothing Then
+                Try
+                    xmlWrt.Close()
+                Catch
+                End Try
                 xmlWrt = Nothing
             End If
             Return False
@@ -235,7 +239,7 @@ Module EFLibrary
     ''' <summary>
     ''' UNC paths, paths of two characters or fewer, and paths without a drive prefix are returned
     ''' unchanged. For a path like "h:\docs\a.msg" the value "RemotePath" is read under HKCU
-    ''' "Network\H", with strPath given as the default.
+    ''' "Network\H"; when no value is found strPath is returned.
     ''' </summary>
     Friend Function GetUNC(ByVal strPath As String) As String
 
@@ -268,8 +272,13 @@ Module EFLibrary
             strBuilder = strLeft2
             strHive = "Network\" & strBuilder
 
-            ' The stored value is returned as it is; the rest of strPath is not appended.
-            GetUNC = CStr(GetRegistryValue(RegistryHive.CurrentUser, strHive, "RemotePath", strPath, RegistryValueKind.Unknown))
+            ' The rest of strPath is appended to the stored value.
+            Dim strRemote As String = CStr(GetRegistryValue(RegistryHive.CurrentUser, strHive, "RemotePath", "", RegistryValueKind.Unknown))
+            If strRemote = "" Then
+                GetUNC = strPath
+            Else
+                GetUNC = strRemote & strPath.Substring(2)
+            End If
 
         Catch ex As Exception
             x0187(ex.Message, "GetUNC [strPath=" & strPath & "]")
@@ -298,11 +307,11 @@ Module EFLibrary
                 Dim [error] As Integer = WNetGetConnection(driveName, sb, size)
 
 
-                ' Zero means success. The buffer then holds the share of the drive only, not the
-                ' full path.
+                ' Zero means success. The buffer then holds the share of the drive only, so the
+                ' rest of the path is appended.
                 If [error] = 0 Then
                     Dim DriveRootFolder As String = sb.ToString()
-                    Return DriveRootFolder
+                    Return DriveRootFolder & Apath.Substring(driveName.Length)
                 Else
                     x0187("Failed with error :" & [error] & ". Returning original path", "GetUNCPath")
                     Return FullPathName
