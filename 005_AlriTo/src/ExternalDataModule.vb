@@ -8,6 +8,7 @@ Module ExternalDataModule
         Dim Identifier As String
         Try
             Identifier = ExtractIdentifier(EMail)
+            If Identifier = "" Then Exit Sub
             ExternalWrite(Identifier, EMail)
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "writeMailData")
@@ -20,6 +21,7 @@ Module ExternalDataModule
     Public Sub readMailData(ByRef EMail As M2F_Mail, Optional ByRef shouldRemove As Boolean = False)
         Dim Identifier As String
         Identifier = ExtractIdentifier(EMail)
+        If Identifier = "" Then Exit Sub
         ExternalReadM2FMail(EMail, Identifier, shouldRemove)
     End Sub
 
