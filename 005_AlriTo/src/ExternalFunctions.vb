@@ -109,7 +109,8 @@ Public Class ExternalFunctions
             End If
 
             ' This rejects names with no dot or with a dot only at position 0.
-            If FullName.IndexOf(".") <= 0 Then
+            ' A dot found only in a folder name is rejected as well.
+            If FullName.IndexOf(".") <= 0 OrElse FullName.LastIndexOf(".") < FullName.LastIndexOf("\") Then
                 _ErrMsg = "No dot in FullName therfore no extension"
                 Return False
             End If
@@ -642,6 +643,7 @@ Public Class ExternalFunctions
 
             'ALEEN gebruiken als flag UpdateLegacyData is true aangezet
             If PublicValues.UpdateLegacyData Then
+                If _MailSave IsNot Nothing Then _MailSave.CloseXmlWriter(False)
                 _MailSave = New MailSave()
                 If _MailSave.WriteFolderDate(DirectoryName, MyDateTime) Then
                     'ok done
@@ -697,6 +699,7 @@ Public Class ExternalFunctions
         Try
             ResetErr()
             If _MailSave IsNot Nothing Then
+                _MailSave.CloseXmlWriter(False)
                 _MailSave = Nothing
             End If
             _MailSave = New MailSave()
@@ -1424,7 +1427,7 @@ Public Class ExternalFunctions
                 Dim info As Byte() = New UTF8Encoding().GetBytes(MsgFullName)
                 fs.Write(info, 0, info.Length)
             End Using
-            fiTmp.Attributes = fiTmp.Attributes And FileAttributes.Hidden
+            fiTmp.Attributes = fiTmp.Attributes Or FileAttributes.Hidden
 
             RenameToXml(fiTmp)
 
