@@ -461,7 +461,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tResult = False
             ElseIf Len(tPath) = 0 Then
                 CheckPathLen = False
-                tResult = True
+                tResult = False
             Else
                 CheckPathLen = True             'Return value
                 tResult = True
