@@ -9,9 +9,14 @@ Module FolderManipulation
     Dim bRDOSessionPosted As Boolean
     Public Function allocFolder(ByRef Name As String, ByRef ParentFolder As Outlook.MAPIFolder, ByRef canCreate As Boolean) As Outlook.MAPIFolder
         Try
-            ' If this lookup throws, the catch returns Nothing and no folder is created, even with
-            ' canCreate set.
-            Dim f2 As Outlook.MAPIFolder = ParentFolder.Folders.Item(Name)
+            ' A lookup that throws counts as not found, so the folder is created when canCreate
+            ' is set.
+            Dim f2 As Outlook.MAPIFolder = Nothing
+            Try
+                f2 = ParentFolder.Folders.Item(Name)
+            Catch
+                f2 = Nothing
+            End Try
             If (f2 Is Nothing) And canCreate Then
                 f2 = ParentFolder.Folders.Add(Name)
             End If
@@ -195,7 +200,12 @@ Module FolderManipulation
                 End Try
                 If m_RDOSess IsNot Nothing Then
                     ' Hands Outlook's MAPI session to Redemption, so no separate logon is made.
-                    m_RDOSess.MAPIOBJECT = getMAPI().MAPIOBJECT
+                    Try
+                        m_RDOSess.MAPIOBJECT = getMAPI().MAPIOBJECT
+                    Catch
+                        m_RDOSess = Nothing
+                        Throw
+                    End Try
                 End If
             End If
             ' The outcome is logged only once, and not before LogEnable exists.
