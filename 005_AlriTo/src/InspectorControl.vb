@@ -407,7 +407,7 @@ Module InspectorControl
                     End If
                 Catch ex As Exception
                 End Try
-                If PreviousWindowCaption = Inspector_Caption Then
+                If Inspector_Caption <> "" AndAlso PreviousWindowCaption = Inspector_Caption Then
                     ' It can still be a Reply/Forward window (with changed subject), not yet in OLHandles
                     PublicValues.x0189("It an Outlook window, but not yet in OLhandles (will come later)", CLogger.LogCommandType.StandardLog_Command)
                     Return PreviousWindow
