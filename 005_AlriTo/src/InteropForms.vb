@@ -175,7 +175,7 @@ Friend Module InteropForms
 
             ' Both conditions are required: a range left checked while the setting hides the range
             ' control falls back to a whole-folder save.
-            If Frm.RangeVisible And Frm.RangeChecked Then
+            If Frm.RangeVisible And Frm.RangeChecked And ManyToFile.PickedFolder IsNot Nothing Then
                x0190("RangeFrom", Frm.RangeStart)
                x0190("RangeTill", Frm.RangeEnd)
                ManyToFile.SaveMAPIFolder(Frm.WindowsFolderPath, Conversions.BoolToLong(True), ManyToFile.PickedFolder.FolderPath, Frm.RangeStart, Frm.RangeEnd)
@@ -680,9 +680,9 @@ Err_Handler:
                      '            or indirect for sent folder)
                      Dlg.DefaultFileName = DefaultFileName & ".msg"
                      ' Both branches add the same two filters and differ only in order; the first
-                     ' is preselected. The zero-based position of the chosen filter becomes
-                     ' .SaveAtt when the Save As result is stored, so reordering changes what
-                     ' SaveAtt receives.
+                     ' is preselected. The chosen filter sets .SaveAtt when the Save As result is
+                     ' stored: the ResString 14 filter gives True and the ResString 13 filter
+                     ' gives False.
                      If M2FMetaCollect.GetSaveAttValue() Then
                         ' Select filter for save attachements
                         Dlg.Filters.Add(New CommonFileDialogFilter(LanReg.LAN.ResString(14, ILang.ResStringType.RSConstants), "*.msg"))
@@ -704,7 +704,7 @@ Err_Handler:
                      If Dlg.ShowDialog() = CommonFileDialogResult.Ok Then
                         ' The path as Windows writes it: Mono's dialog hands it back with "/".
                         SelectedPath = Dlg.FileName().Replace(IO.Path.DirectorySeparatorChar, "\"c)
-                        DummyType = Dlg.SelectedFileTypeIndex - 1
+                        DummyType = If(M2FMetaCollect.GetSaveAttValue(), 2 - Dlg.SelectedFileTypeIndex, Dlg.SelectedFileTypeIndex - 1)
                      End If
                   End Using
                End If
@@ -1455,7 +1455,7 @@ Err_Handler:
          End If
       End With
 
-      If ResultPath.StartsWith("https://") Then
+      If ResultPath.StartsWith("https://") OrElse ResultPath = "" Then
          ConstructPath = ResultPath
       Else
          ConstructPath = StringManipulations.DeleteAllCharsRev(ResultPath, "\ ", CompareMethod.Binary) & "\"
