@@ -414,10 +414,9 @@ Module Legacy
                     StScr.StatusToForeground()
                 End If
                 If CheckLength(MsgFile, False) Then
-                    ' Only an abort reported by UpdateFile ends the folder and the walk. Other
-                    ' failures move on to the next file.
+                    ' An abort reported by UpdateFile ends the folder and the walk. Other failures
+                    ' are logged, or the user is asked whether to continue.
                     If UpdateFile(MetaData, MsgFile.ToString, Aborted) = False Then
-                        If Aborted Then
                             x0190("Aborted", Aborted)
                             If Aborted = False Then
                                 If LanReg.REG.ContinueLegacy Then
@@ -434,7 +433,6 @@ Module Legacy
                             Else
                                 StScr.StatusToForeground()
                             End If
-                        End If
                     End If
                 Else
                     MailInLijst = "File Name too long: '" & MsgFile.ToString & "'"
@@ -729,7 +727,7 @@ Module Legacy
 
             BestandsOnderwerp = FixSubjectTitle(GZProps, ProjectDir, FoundRef, zFout)
             BestandsOnderwerp = RemoveFromNew(BestandsOnderwerp, " >]")
-            BestandsOnderwerp = RemoveFromNew(BestandsOnderwerp, Chr(16) & ">]")
+            BestandsOnderwerp = RemoveFromNew(BestandsOnderwerp, Chr(160) & ">]")
             ' A value made only of two Chr(1) characters counts as empty. The same rule is applied
             ' to the subject and the title below.
             If BestandsOnderwerp = "" & Chr(1) & Chr(1) Then BestandsOnderwerp = ""
@@ -773,7 +771,7 @@ Module Legacy
             Meta.FCCommon.TitelMail = GZProps.DP_Title
             If Meta.FCCommon.TitelMail = "" & Chr(1) & Chr(1) Then Meta.FCCommon.TitelMail = ""
             Meta.FCCommon.DBRef = GZProps.CP_DBRef
-            If x0753 Then If Meta.FCCommon.DBRef.StartsWith(LanReg.REG.Voorloop & ".") Then Meta.FCCommon.DBRef = Meta.FCCommon.DBRef.Substring((LanReg.REG.Voorloop & ".").Length)
+            If x0753 AndAlso Meta.FCCommon.DBRef IsNot Nothing Then If Meta.FCCommon.DBRef.StartsWith(LanReg.REG.Voorloop & ".") Then Meta.FCCommon.DBRef = Meta.FCCommon.DBRef.Substring((LanReg.REG.Voorloop & ".").Length)
             Meta.ItemSending = False
             Meta.FCCommon.SaveInOL = False
             Meta.FCCommon.SaveAtt = GetSaveAttValue()
@@ -808,7 +806,7 @@ Module Legacy
                     ' becomes "Offer v2".
                     If M.MySubject(False).ToLower.StartsWith(BestandsOnderwerp.ToLower) Or (BestandsOnderwerp.Length > 1 AndAlso M.MySubject(False).ToLower.StartsWith(BestandsOnderwerp.Substring(0, BestandsOnderwerp.Length - 1).ToLower)) Then
                         BestandsOnderwerp = RemoveFromNew(M.MySubject(False), " >]")
-                        BestandsOnderwerp = RemoveFromNew(M.MySubject(False), Chr(160) & ">]")
+                        BestandsOnderwerp = RemoveFromNew(BestandsOnderwerp, Chr(160) & ">]")
                         If StrComp(Meta.FCCommon.OndwMail, BestandsOnderwerp, vbTextCompare) <> 0 Then
                             Meta.FCCommon.OndwMail = BestandsOnderwerp
                             x0190("BestandsOnderwerp 0 [Changed into]", BestandsOnderwerp)
@@ -933,8 +931,8 @@ Module Legacy
                     ' NewFullName is only set on this success path; on every other return it keeps
                     ' the caller's value.
                     NewFullName = NieuwNaam
-                    ' The database record is only updated while x0654 is False.
-                    If LanReg.REG.UseDB And x0654 = False Then
+                    ' The database record is updated when the database option is on.
+                    If LanReg.REG.UseDB Then
                         ' Update database
                         DatabaseController.UpdateRefRecord(DBRef, NieuwNaam, FileDateTime, ProjectDir)
                         If LogDBError Then
@@ -1191,7 +1189,13 @@ Module Legacy
             If Melding <> "" Then m_ErrorLogFile.WriteLine(Now.ToString & " " & Melding)
             Return m_LogFileName
         Catch ex As Exception
-            If Not (m_ErrorLogFile Is Nothing) Then m_ErrorLogFile = Nothing
+            If Not (m_ErrorLogFile Is Nothing) Then
+                Try
+                    m_ErrorLogFile.Close()
+                Catch
+                End Try
+                m_ErrorLogFile = Nothing
+            End If
             ' After any failure, all logging is switched off until RunLegacy resets m_Overslaan.
             m_Overslaan = True
             x0187(ex.Message, "AddToLog")
