@@ -66,7 +66,8 @@ Module List
             Loop
 
         Catch ex As Exception
-
+            PublicValues.x0187(ex.Message, "TestLists")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "TestLists")
         End Try
     End Sub
     '-                               SUBROUTINES
