@@ -110,14 +110,15 @@ Module LocalNetwork
             x0189("EXECUTING: " & oCommand)
             ' GO
             Do
-                ' Shell does not wait for net.exe. The loop starts it up to five times, 100 ms
-                ' apart, until the drive letter is listed.
-                TaskId = Shell(oCommand, AppWinStyle.Hide, False, -1)
+                ' Shell does not wait for net.exe. The loop starts it once and checks every 100 ms,
+                ' at least five times and while net.exe still runs (at most 30 s), until the drive
+                ' letter is listed.
+                If attempts = 0 Then TaskId = Shell(oCommand, AppWinStyle.Hide, False, -1)
                 If TaskId <> 0 AndAlso DriveExists(DriveLetter) Then Exit Do
                 System.Threading.Thread.Sleep(100)
                 System.Windows.Forms.Application.DoEvents()
                 attempts += 1
-            Loop Until attempts = 5
+            Loop Until attempts = 300 OrElse (attempts >= 5 AndAlso Not Process.GetProcesses().Any(Function(p) p.Id = CInt(TaskId)))
             PublicValues.x0190("TaskID", TaskId.ToString)
             PublicValues.x0190("loops", (attempts + 1).ToString)
             PublicValues.x0190("Directory.Exists(" & FolderPath.Substring(0, 3).ToString & ")", Directory.Exists(FolderPath.Substring(0, 3)).ToString)
