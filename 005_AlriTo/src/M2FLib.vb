@@ -734,7 +734,7 @@ Module M2FLib
     End Sub
     Friend Function MyCompareEntryIDs(ByVal ID1 As String, ByVal ID2 As String) As Boolean
         Try
-            Return (ID1.GetHashCode = ID2.GetHashCode)
+            Return ID1.Equals(ID2)
         Catch ex As Exception
             x0187(ex.Message, "MyCompareEntryIDs")
             Return FolderManipulation.getMAPI().CompareEntryIDs(ID1, ID2)
@@ -775,7 +775,7 @@ Module M2FLib
             If RefPos <= 0 Then RefPos = MsgFileName.IndexOf(PublicValues.SignOpen(False) & PublicValues.SignFrom(True))
             If RefPos <= 0 Then RefPos = MsgFileName.IndexOf(PublicValues.SignOpen(False) & PublicValues.SignTo(False))
             If RefPos <= 0 Then RefPos = MsgFileName.IndexOf(PublicValues.SignOpen(False) & PublicValues.SignTo(True))
-            If RefPos > 0 Then
+            If RefPos > 0 AndAlso MsgFullName.Length > 240 Then
                 ' Only when the reference lies beyond that excess can the subject absorb the whole
                 ' cut; otherwise the name is left as it is.
                 If RefPos > (MsgFullName.Length - 240) Then
@@ -928,7 +928,7 @@ Module M2FLib
         ' returned, as on any other error.
         Try
             ' Open file for reading
-            Dim _FileStream As New System.IO.FileStream(_FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Using _FileStream As New System.IO.FileStream(_FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             ' attach filestream to binary reader
             Dim _BinaryReader As New IO.BinaryReader(_FileStream)
@@ -943,6 +943,7 @@ Module M2FLib
             _FileStream.Close()
             _FileStream.Dispose()
             _BinaryReader.Close()
+            End Using
 
         Catch _Exception As Exception
             ' Error
