@@ -1238,8 +1238,15 @@ Module M2FMain
 
         Dim RetVal As String = ""
         Dim lh As String = "a"
+        Dim Kind As TxStoreKind
+        Dim KindKnown As Boolean = False
         Try
-            If RStore.StoreKind = TxStoreKind.skPrimaryExchangeMailbox Then
+            Kind = RStore.StoreKind
+            KindKnown = True
+        Catch
+        End Try
+        Try
+            If KindKnown AndAlso Kind = TxStoreKind.skPrimaryExchangeMailbox Then
                 'Stel over van Cached Exchange naar Remote Mailbox
                 Try
                     lh &= "b"
@@ -1252,7 +1259,7 @@ Module M2FMain
 
             If RetVal <> "" Then Return RetVal
 
-            If RStore.StoreKind = TxStoreKind.skDelegateExchangeMailbox Then
+            If KindKnown AndAlso Kind = TxStoreKind.skDelegateExchangeMailbox Then
                 Try
                     lh &= "d"
                     ' Late-bound, so that OstPath is read through whatever the store object
@@ -1266,8 +1273,8 @@ Module M2FMain
 
             If RetVal <> "" Then Return RetVal
 
-            If RetVal = "" AndAlso (RStore.StoreKind = TxStoreKind.skPrimaryExchangeMailbox _
-                            Or RStore.StoreKind = TxStoreKind.skDelegateExchangeMailbox) Then
+            If RetVal = "" AndAlso KindKnown AndAlso (Kind = TxStoreKind.skPrimaryExchangeMailbox _
+                            Or Kind = TxStoreKind.skDelegateExchangeMailbox) Then
                 Try
                     lh &= "f"
                     RetVal = CObj(CType(RStore, RDOExchangeStore)).OstPath
