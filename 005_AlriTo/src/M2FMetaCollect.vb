@@ -251,7 +251,7 @@ Module M2FMetaCollect
                             End If
 
                             If .RootPrev = "" Then
-                                If PublicValues.pMerkel Then
+                                If PublicValues.pMerkel AndAlso m2f IsNot Nothing Then
                                     .RootPrev = EmailBewerkingen.GetPrevious(m2f)
                                     m2f.RootPrevious = .RootPrev
                                 ElseIf m2f IsNot Nothing Then
