@@ -106,17 +106,17 @@ Module Options
                 KKey = KKey & "o"
                 ' A cache entry is emptied only when the new root does not match the stored one,
                 ' so an unchanged root keeps its cached value.
-                If Not REG().RootKlPr Like DefDir1 Then
+                If REG().RootKlPr <> DefDir1 Then
                     REG().RootKlPr = DefDir1
                     SetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "CacheDir1", "", RegistryValueKind.String)
                 End If
 
-                If Not REG().RootCorr Like DefDir2 Then
+                If REG().RootCorr <> DefDir2 Then
                     REG().RootCorr = DefDir2
                     SetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "CacheDir2", "", RegistryValueKind.String)
                 End If
 
-                If Not REG().RootFldr Like DefDir3 Then
+                If REG().RootFldr <> DefDir3 Then
                     REG().RootFldr = DefDir3
                     SetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "CacheFavs", "", RegistryValueKind.String)
                 End If
