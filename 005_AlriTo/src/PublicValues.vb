@@ -354,7 +354,7 @@ Module PublicValues
                     If GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", "") Like "" Then
                         SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", sTimestamp, RegistryValueKind.String)
                     Else
-                        SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", ";" & GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", "") & sTimestamp, RegistryValueKind.String)
+                        SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "DebugChanges", "") & ";" & sTimestamp, RegistryValueKind.String)
                     End If
                 End If
             End If
@@ -832,10 +832,10 @@ Module PublicValues
         If ifs = 0 Then
             ' The lookup is case-insensitive on the file name part only. The "|" terminator keeps
             ' "a.msg" from matching "a.msg.bak".
-            Return InStr(LCase(m_SavedList), LCase(FullName & "|")) > 0
+            Return InStr("|" & LCase(m_SavedList), "|" & LCase(FullName & "|")) > 0
         End If
         Dim tempstr As String = Mid(FullName, ifs + 1)
-        Return InStr(LCase(m_SavedList), LCase(tempstr & "|")) > 0
+        Return InStr("|" & LCase(m_SavedList), "|" & LCase(tempstr & "|")) > 0
     End Function
 
     Public Function SignFrom(Optional ReturnDefault As Boolean = False) As String
@@ -998,7 +998,7 @@ Module PublicValues
             Dim sValueName As String = "-1"
 
             'Als eerste keys in "SOFTWARE\Microsoft\Office\" & OL & "\Common\LanguageResources"
-            Using UIsKey As RegistryKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, "").OpenSubKey("SOFTWARE\Microsoft\Office\" & OutlookVersion & "\Common\LanguageResources\InstalledUIs\")
+            Using BaseKey As RegistryKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, ""), UIsKey As RegistryKey = BaseKey.OpenSubKey("SOFTWARE\Microsoft\Office\" & OutlookVersion & "\Common\LanguageResources\InstalledUIs\")
                 Dim vNames As String() = UIsKey.GetValueNames
                 For Each vs As String In vNames
                     sValueName = vs
@@ -1015,12 +1015,10 @@ Module PublicValues
     End Function
 
     Public Sub Wait(ByRef Pause As Single)
-        Dim Start As Single
         'Pause is een getalwaarde in seconden 
-        Start = CSng(Microsoft.VisualBasic.DateAndTime.Timer)
-        ' This is a busy wait in seconds that keeps the UI responsive through DoEvents. The Timer
-        ' value counts seconds since midnight.
-        Do Until Microsoft.VisualBasic.DateAndTime.Timer >= Start + Pause
+        Dim Finish As Date = Date.UtcNow.AddSeconds(Pause)
+        ' This is a busy wait in seconds that keeps the UI responsive through DoEvents.
+        Do Until Date.UtcNow >= Finish
             System.Windows.Forms.Application.DoEvents()
         Loop
     End Sub
