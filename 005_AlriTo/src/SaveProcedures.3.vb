@@ -51,6 +51,7 @@ Partial Module SaveProcedures
                                 If FilePair(1).Length > 240 Then
                                     Progress = Progress & "5"
                                     FilePair(1) = FixMsgFileLength(FilePair(1))
+                                    bFile = New FileInfo(FilePair(1))
                                 End If
                                 ' The existing target is kept and marked read-only, and only the
                                 ' temp copy is deleted.
