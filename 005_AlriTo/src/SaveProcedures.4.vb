@@ -140,7 +140,7 @@ Partial Module SaveProcedures
                                 ' members of a clashing pair are flagged, so neither keeps the
                                 ' bare name.
                                 For k = 0 To nAtts - 1
-                                    If .MyAttachments(k).Status = M2F_Attachment.AttachmentSaveIO.IOWant Then
+                                    If .MyAttachments(k) IsNot Nothing AndAlso .MyAttachments(k).Status = M2F_Attachment.AttachmentSaveIO.IOWant Then
                                         If k <> i Then
                                             If StrComp(.MyAttachments(k).Filename, .MyAttachments(i).Filename, CompareMethod.Text) = 0 Then
                                                 .MyAttachments(k).DoubleOccurrence = True
@@ -209,7 +209,7 @@ Partial Module SaveProcedures
                                 If Len(.MyAttachments(i).Filename) - Len(GetExtension(.MyAttachments(i).Filename)) > FNbase Then
                                     j = InStr(.MyAttachments(i).Filename, .Settings.SignOpen & "A")
                                     If j > 0 Then
-                                        .MyAttachments(i).Filename = Left(.MyAttachments(i).Filename, Len(.MyAttachments(i).Filename) - FNbase + Len(GetExtension(.MyAttachments(i).Filename))) & Mid(.MyAttachments(i).Filename, j)
+                                        .MyAttachments(i).Filename = Left(.MyAttachments(i).Filename, Math.Max(0, FNbase - Len(.MyAttachments(i).Filename) + Len(GetExtension(.MyAttachments(i).Filename)) + j - 1)) & Mid(.MyAttachments(i).Filename, j)
                                     End If
                                 End If
                                 extN += 1
@@ -437,14 +437,14 @@ Partial Module SaveProcedures
                 AddInCode.x0303(EMail, "7")
 
                 'Replaced zip attachment
-                For i = .MyAttachments.Count - 1 To 0 Step -1
+                For i = nAtts - 1 To 0 Step -1
                     If .MyAttachments(i) IsNot Nothing AndAlso .MyAttachments(i).RenameToZip <> "" Then
                         If Not File.Exists(.MyAttachments(i).RenameToZip) Then
                             PublicValues.x0187("Attachment '" & .MyAttachments(i).RenameToZip & "' not found!", "")
                         Else
                             Try
-                                .oRDOMail.Attachments.Item(i + 1).Delete()
                                 .oRDOMail.Attachments.Add(.MyAttachments(i).RenameToZip)
+                                .oRDOMail.Attachments.Item(i + 1).Delete()
                             Catch ex As Exception
                                 PublicValues.x0187("Replace Attachment '" & .MyAttachments(i).RenameToZip & "' with zip!", "")
                             End Try
@@ -667,7 +667,7 @@ Partial Module SaveProcedures
                                             If blnShow Then
                                                 ' Cancel clears blnShow and silences the boxes for
                                                 ' every later call.
-                                                blnShow = Not (MsgBox(msgtext & vbCrLf & vbCrLf & fullPathAndName, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "MailToFile") = MsgBoxResult.Cancel)
+                                                blnShow = Not (MsgBox(msgtext & vbCrLf & vbCrLf & fullPathAndName, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, "MailToFile") = MsgBoxResult.Cancel)
                                             End If
                                         End If
                                     Else
