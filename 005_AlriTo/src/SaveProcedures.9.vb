@@ -358,7 +358,7 @@ Failure:
             End If
             Dim NewName As String = Left(FullName, FullName.Length - "msg".Length) & "msg"
             x0190("NewName", NewName)
-            If RenameOnly Then Return NewName
+            If RenameOnly Then FullName = NewName : Return True
             ' An existing .msg counts as success without moving anything, and FullName keeps its
             ' .m2f name.
             If File.Exists(NewName) Then
