@@ -112,6 +112,7 @@ Partial Module SaveProcedures
                 End If
                 MerkerHash = MerkerHash & "7"
                 pManualSave = True
+                Try
                 LogMailInfo(Mail)
                 MerkerHash = MerkerHash & "8"
                 Dim SaveInfo As Object = Nothing
@@ -124,7 +125,9 @@ Partial Module SaveProcedures
                 End If
 
                 LogRecipients(Mail, " 3")
+                Finally
                 pManualSave = False
+                End Try
             End If
             Return Result
         Catch ex As Exception
