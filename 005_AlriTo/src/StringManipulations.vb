@@ -128,10 +128,10 @@ Friend Module StringManipulations
         Dim LineCount As Integer
         If Len(Source) Mod Length <> 0 Then NewLen += 1
 
-        ' With MaxLines 2, Length 3 and 10 characters, NewLen becomes 3 and Source is cut to 9
-        ' characters, giving three full pieces.
-        If MaxLines > 0 AndAlso MaxLines < NewLen + 1 Then
-            NewLen = MaxLines + 1
+        ' With MaxLines 2, Length 3 and 10 characters, NewLen becomes 2 and Source is cut to 6
+        ' characters, giving two full pieces.
+        If MaxLines > 0 AndAlso MaxLines < NewLen Then
+            NewLen = MaxLines
             Source = Left$(Source, NewLen * Length)
         End If
         If NewLen = 0 Then
@@ -661,6 +661,8 @@ Friend Module StringManipulations
             'If the path is an https address, do the same as above
             If sx.Length > "https://".Length Then
                 sx = M2FLib.GoodPath(sx, False, "\")
+                ' Only an https address has a scheme to skip; any other path is shown whole.
+                If Not sx.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then Return sx
 
                 DirSep = "/"
                 p1 = "https://"
