@@ -11,7 +11,7 @@ Friend Module TimeChange
     '
     Private Function VoorloopVullen(ByRef InputVariant As Object, ByRef InvulChar As Integer, ByRef TotaalChar As Integer) As String
         Dim TotInputVariant As Object
-        TotInputVariant = InputVariant
+        TotInputVariant = CStr(InputVariant)
         Do While Len(TotInputVariant) < TotaalChar
             TotInputVariant = InvulChar & TotInputVariant
         Loop
