@@ -39,7 +39,7 @@ Module WindowAPICalls
     Private Declare Function SetParent Lib "user32" (ByVal hWndChild As Integer, ByVal hWndNewParent As Integer) As Integer
     Private Declare Function DestroyWindow Lib "user32" (ByVal hWnd As Integer) As Integer
     Private Declare Function CloseWindow Lib "user32" (ByVal hWnd As IntPtr) As Boolean
-    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
+    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Declare Function GetCurrentProcess Lib "kernel32" () As Integer
     Private Declare Function SetWindowLong Lib "user32" Alias "SetWindowLongA" (ByVal hWnd As Integer, ByVal nIndex As Integer, ByVal dwNewLong As Integer) As Integer
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hWnd As Integer, ByVal nIndex As Integer) As Integer
@@ -57,11 +57,11 @@ Module WindowAPICalls
     End Function
 
     <DllImport("user32")>
-    Public Function GetWindowText(ByVal hWnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
+    Public Function GetWindowText(ByVal hWnd As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpString As String, ByVal cch As Integer) As Integer
     End Function
 
     <DllImport("Kernel32.dll", EntryPoint:="FormatMessageW", CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.StdCall)>
-    Public Function FormatMessage(ByVal dwFlags As Integer, ByRef lpSource As IntPtr, ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, ByRef lpBuffer As String, ByVal nSize As Integer, ByRef Arguments As IntPtr) As Integer
+    Public Function FormatMessage(ByVal dwFlags As Integer, ByRef lpSource As IntPtr, ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpBuffer As String, ByVal nSize As Integer, ByRef Arguments As IntPtr) As Integer
     End Function
 
     Private Declare Function GetLastError Lib "kernel32" () As Integer
@@ -123,7 +123,7 @@ Module WindowAPICalls
             ' terminator.
             sCurCaption = sCurCaption.PadRight(APIs.GetWindowTextLength(lngHwnd) + 1, vbNullChar)
             GetWindowText(lngHwnd, sCurCaption, Len(sCurCaption))
-            sCurCaption = CInt(sCurCaption.Length - 1)
+            sCurCaption = sCurCaption.Split(vbNullChar)(0)
             If InStr(1, sCurCaption, sCaption) > 0 Then
                 GetHandleFromPartialCaption = True
                 lWnd = lngHwnd
@@ -753,7 +753,7 @@ errhandler:
         AppParam = IntPtr.Zero                                  'no message source
         ' GetLastError is read first, before any other API call can overwrite it. The message is
         ' written into a 200-character buffer.
-        erNum = GetLastError()                                  'get the error we caused...
+        erNum = Marshal.GetLastWin32Error()                     'get the error we caused...
         MsgId = erNum                                           'I wonder what that var is for...
         LangId = LANG_NEUTRAL                                   'up to the system to pick a language
         Params = IntPtr.Zero                                    'we didn't mess with these
