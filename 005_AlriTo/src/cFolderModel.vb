@@ -24,6 +24,9 @@ Public Class cFolderModel
         End Get
         Set(value As String)
             cFolderDateTime = New DateTime(31241844000000000)
+            Files.Clear()
+            FilteredFiles.Clear()
+            Folders.Clear()
             If EF().IsAFolder(value) Then
                 Dim tmp() As String
                 Dim i As Short
