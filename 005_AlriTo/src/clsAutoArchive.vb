@@ -245,8 +245,8 @@ Public Class clsAutoArchive
                     .RuleDocFolder = CStr(ArchiveRule.Cells.Item(2).FormattedValue)
                     .RuleDocName = CStr(ArchiveRule.Cells.Item(3).FormattedValue)
                     .ScheduledDayTime = CStr(ArchiveRule.Cells.Item(4).FormattedValue)
-                    ' The text is captured before editing so it can be found and replaced in
-                    ' m_ArchiveRules afterwards.
+                    ' The text is captured before editing so a change can be detected
+                    ' afterwards.
                     CurrentRule = AutoArchive.x0533(ArchiveRule)
                 End If
                 .ShowDialog(frmAutoArchive)
@@ -261,7 +261,7 @@ Public Class clsAutoArchive
                     Else
                         CType(dgvRules.SelectedRows(0), DataGridViewRow).SetValues(Row)
                         If CurrentRule <> NewRule Then
-                            m_ArchiveRules = m_ArchiveRules.Replace(CurrentRule, NewRule)
+                            m_ArchiveRules = RulesFromGrid()
                         End If
                     End If
                 End If
@@ -354,7 +354,7 @@ Public Class clsAutoArchive
                 ArchiveExecuted = Now.Day.ToString("00") & "".PadRight(100, "0")
             End If
             If ArchiveExecuted.Length <> 102 Then
-                ArchiveExecuted = ArchiveExecuted.PadRight(100, "0")
+                ArchiveExecuted = ArchiveExecuted.PadRight(102, "0").Substring(0, 102)
             End If
             For Each Rule As DataGridViewRow In dgvRules.SelectedRows
                 DeletedRule = AutoArchive.x0533(Rule)
@@ -363,14 +363,9 @@ Public Class clsAutoArchive
                 ' the grid.
                 dgvRules.Rows.Remove(Rule)
                 If m_ArchiveRules <> "" Then
-                    ' The last rule has no trailing "|", so it is removed bare. Any other rule is
-                    ' removed together with its following separator, so no empty entry is left
-                    ' behind.
-                    If m_ArchiveRules.ToLower.EndsWith(DeletedRule.ToLower) Then
-                        m_ArchiveRules = m_ArchiveRules.Replace(DeletedRule, "")
-                    Else
-                        m_ArchiveRules = m_ArchiveRules.Replace(DeletedRule & "|", "")
-                    End If
+                    ' The saved rules are rebuilt from the remaining grid rows, so no empty entry
+                    ' is left behind.
+                    m_ArchiveRules = RulesFromGrid()
                 End If
                 ' AA_Executed holds a two-digit day followed by one flag per rule position.
                 ' Dropping the character at RuleNumber + 2 shifts later flags down one place, and
@@ -411,6 +406,14 @@ Public Class clsAutoArchive
         btnRulesRemoveAll.Enabled = HasRules
         btnArchiveSelected.Enabled = HasRules
     End Sub
+
+    Private Function RulesFromGrid() As String
+        Dim Rules As New List(Of String)
+        For Each GridRow As DataGridViewRow In dgvRules.Rows
+            If Not GridRow.IsNewRow Then Rules.Add(AutoArchive.x0533(GridRow))
+        Next
+        Return String.Join("|", Rules.ToArray())
+    End Function
 
     Private Sub dgvRules_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvRules.CellDoubleClick
         ' The handler ignores its arguments, and it edits the selected row rather than the row
