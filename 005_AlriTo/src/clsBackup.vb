@@ -141,7 +141,7 @@ Public Class clsBackup
         Dim Question As MsgBoxResult
         Dim Answer As MsgBoxResult
         Dim shellReturn As Integer
-        Const codeSave As String = "reg export HKCU\Software\MailToFile "
+        Const codeSave As String = "reg export ""HKCU\Software\MailToFile"" "
 
         Try
             ' Both results are cleared, so ErrorMsg and Statistics describe only the latest button
@@ -155,15 +155,15 @@ Public Class clsBackup
 
             ' alte Sicherung umbenennen mit Zeitstempel (wenn erzeugt, ist Sicherung immer aktuell
             If FileIO.FileSystem.FileExists(bckupFilePath & bckupFileName) Then
-                ' RenameFile takes a bare name, so the renamed copy stays in the same folder. "hh"
-                ' is the 12-hour clock with no AM/PM marker, so 14:05:09 becomes _020509. If a
+                ' RenameFile takes a bare name, so the renamed copy stays in the same folder. "HH"
+                ' is the 24-hour clock, so 14:05:09 becomes _140509. If a
                 ' file with that name already exists, the rename throws, the catch below reports
                 ' it, and no export runs.
-                FileIO.FileSystem.RenameFile(bckupFilePath & bckupFileName, "m2fbackup" & Format(Now(), "_yyyyMMdd_hhmmss") & ".reg")
+                FileIO.FileSystem.RenameFile(bckupFilePath & bckupFileName, "m2fbackup" & Format(Now(), "_yyyyMMdd_HHmmss") & ".reg")
             End If
 
             ' Registry-Teilbaum HKCU\Software\MailToFile sichern
-            shellReturn = Shell(codeSave & """" & bckupFilePath & bckupFileName & """", vbHide, True)
+            shellReturn = RunHidden(codeSave & """" & bckupFilePath & bckupFileName & """")
 
             ' An exit code of 0 means reg.exe succeeded. Any other code is a failure.
             If shellReturn = 0 Then
@@ -204,7 +204,7 @@ Public Class clsBackup
             If Question = MsgBoxResult.No Then Return 'Button 1  "NO"
 
             'Sicherungsdatei zurücklesen
-            shellReturn = Shell(codeRestore & """" & bckupFilePath & bckupFileName & """", vbHide, True)
+            shellReturn = RunHidden(codeRestore & """" & bckupFilePath & bckupFileName & """")
 
             If shellReturn = 0 Then
                 Answer = MsgBox(m_resSuccess & vbNewLine & vbNewLine & bckupFilePath & bckupFileName, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "MailToFile")
@@ -224,6 +224,20 @@ Public Class clsBackup
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         Me.Close()
     End Sub
+
+    ' Runs a command line hidden, waits for it to finish and returns its exit code.
+    ' Under Mono an unquoted backslash in the arguments is an escape, so the key is quoted.
+    Private Function RunHidden(ByVal commandLine As String) As Integer
+        Dim idx As Integer = commandLine.IndexOf(" "c)
+        Dim psi As New ProcessStartInfo(commandLine.Substring(0, idx), commandLine.Substring(idx + 1))
+        psi.UseShellExecute = False
+        psi.CreateNoWindow = True
+        psi.WindowStyle = ProcessWindowStyle.Hidden
+        Using p As Process = Process.Start(psi)
+            p.WaitForExit()
+            Return p.ExitCode
+        End Using
+    End Function
 
     ''' <summary>
     ''' Creates an Outlook.Application to read the Office UI language. The result looks like
