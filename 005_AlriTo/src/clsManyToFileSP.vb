@@ -403,6 +403,7 @@ Public Class clsManyToFileSP
         Catch ex As Exception
             ' After an exception the dialog stays open and OK remains False.
             m_ErrorMsg = "btnOK_Click (f=" & f & "): " & ex.Message
+            MsgBox(m_ErrorMsg, MsgBoxStyle.Critical, "MailToFile")
         End Try
 
     End Sub
