@@ -858,9 +858,9 @@ Public Class clsOptions
                 End If
             End If
 
-            ' Path 3 is checked even when disabled. Text starting with "https" skips the path
+            ' Path 3 is checked only when enabled. Text starting with "https" skips the path
             ' check.
-            If Me.txtSavePath3.Text <> "" Then
+            If Me.txtSavePath3.Enabled AndAlso Me.txtSavePath3.Text <> "" Then
                 If Not Me.txtSavePath3.Text.StartsWith("https") Then
                     csTempPath = M2FLib.ResolvePath(Me.txtSavePath3.Text)
                     bCheckSECR = False
