@@ -12,9 +12,8 @@ Public Class clsStatusScreen
 
         ' Voeg initialisatiecode toe na de aanroep van InitializeComponent
         m_Activated = False
-        ' Places Cancel 12 pixels from the right and bottom of the outer form size; a width of 666
-        ' and a button width of 70 give X = 584.
-        btnCancel.Location = New Point(Me.Width - btnCancel.Width - 12, Me.Height - btnCancel.Height - 12)
+        ' Places Cancel 12 pixels from the right and bottom of the client area.
+        btnCancel.Location = New Point(Me.ClientSize.Width - btnCancel.Width - 12, Me.ClientSize.Height - btnCancel.Height - 12)
 
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -61,10 +60,8 @@ Public Class clsStatusScreen
 
             ' Zet Statusscherm voor grote vensters
             If (Not m_Activated) Then
-                ' m_Activated is set even when StatusToForeground skipped, so only the first
-                ' visible update can bring the window forward.
+                ' StatusToForeground sets m_Activated once it has brought the window forward.
                 StatusToForeground()
-                m_Activated = True
             End If
 
             ' The ampersand is interpreted in the text.
@@ -100,6 +97,7 @@ Public Class clsStatusScreen
         m_CancelSaving = False
     End Sub
     Public Sub StatusToForeground()
+        On Error Resume Next ' outside Windows the window call throws; the flag is set all the same
         ' CLng rounds, so about 1.5 seconds must pass since construction: 1.4 gives 1, 1.6 gives
         ' 2.
         If CLng((Now() - m_StatusUpdatedDateTime).TotalSeconds) > 1 Then
