@@ -39,6 +39,11 @@ Public Class frmDragDrop
 
     Private m_BrowseFolderCaption As String = "Please select a directory"
 
+    ''' <summary>
+    ''' The font most recently created for lblProgress by ShowError or ShowText.
+    ''' </summary>
+    Private m_StatusFont As Font = Nothing
+
     Private m_InitialX As Integer = 0
     Private m_InitialY As Integer = 0
 
@@ -358,6 +363,8 @@ Public Class frmDragDrop
                 .ForeColor = Color.Red
                 .Text = ErrorMsg
             End With
+            If m_StatusFont IsNot Nothing Then m_StatusFont.Dispose()
+            m_StatusFont = fNormal
             PublicValues.x0189("DragDrop: (Error) " + ErrorMsg, CLogger.LogCommandType.StandardLog_Command)
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "ShowError")
@@ -373,6 +380,8 @@ Public Class frmDragDrop
                 .ForeColor = Color.Black
                 .Text = msg
             End With
+            If m_StatusFont IsNot Nothing Then m_StatusFont.Dispose()
+            m_StatusFont = fNormal
         Catch ex As Exception
             PublicValues.x0187(ex.Message, "ShowText")
         End Try
@@ -571,6 +580,7 @@ Public Class frmDragDrop
                         PublicValues.x0190("Phase2Result", phase2Result.ToString)
                     Else
                         PublicValues.x0187("EMail.Make error!!", "")
+                        phase2Result = True
                         secondError = True
                     End If
 
