@@ -112,31 +112,36 @@ Module modRegistryNew
             Select Case hive
                 Case RegistryHive.ClassesRoot
                     If subKeyPath <> "" Then
-                        My.Computer.Registry.ClassesRoot.CreateSubKey(subKeyPath)
+                        Using createdKey As RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(subKeyPath)
+                        End Using
                     End If
                     Return "HKEY_CLASSES_ROOT"
 
                 Case RegistryHive.CurrentConfig
                     If subKeyPath <> "" Then
-                        My.Computer.Registry.CurrentConfig.CreateSubKey(subKeyPath)
+                        Using createdKey As RegistryKey = My.Computer.Registry.CurrentConfig.CreateSubKey(subKeyPath)
+                        End Using
                     End If
                     Return "HKEY_CURRENT_CONFIG"
 
                 Case RegistryHive.CurrentUser
                     If subKeyPath <> "" Then
-                        My.Computer.Registry.CurrentUser.CreateSubKey(subKeyPath)
+                        Using createdKey As RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(subKeyPath)
+                        End Using
                     End If
                     Return "HKEY_CURRENT_USER"
 
                 Case RegistryHive.LocalMachine
                     If subKeyPath <> "" Then
-                        My.Computer.Registry.LocalMachine.CreateSubKey(subKeyPath)
+                        Using createdKey As RegistryKey = My.Computer.Registry.LocalMachine.CreateSubKey(subKeyPath)
+                        End Using
                     End If
                     Return "HKEY_LOCAL_MACHINE"
 
                 Case RegistryHive.Users
                     If subKeyPath <> "" Then
-                        My.Computer.Registry.Users.CreateSubKey(subKeyPath)
+                        Using createdKey As RegistryKey = My.Computer.Registry.Users.CreateSubKey(subKeyPath)
+                        End Using
                     End If
                     Return "HKEY_USERS"
                 Case Else
