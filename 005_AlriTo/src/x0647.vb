@@ -863,6 +863,7 @@ Friend Class x0647
         ' line shows where the handler left. For example "acd" means the mail had the same entry
         ' ID as the last prompt. Upper-case letters mark caught exceptions.
         Dim t As String = "a"
+        Dim OwnsBusy As Boolean = False
         Try
             x0188("ChangeItem_PropertyChange [" & Name & "]", True)
 
@@ -872,7 +873,7 @@ Friend Class x0647
             x0190("ChangeItem.SenderName", ChangeItem.MySenderName)
             x0190("ChangeItem.subject", ChangeItem.MySubject)
             If m_BusyPropertyChange Then t &= "b" : x0189("ALREADY BUSY!") : Exit Sub
-            m_BusyPropertyChange = True
+            m_BusyPropertyChange = True : OwnsBusy = True
             If m_CI_EntryID <> "" Then
                 t &= "c"
                 If m_CI_EntryID = m_EntryID Then t &= "d" : x0189("(CI_EntryID = m_EntryID = " & m_EntryID & ")") : Exit Sub
@@ -888,7 +889,7 @@ Friend Class x0647
                     t &= "f"
                     If M2FLib.InspectorStopwatch().Elapsed() < Cyfer Then
                         t &= "g"
-                        UnreadMailsAdd(m_EntryID)
+                        UnreadMailsAdd(ChangeItem.OLMail.EntryID)
                         x0189("(Inspector opened)")
                         Exit Sub
                     End If
@@ -990,7 +991,7 @@ Friend Class x0647
             MsgBox(ErNr.ToString & ": " & ex.Message, MsgBoxStyle.Critical, "MailToFile")
             x0187(ex.Message)
         Finally
-            m_BusyPropertyChange = False
+            If OwnsBusy Then m_BusyPropertyChange = False
             x0188("ChangeItem_PropertyChange [" & Name & "] (f=" & t & ")", False)
         End Try
 
