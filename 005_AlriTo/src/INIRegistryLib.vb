@@ -113,10 +113,11 @@ Module INIRegistryLib
 
             ' The key is opened for read-write, so a key that exists but cannot be opened this way
             ' also gives False.
-            Dim KeyM2FRegKey = Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey, ""), RegistryKeyPermissionCheck.ReadWriteSubTree)
-            If KeyM2FRegKey Is Nothing Then Return False
+            Using KeyM2FRegKey = Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey, ""), RegistryKeyPermissionCheck.ReadWriteSubTree)
+                If KeyM2FRegKey Is Nothing Then Return False
 
-            Return KeyM2FRegKey.ValueCount > 0
+                Return KeyM2FRegKey.ValueCount > 0
+            End Using
 
         Catch
             Return False
@@ -256,9 +257,9 @@ Module INIRegistryLib
         Try
             M2FRegKey = Registry.CurrentUser.OpenSubKey(GetSubKey(RegKey, ""), RegistryKeyPermissionCheck.ReadWriteSubTree)
 
-            ' "-x" marks a missing value. DeleteValue without a second argument throws when the
-            ' value does not exist, so the check comes first. Any other error is ignored.
-            If M2FRegKey IsNot Nothing AndAlso M2FRegKey.GetValue(ValueName, "-x") <> "-x" Then M2FRegKey.DeleteValue(ValueName)
+            ' DeleteValue without a second argument throws when the value does not exist, so the
+            ' check comes first. Any other error is ignored.
+            If M2FRegKey IsNot Nothing AndAlso M2FRegKey.GetValue(ValueName) IsNot Nothing Then M2FRegKey.DeleteValue(ValueName)
 
         Catch
             ' continue
