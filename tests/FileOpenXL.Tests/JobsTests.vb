@@ -416,6 +416,23 @@ Public Class JobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WithTheDBRefColumnOffTheSixColumnsKeepTheirOrderAndWidths()
+        Dim Settings As String = "Software\FileOpen\USER_SETTINGS"
+        Dim ColDBRef As Object = Registry.CurrentUser.OpenSubKey(Settings)?.GetValue("ColDBRef")
+        Registry.CurrentUser.CreateSubKey(Settings).SetValue("ColDBRef", "False")
+        Try
+            KeptAcrossStarts()
+        Finally
+            Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey(Settings)
+                For Each Name As String In {"StartupScreen", "FormWidth", "FormHeight", "ColWidth", "ColDisplay", "TreeWidth", "GridHeight", "ColDBRef"}
+                    Key.DeleteValue(Name, False)
+                Next
+                If ColDBRef IsNot Nothing Then Key.SetValue("ColDBRef", ColDBRef)
+            End Using
+        End Try
+    End Sub
+
     Private Sub KeptAcrossStarts()
         Screen.Close()
         Dim First As MainScreen = FileOpenXL.My.MyProject.Forms.MainScreen
