@@ -332,6 +332,22 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub ARenamedMailKeepsItsNewNameWhenItsFolderIsOpenedAgain()
+        WriteMsg(Plain, "Note [N1].msg", New Mail With {.Subject = "Note", .From = "a@example.org", .To = "b@example.org"})
+        Open(Plain)
+        SelectRow("Note")
+        Using D As New Dialogs(Screen, Sub(f)
+                                          DirectCast(f, TitleForm).txtSubject.Text = "Memo"
+                                          f.DialogResult = DialogResult.OK
+                                      End Sub, Dialogs.Reply(DialogResult.OK))
+            Handler("tsmiRename_Click")
+        End Using
+        Open(Target)
+        Open(Plain)
+        Assert.Equal({Plain & "\Memo[N1].msg"}, Screen.dgvMsgData.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("mi_MsgFile").Value)))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesTheFileTheRowAndTheIndexEntry()
         SelectRow("Report 2")
         Using D As New Dialogs(Screen, Dialogs.Reply(DialogResult.Yes))
