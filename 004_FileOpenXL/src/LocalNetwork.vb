@@ -107,11 +107,11 @@ Module LocalNetwork
             tqs = GetDir(Environment.GetFolderPath(Environment.SpecialFolder.System), True)
             tqs = tqs + "net.exe use " & driveLetter & ": " & mapping
             Logger.Log("EXECUTING: " & tqs)
-            ' Shell starts net.exe without waiting. The command is re-run up to five times with
-            ' 100 ms pauses and stops early once the drive letter appears. DoEvents keeps the form
-            ' responsive.
+            ' Shell starts net.exe without waiting. The command is run once and checked every
+            ' 100 ms, at least five times and while net.exe still runs (at most 30 s), and stops
+            ' early once the drive letter appears. DoEvents keeps the form responsive.
             Do
-                prt = Shell(tqs, AppWinStyle.Hide)
+                If cnt = 0 Then prt = Shell(tqs, AppWinStyle.Hide)
                 If prt <> 0 Then
                     Application.DoEvents()
                     If LogicalDriveExists(driveLetter) Then Exit Do
@@ -120,13 +120,13 @@ Module LocalNetwork
                 Threading.Thread.Sleep(100)
                 Application.DoEvents()
                 cnt += 1
-            Loop Until cnt = 5
+            Loop Until cnt = 300 OrElse (cnt >= 5 AndAlso Not Process.GetProcesses().Any(Function(p) p.Id = CInt(prt)))
             Logger.Value("TaskID", prt.ToString)
             Logger.Value("loops", (cnt + 1).ToString)
             Logger.Value("Directory.Exists(" & PathName.Substring(0, 3).ToString & ")", Directory.Exists(PathName.Substring(0, 3)).ToString)
             Logger.Value("Drive.Exists(" & PathName.Substring(0, 1).ToString & ")", LogicalDriveExists(PathName.Substring(0, 1)).ToString)
 
-            ' True only means the last net.exe was started. The drive may still be missing.
+            ' True only means net.exe was started. The drive may still be missing.
             Return prt <> 0
 
         Catch ex As Exception
