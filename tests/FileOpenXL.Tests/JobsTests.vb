@@ -29,7 +29,7 @@ Public Class JobsTests
         Application.DoEvents()
         Dim Mails As New List(Of KeyValuePair(Of String, Mail)) From {
             Pair("Report 1 [R1].msg", New Mail With {.Subject = "Report 1", .From = "anna@example.org", .To = "bob@example.org", .Body = "Budget figures for March", .MailID = "2024-03-01 10.00.00 R1"}),
-            Pair("Report 2 [R2].msg", New Mail With {.Subject = "Report 2", .From = "bob@example.org", .To = "anna@example.org", .Body = "Holiday plans and budget", .MailID = "2024-04-10 10.00.00 R2", .InOut = "Out", .Attachments = "plan.pdf"}),
+            Pair("Report 2 [R2].msg", New Mail With {.Subject = "Report 2", .From = "bob@example.org", .To = "anna@example.org", .Body = "Holiday plans and budget", .MailID = "2024-04-10 10.00.00 R2", .InOut = "Out", .Attachments = "plan.pdf", .Ref = "D2"}),
             Pair("Report 3 [R3].msg", New Mail With {.Subject = "Report 3", .From = "carl@example.net", .To = "anna@example.org", .CC = "dora@example.org", .Body = "Meeting notes", .MailID = "2024-05-20 10.00.00 R3", .Attachments = "notes.docx;photo.jpg"})}
         For Each M In Mails
             WriteMsg(Folder, M.Key, M.Value)
@@ -345,6 +345,19 @@ Public Class JobsTests
         Open(Target)
         Open(Plain)
         Assert.Equal({Plain & "\Memo[N1].msg"}, Screen.dgvMsgData.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("mi_MsgFile").Value)))
+    End Sub
+
+    <Fact>
+    Public Sub RenameOfAMailWithADatabaseReferenceKeepsTheEndOfItsName()
+        ' Report 2 carries a database reference, and its file name has no " Ref " part.
+        SelectRow("Report 2")
+        Using D As New Dialogs(Screen, Sub(f)
+                                          DirectCast(f, TitleForm).txtSubject.Text = "Holiday March"
+                                          f.DialogResult = DialogResult.OK
+                                      End Sub, Dialogs.Reply(DialogResult.OK))
+            Handler("tsmiRename_Click")
+        End Using
+        Assert.Equal(Folder & "\Holiday March[R2].msg", CStr(Screen.dgvMsgData.SelectedRows(0).Cells("mi_MsgFile").Value))
     End Sub
 
     <Fact>
