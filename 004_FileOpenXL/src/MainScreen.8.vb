@@ -223,6 +223,7 @@ Partial Public Class MainScreen
 
         Dim CurCult As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Logger.Log("Exporting names to Excel (Extra)")
+        Dim XL_App As Object = Nothing
 
         Try
             If Not INIRegistryLib.ExcelInstalled Then
@@ -234,7 +235,6 @@ Partial Public Class MainScreen
                 _BusyExporting = True
                 Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-                Dim XL_App As Object
                 Dim XL_Books As Object
                 Dim mySheets As Object
                 Dim mySheet As Object
@@ -264,7 +264,7 @@ Partial Public Class MainScreen
 
                 XL_App.Visible = False
                 ' With UserControl True, Excel stays open for the user once this code lets go of
-                ' it; it is made visible only after all rows are written.
+                ' it; it is made visible after all rows are written, or when the export fails.
                 XL_App.UserControl = True
 
                 Focus()
@@ -343,6 +343,12 @@ Partial Public Class MainScreen
             End If
         Catch ex As Exception
             Logger.Error_("tsBtnExcel_Click", ex.Message)
+            If XL_App IsNot Nothing Then
+                Try
+                    XL_App.Visible = True
+                Catch
+                End Try
+            End If
             Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Critical, My.Application.Info.ProductName)
 
