@@ -77,6 +77,17 @@ Public Class StartTests
             Return {state, CType(mail.Parent, OL.MAPIFolder).Name}
         End Function
 
+        ''' <summary>OpenAndSend while auto-archive runs on its own; the box that asks to switch it off is closed.</summary>
+        Public Function SendWhileAutoArchiveRuns() As String()
+            PublicValues.x0658 = True
+            Dim boxes As New Windows.Forms.Timer() With {.Interval = 200}
+            AddHandler boxes.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Where(Function(o) o.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(o) o.Close())
+            boxes.Start()
+            Dim result As String() = OpenAndSend()
+            boxes.Stop()
+            Return result
+        End Function
+
         Public Function Shutdown() As Boolean
             OutlookHost.Program.Shutdown()
             Return PublicValues.x0668 Is Nothing
@@ -126,6 +137,14 @@ Public Class StartTests
         Assert.Contains("START ExtraActiesInsp_Add", log)
         Assert.Matches("END\s+x0261 \(\w+\)", log)
         Assert.Contains("VALUE   Cancel = 'False'", log)
+        File.Delete(session.LogFile)
+    End Sub
+
+    <Fact>
+    Public Sub AMailSentWhileAutoArchiveRunsIsSentUnfiled()
+        Dim session As HostSession = NewSession()
+        Assert.Equal({"wrappers=1/True", "Sent Items"}, session.SendWhileAutoArchiveRuns())
+        Assert.True(session.Shutdown())
         File.Delete(session.LogFile)
     End Sub
 End Class
