@@ -231,7 +231,7 @@ Public Class Jobs12Tests
 
         s = NewSession(dir, {}, "ActieBijSend=True", "DirectSend=True")
         Assert.Equal("Sent Items/False", s.Send("Quote 9", Path.Combine(dir, "Filed")))
-        Assert.Equal("Inbox=0,Drafts=0,Sent Items=1,MailToFile_temp=0,Deleted Items=0", s.Folders())
+        Assert.Equal("Inbox=0,Drafts=0,MailToFile_temp=0,Sent Items=1,Deleted Items=0", s.Folders())
         s.Shutdown()
         Assert.Matches("^Quote 9 \[»anna@example.com\]\[[-0-9 .]+\]\.msg$", Filed(dir))
     End Sub
