@@ -520,6 +520,10 @@ L0:
 
         Catch ex As Exception
             If Not m_ErrorLogManyToF Is Nothing Then
+                Try
+                    m_ErrorLogManyToF.Close()
+                Catch
+                End Try
                 m_ErrorLogManyToF = Nothing
             End If
             m_Overslaan = True
