@@ -255,6 +255,22 @@ Public Class FilingTests
     End Sub
 
     <Fact>
+    Public Sub TheSaveAsDialogsPreselectedFilterKeepsSavingAttachmentsWhenThatIsTheDefault()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Offer", New Date(2026, 3, 4, 10, 20, 0), "prices.txt")
+        ' AttachmentsMeeOpslaan 2: attachments are always saved; the user keeps the filter the dialog offers.
+        Dim session As HostSession = NewSession(mails, "ConfigKey=SaveAs", "AttachmentsMeeOpslaan=2")
+        Assert.Equal("S", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Offer"}, target, False, Nothing))
+        session.Shutdown()
+        Assert.Contains("prices [«anna@example.com][2026-03-04 10.20.00].txt", FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub TheOutboxNothingSelectedAndAnItemThatIsNoMailAreRefused()
         Dim dir As String = TempDir()
         Dim mails As String = Path.Combine(dir, "mails")
