@@ -443,9 +443,9 @@ Partial Public Class MainScreen
                     ' No skips this file and Cancel also stops the remaining files.
                     While deletionOK = False
                         If SelectedRowsCount = 1 Then
-                            Response = MsgBox(My.Resources.Deleting & mS2.Name & My.Resources.NotSuccessful & " " & My.Resources.FileOpened, MsgBoxStyle.RetryCancel + MsgBoxStyle.Critical + MsgBoxStyle.Question, My.Application.Info.ProductName)
+                            Response = MsgBox(My.Resources.Deleting & mS2.Name & My.Resources.NotSuccessful & " " & My.Resources.FileOpened, MsgBoxStyle.RetryCancel + MsgBoxStyle.Critical, My.Application.Info.ProductName)
                         Else
-                            Response = MsgBox(My.Resources.Deleting & mS2.Name & My.Resources.NotSuccessful & " " & My.Resources.FileOpened & vbCrLf & My.Resources.FileOpenedRetry, MsgBoxStyle.Question + MsgBoxStyle.Critical + MsgBoxStyle.YesNoCancel, My.Application.Info.ProductName)
+                            Response = MsgBox(My.Resources.Deleting & mS2.Name & My.Resources.NotSuccessful & " " & My.Resources.FileOpened & vbCrLf & My.Resources.FileOpenedRetry, MsgBoxStyle.Critical + MsgBoxStyle.YesNoCancel, My.Application.Info.ProductName)
                         End If
                         If Response = MsgBoxResult.Cancel Or Response = MsgBoxResult.No Then
                             FilesNotDeleted += 1
