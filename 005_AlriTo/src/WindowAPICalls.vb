@@ -800,7 +800,7 @@ errhandler:
         ExP = FORMAT_MESSAGE_FROM_SYSTEM                        'get the DLL's attention
         AppParam = IntPtr.Zero                                  'no message source
         ' The error code must be read before the message box or any other call changes it.
-        erNum = GetLastError()                                  'get the error
+        erNum = Marshal.GetLastWin32Error()                     'get the error
         MsgId = erNum                                           'Into a message...
         LangId = LANG_NEUTRAL                                   'LangId doesn't matter
         Params = IntPtr.Zero                                    'so it's NEUTRAL
