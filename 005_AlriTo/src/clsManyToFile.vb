@@ -379,8 +379,8 @@ Public Class clsManyToFile
     ''' <summary>
     ''' Each step appends a letter to f, so the logged error shows how far the checks got; for
     ''' example "abcd" means the checks passed and the failure came from isPath. m_OK becomes True
-    ''' only on the success branch, just before Close; any exception leaves it False and is only
-    ''' stored in ErrorMsg, not shown.
+    ''' only on the success branch, just before Close; any exception leaves it False, is stored in
+    ''' ErrorMsg and shown.
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Dim f As String = "a"
@@ -424,6 +424,7 @@ Public Class clsManyToFile
             f += "g"
         Catch ex As Exception
             m_ErrorMsg = "btnOK_Click (f=" & f & "): " & ex.Message
+            MsgBox(m_ErrorMsg, MsgBoxStyle.Critical, "MailToFile")
         End Try
 
     End Sub
