@@ -94,6 +94,8 @@ Public Class AlriToTests
         Assert.Equal("", M2FLib.GetFilePart("Offer.lnk"))
         ' The shortened path keeps the drive and the last folders.
         Assert.Equal("C:\...\Deep\file.msg", StringManipulations.GetShortenedPath("C:\Data\Sub\Deep\file.msg", 2))
+        ' A link of another scheme than https is shown whole.
+        Assert.Equal("http://intranet/a/b/c/d", StringManipulations.GetShortenedPath("http://intranet/a/b/c/d", 4))
     End Sub
 
     <Fact>
