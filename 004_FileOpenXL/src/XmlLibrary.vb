@@ -218,16 +218,18 @@ Module XmlLibrary
             If Not fChanged Then Return True
 
             ' The index is marked Hidden, and creating a file over an existing hidden file fails
-            ' on Windows. The old file is therefore deleted before Create writes the new one.
-            MailIndexInfo.Delete()
-
+            ' on Windows. The new index is therefore written under a temporary name, and the old
+            ' file is deleted only then and replaced by it.
             Dim fileData As Byte() = XDocToByteArray(MailIndexXDoc)
+            Dim TmpInfo As New FileInfo(MailIndexInfo.FullName & ".tmp")
 
-            Using fs As FileStream = MailIndexInfo.Create()
+            Using fs As FileStream = TmpInfo.Create()
                 Using gzs As New GZipStream(fs, CompressionMode.Compress)
                     gzs.Write(fileData, 0, fileData.Length)
                 End Using
             End Using
+            MailIndexInfo.Delete()
+            TmpInfo.MoveTo(MailIndexInfo.FullName)
             MailIndexInfo.Attributes = FileAttributes.Hidden Or FileAttributes.Archive
             MailIndexInfo.LastAccessTime = fLastAccessTime
             MailIndexInfo.LastWriteTime = fLastWriteTime
