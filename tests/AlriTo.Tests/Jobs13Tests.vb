@@ -206,6 +206,23 @@ Public Class Jobs13Tests
             Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").PadRight(4).Substring(2, 2)
         End Function
 
+        ''' <summary>The rules window from the ribbon: the rule of the given row removed, the question answered Yes, then saved and closed.</summary>
+        Public Function RemoveRule(ByVal Row As Integer) As String
+            Dim yes As New Timer() With {.Interval = 200}
+            AddHandler yes.Tick, Sub() Application.OpenForms.OfType(Of Form)().Where(Function(o) o.Visible AndAlso o.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(o) o.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+            yes.Start()
+            Answer(Of clsAutoArchive)(Sub(f)
+                                          f.dgvRules.ClearSelection()
+                                          f.dgvRules.Rows(Row).Selected = True
+                                          f.btnRulesRemove.PerformClick()
+                                          f.btnSaveClose.PerformClick()
+                                      End Sub)
+            ' No reminder shows before this window, so the click goes without Click's closer.
+            OutlookHost.Program.Callback(OutlookHost.Program.RibbonControls(OutlookHost.Program.ExplorerXml).First(Function(c) c.Attribute("id").Value = "M2F_AutoArchive"), "onAction", OutlookHost.Program.App.ActiveExplorer())
+            yes.Stop()
+            Return Setting("AA_Rules")
+        End Function
+
         Public Function Setting(ByVal Name As String) As String
             Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, Name, "")
         End Function
@@ -399,6 +416,18 @@ Public Class Jobs13Tests
         Assert.Equal(root & "\Inbox\Clients*False*" & dir.Replace("/", "\") & "*rules.docx*Always@", rules)
         Assert.Equal("10", flags)
         Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
+    End Sub
+
+    <Fact>
+    Public Sub AutoArchiveRemovesOnlyTheRemovedOneOfTwoLikeRules()
+        Dim dir As String = TempDir()
+        Dim s As Session = NewSession(dir, "AA_Executed=")
+        Dim rule As String = s.StoreRoot() & "\Inbox*False*" & dir & "*rules.docx*Daily@00:00"
+        INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules", rule & "|" & rule)
+        Dim rules As String = s.RemoveRule(1)
+        s.Shutdown()
+        INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Rules")
+        Assert.Equal(rule, rules)
     End Sub
 
     ''' <summary>The rows of the reference database's table, one "field=value;..." line each.</summary>
