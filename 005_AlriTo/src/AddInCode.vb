@@ -71,16 +71,16 @@ Module AddInCode
                     Try
                         If Directory.Exists(oldFolder) Then
                             Directory.Move(oldFolder, newFolder)
-                            x0189("Action from previous Outlook session: old temp folder moved to: " & newFolder)
+                            LogMessage("Action from previous Outlook session: old temp folder moved to: " & newFolder)
                         Else
-                            x0189("Action from previous Outlook session aborted: could not find folder: " & oldFolder & ". Move it manually to: " & newFolder)
+                            LogMessage("Action from previous Outlook session aborted: could not find folder: " & oldFolder & ". Move it manually to: " & newFolder)
                         End If
                         ' The request is cleared after a move and also when the source folder is
                         ' missing, so it is tried only once. It stays set only when Directory.Move
                         ' throws, and is then tried again at the next start.
                         INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MoveOldFolder", "")
                     Catch ex As Exception
-                        x0187(ex.Message, "Trying to move old folder to new location")
+                        LogError(ex.Message, "Trying to move old folder to new location")
                     End Try
                 End If
             End If
@@ -89,12 +89,12 @@ Module AddInCode
             M2FMain.LogDefaultAccount()
             M2FMain.DefaultAccountInfo()
 
-            x0190("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
+            LogValue("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
             x0275()
             If INIRegistryLib.M2FRegHasValues(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO) Then
-                x0189("There ARE keys in EMAIL_INFO")
+                LogMessage("There ARE keys in EMAIL_INFO")
             Else
-                x0189("There are NO keys in EMAIL_INFO")
+                LogMessage("There are NO keys in EMAIL_INFO")
             End If
 
             ' Only explorers with CommandBars are counted. Further down, Cnt = 0 means no main
@@ -102,12 +102,12 @@ Module AddInCode
             ' registration in x0275.
             For i As Integer = 1 To x0747.x0058.Explorers.Count
                 If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
-                    x0189("Found explorer no. " & i.ToString & " [" & x0747.x0058.Explorers(i).Caption & "]")
+                    LogMessage("Found explorer no. " & i.ToString & " [" & x0747.x0058.Explorers(i).Caption & "]")
                     Cnt += 1
                 End If
             Next
 
-            x0190("x0309", Cnt.ToString)
+            LogValue("x0309", Cnt.ToString)
             Update.REGCheckUpdate()
 
             ' When RDO_S is missing and the machine-wide InstallBitness equals x0768, a general
@@ -133,24 +133,24 @@ Module AddInCode
             If Cnt > 0 Then
                 If Update.UpdateChecked = False Then
                     Dim accountInfo As String = M2FMain.DefaultAccountInfo
-                    x0190("Statistics", "True")
+                    LogValue("Statistics", "True")
                     Try
-                        ' x0669 is True only while update info is fetched. Finally clears it even
+                        ' LogMuted is True only while update info is fetched. Finally clears it even
                         ' when the fetch throws, and that exception is dropped.
-                        x0669 = True
+                        LogMuted = True
                         Update.GetUpdateInfo(CurrentAppVersion(), accountInfo)
                         If M2FLib.MailToFileLicense = 4 Or M2FLib.MailToFileLicense = 131072 Or M2FLib.MailToFileLicense = 2 Then
                             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "CheckUpdate", Format(Now, "yyyy") & ((Now.Month + 2) / 3).ToString.Substring(0, 1))
                         End If
                     Catch ex As Exception
                     Finally
-                        x0669 = False
+                        LogMuted = False
                     End Try
                 Else
-                    x0190("Statistics", "False-1")
+                    LogValue("Statistics", "False-1")
                 End If
             Else
-                x0190("Statistics", "False-2")
+                LogValue("Statistics", "False-2")
             End If
 
             Dim inspectorCount As Integer = 0
@@ -160,13 +160,13 @@ Module AddInCode
             For i As Integer = 1 To inspectorCount
                 captions += x0747.GetOLInspectors(False)(i).Caption & ";"
             Next
-            x0190("Inspector Captions", captions)
+            LogValue("Inspector Captions", captions)
 
             If inspectorCount > 0 Then
                 If Cnt = 0 Then
-                    x0189("No Explorer and 1 or more Inspectors! Doubleclicked on msg file")
+                    LogMessage("No Explorer and 1 or more Inspectors! Doubleclicked on msg file")
                 Else
-                    x0189("Inspector during startup, possibly recovering from Outlook crash")
+                    LogMessage("Inspector during startup, possibly recovering from Outlook crash")
                 End If
                 System.Windows.Forms.Application.DoEvents()
                 ' Without an explorer, only the active inspector is registered. Otherwise every
@@ -182,19 +182,19 @@ Module AddInCode
                         With x0747.GetOLInspectors(False)
                             For i As Integer = 1 To inspectorCount
                                 Try
-                                    x0189("x0145. " & i.ToString & " caption: " & .Item(i).Caption)
+                                    LogMessage("x0145. " & i.ToString & " caption: " & .Item(i).Caption)
                                     x0293(.Item(i), 0, Cnt, True)
                                 Catch ex As Exception
-                                    x0187(ex.Message, "Error in inspector " & i.ToString)
+                                    LogError(ex.Message, "Error in inspector " & i.ToString)
                                 End Try
                             Next
                         End With
                     Catch ex As Exception
-                        x0187(ex.Message, "Get inspectors")
+                        LogError(ex.Message, "Get inspectors")
                     End Try
                 End If
             Else
-                x0189("Inspector was started from outside Outlook")
+                LogMessage("Inspector was started from outside Outlook")
             End If
 
             If LanReg.REG.UseDB Then DatabaseController.DBE()
@@ -214,14 +214,14 @@ Module AddInCode
             End If
 
             M2FLib.SetResiliencyEtc()
-            x0189("Resiliency Etc set.")
+            LogMessage("Resiliency Etc set.")
             Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, x0778.x0780)
             If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False, OnlyInitialize:=True)
             x0299()
 
             For i As Integer = 1 To x0747.x0058.Explorers.Count
                 If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
-                    x0189("Adding explorer no. " & i.ToString)
+                    LogMessage("Adding explorer no. " & i.ToString)
                     x0287(x0747.x0058.Explorers(i))
                 End If
             Next
@@ -246,19 +246,19 @@ Module AddInCode
             If x0761 Then
                 MsgBox(LanReg.LAN().ResString(52, ILang.ResStringType.RSConstants, Split(vbCrLf & "%&^" & vbCrLf & vbCrLf, "%&^")), MsgBoxStyle.Information, "MailToFile")
             End If
-            x0190("x0805", x0805)
+            LogValue("x0805", x0805)
 
             ' pINIFile is left empty when mailtofile.ini is not in the add-in folder, so an empty
             ' value means there is no INI file.
             pINIFile = GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True) & "mailtofile.ini"
             Dim iniExists As Boolean = File.Exists(pINIFile)
             If iniExists = False Then pINIFile = ""
-            x0189("mailtofile.ini " & IIf(iniExists, "IS", "is NOT") & " present")
+            LogMessage("mailtofile.ini " & IIf(iniExists, "IS", "is NOT") & " present")
 
             SaveProcedures.MoveAllFromTempToDestination()
-            x0190("DirectSend", pDirectSend.ToString)
+            LogValue("DirectSend", pDirectSend.ToString)
         Catch ex As Exception
-            x0187(ex.Message, "x0273 (user message)")
+            LogError(ex.Message, "x0273 (user message)")
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
@@ -271,12 +271,12 @@ Module AddInCode
             ' any event handlers are registered.
             Dim daysTillExp As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "DaysTillExp", "7"))
             If x0747.x0058.Class <> OlObjectClass.olApplication Then
-                x0187("x0275: Class is not Outlook", "")
+                LogError("x0275: Class is not Outlook", "")
                 MsgBox("Systemerror JU 1784: The add-in was started, but no reference to Outlook was supplied!")
                 Exit Sub
             End If
 
-            x0188("x0275")
+            LogMethod("x0275")
             LanReg.LAN().DetermineLanguage()
 
             'Tell the user the license is about to expire
@@ -332,25 +332,25 @@ Module AddInCode
                 End If
             End If
 
-            x0189("MailToFile is geladen")
+            LogMessage("MailToFile is geladen")
             x0296()
             Try
                 Const settingKey = "x0340"
                 Dim reader As New ReadFolder
                 Dim oneDriveSetting As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, settingKey, "3"))
-                x0190(settingKey, oneDriveSetting.ToString)
+                LogValue(settingKey, oneDriveSetting.ToString)
                 x0751 = reader.getOneDriveFolderPath(oneDriveSetting)
-                x0190("OneDriveFolder", x0751)
+                LogValue("OneDriveFolder", x0751)
             Catch ex As Exception
-                x0187(ex.Message, "ReadFolder class error")
+                LogError(ex.Message, "ReadFolder class error")
             End Try
             Try
                 x0753 = (INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexCentralDB", "").ToLower = "true")
-                x0190("FlexCentralDB", x0753.ToString)
+                LogValue("FlexCentralDB", x0753.ToString)
                 x0754 = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexDBConfigFile", "")
-                x0190("FlexDBConfigFile", x0754)
+                LogValue("FlexDBConfigFile", x0754)
             Catch ex As Exception
-                x0187(ex.Message, "FlexCentralDB error")
+                LogError(ex.Message, "FlexCentralDB error")
             End Try
 
             Dim driveList As List(Of String) = LocalNetwork.DriveList(LanReg.REG.RootKlPr, LanReg.REG.RootCorr, LanReg.REG.RootFldr, LanReg.REG.ShortcutFolder)
@@ -358,21 +358,21 @@ Module AddInCode
 
             If LanReg.REG IsNot Nothing Then
                 x0748 = SaveAsXml()
-                x0189("SaveAsXml = " & x0748.ToString)
+                LogMessage("SaveAsXml = " & x0748.ToString)
                 If x0748 AndAlso GetOLVersionShort() <= 9 Then
                     MsgBox(LanReg.LAN().ResString(93, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "MailToFile")
                     x0748 = False
-                    x0189("SaveAsXml = " & x0748.ToString & " na usermessage")
+                    LogMessage("SaveAsXml = " & x0748.ToString & " na usermessage")
                 End If
             Else
-                x0187("REG Is Nothing", "")
+                LogError("REG Is Nothing", "")
             End If
 
             If pIxtetro Then
                 Dim saveUnreadKey As String = "SaveUnread"
                 If INIRegistryLib.M2FRegSetting(saveUnreadKey) = True Then
                     EventTime = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "EventTime", "100"))
-                    x0190("EventTime", EventTime.ToString)
+                    LogValue("EventTime", EventTime.ToString)
                 End If
             End If
 
@@ -393,21 +393,21 @@ Module AddInCode
             CheckReg_EmailInfo(tempFolder)
 
         Catch ex As Exception
-            x0187("x0275 error: " & ex.Message, ex.HResult)
+            LogError("x0275 error: " & ex.Message, ex.HResult)
         Finally
-            x0188("x0275", False)
+            LogMethod("x0275", False)
         End Try
     End Sub
 
     ''' <remarks>Close stuff</remarks>
     Friend Sub x0276()
         Try
-            If x0668 IsNot Nothing Then x0188("x0276", True)
+            If Logger IsNot Nothing Then LogMethod("x0276", True)
 
             'ONDISCONNECTION
             x0284()
 
-            x0186("x0276")
+            StopLogging("x0276")
         Catch ex As Exception
             'Pas wel op met de aanpassing om bij close te loggen.
             'Als hierna gelogd (en geflusht) moet worden, moeten ook netwerkbestanden nog gesloten
@@ -421,7 +421,7 @@ Module AddInCode
         Try
             StScr.Initialize()
         Catch ex As Exception
-            x0187(ex.Message, "x0279 > StatusScreen.Initialize")
+            LogError(ex.Message, "x0279 > StatusScreen.Initialize")
         End Try
     End Sub
 
@@ -435,14 +435,14 @@ Module AddInCode
     ''' </summary>
     Private Sub Register_Event_Handlers()
         Try
-            x0188("Register_Event_Handlers")
+            LogMethod("Register_Event_Handlers")
             If GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox) Is Nothing Then
-                x0187("GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox) Is Nothing !!", "")
+                LogError("GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox) Is Nothing !!", "")
                 Exit Sub
             End If
 
             If GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox).Items.Count > 0 Then
-                x0189("Outbox.Items.Count>0")
+                LogMessage("Outbox.Items.Count>0")
                 If LanReg.REG.ActionOnSend And x0747.GetOLExplorers(False).Count > 0 Then
                     If Register_M2FTemp(False) Then
                         Register_SentItems_Folder()
@@ -450,14 +450,14 @@ Module AddInCode
                     End If
                 End If
             Else
-                x0189("Outbox.Items.Count=0")
+                LogMessage("Outbox.Items.Count=0")
             End If
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
             ' Runs on every exit path, including the early exit when there is no Outbox.
             x0747.GetOLInspectors(False, True)
-            x0188("Register_Event_Handlers", False)
+            LogMethod("Register_Event_Handlers", False)
         End Try
     End Sub
 
@@ -474,7 +474,7 @@ Module AddInCode
         ' mark failure branches.
         Dim flow As String = "a"
         Try
-            x0188("Register_M2FTemp")
+            LogMethod("Register_M2FTemp")
 
             If pDirectSend Then
                 Return True
@@ -482,7 +482,7 @@ Module AddInCode
                 If pM2FTempRegistered Then Return True
             End If
 
-            x0190("x0345", x0345.ToString)
+            LogValue("x0345", x0345.ToString)
             If x0747.GetOLExplorers(False).Count = 0 Then Return True
             flow += "b"
 
@@ -492,7 +492,7 @@ Module AddInCode
 
             If tempFolder Is Nothing Then
                 flow += "D"
-                x0187("Folder MailToFile_temp not created", "Register_M2FTemp")
+                LogError("Folder MailToFile_temp not created", "Register_M2FTemp")
                 Return False
             End If
 
@@ -502,7 +502,7 @@ Module AddInCode
             ' The stored folder is read back to confirm it was kept. Only then is its Items
             ' collection attached.
             pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
-            x0190("pM2FTempRegistered", pM2FTempRegistered.ToString)
+            LogValue("pM2FTempRegistered", pM2FTempRegistered.ToString)
 
             If pM2FTempRegistered = False Then Return False
 
@@ -512,12 +512,12 @@ Module AddInCode
             x0747.GetOLMailToArchiveItems(, x0747.GetOLMailTempFolder.Items)
             flow += "g"
 
-            x0190("x0747.GetOLMailTempFolder.FolderPath", x0747.GetOLMailTempFolder.FolderPath)
-            x0190("x0644.Count", x0747.GetOLMailToArchiveItems.Count)
+            LogValue("x0747.GetOLMailTempFolder.FolderPath", x0747.GetOLMailTempFolder.FolderPath)
+            LogValue("x0644.Count", x0747.GetOLMailToArchiveItems.Count)
             For i As Integer = 1 To x0747.GetOLMailToArchiveItems.Count
                 Try
                     flow += "1"
-                    x0190("OLMailToArchiveItem(" & i.ToString & ").Subject", x0747.GetOLMailToArchiveItems.Item(i).Subject)
+                    LogValue("OLMailToArchiveItem(" & i.ToString & ").Subject", x0747.GetOLMailToArchiveItems.Item(i).Subject)
                 Catch ex As Exception
                     flow += "2"
                 End Try
@@ -531,12 +531,12 @@ Module AddInCode
             If x0345 Then
                 flow += "H"
                 MsgBox(LanReg.LAN().ResString(27, ILang.ResStringType.RSCommon), MsgBoxStyle.Exclamation, "MailToFile")
-                x0189("User message:  " & LanReg.LAN().ResString(27, ILang.ResStringType.RSCommon))
+                LogMessage("User message:  " & LanReg.LAN().ResString(27, ILang.ResStringType.RSCommon))
             End If
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
-            x0188("Register_M2FTemp (" & flow & ")", False)
+            LogMethod("Register_M2FTemp (" & flow & ")", False)
         End Try
     End Function
 
@@ -557,9 +557,9 @@ Module AddInCode
 
             Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail, varStoreID)
             x0747.GetOLSentItems(, sentFolder.Items)
-            x0190("Registered SentItems folder", sentFolder.FolderPath)
+            LogValue("Registered SentItems folder", sentFolder.FolderPath)
         Catch ex As Exception
-            x0187(ex.Message, "Register_SentItems_Folder")
+            LogError(ex.Message, "Register_SentItems_Folder")
         End Try
     End Sub
 
@@ -570,10 +570,10 @@ Module AddInCode
     Friend Sub x0281(ByRef x0348 As MAPIFolder, Optional x0349 As Boolean = False, Optional x0350 As Boolean = True, Optional ByVal x0351 As Boolean = False)
         Dim currentItem As Object = Nothing
         Try
-            x0188("x0281")
+            LogMethod("x0281")
 
             If x0348 Is Nothing Then
-                x0189("No folder present to process", CLogger.LogCommandType.ValueTrace_Command)
+                LogMessage("No folder present to process", CLogger.LogCommandType.ValueTrace_Command)
                 Exit Sub
             End If
 
@@ -584,7 +584,7 @@ Module AddInCode
 
             Do
                 itemCount = x0348.Items.Count
-                x0190("Loop " & loopCount.ToString & " - x0281->x0348.Items.Count", itemCount.ToString)
+                LogValue("Loop " & loopCount.ToString & " - x0281->x0348.Items.Count", itemCount.ToString)
 
                 ' Walks the items from last to first because x0253 may remove an item from the
                 ' folder, and that would shift the indexes of the items after it.
@@ -610,10 +610,10 @@ Module AddInCode
             Loop While loopCount <= CInt(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "MaxProcess", "10"))
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
             If currentItem IsNot Nothing Then currentItem = Nothing
-            x0188("x0281", False)
+            LogMethod("x0281", False)
         End Try
     End Sub
 
@@ -627,14 +627,14 @@ Module AddInCode
         Dim mail As M2F_Mail
 
         Try
-            x0188("x0253")
+            LogMethod("x0253")
 
             result = True
             If IsEmail(x0357) = False Then
-                x0190("IsEmail(x0357)", "False")
+                LogValue("IsEmail(x0357)", "False")
                 Return False
             End If
-            x0190("IsEmail(x0357)", "True")
+            LogValue("IsEmail(x0357)", "True")
 
             If x0351 Then
                 System.Windows.Forms.Application.DoEvents()
@@ -642,35 +642,35 @@ Module AddInCode
                 ' only when x0351 is set.
                 Threading.Thread.Sleep(CLng(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "SlowdownTime", "1000")))
                 System.Windows.Forms.Application.DoEvents()
-                x0189("After x0351")
+                LogMessage("After x0351")
             End If
 
             ' The ArchiveID passed in is always replaced by the item's own ID.
             ArchiveID = OLMail_getID(x0357)
 
-            x0190("ArchiveID", ArchiveID.ToString)
-            x0190("OLMail_getID(x0357)", ArchiveID.ToString)
+            LogValue("ArchiveID", ArchiveID.ToString)
+            LogValue("OLMail_getID(x0357)", ArchiveID.ToString)
 
             If InReg(ArchiveID) Then
-                x0190("InReg(OLMail_getID(x0357))", "True")
+                LogValue("InReg(OLMail_getID(x0357))", "True")
                 mail = New M2F_Mail
                 If mail.Make(x0357, False, True) = False Then
-                    x0189("Creating m2f-Item failed!")
+                    LogMessage("Creating m2f-Item failed!")
                     Return False
                 End If
 
                 ' When the item itself carries no ID, the registry is searched by subject and
                 ' receivers. -1 is stored when nothing matches, and existsID then decides.
                 If OLMail_existsID(x0357) = False Then
-                    x0189("OLMail_existsID(x0357) = False --> Search Registry")
+                    LogMessage("OLMail_existsID(x0357) = False --> Search Registry")
                     ArchiveID = FindArchiveIDInRegistry(mail)
-                    x0190("ArchiveID", ArchiveID.ToString)
+                    LogValue("ArchiveID", ArchiveID.ToString)
                     addID(mail, ArchiveID)
                 End If
 
                 If existsID(mail) Then
-                    x0190("OLMail_existsID(x0357)", "True")
-                    x0190("getID(x0362)", getID(mail).ToString)
+                    LogValue("OLMail_existsID(x0357)", "True")
+                    LogValue("getID(x0362)", getID(mail).ToString)
 
                     Dim itemToEnd As Boolean
                     itemToEnd = False
@@ -687,22 +687,22 @@ Module AddInCode
                     x0358 = mail.RemoveFromOL
                     mail = Nothing
                 Else
-                    x0189("--> (OLMail_)existsID = FALSE!")
+                    LogMessage("--> (OLMail_)existsID = FALSE!")
                     Return False
                 End If
             Else
-                x0190("InReg(OLMail_getID(x0357))", "False")
-                x0189("[Object not found in Registry. Made by other (Exchange) user using same account?]")
+                LogValue("InReg(OLMail_getID(x0357))", "False")
+                LogMessage("[Object not found in Registry. Made by other (Exchange) user using same account?]")
                 result = False
             End If
 
             Return result
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
-            x0188("x0253", False)
+            LogMethod("x0253", False)
         End Try
     End Function
 
@@ -713,11 +713,11 @@ Module AddInCode
         Try
             ' Returns True when the folder is Nothing or empty. Returns False only when an
             ' exception escapes.
-            x0188("x0254")
+            LogMethod("x0254")
             If x0348 Is Nothing Then Return True
 
             Dim itemCount As Integer = x0348.Items.Count
-            x0190("Number of items in M2F_Temp folder", itemCount.ToString)
+            LogValue("Number of items in M2F_Temp folder", itemCount.ToString)
             If itemCount = 0 Then Return True
 
             Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
@@ -728,7 +728,7 @@ Module AddInCode
             sentFolder = Nothing
             If Melding Then
                 MsgBox(MessageText, MsgBoxStyle.OkOnly, "MailToFile")
-                x0189("The user got a message about items in the temp folder!")
+                LogMessage("The user got a message about items in the temp folder!")
             End If
             If x0367 Then
                 ' Deletes from last to first so the remaining indexes stay valid. A delete that
@@ -742,33 +742,33 @@ Module AddInCode
             End If
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
-            x0188("x0254", False)
+            LogMethod("x0254", False)
         End Try
     End Function
 
     Private Sub CheckReg_EmailInfo(ByRef x0388 As MAPIFolder)
         Try
-            x0188("CheckReg_EmailInfo")
+            LogMethod("CheckReg_EmailInfo")
             If LanReg.REG.ActionOnSend Then
                 If x0388 IsNot Nothing Then
                     If x0388.Items.Count > 0 Then
-                        x0189("Er staan mailitems in de Temp-folder!")
+                        LogMessage("Er staan mailitems in de Temp-folder!")
                     Else
-                        x0189("Er staan GEEN mailitems in de Temp-folder!")
+                        LogMessage("Er staan GEEN mailitems in de Temp-folder!")
                     End If
                 Else
-                    x0189("Me.x0388 Is Nothing")
+                    LogMessage("Me.x0388 Is Nothing")
                 End If
             Else
-                x0189("ActionOnSend=False")
+                LogMessage("ActionOnSend=False")
             End If
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("CheckReg_EmailInfo", False)
+            LogMethod("CheckReg_EmailInfo", False)
         End Try
     End Sub
 
@@ -780,14 +780,14 @@ Module AddInCode
     Friend Sub x0284()
         'ONDISCONNECTION
         Try
-            x0188("CloseOutlook")
+            LogMethod("CloseOutlook")
 
             SaveProcedures.CheckSavedMsgs()
             Legacy.SetDirDateTime("2")
             If x0666 Then
-                x0189("MailToFileBusy = True")
+                LogMessage("MailToFileBusy = True")
                 SetCheckDebugMode()
-                x0189("Ready")
+                LogMessage("Ready")
             End If
 
             Try
@@ -805,37 +805,37 @@ Module AddInCode
             Catch ex As Exception
             End Try
 
-            x0189("unregister mainaddinn.")
+            LogMessage("unregister mainaddinn.")
             Try
                 Logged_Unregister_Object(x0747, "Main AddIn")
-                x0189("ready unregistering mainaddinn.")
+                LogMessage("ready unregistering mainaddinn.")
             Catch ex As Exception
-                x0187("error unregistering mainaddinn", "")
+                LogError("error unregistering mainaddinn", "")
             End Try
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("CloseOutlook", False)
+            LogMethod("CloseOutlook", False)
         End Try
     End Sub
 
     Private Sub CloseAllInspectors(closeMode As OlInspectorClose)
         Try
-            x0188("x0285")
+            LogMethod("x0285")
             If x0747 Is Nothing Then Exit Sub
             'ONQUITTING
             For i As Int32 = x0747.x0058.Inspectors.Count To 1 Step -1
-                x0189("Closing inspector (nr " & i & ") " & x0747.x0058.Inspectors(i).Caption)
+                LogMessage("Closing inspector (nr " & i & ") " & x0747.x0058.Inspectors(i).Caption)
                 Try
                     x0747.x0058.Inspectors(i).Close(closeMode)
                 Catch
                 End Try
             Next
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("x0285", False)
+            LogMethod("x0285", False)
         End Try
     End Sub
 
@@ -861,7 +861,7 @@ Module AddInCode
                 Return Nothing
             End If
             If folder Is Nothing Then
-                x0187("Basis Outlook folder object '" & folderName & "' kon niet aangemaakt worden!", "")
+                LogError("Basis Outlook folder object '" & folderName & "' kon niet aangemaakt worden!", "")
                 Return Nothing
             End If
             Do While separatorPosition > 0
@@ -879,7 +879,7 @@ Module AddInCode
 
             Return folder
         Catch ex As Exception
-            x0187(ex.Message, "x0256")
+            LogError(ex.Message, "x0256")
             Return Nothing
         End Try
     End Function
@@ -900,7 +900,7 @@ Module AddInCode
             Next
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "x0257")
+            LogError(ex.Message, "x0257")
             Return Nothing
         Finally
             subFolder = Nothing
@@ -909,7 +909,7 @@ Module AddInCode
 
     Private Function FindArchiveIDInRegistry(ByRef mail As M2F_Mail) As Long
         Try
-            x0188("x0258")
+            LogMethod("x0258")
             Dim senderAddress As String = mail.MySenderAddress()
             Dim senderName As String = mail.MySenderName()
 
@@ -920,8 +920,8 @@ Module AddInCode
             Dim setting As String
             Dim subjectMatches As Boolean, receiversMatch As Boolean, fileText As String
 
-            x0190("REG.EmailCounter", LanReg.REG.EmailCounter)
-            x0190("x0411", subject)
+            LogValue("REG.EmailCounter", LanReg.REG.EmailCounter)
+            LogValue("x0411", subject)
             ' Counters are walked from EmailCounter down to 0, so the newest matching entry wins.
             ' Entries equal to StrRegDefReply are skipped.
             For counter As Long = LanReg.REG.EmailCounter To 0 Step -1
@@ -929,15 +929,15 @@ Module AddInCode
                 If setting = StrRegDefReply() Then Continue For
                 saveInfo = Str2SaveInformation(setting)
                 fileText = saveInfo.Data.FileTitle & saveInfo.Data.FileRef
-                x0190("x0415", fileText)
-                x0190("x0408.Data.Receivers(0)", saveInfo.Data.Receivers(0))
+                LogValue("x0415", fileText)
+                LogValue("x0408.Data.Receivers(0)", saveInfo.Data.Receivers(0))
                 ' subject is the Like pattern here, so any * ? # or [ in it matches loosely
                 ' against FileTitle & FileRef.
                 subjectMatches = fileText Like subject
 
                 receiversMatch = AddInCode.ReceiversMatch(saveInfo.Data.Receivers, receivers)
-                x0190("x0413", subjectMatches)
-                x0190("x0414", receiversMatch)
+                LogValue("x0413", subjectMatches)
+                LogValue("x0414", receiversMatch)
                 If subjectMatches And receiversMatch Then
                     ' On a match, the counter and the current time are stored as user properties
                     ' on the mail. -1 means no entry matched.
@@ -950,10 +950,10 @@ Module AddInCode
             Next
             Return -1
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return -1
         Finally
-            x0188("x0258", False)
+            LogMethod("x0258", False)
         End Try
     End Function
 
@@ -1013,7 +1013,7 @@ Module AddInCode
             x0747.GetOLMailToArchiveItems(True)
             x0747.GetOLSentItems(True)
         Catch ex As Exception
-            x0187(ex.Message, "x0286 (" & flow & ")")
+            LogError(ex.Message, "x0286 (" & flow & ")")
         End Try
     End Sub
 
@@ -1034,7 +1034,7 @@ Module AddInCode
         Return True
 ' After an error the function logs it and returns the default False.
 ErrorHandler:
-        x0187("x0259: " & Err.Description, Err.Number)
+        LogError("x0259: " & Err.Description, Err.Number)
     End Function
 
     Private Function ReceiversMatch(ByVal Recv1 As String(), ByVal receivers As List(Of String)) As Boolean
@@ -1049,7 +1049,7 @@ ErrorHandler:
             Next
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "x0259")
+            LogError(ex.Message, "x0259")
             Return False
         End Try
     End Function
@@ -1058,9 +1058,9 @@ ErrorHandler:
         Dim flow As String = "a"
         Dim explorerInfo As x0647
         Try
-            x0188("x0287")
+            LogMethod("x0287")
             If NewExplorer Is Nothing Then
-                x0187("x0287 > NewExplorer Is Nothing", 345345)
+                LogError("x0287 > NewExplorer Is Nothing", 345345)
                 Exit Sub
             End If
 
@@ -1076,7 +1076,7 @@ ErrorHandler:
                     flow += "g"
                     If x0747.GetOLActiveIExplorers(False)(i).RemoveThis Then
                         flow += "h"
-                        x0189("Explorer " & i.ToString & " will be replaced with new explorer")
+                        LogMessage("Explorer " & i.ToString & " will be replaced with new explorer")
                         x0747.GetOLActiveIExplorers(False)(i) = Nothing
                         freeIndex = i
                         Exit For
@@ -1087,7 +1087,7 @@ ErrorHandler:
                 flow += "x"
             Else
                 Dim explorerHandle As Integer = InteropForms.GetSafeExplorerHandle(NewExplorer)
-                x0190("x0422 (Safe)", explorerHandle.ToString)
+                LogValue("x0422 (Safe)", explorerHandle.ToString)
 
                 If freeIndex >= 0 Then
                     flow += "i"
@@ -1104,9 +1104,9 @@ ErrorHandler:
                 flow += "l"
             End If
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("x0287 (" & flow & ")", False)
+            LogMethod("x0287 (" & flow & ")", False)
         End Try
     End Sub
 
@@ -1116,7 +1116,7 @@ ErrorHandler:
         ' sentFolderPath is only used for logging, and failing to read it is tolerated.
         Dim flow As String = "a"
         Try
-            x0188("x0288")
+            LogMethod("x0288")
             Dim sentFolderPath As String = ""
             Try
                 sentFolderPath = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail).FolderPath
@@ -1130,7 +1130,7 @@ ErrorHandler:
                     flow += "e"
                     If MyCompareEntryIDs(EMail.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
                         flow += "f"
-                        x0190("De nieuwe SaveSentMessageFolder (1)", sentFolderPath)
+                        LogValue("De nieuwe SaveSentMessageFolder (1)", sentFolderPath)
                         EMail.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
                         ' For an M2F_Mail, the item's default sent folder is set as well.
                         EMail.ItemDefaultSaveSentMessageFolder = EMail.SaveSentMessageFolder
@@ -1142,7 +1142,7 @@ ErrorHandler:
                     flow += "h"
                     If MyCompareEntryIDs(x0426.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
                         flow += "i"
-                        x0190("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
+                        LogValue("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
                         Try
                             flow += "1"
                             x0426.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
@@ -1155,9 +1155,9 @@ ErrorHandler:
             End If
             flow += "k"
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("x0288 (" & flow & ")", False)
+            LogMethod("x0288 (" & flow & ")", False)
         End Try
     End Sub
 
@@ -1171,7 +1171,7 @@ ErrorHandler:
                 Try
                     x0428.Save()
                 Catch ex As Exception
-                    x0187(ex.Message, "Save object before 'make new m2f_mail'")
+                    LogError(ex.Message, "Save object before 'make new m2f_mail'")
                 End Try
             End If
 
@@ -1181,7 +1181,7 @@ ErrorHandler:
             End If
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "Make_M2F_Mail")
+            LogError(ex.Message, "Make_M2F_Mail")
             Return Nothing
         End Try
     End Function
@@ -1205,12 +1205,12 @@ ErrorHandler:
                 If Not pSkipSave Then x0085.Save()
             End If
         Catch ex As Exception
-            x0187(ex.Message, "itemsend item save")
+            LogError(ex.Message, "itemsend item save")
         End Try
 
         Try
-            x0188("x0261")
-            x0190("REG.ActionOnSend", LanReg.REG.ActionOnSend.ToString)
+            LogMethod("x0261")
+            LogValue("REG.ActionOnSend", LanReg.REG.ActionOnSend.ToString)
             ' m_ItemSendRunning and x0666 are both cleared in Finally on every exit path.
             m_ItemSendRunning = True
             Dim subject As String = ""
@@ -1226,13 +1226,13 @@ ErrorHandler:
 
             flow += "d"
 
-            x0668.TimerReset()
+            Logger.TimerReset()
             flow += "e"
 
             Dim noUser32 As Boolean = False
             Try
                 hWnd = GetForegroundWindowHandle()
-                x0190("GetForegroundWindow", LogHandle(hWnd))
+                LogValue("GetForegroundWindow", LogHandle(hWnd))
             Catch ex As Exception
                 ' Without user32 (Mono) the window of the mail being sent stands for the foreground one.
                 noUser32 = True : hWnd = InteropForms.GetSafeInspectorHandle(x0085.GetInspector, False) : subject = x0085.subject
@@ -1243,8 +1243,8 @@ ErrorHandler:
                 Dim foregroundTitle As String = WindowTitle(hWnd)
                 subject = x0085.subject
                 Dim foregroundHandle As Int32 = hWnd
-                x0190("WindowTitle(hWnd)", foregroundTitle)
-                x0190("x0085.subject", subject)
+                LogValue("WindowTitle(hWnd)", foregroundTitle)
+                LogValue("x0085.subject", subject)
 
                 ' When reading-pane compose is off, or EnableCrash is "true", a foreground title
                 ' equal to the explorer caption is taken as sending from the reading pane. Such a
@@ -1252,7 +1252,7 @@ ErrorHandler:
                 If GetReadingPaneCompose() = False Or INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "EnableCrash", "").ToLower = "true" Then
                     flow += "h"
                     If StrComp(foregroundTitle, x0747.Application.ActiveExplorer.Caption, CompareMethod.Text) = 0 Then
-                        x0189("ReadingPaneCompose not enabled and also sending from inline mail > no mailtofile")
+                        LogMessage("ReadingPaneCompose not enabled and also sending from inline mail > no mailtofile")
                         Return False
                     End If
                 End If
@@ -1262,22 +1262,22 @@ ErrorHandler:
                 ' differs from the foreground one.
                 If InStr(1, foregroundTitle, subject) < 1 Then
                     flow += "i"
-                    x0190("hWnd (voor)", LogHandle(hWnd))
+                    LogValue("hWnd (voor)", LogHandle(hWnd))
                     hWnd = GetWindowHandle(x0085.GetInspector.Caption, False)
-                    x0190("hWnd (na)", LogHandle(hWnd))
+                    LogValue("hWnd (na)", LogHandle(hWnd))
                 End If
                 flow += "j"
                 otherWindow = (hWnd <> foregroundHandle)
             End If
             flow += "k"
-            x0190("x0439", otherWindow.ToString)
+            LogValue("x0439", otherWindow.ToString)
             If AutoArchive.x0539 = False Then Return False
             If True = IsMeetingItem(x0085) Then
                 flow += "l" : Return False
             End If
             flow += "m"
             inspectorInfo = x0265(hWnd, x0085, inspectorIndex)
-            x0190("x0435", inspectorIndex.ToString)
+            LogValue("x0435", inspectorIndex.ToString)
 
             flow += "n"
             If M2FLib.MailToFileLicense = 4096 Then
@@ -1291,7 +1291,7 @@ ErrorHandler:
                 ' started.
                 If M2FMain.LaatsteMaandIngegaan = True Then
                     flow += "p"
-                    x0189("Entered last month of demo period")
+                    LogMessage("Entered last month of demo period")
                     Return False
                 ElseIf LanReg.REG.TOSeen Then
                     tosAccepted = True
@@ -1300,7 +1300,7 @@ ErrorHandler:
                 flow += "q"
                 tosAccepted = True
             End If
-            x0190("x0441", tosAccepted.ToString) : x0190("pM2FTempRegistered", pM2FTempRegistered.ToString)
+            LogValue("x0441", tosAccepted.ToString) : LogValue("pM2FTempRegistered", pM2FTempRegistered.ToString)
             If LanReg.REG.ActionOnSend = False Then
                 flow += "r" : Return cancel
 
@@ -1314,14 +1314,14 @@ ErrorHandler:
                                     GetMAPIDefaultFolder(OlDefaultFolders.olFolderDrafts, pM2FDefaultStoreID, False)))
                         flow += "u"
                         pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
-                        x0190("pM2FTempRegistered (after registering)", pM2FTempRegistered.ToString)
+                        LogValue("pM2FTempRegistered (after registering)", pM2FTempRegistered.ToString)
                     Catch ex As Exception
-                        x0187(ex.Message, "ItemSend > alsnog registreren")
+                        LogError(ex.Message, "ItemSend > alsnog registreren")
                     End Try
                 End If
 
                 If LanReg.REG.ActionOnSend = True And pM2FTempRegistered = False Then
-                    flow += "v" : x0189("User message: '" & LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon) & "'")
+                    flow += "v" : LogMessage("User message: '" & LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon) & "'")
                     ' If the temp folder is still not registered, the user chooses. Cancel stops
                     ' the send. OK sends the message without filing.
                     cancel = MsgBox(LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "MailToFile") = MsgBoxResult.Cancel
@@ -1330,13 +1330,13 @@ ErrorHandler:
                     If M2FMain.EindDatumBereikt = False Then
                         flow += "x"
                         tosAccepted = True
-                        x0668.Value("x0435 (1)", inspectorIndex.ToString)
+                        Logger.Value("x0435 (1)", inspectorIndex.ToString)
                         If inspectorIndex >= 0 Then
                             flow += "y"
                             ' An inspector with no explorer is treated as a fax. The record is
                             ' marked IsFax and nothing is filed.
                             If x0747.x0058.Explorers.Count = 0 Then  'Event triggered by e.g. fax
-                                x0189("No Explorer found, is probably a fax")
+                                LogMessage("No Explorer found, is probably a fax")
                                 inspectorInfo.IsFax = True
                                 Return False
                             End If
@@ -1349,13 +1349,13 @@ ErrorHandler:
                                             flow += "a"
                                             If Not pSkipSave Then inspectorInfo.CV_Item.OLMail.Save()
                                         Catch ex As Exception
-                                            x0187(ex.Message, "x0437.CV_Item.x0383.Save()")
+                                            LogError(ex.Message, "x0437.CV_Item.x0383.Save()")
                                         End Try
                                     End If
                                 End If
                                 flow += "b"
                             Catch ex As Exception
-                                x0187(ex.Message, "Saving x0383")
+                                LogError(ex.Message, "Saving x0383")
                             End Try
                             flow += "c"
                             ' The body is copied and the subject is synced before Mail2File runs,
@@ -1365,10 +1365,10 @@ ErrorHandler:
                             If inspectorInfo.ParentEntryID <> "" Then
                                 flow += "d"
                             End If
-                            x0190("x0435 (3)", inspectorIndex.ToString)
+                            LogValue("x0435 (3)", inspectorIndex.ToString)
 
                             If inspectorInfo.CV_Item Is Nothing Then
-                                x0187("x0437.CV_Item Is Nothing", "")
+                                LogError("x0437.CV_Item Is Nothing", "")
                             Else
                                 flow += "e"
                                 delete_M2FInfo(inspectorInfo.CV_Item)
@@ -1377,21 +1377,21 @@ ErrorHandler:
                             Dim senderBefore As String = inspectorInfo.CV_Item.MySenderAddress()
                             Dim senderAfter As String = inspectorInfo.CV_Item.MySenderAddress(True, True)
                             If senderBefore <> senderAfter Then
-                                x0189("Sender address Changed from '" & senderBefore & "' to '" & senderAfter & "'")
+                                LogMessage("Sender address Changed from '" & senderBefore & "' to '" & senderAfter & "'")
                             Else
-                                x0190("Sender Address", senderBefore)
+                                LogValue("Sender Address", senderBefore)
                             End If
                             Try
-                                x0190("SentOnBehalfOfName", inspectorInfo.CV_Item.SentOnBehalfOfName)
+                                LogValue("SentOnBehalfOfName", inspectorInfo.CV_Item.SentOnBehalfOfName)
                                 If inspectorInfo.CV_Item.OLMail.SendUsingAccount Is Nothing Then
                                     flow += "f"
-                                    x0190("SendUsingAccount", "Nothing")
+                                    LogValue("SendUsingAccount", "Nothing")
                                 Else
                                     flow += "g"
-                                    x0190("SendUsingAccount", inspectorInfo.CV_Item.OLMail.SendUsingAccount.SmtpAddress)
+                                    LogValue("SendUsingAccount", inspectorInfo.CV_Item.OLMail.SendUsingAccount.SmtpAddress)
                                 End If
                             Catch ex As Exception
-                                x0187(ex.Message, "Account logging")
+                                LogError(ex.Message, "Account logging")
                             End Try
                             If pIxtetro Then
                                 Try
@@ -1400,27 +1400,27 @@ ErrorHandler:
                                 End Try
                             End If
                             If inspectorInfo.CV_Item.MyRecipients().Count = 0 Then
-                                x0189("No recipients found! [BEFORE]")
+                                LogMessage("No recipients found! [BEFORE]")
                             Else
-                                x0190("x0437.CV_Item.MyRecipients.Item(0) [BEFORE]", inspectorInfo.CV_Item.MyRecipients().Item(0))
+                                LogValue("x0437.CV_Item.MyRecipients.Item(0) [BEFORE]", inspectorInfo.CV_Item.MyRecipients().Item(0))
                             End If
 
                             Dim result As mcInterface.FCMeta = M2FMain.Mail2File(hWnd, Nothing, inspectorInfo.CV_Item, inspectorInfo.ParentEntryID, inspectorInfo.ParentStoreID, M2FMain.SendStatus.BackupSent)
 
                             If inspectorInfo.CV_Item.MyRecipients().Count = 0 Then
-                                x0189("No recipients found! [AFTER]")
+                                LogMessage("No recipients found! [AFTER]")
                             Else
-                                x0190("x0437.CV_Item.MyRecipients.Item(0) [AFTER]", inspectorInfo.CV_Item.MyRecipients().Item(0))
+                                LogValue("x0437.CV_Item.MyRecipients.Item(0) [AFTER]", inspectorInfo.CV_Item.MyRecipients().Item(0))
                             End If
 
                             ' The filing dialog's Cancel result becomes the cancel value returned
                             ' for the send.
                             cancel = result.FCOutput.Cancel
-                            x0190("x0447.ItemSending", result.ItemSending.ToString)
-                            x0190("MailToFile interact Cancel", cancel)
+                            LogValue("x0447.ItemSending", result.ItemSending.ToString)
+                            LogValue("MailToFile interact Cancel", cancel)
 
                             If cancel = True Then
-                                x0189("M2FResult=Cancel")
+                                LogMessage("M2FResult=Cancel")
                                 flow += "h"
                                 ' After a cancelled filing, the sent copy is saved to Sent Items
                                 ' rather than to the temp folder.
@@ -1428,9 +1428,9 @@ ErrorHandler:
                             Else
                                 flow += "i"
                                 If result.FCOutput.Save Then
-                                    x0189("M2FResult=Save")
+                                    LogMessage("M2FResult=Save")
                                 Else
-                                    x0189("M2FResult=x0429")
+                                    LogMessage("M2FResult=x0429")
                                     If inspectorInfo.CV_Item.OLMail.Subject <> inspectorInfo.CV_Item.MySubject(True) Then
                                         flow += "j"
                                         ' When the result is not Save, the item's subject is set
@@ -1446,7 +1446,7 @@ ErrorHandler:
                                     If Not pSkipSave Then inspectorInfo.CV_Item.OLMail.Save()
                                 End If
                             Catch ex As Exception
-                                x0187(ex.Message, "Trying to save child mail object")
+                                LogError(ex.Message, "Trying to save child mail object")
                             End Try
                             x0303(inspectorInfo.CV_Item, "ISC2")
 
@@ -1466,14 +1466,14 @@ ErrorHandler:
             If pDirectSend Then pSkipSave = True
             Return cancel
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
             m_ItemSendRunning = False
 
             x0666 = False
-            x0190("Cancel", cancel.ToString)
-            x0188("x0261 (" & flow & ")", False)
+            LogValue("Cancel", cancel.ToString)
+            LogMethod("x0261 (" & flow & ")", False)
         End Try
 
     End Function
@@ -1489,7 +1489,7 @@ ErrorHandler:
             Next
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "x0262")
+            LogError(ex.Message, "x0262")
             Return Nothing
         End Try
     End Function
@@ -1498,19 +1498,19 @@ ErrorHandler:
     Friend Sub x0290(ByVal x0085 As Object)
         ' Does nothing without an explorer or an item, or while x0653 or x0659 is set.
         Try
-            x0188("x0290")
+            LogMethod("x0290")
             If x0747.GetOLExplorers(False) Is Nothing Then Exit Sub
             If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
             If x0085 Is Nothing Then Exit Sub
             If x0653 Or x0659 Then Exit Sub
 
-            x0190("x0085 Is Nothing", x0085 Is Nothing)
-            x0190("Me.x0388.Items.Count", x0747.GetOLMailTempFolder(False).Items.Count)
+            LogValue("x0085 Is Nothing", x0085 Is Nothing)
+            LogValue("Me.x0388.Items.Count", x0747.GetOLMailTempFolder(False).Items.Count)
 
             ' Any SlowdownTime other than the "-1" default turns the slowdown on. x0253 then waits
             ' for the SlowdownTime value itself.
             Dim slowDown As Boolean = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SlowdownTime", "-1") <> "-1"
-            x0668.TimerReset()
+            Logger.TimerReset()
 
             Dim removed As Boolean = False
 
@@ -1522,23 +1522,23 @@ ErrorHandler:
             x0254(x0747.GetOLMailTempFolder(False), , True)
         Catch ex As Exception
             ' The user sees this message only while logging is on.
-            If x0668.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
-            x0187(ex.Message, "")
+            If Logger.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
+            LogError(ex.Message, "")
         Finally
             StScr.Verberg()
-            x0188("x0290", False)
+            LogMethod("x0290", False)
         End Try
     End Sub
 
     Friend Sub x0291()
-        x0189("OLMailToArchiveItems_ItemRemove event triggered from MailToFile_Temp folder")
+        LogMessage("OLMailToArchiveItems_ItemRemove event triggered from MailToFile_Temp folder")
     End Sub
 
     Friend Sub x0293(ByVal NewInspector As Outlook.Inspector, x0466 As Int32, x0467 As Int32, Optional x0056 As Boolean = False)
         Dim inspectorIndex As Integer
         Try
             Dim itemClass As Integer = NewInspector.CurrentItem.Class
-            x0190("x0464", itemClass.ToString)
+            LogValue("x0464", itemClass.ToString)
             ' Only items whose Class is one of these values get a record. Any other item leaves no
             ' trace.
             If Not (itemClass = 43 Or itemClass = 46 Or itemClass = 53 Or itemClass = 54 Or itemClass = 181 Or itemClass = 55 Or itemClass = 56 Or itemClass = 57) Then Exit Sub
@@ -1561,7 +1561,7 @@ ErrorHandler:
             End If
             inspectorInfo.ExtraActiesInsp_Add()
         Catch ex As Exception
-            x0187(ex.Message, "x0293")
+            LogError(ex.Message, "x0293")
         End Try
     End Sub
 
@@ -1570,7 +1570,7 @@ ErrorHandler:
         Dim flow As String = "a" : Dim found As InspectorWrapper = Nothing
 
         Try
-            x0188("x0265")
+            LogMethod("x0265")
             ' The search by window handle covers every slot, including 0. A Nothing slot is logged
             ' and skipped.
             For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
@@ -1579,10 +1579,10 @@ ErrorHandler:
                 If found IsNot Nothing Then
                     flow += "c"
                     If found.InspectorHandle <> x0470 Then Continue For
-                    x0189("Found matching, current inspector at place # " & CStr(i))
+                    LogMessage("Found matching, current inspector at place # " & CStr(i))
                     x0471 = i : Return found
                 Else
-                    x0189("!! x0641[1](" & i.ToString & ") Is Nothing !!")
+                    LogMessage("!! x0641[1](" & i.ToString & ") Is Nothing !!")
                 End If
             Next
             If x0472 Then
@@ -1594,7 +1594,7 @@ ErrorHandler:
                     If found IsNot Nothing Then
                         flow += "e"
                         If IsNothing(found.CV_Item) And IsNothing(found.InspectorObject) Then
-                            x0189("Found empty Inspector, will use this")
+                            LogMessage("Found empty Inspector, will use this")
                             x0471 = i : Return found
                         End If
                     End If
@@ -1608,10 +1608,10 @@ ErrorHandler:
             x0471 = x0747.GetOLActiveIInspectors(False).Count - 1
             Return found
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return found
         Finally
-            x0188("x0265 (" & flow & ") with x0471=" & x0471, False)
+            LogMethod("x0265 (" & flow & ") with x0471=" & x0471, False)
         End Try
     End Function
 
@@ -1638,7 +1638,7 @@ ErrorHandler:
             End If
             Return StrComp(firstSubject, secondSubject, CompareMethod.Text) = 0
         Catch ex As Exception
-            x0187(ex.Message, "x0267")
+            LogError(ex.Message, "x0267")
             Return False
         End Try
     End Function
@@ -1662,14 +1662,14 @@ ErrorHandler:
                 If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
                 If x0747.GetOLActiveIInspectors(False)(i).CV_Item Is Nothing Then Continue For
                 If x0747.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID = archiveID Then
-                    x0189("Op basis van de ArchivedID kon (met x0268) een inspector gevonden worden bij dit item")
+                    LogMessage("Op basis van de ArchivedID kon (met x0268) een inspector gevonden worden bij dit item")
                     Return x0747.GetOLActiveIInspectors(False)(i).InspectorObject
                 End If
             Next
-            x0189("Could not find inspector with this item (using x0268)")
+            LogMessage("Could not find inspector with this item (using x0268)")
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "x0268")
+            LogError(ex.Message, "x0268")
             Return Nothing
         End Try
     End Function
@@ -1680,7 +1680,7 @@ ErrorHandler:
             ' An LCID in the settings overrides Outlook's UI language.
             Dim lcid As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LCID", "")
             If lcid = "" Then lcid = x0747.x0058.LanguageSettings(MsoAppLanguageID.msoLanguageIDUI)
-            x0190("LCID", lcid)
+            LogValue("LCID", lcid)
 
             Select Case lcid
                 Case "1043"
@@ -1695,10 +1695,10 @@ ErrorHandler:
                 Case Else
                     language = "1"
             End Select
-            x0190("Lang", language)
+            LogValue("Lang", language)
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "Lang", language)
         Catch ex As Exception
-            x0187(ex.Message, "x0294")
+            LogError(ex.Message, "x0294")
         End Try
     End Sub
 
@@ -1709,12 +1709,12 @@ ErrorHandler:
             ' is no longer "-1", so this runs only once.
             If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SaveXml", "-1") = "-1" Then
                 If defaultValue <> "-1" Then
-                    x0189("SaveXml registry value onetime correction!")
+                    LogMessage("SaveXml registry value onetime correction!")
                     INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SaveXml", defaultValue)
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message, "x0295")
+            LogError(ex.Message, "x0295")
         End Try
     End Sub
 
@@ -1722,7 +1722,7 @@ ErrorHandler:
         Try
             Dim addIns As COMAddIns = x0747.x0058.COMAddIns
             Dim addInLines As New List(Of String)
-            x0189("addIns:")
+            LogMessage("addIns:")
             For i As Integer = 1 To addIns.Count
                 ' Each add-in's enabled state and ProgId are logged, sorted alphabetically and
                 ' numbered from 01.
@@ -1731,10 +1731,10 @@ ErrorHandler:
             addInLines.Sort()
 
             For i As Int32 = 0 To addInLines.Count - 1
-                x0189(" " & (i + 1).ToString("00") & " " & addInLines(i))
+                LogMessage(" " & (i + 1).ToString("00") & " " & addInLines(i))
             Next
         Catch ex As Exception
-            x0187(ex.Message, "x0296")
+            LogError(ex.Message, "x0296")
         End Try
     End Sub
 
@@ -1743,19 +1743,19 @@ ErrorHandler:
         Dim flow As String = "a"
         Dim mail As New M2F_Mail
         Try
-            x0188("x0271")
+            LogMethod("x0271")
             If AutoArchive.x0539 = False Then Exit Sub
             If M2FLib.MailToFileLicense = 128 And GetOLVersionShort() > 12 Then
-                x0189("[Evsadex met OL>2007!!]")
+                LogMessage("[Evsadex met OL>2007!!]")
                 flow += "b" : Exit Sub
             End If
 
             If x0653 Then
-                x0189("(ManyToFile running)")
+                LogMessage("(ManyToFile running)")
                 flow += "d" : Exit Sub
             End If
 
-            x0668.TimerReset()
+            Logger.TimerReset()
 
             Dim notOutbox As Boolean, selectionCount As Integer
             Dim outboxMessage As String = LanReg.LAN().ResString(8, ILang.ResStringType.RSMsgBoxes)
@@ -1770,19 +1770,19 @@ ErrorHandler:
             Else
                 notOutbox = Not MyCompareEntryIDs(currentFolder.EntryID, GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox, storeId).EntryID)
             End If
-            x0190("x0497", notOutbox.ToString)
+            LogValue("x0497", notOutbox.ToString)
             If Not notOutbox Then
-                x0189("x0497=False, msg To user")
+                LogMessage("x0497=False, msg To user")
                 MsgBox(outboxMessage, MsgBoxStyle.OkOnly, "MailToFile")
                 flow += "g"
                 Exit Sub
             End If
-            x0189("Voor 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            LogMessage("Voor 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
             selectionCount = selection.count
-            x0189("Na 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            LogMessage("Na 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
             If selectionCount = 0 Then
                 flow += "h"
-                x0189("Na 'If x0419(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
+                LogMessage("Na 'If x0419(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
                 MsgBox(LanReg.LAN().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
             End If
             If selectionCount > 0 Then
@@ -1802,7 +1802,7 @@ ErrorHandler:
 
             If selectionCount <> 1 Then
                 flow += "j"
-                x0190("ExpSelection.Count <> 1", "True") : Dim legacyKey As String = "LegacySaveAs"
+                LogValue("ExpSelection.Count <> 1", "True") : Dim legacyKey As String = "LegacySaveAs"
                 Dim legacySaveAs As Boolean = M2FRegSetting(legacyKey)
                 ' And binds tighter than Or. This branch is true for licence 4096, or for licence
                 ' 2 without LegacySaveAs, and it allows at most 3 items. The next branch allows at
@@ -1866,7 +1866,7 @@ ErrorHandler:
                                               "",
                                               M2FMain.SendStatus.AlreadySent)
                             x0666 = False
-                            x0190("Na Mail2File()", "True")
+                            LogValue("Na Mail2File()", "True")
                         End If
                     Else
                         makeFailed = True
@@ -1874,7 +1874,7 @@ ErrorHandler:
 
                     If makeFailed Then
                         flow += "z"
-                        x0189("Make failed: Critical user message")
+                        LogMessage("Make failed: Critical user message")
                         MsgBox(LanReg.LAN().ResString(243, ILang.ResStringType.RSCaptions, Split(vbCrLf & vbCrLf & "%&^" & makeInfo, "%&^")), MsgBoxStyle.Critical, "MailToFile")
                         Exit Sub
                     End If
@@ -1882,7 +1882,7 @@ ErrorHandler:
                     If Not pIxtetro Then x0303(mail, "MC")
 
                 Catch ex As Exception
-                    x0187(ex.Message, "x0085.Make(x0494.Item(1))")
+                    LogError(ex.Message, "x0085.Make(x0494.Item(1))")
                 End Try
                 flow += "n"
                 SaveProcedures.ProcessRecoveryList()
@@ -1906,17 +1906,17 @@ ErrorHandler:
                 If activeExplorer IsNot Nothing Then activeExplorer = Nothing
                 flow += "v"
             Catch ex As Exception
-                x0187(ex.Message, "Trying to set objects to Nothing, flow =" & flow)
+                LogError(ex.Message, "Trying to set objects to Nothing, flow =" & flow)
             End Try
         Catch ex As Exception
             MsgBox(LanReg.LAN().ResString(7, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Critical, LanReg.REG.StrRegAppName)
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
             ' The status screen is left visible while x0653 is set.
             If Not x0653 Then StScr.Verberg()
 
             x0666 = False
-            x0188("x0271 (" & flow & ")", False)
+            LogMethod("x0271 (" & flow & ")", False)
         End Try
     End Sub
 
@@ -1933,15 +1933,15 @@ ErrorHandler:
                     If IsNothing(x0747.GetOLActiveIInspectors(False)(i).CV_Item) Then
                         x0747.GetOLActiveIInspectors(False)(i).KillIInspObjects()
                         x0747.GetOLActiveIInspectors(False)(i) = Nothing
-                        x0189("Cleanup, iinp nothing gemaakt, position " & i)
+                        LogMessage("Cleanup, iinp nothing gemaakt, position " & i)
                     End If
                 Else
                     x0747.GetOLActiveIInspectors(False).RemoveAt(i)
-                    x0189("Cleanup, iinp deleted, position " & i)
+                    LogMessage("Cleanup, iinp deleted, position " & i)
                 End If
             Next
         Catch ex As Exception
-            x0187(ex.Message, "' 21-2-22 niet meer doen, we moeten x0465 herbruiken x0297")
+            LogError(ex.Message, "' 21-2-22 niet meer doen, we moeten x0465 herbruiken x0297")
         End Try
     End Sub
 
@@ -1960,13 +1960,13 @@ ErrorHandler:
                 End If
             Next
             If foundIndex >= 0 Then
-                x0189("Removing from list of x0465 at " & foundIndex.ToString)
+                LogMessage("Removing from list of x0465 at " & foundIndex.ToString)
                 ' RemoveAt moves every later record down by one. Indexes that x0265 handed out
                 ' earlier for those records no longer point at them.
                 x0747.GetOLActiveIInspectors(False).RemoveAt(foundIndex)
             End If
         Catch ex As Exception
-            x0187(ex.Message, "x0298")
+            LogError(ex.Message, "x0298")
         End Try
     End Sub
 
@@ -1978,19 +1978,19 @@ ErrorHandler:
         ' 10 all pass the test. Only calls where Explorers is not Nothing are counted.
         If attempts <= 10 Then
             Try
-                x0188("x0299")
+                LogMethod("x0299")
                 If x0747.x0058.Explorers Is Nothing Then
                     Exit Sub
                 Else
                     flow += "b"
                     attempts += 1
-                    x0189("Attempt nr. " & attempts.ToString)
+                    LogMessage("Attempt nr. " & attempts.ToString)
 
                     If x0747.x0058.Explorers.Count > 0 Then
                         flow += "c"
                         If pRibbon IsNot Nothing Then
                             flow += "d"
-                            x0189("Fixing Ribbon Menu Caption")
+                            LogMessage("Fixing Ribbon Menu Caption")
                             flow += "e"
                             Try
                                 pRibbon.ActivateTabMso("TabMail")
@@ -2006,16 +2006,16 @@ ErrorHandler:
                             pRibbon.InvalidateControl("M2F_Drop")
                             System.Windows.Forms.Application.DoEvents()
                         Else : flow += "h"
-                            x0189("x0059 is still Nothing!")
+                            LogMessage("x0059 is still Nothing!")
                         End If
                     Else : flow += "i"
-                        x0189("No Explorers found!")
+                        LogMessage("No Explorers found!")
                     End If
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "")
+                LogError(ex.Message, "")
             Finally
-                x0188("x0299 (" & flow & ")", False)
+                LogMethod("x0299 (" & flow & ")", False)
             End Try
         End If
     End Sub
@@ -2024,9 +2024,9 @@ ErrorHandler:
         Try
             Dim inspectorCount As Int32 = 0
             If x0747.GetOLInspectors(False) Is Nothing Then inspectorCount = 0 Else inspectorCount = x0747.GetOLInspectors(False).Count
-            x0190("Number of Inspectors", inspectorCount.ToString)
+            LogValue("Number of Inspectors", inspectorCount.ToString)
         Catch ex As Exception
-            x0187(ex.Message, "x0300")
+            LogError(ex.Message, "x0300")
         End Try
     End Sub
 
@@ -2040,7 +2040,7 @@ ErrorHandler:
                 x0308.Subject = "system mailtofile invisible mailitem " & x0272()
                 x0747.x0058.Inspectors.Add(x0308)
             Catch ex As Exception
-                x0187(ex.Message, "x0301")
+                LogError(ex.Message, "x0301")
             End Try
         Catch
         End Try
@@ -2062,7 +2062,7 @@ ErrorHandler:
             Next
             Return builder.ToString
         Catch ex As Exception
-            x0187(ex.Message, "x0272")
+            LogError(ex.Message, "x0272")
             ' On error the whole character set is returned as the text.
             Return characters
         End Try
@@ -2073,8 +2073,8 @@ ErrorHandler:
         Dim visibleCaptions As List(Of String)
         Dim handle As Int32
         Try
-            x0188(String.Concat("x0302 ", x0510).Trim)
-            x0189("Outlook Inspectors:")
+            LogMethod(String.Concat("x0302 ", x0510).Trim)
+            LogMessage("Outlook Inspectors:")
 
             visibleCaptions = New List(Of String)
             For Each openWindow As ObvoTor.OpenWindowList.SingleWindow In ObvoTor.OpenWindowList.GetOpenWindows
@@ -2100,7 +2100,7 @@ ErrorHandler:
                         flow += "E"
                     End Try
 
-                    x0189(i.ToString & " Saved=" & savedText & " Visible=" & visibleText & " Caption=" & caption)
+                    LogMessage(i.ToString & " Saved=" & savedText & " Visible=" & visibleText & " Caption=" & caption)
                     flow += "f"
 
                     Try
@@ -2114,7 +2114,7 @@ ErrorHandler:
                                 If Not .GetOLInspectors(False).Item(i).CurrentItem.Saved Then
                                     Try
                                         flow += "i"
-                                        x0189("Trying to save invisible inspector")
+                                        LogMessage("Trying to save invisible inspector")
                                         If pSkipSave = False Then .GetOLInspectors(False).Item(i).CurrentItem.Save()
                                         flow += "j"
                                     Catch ex As Exception
@@ -2129,7 +2129,7 @@ ErrorHandler:
                     flow += "m"
                 Next
 
-                x0189("MailToFile IInspectors:")
+                LogMessage("MailToFile IInspectors:")
                 flow += "n"
                 ' Outlook's inspector collection starts at 1 and the tracked list at 0. Both are
                 ' printed counting from 1.
@@ -2146,16 +2146,16 @@ ErrorHandler:
                     End Try
 
                     flow += "r"
-                    x0189((i + 1).ToString & " Saved=" & savedText & "               Caption=" & caption & "  hWnd= " & handle)
+                    LogMessage((i + 1).ToString & " Saved=" & savedText & "               Caption=" & caption & "  hWnd= " & handle)
                 Next
             End With
             flow += "s"
 
         Catch ex As Exception
             flow += "T"
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("x0302 (" & flow & ")", False)
+            LogMethod("x0302 (" & flow & ")", False)
         End Try
     End Sub
 
@@ -2164,12 +2164,12 @@ ErrorHandler:
             If x0460.IsMsgFile = True Then Exit Sub
             Select Case x0460.M2F_ObjectType
                 ' Only these three object types are logged. Anything else logs nothing.
-                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLMail.Saved.ToString & " Subject=" & x0460.MySubject)
-                Case M2F_Mail.ObjectType.OutlookReport : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLReport.Saved.ToString & " Subject=" & x0460.MySubject)
-                Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then x0189("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLMail.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookReport : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLReport.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
             End Select
         Catch ex As Exception
-            x0187(ex.Message, "x0303 (" & x0517 & ")")
+            LogError(ex.Message, "x0303 (" & x0517 & ")")
         End Try
     End Sub
 
@@ -2178,7 +2178,7 @@ ErrorHandler:
         Try
             OLHandles.AddToHandles(hWnd)
         Catch ex As Exception
-            x0187(ex.Message, "x0304")
+            LogError(ex.Message, "x0304")
         End Try
     End Sub
 
@@ -2189,7 +2189,7 @@ ErrorHandler:
             modRegistryNew.SetRegistryValue(RegistryHive.CurrentUser, "SOFTWARE\Microsoft\Office\16.0\Outlook\Preferences", "EnableSingleLineRibbon", 0, Microsoft.Win32.RegistryValueKind.DWord)
             modRegistryNew.SetRegistryValue(RegistryHive.CurrentUser, "SOFTWARE\Microsoft\Office\16.0\Common\Toolbars\Outlook", "QuickAccessToolbarStyleExplorer", 16, Microsoft.Win32.RegistryValueKind.DWord)
         Catch ex As Exception
-            x0187(ex.Message, "x0305")
+            LogError(ex.Message, "x0305")
         End Try
     End Sub
 End Module

@@ -71,7 +71,7 @@ Module MailToFilePad
             End If
             Return GoodPath(m_UserPath, True, "\")
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0192")
+            PublicValues.LogError(ex.Message, "x0192")
             ' This fallback path is not passed through x0040, unlike the other return values.
             Return System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         End Try
@@ -86,7 +86,7 @@ Module MailToFilePad
             End If
             result = m_MyDocspath
         Catch ex As Exception
-            PublicValues.x0187("x0191: " & ex.Message, CStr(ex.HResult))
+            PublicValues.LogError("x0191: " & ex.Message, CStr(ex.HResult))
             ' The current directory fallback is not cached, so the next call tries Documents
             ' again.
             result = GoodPath(My.Computer.FileSystem.CurrentDirectory, True, "\")
@@ -114,7 +114,7 @@ Module MailToFilePad
             m_GetLogDir = m_GetLogDir & "Logs\"
             Return m_GetLogDir
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetLogDir")
+            PublicValues.LogError(ex.Message, "GetLogDir")
             Return GoodPath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, True, "\")
         End Try
     End Function

@@ -59,7 +59,7 @@ Module AutoArchive
             Dim rule As New RuleType
             'Fill rule list
             For Each ruleText As String In ruleList
-                PublicValues.x0190("x0560", ruleText)
+                PublicValues.LogValue("x0560", ruleText)
                 ' A line with fewer than five fields throws inside the inner Try, so only that
                 ' rule is logged and skipped.
                 RuleFields = ruleText.Split("*"c)
@@ -76,7 +76,7 @@ Module AutoArchive
                     rule.x0548 = CheckDayOfTime(1)
                     rule.x0541 = True
                 Catch ex As Exception
-                    PublicValues.x0187(ex.Message, $"Rule is not valid: {ruleText}")
+                    PublicValues.LogError(ex.Message, $"Rule is not valid: {ruleText}")
                     rule.x0541 = False
                 End Try
 
@@ -87,7 +87,7 @@ Module AutoArchive
 
             Return result
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0527")
+            PublicValues.LogError(ex.Message, "x0527")
             Return New List(Of RuleType)
         End Try
     End Function
@@ -172,7 +172,7 @@ Module AutoArchive
                 End If
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0528")
+            PublicValues.LogError(ex.Message, "x0528")
             Return False
         End Try
     End Function
@@ -216,7 +216,7 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0529")
+            PublicValues.LogError(ex.Message, "x0529")
             Return False
         Finally
             PublicValues.x0655 = False
@@ -228,9 +228,9 @@ Module AutoArchive
         Dim WordApp As Word.Application = Nothing
 
         Try
-            PublicValues.x0188("x0530", True)
+            PublicValues.LogMethod("x0530", True)
 
-            PublicValues.x0190("x0561.OutlookFolder", rule.OutlookFolder)
+            PublicValues.LogValue("x0561.OutlookFolder", rule.OutlookFolder)
 
             'Initialization
             Dim TargetOutlookStore As Outlook.Store = Nothing
@@ -245,23 +245,23 @@ Module AutoArchive
                 End If
             Next
             If TargetOutlookStore Is Nothing Then
-                PublicValues.x0187("Outlook Store not found (" & StoreName & ")", "")
+                PublicValues.LogError("Outlook Store not found (" & StoreName & ")", "")
                 If showMessages Then MsgBox("Outlook Store not found" & vbCrLf & vbCrLf & StoreName, vbExclamation + vbOKOnly, x0540)
                 Return False
             End If
 
-            PublicValues.x0190("Rule Document", M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546)
+            PublicValues.LogValue("Rule Document", M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546)
 
             'Outlook Folder section parameters
             TargetOutlookFolder = GetOutlookFolder(TargetOutlookStore, rule.OutlookFolder)
             If TargetOutlookFolder Is Nothing Then
-                PublicValues.x0187("Outlook Folder not found (" & rule.OutlookFolder & ")", "")
+                PublicValues.LogError("Outlook Folder not found (" & rule.OutlookFolder & ")", "")
                 If showMessages Then MsgBox("Outlook folder not found" & vbCrLf & vbCrLf & rule.OutlookFolder, vbExclamation + vbOKOnly, x0540)
                 Return False
             End If
             Dim RuleDoc As String = M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546
             If Not File.Exists(RuleDoc) Then
-                PublicValues.x0187("Rule document not found (" & RuleDoc & ")", "")
+                PublicValues.LogError("Rule document not found (" & RuleDoc & ")", "")
                 If showMessages Then MsgBox("Rule document not found" & vbCrLf & vbCrLf & RuleDoc, vbExclamation + vbOKOnly, x0540)
                 Return False
             End If
@@ -292,7 +292,7 @@ Module AutoArchive
                     Work += 1
                     ' Work counts only rows that are executed, so log numbers do not include
                     ' skipped rows.
-                    PublicValues.x0189("Executing x0571 Rule nr " & Work.ToString & IIf(cellTexts(1) = "", "", " (" & cellTexts(1) & ")"), CLogger.LogCommandType.StandardLog_Command)
+                    PublicValues.LogMessage("Executing x0571 Rule nr " & Work.ToString & IIf(cellTexts(1) = "", "", " (" & cellTexts(1) & ")"), CLogger.LogCommandType.StandardLog_Command)
 
                     ManyToFile.PickedFolder = TargetOutlookFolder
                     ManyToFile.pIncludeSubdirs = rule.SubFolders
@@ -309,7 +309,7 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             If showMessages Then MsgBox(ex.Message, vbCritical + vbOKOnly, x0540)
             Return False
         Finally
@@ -319,7 +319,7 @@ Module AutoArchive
             If WordApp IsNot Nothing Then WordApp.Quit(False)
             WordApp = Nothing
 
-            PublicValues.x0188("x0530", False)
+            PublicValues.LogMethod("x0530", False)
         End Try
     End Function
 
@@ -328,7 +328,7 @@ Module AutoArchive
         Dim result As Boolean = True
 
         Try
-            PublicValues.x0188("x0531", True)
+            PublicValues.LogMethod("x0531", True)
 
             'Only perform the subrutine if any criteria is filled in.
             If subjectFilter = "" And recipientFilter = "" And senderFilter = "" And attachmentFilter = "" Then
@@ -416,11 +416,11 @@ Module AutoArchive
                 Return False
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             result = False
             Return False
         Finally
-            PublicValues.x0188("x0531 (" & Invalid & "), ReturnValue=" & result, False)
+            PublicValues.LogMethod("x0531 (" & Invalid & "), ReturnValue=" & result, False)
         End Try
     End Function
 
@@ -458,7 +458,7 @@ Module AutoArchive
 
             Return output
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0532")
+            PublicValues.LogError(ex.Message, "x0532")
             Return Nothing
         End Try
     End Function
@@ -471,7 +471,7 @@ Module AutoArchive
         Try
             Return row.Cells(0).FormattedValue & "*" & row.Cells(1).FormattedValue & "*" & row.Cells(2).FormattedValue & "*" & row.Cells(3).FormattedValue & "*" & row.Cells(4).FormattedValue
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RowToRule1")
+            PublicValues.LogError(ex.Message, "RowToRule1")
             Return ""
         End Try
     End Function
@@ -480,7 +480,7 @@ Module AutoArchive
         Try
             Return Values(0).ToString & "*" & BasicFunctions.x0628(Values(1)) & "*" & Values(2).ToString & "*" & Values(3).ToString & "*" & Values(4).ToString
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RowToRule2")
+            PublicValues.LogError(ex.Message, "RowToRule2")
             Return ""
         End Try
     End Function
@@ -506,7 +506,7 @@ Module AutoArchive
             Next
             Return False
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0535")
+            PublicValues.LogError(ex.Message, "x0535")
             Return False
         End Try
     End Function
@@ -547,12 +547,12 @@ Module AutoArchive
 
                 App1.Visible = True
             Catch ex2 As Exception
-                PublicValues.x0187(ex2.Message, "WordApp object")
+                PublicValues.LogError(ex2.Message, "WordApp object")
             End Try
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0536")
+            PublicValues.LogError(ex.Message, "x0536")
             Return False
         End Try
     End Function
@@ -569,7 +569,7 @@ Module AutoArchive
 
             Return result
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0537")
+            PublicValues.LogError(ex.Message, "x0537")
             Return ""
         End Try
     End Function
@@ -609,7 +609,7 @@ Module AutoArchive
                     r_Folder = r_Folder.Folders(folderParts(i))
                 Next
             Catch
-                PublicValues.x0189("Could not find default folder " & rdoDefaultFolders.olFolderInbox.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Could not find default folder " & rdoDefaultFolders.olFolderInbox.ToString, CLogger.LogCommandType.StandardLog_Command)
                 If showMessages = True Then MsgBox("Outlook folder not found in Store " & _foldername, vbExclamation + vbOKOnly, "MailToFile")
                 failedControl = "btnOutlookFolder" : Return False
             End Try
@@ -623,7 +623,7 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0538")
+            PublicValues.LogError(ex.Message, "x0538")
             Return False
         End Try
     End Function
@@ -633,7 +633,7 @@ Module AutoArchive
     ''' </summary>
     Friend Function x0539() As Boolean
         If PublicValues.x0658 = True Then MsgBox("Switch off automatic execution of Auto Archive first", vbExclamation, "MailToFile")
-        PublicValues.x0190("x0658", PublicValues.x0658.ToString)
+        PublicValues.LogValue("x0658", PublicValues.x0658.ToString)
         Return PublicValues.x0658 = False
     End Function
 End Module

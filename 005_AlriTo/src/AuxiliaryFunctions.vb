@@ -49,21 +49,21 @@ Module AuxiliaryFunctions
                 x0614 = fileName
             End If
         Catch ex As Exception
-            x0187(ex.Message, "x0614")
+            LogError(ex.Message, "x0614")
             x0614 = fileName
         End Try
     End Function
 
     Public Sub x0616(ByVal FullPath As String) 'Adds or replaces a path to the Mru list
         Try
-            x0188("x0616", True)
+            LogMethod("x0616", True)
             Dim path = M2FLib.GoodPath(FullPath, True, "\")
-            x0190("Path", path)
+            LogValue("Path", path)
             Dim MruList As List(Of String) = List.RegToList(INIRegistryLib.M2FRegType.AlleVik_USER_SETTINGS, "MRUFolderList", "|", "")
 
             If Not path.StartsWith("https") Then
                 If Not Directory.Exists(path) Then
-                    x0187("Saving non-directory to MRU Folders!", "")
+                    LogError("Saving non-directory to MRU Folders!", "")
                 End If
             End If
 
@@ -82,9 +82,9 @@ Module AuxiliaryFunctions
             Next
             List.ListToReg(INIRegistryLib.M2FRegType.AlleVik_USER_SETTINGS, "MRUFolderList", "|", MruList)
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("x0616", False)
+            LogMethod("x0616", False)
         End Try
     End Sub
 
@@ -104,7 +104,7 @@ Module AuxiliaryFunctions
             Dim encoding__1 As Encoding = Encoding.UTF8
             x0815 = encoding__1.GetString(ms.ToArray())
         Catch ex As Exception
-            x0187("Error trying to decrypt: " & ex.Message, "x0815")
+            LogError("Error trying to decrypt: " & ex.Message, "x0815")
             x0815 = ""
         End Try
     End Function

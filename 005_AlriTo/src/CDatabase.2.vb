@@ -8,9 +8,9 @@ Partial Friend Class CDatabase
     Public Function AddERecord(TableName As String, IDColumn As String) As String
         Dim rs As Object = Nothing
         Try
-            x0188("AddERecord", True)
+            LogMethod("AddERecord", True)
             If Not IsOpen Then
-                x0190("Me.IsOpen", "False")
+                LogValue("Me.IsOpen", "False")
                 Return ""
             End If
             rs = DBObj.OpenRecordset(TableName)
@@ -19,11 +19,11 @@ Partial Friend Class CDatabase
             rs.Bookmark = rs.LastModified
             Return CStr(rs.Fields(IDColumn).Value)
         Catch ex As Exception
-            x0187(ex.Message, "AddERecord")
+            LogError(ex.Message, "AddERecord")
             Return ""
         Finally
             If rs IsNot Nothing Then rs.Close()
-            x0188("AddERecord", False)
+            LogMethod("AddERecord", False)
         End Try
     End Function
 End Class

@@ -26,7 +26,7 @@ Friend Class CDatabase
                 Logged_Unregister_Object(DBObj, "CDatabase.DBObj")
             End If
         Catch ex As Exception
-            x0187(ex.Message, "CDatabase>Class_Terminate")
+            LogError(ex.Message, "CDatabase>Class_Terminate")
         End Try
     End Sub
 
@@ -35,7 +35,7 @@ Friend Class CDatabase
         Dim strError As String
 
         Try
-            x0188("GetERecord", True)
+            LogMethod("GetERecord", True)
             If IsOpen Then
                 Dim criteria As String = ID
                 If Not IsNumeric(ID) Then criteria = "'" & Replace(ID, "'", "''") & "'"
@@ -48,16 +48,16 @@ Friend Class CDatabase
                 GetERecord = rs
             Else
                 'Me.IsOpen = False, Foutafhandeling: Database openen?
-                x0190("Me.IsOpen", "False")
+                LogValue("Me.IsOpen", "False")
                 GetERecord = Nothing
             End If
         Catch ex As Exception
             strError = ex.Message
-            x0187(strError, "")
+            LogError(strError, "")
             GetERecord = Nothing
         Finally
             rs = Nothing
-            x0188("GetERecord", False)
+            LogMethod("GetERecord", False)
         End Try
     End Function
 
@@ -68,7 +68,7 @@ Friend Class CDatabase
         Dim deb As String = "a"
 
         Try
-            x0188("UpdERecord", True)
+            LogMethod("UpdERecord", True)
             rs = GetERecord(TableName, IDColumn, RecSet.Fields(IDColumn).Value)
             deb &= "b"
             If rs Is Nothing Then
@@ -101,10 +101,10 @@ Friend Class CDatabase
             UpdERecord = True
         Catch ex As Exception
             strError = ex.Message
-            x0187(strError, "")
+            LogError(strError, "")
             UpdERecord = False
         Finally
-            x0188("UpdERecord (" & deb & ")", False)
+            LogMethod("UpdERecord (" & deb & ")", False)
         End Try
     End Function
 
@@ -114,7 +114,7 @@ Friend Class CDatabase
                 DBObj.Close()
             End If
         Catch ex As Exception
-            x0187(ex.Message, "CloseDB")
+            LogError(ex.Message, "CloseDB")
         End Try
     End Sub
 
@@ -126,13 +126,13 @@ Friend Class CDatabase
         Set(NewValue As Boolean)
             If Not NewValue Then
                 Try
-                    x0190("IsOpen>DBObj Is Nothing", (DBObj Is Nothing).ToString())
+                    LogValue("IsOpen>DBObj Is Nothing", (DBObj Is Nothing).ToString())
                     If DBObj IsNot Nothing Then
                         DBObj.Close()
                         DBObj = Nothing
                     End If
                 Catch ex As Exception
-                    x0187(ex.Message, "IsOpen [SET]")
+                    LogError(ex.Message, "IsOpen [SET]")
                 End Try
             End If
             'There's no other option to set this attribute in other way
@@ -145,14 +145,14 @@ Friend Class CDatabase
         Dim dr As String = "a"
 
         Try
-            x0190("OpenDB>DBPath", DBPath)
+            LogValue("OpenDB>DBPath", DBPath)
             If DBPath = "" Then
                 'Een waarde voor [DBPath] moet voordat de database geopend kan worden!
                 dr &= "b"
                 If Not x0654 Then 'Show messages
                     dr &= "c"
                     MsgTxt = LanReg.LAN().ResString(27, ILang.ResStringType.RSErrors, Nothing)
-                    x0189("Critical User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Critical User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
                     dr &= "d"
                     MsgBox(MsgTxt, vbOKOnly + vbCritical, LanReg.LAN().ResString(11, ILang.ResStringType.RSErrors, Nothing))
                 End If
@@ -160,27 +160,27 @@ Friend Class CDatabase
             End If
             If DBObj Is Nothing Or Force Then
                 dr &= "e"
-                x0189("OpenDB 1", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("OpenDB 1", CLogger.LogCommandType.StandardLog_Command)
                 If DBObj IsNot Nothing Then
-                    x0189("OpenDB 2", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("OpenDB 2", CLogger.LogCommandType.StandardLog_Command)
                     DBObj.Close()
                 End If
                 dr &= "f"
                 DBObj = Nothing
-                x0189("OpenDB 3", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("OpenDB 3", CLogger.LogCommandType.StandardLog_Command)
                 dr &= "g"
                 Try
                     Dim findex = System.IO.File.Exists(DBPath)
                     dr &= "1"
-                    x0190("Database exists", findex.ToString())
+                    LogValue("Database exists", findex.ToString())
                 Catch ex As Exception
                     dr &= "2"
-                    x0187(ex.Message, "Database exists")
+                    LogError(ex.Message, "Database exists")
                 End Try
-                x0189("OpenDB 4 (voor Open '" & DBPath & "'", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("OpenDB 4 (voor Open '" & DBPath & "'", CLogger.LogCommandType.StandardLog_Command)
                 dr &= "h"
                 DBObj = DatabaseController.DBE().OpenDatabase(DBPath)
-                x0189("OpenDB 5", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("OpenDB 5", CLogger.LogCommandType.StandardLog_Command)
                 dr &= "i"
             End If
         Catch ex As Exception
@@ -188,15 +188,15 @@ Friend Class CDatabase
                 dr &= "J"
                 If Not x0663 And Not Force Then
                     MsgTxt = LanReg.LAN().ResString(13, ILang.ResStringType.RSErrors, ex.HResult.ToString()) & vbNewLine & ex.Message & vbNewLine & vbNewLine & LanReg.LAN().ResString(186, ILang.ResStringType.RSCaptions, Nothing)
-                    x0189("Exclamation User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Exclamation User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
                     MsgBox(MsgTxt, vbOKOnly + vbExclamation, "AlleVik")
                     x0663 = True
                 End If
             End If
-            x0187(ex.Message, "OpenDB")
+            LogError(ex.Message, "OpenDB")
         Finally
             dr &= "k"
-            x0189("OpenDB (" & dr & ")", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("OpenDB (" & dr & ")", CLogger.LogCommandType.StandardLog_Command)
         End Try
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The add-in's log (PublicValues.x0668). x0187 to x0190 write errors, method entries and exits,
+''' The add-in's log (PublicValues.Logger). LogError to LogValue write errors, method entries and exits,
 ''' messages and values to one file per session in the log folder (MailToFilePad.GetLogDir).
 ''' </summary>
 Public Class CLogger

@@ -29,7 +29,7 @@ Friend Module Conversions
                 Return d.ToString(cM2FDateFormatYearFirst)
             End If
         Catch ex1 As Exception
-            Call x0187(ex1.Message, "M2FDate")
+            Call LogError(ex1.Message, "M2FDate")
             Return d.ToString
         End Try
     End Function
@@ -44,7 +44,7 @@ Friend Module Conversions
             AttachIOToStr = Attach.Status & "?" & Attach.Filename & "?" & Attach.FullName & "?" & Attach.OriginalName
             AttachIOToStr = AttachIOToStr & "?" & Attach.DateTime & "?" & Attach.RenameToZip & "?" & Attach.InlineStatus
         Catch EX As Exception
-            Call x0187(EX.Message, "AttachIOToStr")
+            Call LogError(EX.Message, "AttachIOToStr")
             AttachIOToStr = ""
         End Try
     End Function
@@ -73,7 +73,7 @@ Friend Module Conversions
             AID.InlineStatus = CShort(AID2(6))
             StrToAttachIO = AID
         Catch EX As Exception
-            Call x0187(EX.Message, "StrToAttachIO")
+            Call LogError(EX.Message, "StrToAttachIO")
             StrToAttachIO = Nothing
         End Try
     End Function
@@ -102,7 +102,7 @@ Friend Module Conversions
             StrToAttachIOM2FItem = AID
 
         Catch EX As Exception
-            Call x0187(EX.Message, "StrToAttachIOM2FItem")
+            Call LogError(EX.Message, "StrToAttachIOM2FItem")
             ' On failure the partly filled attachment is returned, whereas StrToAttachIO returns
             ' Nothing.
             StrToAttachIOM2FItem = AID
@@ -143,7 +143,7 @@ Friend Module Conversions
             End If
             StrToTPBI_M2F = tbpi
         Catch EX As Exception
-            Call x0187(EX.Message, "StrToTPBI")
+            Call LogError(EX.Message, "StrToTPBI")
             StrToTPBI_M2F = Nothing
         End Try
     End Function
@@ -192,10 +192,10 @@ Friend Module Conversions
         Try
             CompareTimes = DateAndTime.DateDiff(DateInterval.Hour, Time1, Time2) < 3
         Catch ex1 As Exception
-            Call x0187(ex1.Message, "CompareTimes")
-            Call x0190("Time1.ToString", Time1.ToString)
+            Call LogError(ex1.Message, "CompareTimes")
+            Call LogValue("Time1.ToString", Time1.ToString)
 
-            Call x0190("Time1.ToString", Time1.ToString)
+            Call LogValue("Time1.ToString", Time1.ToString)
             Return False
         End Try
     End Function
@@ -232,10 +232,10 @@ Friend Module Conversions
             step1 = step1 & "h"
             Return CompareTimes(d1, d2)
         Catch ex1 As Exception
-            Call x0187(ex1.Message, "CompareTimes (string) (" & step1 & ")")
-            Call x0190("Time1.ToString", d1.ToString)
+            Call LogError(ex1.Message, "CompareTimes (string) (" & step1 & ")")
+            Call LogValue("Time1.ToString", d1.ToString)
 
-            Call x0190("Time1.ToString", d1.ToString)
+            Call LogValue("Time1.ToString", d1.ToString)
             Return False
         End Try
     End Function
@@ -266,7 +266,7 @@ Friend Module Conversions
             If S <> "" Then S = S.Substring(0, S.Length - Separator.Length)
             Return S
         Catch ex As Exception
-            Call x0187(ex.Message, "JoinList")
+            Call LogError(ex.Message, "JoinList")
             Return ""
         End Try
     End Function
@@ -293,12 +293,12 @@ Friend Module Conversions
                     ' checked.
                     For a As Integer = EMail.MyAttachments.Count - 1 To 0 Step -1
                         If EMail.MyAttachments.Item(a) Is Nothing Then
-                            x0187("MyAttachment.Item(" & a.ToString & ") Is Nothing and will be removed!", "")
+                            LogError("MyAttachment.Item(" & a.ToString & ") Is Nothing and will be removed!", "")
                             EMail.MyAttachments.RemoveAt(a)
                         End If
                     Next
                 Catch EX As Exception
-                    Call x0187(EX.Message, "Check MyAttachments")
+                    Call LogError(EX.Message, "Check MyAttachments")
                 End Try
                 ReDim AttachIOStr(EMail.MyAttachments.Count - 1)
                 For a As Integer = 0 To EMail.MyAttachments.Count - 1
@@ -324,7 +324,7 @@ Friend Module Conversions
             SIRecord(9) = Join(SaveAs_Str, ";")
             SIRecord(10) = Join(AttachIOStr, "~%~")
             SIRecord(11) = EMail.FileTitle
-            x0190(".Data.Sender", EMail.MySender)
+            LogValue(".Data.Sender", EMail.MySender)
             SIRecord(12) = EMail.MySender
             SIRecord(13) = JoinList(EMail.MyRecipients, "@*&%")
             SIRecord(14) = EMail.FileRef
@@ -342,7 +342,7 @@ Friend Module Conversions
             SIRecord(23) = EMail.InternalID
             SaveInformation2Str = Join(SIRecord, "#$%^")
         Catch EX As Exception
-            Call x0187(EX.Message, "SaveInformation2Str")
+            Call LogError(EX.Message, "SaveInformation2Str")
             Return Nothing
         End Try
     End Function
@@ -401,7 +401,7 @@ Friend Module Conversions
             SI_Return.InternalID = SI_myString(23)
             Return SI_Return
         Catch EX As Exception
-            Call x0187(EX.Message, "Str2SaveInformation")
+            Call LogError(EX.Message, "Str2SaveInformation")
             ' On failure the partly filled structure is returned, not Nothing.
             Return SI_Return
         End Try
@@ -468,7 +468,7 @@ Friend Module Conversions
             End With
             Return SI_Return
         Catch EX As Exception
-            Call x0187(EX.Message, "Str2SaveInformation [M2F_Mail]")
+            Call LogError(EX.Message, "Str2SaveInformation [M2F_Mail]")
             ' Unlike Str2SaveInformation, a failure here returns Nothing, so callers must check
             ' for it.
             Return Nothing

@@ -76,11 +76,11 @@ Module DSO21Properties
         PropReader = m_PropReader
         Exit Function
 ErrHandler:
-        PublicValues.x0187(Err.Description, "PropReader")
+        PublicValues.LogError(Err.Description, "PropReader")
         If PublicValues.pDSOUserMsg Then
             Dim Msg As String = LanReg.LAN.ResString(60, ILang.ResStringType.RSErrors, Nothing)
             MsgBox(Msg, MsgBoxStyle.Critical, "MailToFile")
-            PublicValues.x0189("User message: " & Msg, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("User message: " & Msg, CLogger.LogCommandType.StandardLog_Command)
             PublicValues.pDSOUserMsg = False
         End If
         PropReader = Nothing
@@ -96,7 +96,7 @@ ErrHandler:
                 m_PropReader = Nothing
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "PropReaderSetNothing")
+            PublicValues.LogError(ex.Message, "PropReaderSetNothing")
         End Try
     End Sub
 
@@ -116,7 +116,7 @@ ErrHandler:
                         Try
                             m_PropReader.Save()
                         Catch ex As Exception
-                            PublicValues.x0187(ex.Message, "m_PropReader.Save")
+                            PublicValues.LogError(ex.Message, "m_PropReader.Save")
                             SaveGelukt = False
                         End Try
                     End If
@@ -128,7 +128,7 @@ ErrHandler:
             End If
             Return SaveGelukt
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "PropReaderClose")
+            PublicValues.LogError(ex.Message, "PropReaderClose")
             Return False
         End Try
     End Function
@@ -182,7 +182,7 @@ ErrHandler:
         Props.CP_WindowsVersion = PublicValues.WindowsVersion
         Return Props
 ErrHandler:
-        PublicValues.x0187(Err.Description, "PropertiesToUpdateFrom")
+        PublicValues.LogError(Err.Description, "PropertiesToUpdateFrom")
     End Function
 
 #End Region
@@ -285,7 +285,7 @@ ErrHandler:
             metRoutine &= "k"
             Return Props
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetAllProps (" & metRoutine & ")")
+            PublicValues.LogError(ex.Message, "GetAllProps (" & metRoutine & ")")
             Return Nothing
         Finally
             CustProps = Nothing
@@ -323,7 +323,7 @@ ErrHandler:
             If Not Props1.CP_Location = Props2.CP_Location Then Return False
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CompareProps")
+            PublicValues.LogError(ex.Message, "CompareProps")
             Return False
         End Try
     End Function
@@ -346,19 +346,19 @@ ErrHandler:
             Dim SaveGelukt As Boolean = False
             Dim msg As String = ""
             Dim FullName As String = EMailProps.GP_M2FName
-            PublicValues.x0188("UpdateProperties", True)
+            PublicValues.LogMethod("UpdateProperties", True)
             If FullName = "" Then FullName = EMailProps.GP_FullName
             ' A read-only file gets no attempt at all, only a log line, and CopyPart and NieuwNaam
             ' stay unchanged.
             If FileSystemManipulation.isReadOnly(FullName) Then
-                PublicValues.x0189("Geen Property-update. Bestand '" & FullName & "' is readonly", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Geen Property-update. Bestand '" & FullName & "' is readonly", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
             metRoutine &= "b"
             Do
                 Attempt += 1
                 metRoutine &= "2"
-                PublicValues.x0189("Poging " & Attempt.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Poging " & Attempt.ToString, CLogger.LogCommandType.StandardLog_Command)
                 If Attempt > 1 Then
                     metRoutine &= "3"
                     Dim PrevProps As PropertiesToUpdate = EMailProps
@@ -372,34 +372,34 @@ ErrHandler:
                 metRoutine &= "c"
             Loop While Not (SaveGelukt Or Attempt >= 5)
             If Not SaveGelukt Then
-                PublicValues.x0189("Niet gelukt. Nu kopieren", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Niet gelukt. Nu kopieren", CLogger.LogCommandType.StandardLog_Command)
                 metRoutine &= "d"
                 '1) Indien SentTo reeds een keer bestand kopie met "_1" extensie
                 If LCase(Right(FullName, 4)) Like ".msg" Or LCase(Right(FullName, 4)) Like ".m2f" Then
                     metRoutine &= "e"
                     Dim CopiedFileName As String = Copy1(FullName, msg)
                     If CopiedFileName Like "" Then 'dus niet gelukt
-                        PublicValues.x0189("Kopieren NIET gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Kopieren NIET gelukt!", CLogger.LogCommandType.StandardLog_Command)
                     Else
-                        PublicValues.x0189("Kopieren WEL gelukt!", CLogger.LogCommandType.StandardLog_Command)
-                        PublicValues.x0190("Gekopieerd bestand", CopiedFileName)
+                        PublicValues.LogMessage("Kopieren WEL gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogValue("Gekopieerd bestand", CopiedFileName)
                         metRoutine &= "f"
                         If Update1(EMailProps, CopiedFileName) Then
-                            PublicValues.x0189("UpdateProps TOCH WEL gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("UpdateProps TOCH WEL gelukt!", CLogger.LogCommandType.StandardLog_Command)
                             CopyPart = msg
                             metRoutine &= "g"
                             NieuwNaam = CopiedFileName
                         Else
-                            PublicValues.x0189("UpdateProps WEER NIET gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("UpdateProps WEER NIET gelukt!", CLogger.LogCommandType.StandardLog_Command)
                             metRoutine &= "h"
                         End If
                     End If
                 End If
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "(" & metRoutine & ")")
+            PublicValues.LogError(ex.Message, "(" & metRoutine & ")")
         Finally
-            PublicValues.x0188("UpdateProperties", False)
+            PublicValues.LogMethod("UpdateProperties", False)
         End Try
     End Sub
 
@@ -414,9 +414,9 @@ ErrHandler:
         DocProps = Nothing : CustProps = Nothing : Dim Body As String = "" : Dim NewFullName As String = ""
         Dim metRoutine As String = "a"
         Try
-            PublicValues.x0188("Update1", True)
+            PublicValues.LogMethod("Update1", True)
             '6.02.04
-            PublicValues.x0190("FullName", FullName)
+            PublicValues.LogValue("FullName", FullName)
             Try
                 'Eerst leeg object aanmaken
                 DocProps = CreateObject("DSOFile.SummaryProperties")
@@ -438,7 +438,7 @@ ErrHandler:
 
             Catch ex As Exception
                 metRoutine &= "4"
-                PublicValues.x0187(ex.Message, "Update1 > 'DocProps = PropReader.SummaryProperties'")
+                PublicValues.LogError(ex.Message, "Update1 > 'DocProps = PropReader.SummaryProperties'")
             End Try
 
             metRoutine &= "d"
@@ -461,26 +461,26 @@ ErrHandler:
                                 PropReader.Open(TempFile, False, 2)
                                 If PropReader IsNot Nothing Then
                                     DocProps = PropReader.SummaryProperties
-                                    PublicValues.x0190("NewName", TempFile)
+                                    PublicValues.LogValue("NewName", TempFile)
                                     If Not UpdateSummaryProps(DocProps, EMailProps) Then
-                                        PublicValues.x0187("weer niet gelukt!", "")
+                                        PublicValues.LogError("weer niet gelukt!", "")
                                         Update1 = False
                                     Else '6.02.06 
-                                        PublicValues.x0189("Gelukt! Nu kopieren", CLogger.LogCommandType.StandardLog_Command)
+                                        PublicValues.LogMessage("Gelukt! Nu kopieren", CLogger.LogCommandType.StandardLog_Command)
                                         System.IO.File.Copy(TempFile, FullName, True)
-                                        PublicValues.x0189("Gekopieerd naar: " & FullName, CLogger.LogCommandType.StandardLog_Command)
+                                        PublicValues.LogMessage("Gekopieerd naar: " & FullName, CLogger.LogCommandType.StandardLog_Command)
                                     End If
                                 Else
-                                    PublicValues.x0187("PropReader Is Nothing", "")
+                                    PublicValues.LogError("PropReader Is Nothing", "")
                                     Update1 = False
                                 End If
                             Else
-                                PublicValues.x0187("NewName is empty", "")
+                                PublicValues.LogError("NewName is empty", "")
                                 Update1 = False
                             End If
                         End If
                     Else
-                        PublicValues.x0187("PropReader Is Nothing", "")
+                        PublicValues.LogError("PropReader Is Nothing", "")
                         Update1 = False
                     End If
                 End If
@@ -521,10 +521,10 @@ ErrHandler:
 
                 metRoutine &= "h"
                 If Not CustomPropertyHasValue(CustProps, "MailID", EMailProps.CP_MailID) Then
-                    PublicValues.x0187(FullName & " has not had its properties updated.", 0)
+                    PublicValues.LogError(FullName & " has not had its properties updated.", 0)
                 End If
             Else
-                PublicValues.x0187("Document properties not initialized", 0)
+                PublicValues.LogError("Document properties not initialized", 0)
 
             End If
             Exit Function
@@ -537,13 +537,13 @@ ErrHandler:
                     If MsgBox(ex.Message, vbCritical + vbOKCancel, "MailToFile") = vbCancel Then ViewMessage(True)
                 End If
             End If
-            PublicValues.x0187(ex.Message, "(" & metRoutine & ") ")
+            PublicValues.LogError(ex.Message, "(" & metRoutine & ") ")
             Update1 = False
         Finally
             If CustProps IsNot Nothing Then CustProps = Nothing
             If DocProps IsNot Nothing Then DocProps = Nothing
             PropReaderClose(True)
-            PublicValues.x0188("Update1", False)
+            PublicValues.LogMethod("Update1", False)
         End Try
     End Function
 
@@ -551,11 +551,11 @@ ErrHandler:
         Dim DocProps, CustProps As Object
         DocProps = Nothing : CustProps = Nothing : Dim metRoutine As String = "a" : Dim SaveGelukt As Boolean = True
         Try
-            PublicValues.x0188("Update2", True)
+            PublicValues.LogMethod("Update2", True)
             '6.02.04
             Dim FullName As String = EMailProps.GP_M2FName : Dim Body As String = ""
             If FullName = "" Then FullName = EMailProps.GP_FullName
-            PublicValues.x0190("FullName", FullName)
+            PublicValues.LogValue("FullName", FullName)
 
 
             Try
@@ -567,7 +567,7 @@ ErrHandler:
                 DocProps = PropReader.SummaryProperties 'Mogelijk Nothing na mislukken .open
             Catch ex As Exception
                 metRoutine &= "4"
-                PublicValues.x0187(ex.Message, "Update1 > 'DocProps = PropReader.SummaryProperties'")
+                PublicValues.LogError(ex.Message, "Update1 > 'DocProps = PropReader.SummaryProperties'")
             End Try
             Try
                 metRoutine &= "5"
@@ -575,7 +575,7 @@ ErrHandler:
                 metRoutine &= "6"
             Catch ex As Exception
                 metRoutine &= "7"
-                PublicValues.x0187(ex.Message, "Update2 > 'CustProps = PropReader.CustomProperties'")
+                PublicValues.LogError(ex.Message, "Update2 > 'CustProps = PropReader.CustomProperties'")
             End Try
 
             If DocProps IsNot Nothing Then
@@ -626,7 +626,7 @@ ErrHandler:
 
                 If Not CustomPropertyHasValue(CustProps, "MailID", EMailProps.CP_MailID) Then
                     metRoutine &= "k"
-                    PublicValues.x0187(FullName & " has not had its properties updated.", 0)
+                    PublicValues.LogError(FullName & " has not had its properties updated.", 0)
                 End If
 
             End If
@@ -646,12 +646,12 @@ ErrHandler:
                     If MsgBox(ex.Message, vbCritical + vbOKCancel, "MailToFile") = vbCancel Then ViewMessage(True)
                 End If
             End If
-            PublicValues.x0187(ex.Message, "(" & metRoutine & ") ")
+            PublicValues.LogError(ex.Message, "(" & metRoutine & ") ")
             Update2 = False
         Finally
             If CustProps IsNot Nothing Then CustProps = Nothing
             If DocProps IsNot Nothing Then DocProps = Nothing
-            PublicValues.x0188("Update2", False)
+            PublicValues.LogMethod("Update2", False)
         End Try
     End Function
 
@@ -667,7 +667,7 @@ ErrHandler:
             Items = StringManipulations.LenSplit(FullBody, x, y).ToList
             Return Items
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetBodyParts")
+            PublicValues.LogError(ex.Message, "GetBodyParts")
             Return Items
         End Try
     End Function
@@ -714,7 +714,7 @@ ErrHandler:
             End With
             Return NewProps
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RefillProps")
+            PublicValues.LogError(ex.Message, "RefillProps")
             Return Props
         End Try
     End Function
@@ -757,7 +757,7 @@ ErrHandler:
                 Return False
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CustomPropertyHasValue")
+            PublicValues.LogError(ex.Message, "CustomPropertyHasValue")
             Return False
         End Try
     End Function
@@ -778,7 +778,7 @@ ErrHandler:
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "UpdateSummaryProps")
+            PublicValues.LogError(ex.Message, "UpdateSummaryProps")
             Return False
         End Try
     End Function
@@ -799,7 +799,7 @@ ErrHandler:
                 CustProps.Add(Field, NewValue)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "UpdateCustomProperty (" & Field & "=" & Value.ToString & ")")
+            PublicValues.LogError(ex.Message, "UpdateCustomProperty (" & Field & "=" & Value.ToString & ")")
         End Try
     End Sub
 
@@ -843,7 +843,7 @@ ErrHandler:
             End If
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetCustomPropertyFromFile")
+            PublicValues.LogError(ex.Message, "GetCustomPropertyFromFile")
             Return ""
 
         Finally
@@ -968,7 +968,7 @@ ErrHandler:
             SaveString = SaveString.Replace(" RCVD_FR", "")
             Return SaveString
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "FixSubjectTitle (vh SubjectIn)")
+            PublicValues.LogError(ex.Message, "FixSubjectTitle (vh SubjectIn)")
             Return NaamZonderExt 'In geval van fout terug naar de naam
         End Try
     End Function
@@ -1011,7 +1011,7 @@ ErrHandler:
             Return True
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "StartsWithPrefix")
+            PublicValues.LogError(ex.Message, "StartsWithPrefix")
             Return False
         End Try
     End Function
@@ -1032,32 +1032,32 @@ ErrHandler:
     Public Function DSOPropLevel(ByRef Props As PropertiesToUpdate, Optional ByRef M2FID As String = "") As PropLevel
         Dim Level As PropLevel = PropLevel.NoProps
         Try
-            PublicValues.x0188("DSOPropLevel", True)
+            PublicValues.LogMethod("DSOPropLevel", True)
             If Props.GP_FullName = "" Then
-                PublicValues.x0189("Not even filename found in AllProps", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Not even filename found in AllProps", CLogger.LogCommandType.StandardLog_Command)
 
                 Return Level
             End If
             If Not EFLibrary.FileFound(Props.GP_FullName, "") Then
-                PublicValues.x0189("(file not found)", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("(file not found)", CLogger.LogCommandType.StandardLog_Command)
 
                 Return Level
             End If
             Dim Author As String = Props.DP_Author
             Level = PropLevel.NormalProps
-            PublicValues.x0190("Author", Author)
+            PublicValues.LogValue("Author", Author)
             Dim M2FID1 As String = Props.CP_MailID
-            PublicValues.x0190("M2FID", M2FID1)
+            PublicValues.LogValue("M2FID", M2FID1)
             M2FID = M2FID1
             If Not M2FID1 = "" Then Level = PropLevel.MailToFileProps
-            PublicValues.x0190("DSOPropLevel", Level.ToString)
+            PublicValues.LogValue("DSOPropLevel", Level.ToString)
 
             Return Level
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             Return Level
         Finally
-            PublicValues.x0188("DSOPropLevel", False)
+            PublicValues.LogMethod("DSOPropLevel", False)
         End Try
     End Function
 
@@ -1106,7 +1106,7 @@ ErrHandler:
             PublicValues.EF.pLocation = Props.CP_Location
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "EFSetProps")
+            PublicValues.LogError(ex.Message, "EFSetProps")
             Return False
         End Try
     End Function
@@ -1123,7 +1123,7 @@ ErrHandler:
             System.IO.File.Copy(MsgFile, TempFilePath)
             MsgFile = TempFilePath
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "MakeTemp")
+            PublicValues.LogError(ex.Message, "MakeTemp")
         End Try
     End Sub
 
@@ -1138,7 +1138,7 @@ ErrHandler:
             System.IO.File.Delete(MsgFile)
             MsgFile = m_TempFile
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RestoreTemp")
+            PublicValues.LogError(ex.Message, "RestoreTemp")
         End Try
     End Sub
 
@@ -1159,7 +1159,7 @@ ErrHandler:
                 Return m_ViewMessage
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ViewMessage")
+            PublicValues.LogError(ex.Message, "ViewMessage")
             Return False
         End Try
     End Function

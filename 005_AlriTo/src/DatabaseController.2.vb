@@ -7,7 +7,7 @@ Partial Module DatabaseController
 	''' </summary>
 	Friend Function AddDBRecord(ByVal EMail As M2F_Mail) As M2F_Mail.TypPostBoekInfo
 		Try
-			x0188("AddDBRecord", True)
+			LogMethod("AddDBRecord", True)
 			If HuidigeStatus() = DBStatus.DBError Then Return Nothing
 			If Not x0753 And LanReg.REG().FlexDB <> "" And EMail.ProjectDir <> "" Then
 				HuidigeStatus(M2FOpenDataBase(EMail, EMail.ProjectDir))
@@ -23,16 +23,16 @@ Partial Module DatabaseController
 			End If
 			Dim DBRef As String = MyFormat(ID, "###0")
 			If LanReg.REG.GebruikJaar Then DBRef = Format(EMailDate(EMail), "yy") & "." & DBRef
-			x0190("New DBRef", DBRef)
+			LogValue("New DBRef", DBRef)
 
 			UpdateDBRecord(DBRef, EMail, Nothing)
 			Return Conversions.DBRefToTPBIm2f(DBRef, EMail.MailStatus(False) = M2F_Mail.M2F_MailStatus.Outgoing)
 		Catch ex As Exception
-			x0187(ex.Message, "AddDBRecord")
+			LogError(ex.Message, "AddDBRecord")
 			SetErrorStatus()
 			Return Nothing
 		Finally
-			x0188("AddDBRecord", False)
+			LogMethod("AddDBRecord", False)
 		End Try
 	End Function
 End Module

@@ -31,7 +31,7 @@ Module DatabaseController
 
 			Dim theComment As String = ""
 
-			x0188( "UpdateDBRecord", True )
+			LogMethod( "UpdateDBRecord", True )
 
 			If( HuidigeStatus() = DBStatus.DBError ) Then
 				UpdateDBRecord = False
@@ -57,10 +57,10 @@ Module DatabaseController
 			Dim zNr As String = ExtractDBID( DBVolgnr )
 			MyRec = CM2FDB.GetERecord( LanReg.REG().DBTable, LanReg.REG().DBIDColumn, zNr )
 
-			x0190("Database file", CM2FDB.DBPath )
+			LogValue("Database file", CM2FDB.DBPath )
 
 			If( MyRec Is Nothing ) Then
-				x0189("(MyRec Is Nothing dus nummer " & zNr & " niet gevonden via 'GetERecord')", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("(MyRec Is Nothing dus nummer " & zNr & " niet gevonden via 'GetERecord')", CLogger.LogCommandType.StandardLog_Command)
 				Return False
 			End If
 
@@ -70,8 +70,8 @@ Module DatabaseController
 				MyRec.Close
 				MyRec = Nothing
 
-				x0189("RECORDCOUNT=0!", CLogger.LogCommandType.StandardLog_Command)
-				x0189("REG.DBTable='" & LanReg.REG().DBTable & "', REG.DBIDColumn='" & LanReg.REG().DBIDColumn & "', ZoekNummer='" & zNr & "'", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("RECORDCOUNT=0!", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("REG.DBTable='" & LanReg.REG().DBTable & "', REG.DBIDColumn='" & LanReg.REG().DBIDColumn & "', ZoekNummer='" & zNr & "'", CLogger.LogCommandType.StandardLog_Command)
 
 				Return False
 			End If
@@ -89,7 +89,7 @@ Module DatabaseController
 						x += "e"
 						If (CompareTimes(.Fields("DatumDocument").Value, EMailDate(EMail)) = False) Then
 							x += "f"
-							x0189("Tijden verschillen dus geen Update-DB-Record!", CLogger.LogCommandType.StandardLog_Command)
+							LogMessage("Tijden verschillen dus geen Update-DB-Record!", CLogger.LogCommandType.StandardLog_Command)
 							Return False
 						End If
 					End If
@@ -134,20 +134,20 @@ Module DatabaseController
 
 				x += "o"
 				Dim CC As String = EMail.MyCC(False)
-				x0190("EMail.CC", CC)
+				LogValue("EMail.CC", CC)
 				' The separator goes in only when both lists are non-empty, so "a@x" and "b@y"
 				' give "a@x; b@y".
 				If (CC <> "" And EMail.MyBCC(False) <> "") Then CC &= "; "
 				CC &= EMail.MyBCC(False)
 
-				x0190("EMail.BCC", EMail.MyBCC(False))
-				x0190("CcBcc", CC)
+				LogValue("EMail.BCC", EMail.MyBCC(False))
+				LogValue("CcBcc", CC)
 
 				' An empty CC/BCC leaves InternCC as it is.
 				If (CC <> "") Then
 					x += "p"
 					.Fields("InternCC").Value = Left(CC, .Fields("InternCC").Size)
-					x0190(".Fields('InternCC').Value", .Fields("InternCC").Value)
+					LogValue(".Fields('InternCC').Value", .Fields("InternCC").Value)
 				End If
 
 				If (Not EMail.FileRef Like "") Then
@@ -194,7 +194,7 @@ Module DatabaseController
 			UpdateDBRecord = CM2FDB.UpdERecord(LanReg.REG().DBTable, LanReg.REG().DBIDColumn, MyRec)
 
 		Catch ex As Exception
-			PublicValues.x0187( ex.Message, "" )
+			PublicValues.LogError( ex.Message, "" )
 
 			' x0663 is set once the message has been shown, so later failures are only logged.
 			If (x0654 = False AndAlso x0663 = False) Then
@@ -204,7 +204,7 @@ Module DatabaseController
 					CM2FDB.DBPath,
 					MsgBoxStyle.Exclamation, "MailToFile"
 				)
-				x0189("User message shown", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("User message shown", CLogger.LogCommandType.StandardLog_Command)
 				x0663 = True
 			End If
 			' The error status is sticky. Later calls return False without opening the database
@@ -218,7 +218,7 @@ Module DatabaseController
 				MyRec.Close
 				MyRec = Nothing
 			End If
-			x0188("UpdateDBRecord (" & x & ")", False)
+			LogMethod("UpdateDBRecord (" & x & ")", False)
 		End Try
 	End Function
 
@@ -301,11 +301,11 @@ Module DatabaseController
 						.Fields("DatumDocument").Value = M2FDateFormat( RealDateTime, True )
 						x += "o"
 					Else
-						x0189("TIJDEN KLOPPEN NIET!", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("TIJDEN KLOPPEN NIET!", CLogger.LogCommandType.StandardLog_Command)
 						x += "p"
-						x0190("theTimeToString(.Fields('DatumDocument').Value)", M2FDateFormat( CDate(.Fields("DatumDocument").Value), True ) )
+						LogValue("theTimeToString(.Fields('DatumDocument').Value)", M2FDateFormat( CDate(.Fields("DatumDocument").Value), True ) )
 						x += "q"
-						x0190("theTimeToString(RealDateTime)", M2FDateFormat(RealDateTime, True) )
+						LogValue("theTimeToString(RealDateTime)", M2FDateFormat(RealDateTime, True) )
 					End If
 
 					opslaan:
@@ -320,13 +320,13 @@ Module DatabaseController
 				End With
 			Else
 				x += "u"
-				x0187( "UpdateRefRecord: POINTER NAAR VERKEERDE RECORD!! Zoeknummer " + zNr + " niet gevonden!", "" )
+				LogError( "UpdateRefRecord: POINTER NAAR VERKEERDE RECORD!! Zoeknummer " + zNr + " niet gevonden!", "" )
 			End If
 			x += "v"
 			UpdateRefRecord = True
 
 		Catch ex As Exception
-			PublicValues.x0187( ex.Message, "UpdateRefRecord (" & x & ")" )
+			PublicValues.LogError( ex.Message, "UpdateRefRecord (" & x & ")" )
 			UpdateRefRecord = False
 		Finally
 			If (MyRec Is Nothing) = False Then
@@ -340,7 +340,7 @@ Module DatabaseController
 	Private Sub SetDBPath(DBPath As String, Optional External As Boolean = False)
 		Dim x As String = "a"
 		Try
-			x0188("SetDBPath", True)
+			LogMethod("SetDBPath", True)
 			If (CM2FDB Is Nothing) = False Then
 				x += "b"
 				' The same non-empty path keeps the existing CDatabase and its state. Any other
@@ -360,9 +360,9 @@ Module DatabaseController
 			CM2FDB.x0788 = External
 			x += "h"
 		Catch ex As Exception
-			PublicValues.x0187(ex.Message, "")
+			PublicValues.LogError(ex.Message, "")
 		Finally
-			x0188("SetDBPath (" & x & ")", False)
+			LogMethod("SetDBPath (" & x & ")", False)
 		End Try
 
 	End Sub
@@ -374,7 +374,7 @@ Module DatabaseController
 			CM2FDB.CloseDB()
 			CM2FDB = Nothing
 		End If
-		x0190("CM2FDB Is Nothing", CM2FDB Is Nothing)
+		LogValue("CM2FDB Is Nothing", CM2FDB Is Nothing)
 		Err.Clear()
 	End Sub
 
@@ -382,15 +382,15 @@ Module DatabaseController
 		Dim x As String = "a"
 
 		Try
-			x0188("M2FOpenDataBase", True)
-			x0190("Project", Project)
+			LogMethod("M2FOpenDataBase", True)
+			LogValue("Project", Project)
 
 			Dim DBFile As String = ""
 
 			If (PublicValues.x0753) Then
 				Try
 					x += "0"
-					x0189("deel 1", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 1", CLogger.LogCommandType.StandardLog_Command)
 
 					' A Nothing mail returns DBOK at once without touching CM2FDB. UpdateRefRecord
 					' relies on this to reuse whatever database is already set up.
@@ -401,23 +401,23 @@ Module DatabaseController
 					x += "1"
 					DBFile = EMail.CentralDB
 					If(DBFile = "") Then
-						x0189("x0753 = True but DBFile is Nothing! Database file not set. No FlexDB reference added", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("x0753 = True but DBFile is Nothing! Database file not set. No FlexDB reference added", CLogger.LogCommandType.StandardLog_Command)
 						' DBUnknown passed to HuidigeStatus leaves the stored status as it was, so
 						' a missing central path does not mark an error.
 						Return DBStatus.DBUnknown
 					End If
 
 					If (IO.File.Exists(DBFile) = False) Then
-						x0189("Database not found, checking drive...", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("Database not found, checking drive...", CLogger.LogCommandType.StandardLog_Command)
 						' A missing file triggers a check of the drives in its path before the
 						' existence is tested again.
 						Dim Drives As List(Of String) = LocalNetwork.DriveList( DBFile, "", "", "", "" )
 						Dim CheckDr As Boolean = LocalNetwork.CheckDrives(Drives)
 						If (CheckDr) Then CheckDr = FileFound(DBFile, "")
-						x0190("Database found", CheckDr.ToString)
+						LogValue("Database found", CheckDr.ToString)
 
 						If (IO.File.Exists(DBFile) = False) Then
-							x0187("Database not found (" & DBFile & ")", "")
+							LogError("Database not found (" & DBFile & ")", "")
 							If (x0755) Then
 								x += "2"
 								x0755 = False
@@ -434,17 +434,17 @@ Module DatabaseController
 						End If
 					End If
 				Catch ex As Exception
-					x0187(ex.Message, "deel1")
+					LogError(ex.Message, "deel1")
 				Finally
-					x0190("flow1", x)
+					LogValue("flow1", x)
 				End Try
 			Else
 				Try
 					x += "4"
-					x0189("deel 2", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 2", CLogger.LogCommandType.StandardLog_Command)
 
 					DBFile = LanReg.REG().DBPath
-					x0190("REG.DBPath", DBFile)
+					LogValue("REG.DBPath", DBFile)
 					x += "b"
 					If (LanReg.REG().RefDirUse = True) Then
 						x += "c"
@@ -487,7 +487,7 @@ Module DatabaseController
 										x += "j"
 										DBFile = LanReg.REG().DBPath
 									End If
-									x0190("DBFile (0)", DBFile)
+									LogValue("DBFile (0)", DBFile)
 								End If
 							Else
 								x += "k"
@@ -496,45 +496,45 @@ Module DatabaseController
 
 					End If
 				Catch ex As Exception
-					x0187(ex.Message, "deel2")
+					LogError(ex.Message, "deel2")
 				Finally
-					x0190("flow2", x)
+					LogValue("flow2", x)
 				End Try
 			End If
-			x0190("DBFile (1)", DBFile)
+			LogValue("DBFile (1)", DBFile)
 
 			If (CM2FDB Is Nothing = False) Then
 				Try
-					x0189("deel 3", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 3", CLogger.LogCommandType.StandardLog_Command)
 					x += "5"
 
 					x += "f"
 					' An instance for another file is dropped so a new one is made for DBFile
 					' below.
 					If (CM2FDB.DBPath <> DBFile) Then
-						x0189("CM2FDB.DBPath <> DBFile", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("CM2FDB.DBPath <> DBFile", CLogger.LogCommandType.StandardLog_Command)
 						x += "g"
 						Dim OudeDB As CDatabase = CM2FDB
 						CM2FDB = Nothing
 						OudeDB.CloseDB()
 					End If
 				Catch ex As Exception
-					x0187(ex.Message, "deel3")
+					LogError(ex.Message, "deel3")
 				Finally
-					x0190("flow3", x)
+					LogValue("flow3", x)
 				End Try
 			End If
 
 
 			If (CM2FDB Is Nothing) Then
 				Try
-					x0189("deel 4", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 4", CLogger.LogCommandType.StandardLog_Command)
 					x += "5"
 
 					x += "h"
 					If (FileFound(DBFile, "") = False) Then
 						x += "i"
-						x0189("CM2FDB Is Nothing AND DBFILE NOT FOUND!", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("CM2FDB Is Nothing AND DBFILE NOT FOUND!", CLogger.LogCommandType.StandardLog_Command)
 						Dim Drives As List(Of String) = LocalNetwork.DriveList( DBFile, "", "", "", "" )
 						Dim CheckDr As Boolean = LocalNetwork.CheckDrives(Drives)
 						If (CheckDr) Then CheckDr = FileFound(DBFile, "")
@@ -542,7 +542,7 @@ Module DatabaseController
 							x += "j"
 							' x0665 limits the "not found" log to the first occurrence.
 							If (x0665 = False) Then
-								x0187("Database niet gevonden: '" & DBFile & "'", "")
+								LogError("Database niet gevonden: '" & DBFile & "'", "")
 								x0665 = True
 							End If
 							Return DBStatus.DBError
@@ -555,9 +555,9 @@ Module DatabaseController
 						SetDBPath(DBFile)
 					End If
 				Catch ex As Exception
-					x0187(ex.Message, "deel4")
+					LogError(ex.Message, "deel4")
 				Finally
-					x0190("flow4", x)
+					LogValue("flow4", x)
 				End Try
 			End If
 
@@ -568,11 +568,11 @@ Module DatabaseController
 			End If
 
 			x += "m"
-			x0190("DBFile (2)", DBFile)
+			LogValue("DBFile (2)", DBFile)
 
 			If (FileFound(DBFile, "") = False) Then
 				Try
-					x0189("deel 5", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 5", CLogger.LogCommandType.StandardLog_Command)
 					x += "6"
 
 					x += "n"
@@ -588,35 +588,35 @@ Module DatabaseController
 						Return DBStatus.DBError
 					End If
 				Catch ex As Exception
-					x0187(ex.Message, "deel5")
+					LogError(ex.Message, "deel5")
 				Finally
-					x0190("flow5", x)
+					LogValue("flow5", x)
 				End Try
 			End If
 
 			If (CM2FDB.IsOpen = False) Then
 				Try
-					x0189("deel 6", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 6", CLogger.LogCommandType.StandardLog_Command)
 					x += "p7"
 					CM2FDB.IsOpen = False
 					x += "8"
 
-					x0189("deel 6a", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 6a", CLogger.LogCommandType.StandardLog_Command)
 					CM2FDB.OpenDB(False)
 
 					x += "9"
-					x0189("deel 6b", CLogger.LogCommandType.StandardLog_Command)
+					LogMessage("deel 6b", CLogger.LogCommandType.StandardLog_Command)
 				Catch ex As Exception
-					x0187(ex.Message, "deel6")
+					LogError(ex.Message, "deel6")
 				Finally
-					x0190("flow6", x)
+					LogValue("flow6", x)
 				End Try
 			End If
 
 			' A failure in OpenDB is only logged above, so IsOpen decides the result.
 			If (CM2FDB.IsOpen = False) Then
 				x += "q"
-				x0189("deel 7: niet open dus dbstatus=error", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("deel 7: niet open dus dbstatus=error", CLogger.LogCommandType.StandardLog_Command)
 				Return DBStatus.DBError
 			End If
 
@@ -624,11 +624,11 @@ Module DatabaseController
 			Return DBStatus.DBOK
 		Catch ex As Exception
 			x += "S"
-			PublicValues.x0187(ex.Message, "")
+			PublicValues.LogError(ex.Message, "")
 			Return DBStatus.DBError
 		Finally
 			x += "t"
-			x0188("M2FOpenDataBase (" & x & ")", False)
+			LogMethod("M2FOpenDataBase (" & x & ")", False)
 		End Try
 
 	End Function
@@ -655,7 +655,7 @@ Module DatabaseController
 			x &= "e"
 			Return m_Status
 		Catch ex As Exception
-			PublicValues.x0187( ex.Message, "HuidigeStatus (" & x & ")" )
+			PublicValues.LogError( ex.Message, "HuidigeStatus (" & x & ")" )
 			m_Status = DBStatus.DBUnknown
 
 			Return m_Status
@@ -732,7 +732,7 @@ Module DatabaseController
 			f &= sData
 			Return f
 		Catch ex As Exception
-			PublicValues.x0187( ex.Message, "MyFormat" )
+			PublicValues.LogError( ex.Message, "MyFormat" )
 			Return oData.ToString
 		End Try
 	End Function
@@ -745,7 +745,7 @@ Module DatabaseController
 			If (m_DBE Is Nothing) Then m_DBE = New DBEngine
 			Return m_DBE
 		Catch ex As Exception
-			PublicValues.x0187( ex.Message, "DBE" )
+			PublicValues.LogError( ex.Message, "DBE" )
 			Return Nothing
 		End Try
 	End Function

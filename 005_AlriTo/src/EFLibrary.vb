@@ -56,7 +56,7 @@ Module EFLibrary
     Friend Function FileFound(FullName As String, Optional ByRef Flow As String = "") As Boolean
         Dim flwout As String = ""
         Try
-            x0188("FileFound", True)
+            LogMethod("FileFound", True)
             Dim ff As String = FullName
             If FileFoundExists(ff) Then
                 flwout = flwout & "FFExists YES;"
@@ -84,14 +84,14 @@ Module EFLibrary
             ' The error is logged only when the caller passed an empty Flow; a caller that passes
             ' its own Flow text gets the message in Flow instead.
             If Flow = "" Then
-                x0187(ex.Message, "")
+                LogError(ex.Message, "")
             End If
             Return False
         Finally
             ' This runs on every return path, so Flow and the trace always show how far the checks
             ' got.
             Flow = flwout
-            x0188("FileFound (" & flwout & ")", False)
+            LogMethod("FileFound (" & flwout & ")", False)
         End Try
     End Function
     Friend Function FileFoundExists(FullName As String) As Boolean
@@ -281,7 +281,7 @@ Module EFLibrary
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "GetUNC [strPath=" & strPath & "]")
+            LogError(ex.Message, "GetUNC [strPath=" & strPath & "]")
             GetUNC = strPath
         End Try
 
@@ -313,13 +313,13 @@ Module EFLibrary
                     Dim DriveRootFolder As String = sb.ToString()
                     Return DriveRootFolder & Apath.Substring(driveName.Length)
                 Else
-                    x0187("Failed with error :" & [error] & ". Returning original path", "GetUNCPath")
+                    LogError("Failed with error :" & [error] & ". Returning original path", "GetUNCPath")
                     Return FullPathName
                 End If
             End If
             Return FullPathName
         Catch ex As Exception
-            x0187(ex.Message, "GetUNCPath")
+            LogError(ex.Message, "GetUNCPath")
             Return FullPathName
         End Try
 

@@ -55,12 +55,12 @@ Module EmailBewerkingen
         ' and for unknown item types, it returns True without saving.
         Try
             If x0743 = True Then
-                x0187("EmailSave not executed because x0743=True!", "EMailSave")
+                LogError("EmailSave not executed because x0743=True!", "EMailSave")
                 Return False
             End If
 
             If pSkipSave = True Then
-                x0187("EmailSave not executed because of DirectSend!", "EMailSave")
+                LogError("EmailSave not executed because of DirectSend!", "EMailSave")
                 Return True
             End If
 
@@ -68,7 +68,7 @@ Module EmailBewerkingen
 
             ' The item is marked read before the save, so the read state is saved with it.
             If SetRead Then EMail.IsRead()
-            x0189("> Saving M2F_Mail if not saved.")
+            LogMessage("> Saving M2F_Mail if not saved.")
 
             Select Case EMail.M2F_ObjectType
                 Case M2F_Mail.ObjectType.OutlookEmail
@@ -84,7 +84,7 @@ Module EmailBewerkingen
 
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "EMailSave [M2F_Mail]")
+            LogError(ex.Message, "EMailSave [M2F_Mail]")
             ' The message box appears only when MeldingAan is True.
             If MeldingAan = True Then
                 MsgBox(LanReg.LAN.ResString(12, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Information)
@@ -125,7 +125,7 @@ Module EmailBewerkingen
             Return Subject
 
         Catch ex As Exception
-            x0187(ex.Message, "GetSubject [M2F_Mail]")
+            LogError(ex.Message, "GetSubject [M2F_Mail]")
             Return Subject
         End Try
     End Function
@@ -136,10 +136,10 @@ Module EmailBewerkingen
     ''' </summary>
     Public Function VoorstelDomein(ByRef M2FMail As M2F_Mail, RootOf As String, DomainNames As String) As String
         Try
-            x0188("VoorstelDomein")
+            LogMethod("VoorstelDomein")
 
             If M2FMail Is Nothing Then
-                x0189("M2FMail Is Nothing !!")
+                LogMessage("M2FMail Is Nothing !!")
                 Return ""
             End If
 
@@ -174,16 +174,16 @@ Module EmailBewerkingen
                 End If
             Next
 
-            x0190("Geadresseerden", Geadresseerde)
-            x0190("VoorstelDomein", Voorstel)
+            LogValue("Geadresseerden", Geadresseerde)
+            LogValue("VoorstelDomein", Voorstel)
             Return Voorstel
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return ""
 
         Finally
-            x0188("VoorstelDomein", False)
+            LogMethod("VoorstelDomein", False)
 
         End Try
     End Function
@@ -223,7 +223,7 @@ Module EmailBewerkingen
             Return Adressen
 
         Catch ex As Exception
-            x0187(ex.Message, "Geadresseerden (" & XXX & ")")
+            LogError(ex.Message, "Geadresseerden (" & XXX & ")")
             Return Adressen
 
         End Try
@@ -251,7 +251,7 @@ Module EmailBewerkingen
             Return Adres
 
         Catch ex As Exception
-            x0187(ex.Message, "Geadresseerde")
+            LogError(ex.Message, "Geadresseerde")
             Return ""
 
         End Try
@@ -259,7 +259,7 @@ Module EmailBewerkingen
 
     'EmailBewerkingen
     Friend Function GeadresseerdeAdressen(ByRef M2FMail As M2F_Mail) As String
-        ' Stap gathers one letter per branch taken and is passed to x0187 with the error message.
+        ' Stap gathers one letter per branch taken and is passed to LogError with the error message.
         ' XXX, f, ZoekStap and STAP do the same elsewhere.
         Dim Stap As String = "a"
 
@@ -315,7 +315,7 @@ Module EmailBewerkingen
             Return Adressen
 
         Catch ex As Exception
-            x0187(ex.Message, "GeadresseerdeAdressen (" & Stap & ")")
+            LogError(ex.Message, "GeadresseerdeAdressen (" & Stap & ")")
             Return ""
         End Try
 
@@ -346,7 +346,7 @@ Module EmailBewerkingen
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "GeadresseerdeEenAdres [Outlook]")
+            LogError(ex.Message, "GeadresseerdeEenAdres [Outlook]")
             Return ""
         End Try
     End Function
@@ -374,7 +374,7 @@ Module EmailBewerkingen
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "GeadresseerdeEenAdres [RDO]")
+            LogError(ex.Message, "GeadresseerdeEenAdres [RDO]")
             Return ""
         End Try
     End Function
@@ -404,7 +404,7 @@ Module EmailBewerkingen
             Return Resultaat
 
         Catch ex As Exception
-            x0187(ex.Message, "Domein")
+            LogError(ex.Message, "Domein")
             Return ""
 
         End Try
@@ -457,7 +457,7 @@ Module EmailBewerkingen
             Return Result
 
         Catch ex As Exception
-            x0187(ex.Message, "UpdateDomain")
+            LogError(ex.Message, "UpdateDomain")
             Return ""
         End Try
     End Function
@@ -468,10 +468,10 @@ Module EmailBewerkingen
         Dim f As String = "a"
 
         Try
-            x0188("GetPrevious")
+            LogMethod("GetPrevious")
 
             If M2FMail Is Nothing Then
-                x0189("Mail Is Nothing")
+                LogMessage("Mail Is Nothing")
                 Return ""
             End If
 
@@ -481,9 +481,9 @@ Module EmailBewerkingen
             Dim Dir As String = ""
 
             If isUitMail(M2FMail, False) Then
-                x0189("OUT MAIL")
+                LogMessage("OUT MAIL")
             Else
-                x0189("IN MAIL")
+                LogMessage("IN MAIL")
             End If
 
             ' Fallbacks when no address was found: addresses, then display names, then the raw To
@@ -494,12 +494,12 @@ Module EmailBewerkingen
             If Geadresseerde.EndsWith(AD) Then Geadresseerde = Geadresseerde.Substring(0, Geadresseerde.Length - 1)
 
             If Geadresseerde = "" Then
-                x0187("Mail has no recipients", "")
+                LogError("Mail has no recipients", "")
                 Return ""
             End If
 
-            x0668.Value("Addressed", Geadresseerde)
-            x0189("First loop: searching for emailaddress")
+            Logger.Value("Addressed", Geadresseerde)
+            LogMessage("First loop: searching for emailaddress")
 
             Dim ToList() As String
 
@@ -507,9 +507,9 @@ Module EmailBewerkingen
             For Each ToAdres In ToList
                 ToAdres = ToAdres.Trim
                 If ToAdres = "" Then Continue For
-                x0190("Addressee", ToAdres)
+                LogValue("Addressee", ToAdres)
                 If Not M2FMain.IsValidEmailFormat(ToAdres) Then
-                    x0189("Not a valid email address, skipping this one...")
+                    LogMessage("Not a valid email address, skipping this one...")
                     Continue For
                 End If
 
@@ -523,19 +523,19 @@ Module EmailBewerkingen
             Next
 
             If Dir = "" Then
-                x0189("Second loop: searching for domain")
+                LogMessage("Second loop: searching for domain")
                 f = f & "b"
                 ToList = Geadresseerde.Split(AD)
                 For Each ToAdres In ToList
                     f = f & "c"
                     ToAdres = ToAdres.Trim
                     If ToAdres = "" Then Continue For
-                    x0190("Addressee", ToAdres)
+                    LogValue("Addressee", ToAdres)
                     f = f & "d"
                     ' Unlike the first pass, this pass only needs an "@", so addresses that failed
                     ' the format check can still get a domain match.
                     If Not ToAdres.Contains(DS) Then
-                        x0189("Address still not valid (no '@' found)..")
+                        LogMessage("Address still not valid (no '@' found)..")
                         Continue For
                     End If
 
@@ -547,15 +547,15 @@ Module EmailBewerkingen
                 Next
             End If
 
-            x0190("GetPrevious", Dir)
+            LogValue("GetPrevious", Dir)
             Return Dir
 
         Catch ex As Exception
-            x0187(ex.Message, "f=" & f)
+            LogError(ex.Message, "f=" & f)
             Return ""
 
         Finally
-            x0188("GetPrevious", False)
+            LogMethod("GetPrevious", False)
 
         End Try
     End Function
@@ -566,24 +566,24 @@ Module EmailBewerkingen
         Dim LastIndex As Integer = -1
 
         Try
-            x0188("AddPrevious")
+            LogMethod("AddPrevious")
 
             If Addressed = "" Or FolderPath = "" Then
-                x0190("Addressed", Addressed)
-                x0190("x0404", FolderPath)
+                LogValue("Addressed", Addressed)
+                LogValue("x0404", FolderPath)
                 Exit Sub
             End If
 
             Dim EmailFolderConnection As List(Of String) = List.RegToList(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "EmailFolder", SepExternal, "")
-            x0190("Len(EmailFolderConnection)", EmailFolderConnection.Count.ToString)
+            LogValue("Len(EmailFolderConnection)", EmailFolderConnection.Count.ToString)
 
             For Each ToAdres As String In Split(Addressed, AD)
                 ToAdres = ToAdres.ToString.Trim
                 If ToAdres = "" Then Continue For
 
                 If Not M2FMain.IsValidEmailFormat(ToAdres) Then
-                    x0190("Addressee", ToAdres)
-                    x0189("Not a valid email address, not added to list...")
+                    LogValue("Addressee", ToAdres)
+                    LogMessage("Not a valid email address, not added to list...")
                     Continue For
                 End If
 
@@ -607,10 +607,10 @@ Module EmailBewerkingen
             List.ListToReg(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "EmailFolder", SepExternal, EmailFolderConnection)
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
 
         Finally
-            x0188("AddPrevious", False)
+            LogMethod("AddPrevious", False)
         End Try
     End Sub
 
@@ -628,7 +628,7 @@ Module EmailBewerkingen
             Return Afzender
 
         Catch ex As Exception
-            x0187(ex.Message, "GetOutmailSender")
+            LogError(ex.Message, "GetOutmailSender")
             Return ""
         End Try
     End Function
@@ -651,7 +651,7 @@ Module EmailBewerkingen
             Return ""
 
         Catch ex As Exception
-            x0187(ex.Message, "GetFrom")
+            LogError(ex.Message, "GetFrom")
             Return ""
         End Try
     End Function
@@ -680,12 +680,12 @@ Module EmailBewerkingen
             Return OntvangersWeergave
 
         Catch ex As Exception
-            x0187(ex.Message, "OntvangersEMailWeergave")
+            LogError(ex.Message, "OntvangersEMailWeergave")
 
             Return OntvangersWeergave
 
         Finally
-            x0668.Value("OntvangersEMailWeergave", OntvangersWeergave)
+            Logger.Value("OntvangersEMailWeergave", OntvangersWeergave)
 
         End Try
     End Function
@@ -700,12 +700,12 @@ Module EmailBewerkingen
         Dim RecList As New List(Of String)
 
         Try
-            x0188("OntvangersEMailWeergaveList")
+            LogMethod("OntvangersEMailWeergaveList")
             Dim count As Integer = 0
 
-            x0190("AlleenAan", AlleenAan.ToString)
-            x0190("AllesBehalveBCC", AllesBehalveBCC.ToString)
-            x0190("M2FMail.x0383 Is Nothing", (M2FMail.OLMail Is Nothing).ToString)
+            LogValue("AlleenAan", AlleenAan.ToString)
+            LogValue("AllesBehalveBCC", AllesBehalveBCC.ToString)
+            LogValue("M2FMail.x0383 Is Nothing", (M2FMail.OLMail Is Nothing).ToString)
 
             ' Without the Outlook item the stored list is returned as is, and Weergave, AlleenAan
             ' and AllesBehalveBCC have no effect.
@@ -716,13 +716,13 @@ Module EmailBewerkingen
                     Next
                 End If
 
-                x0190("RecList.Count", RecList.Count.ToString)
+                LogValue("RecList.Count", RecList.Count.ToString)
                 Return RecList
             End If
 
             ' Outlook's Recipients collection is 1-based, hence the loops from 1 to count.
             count = M2FMail.OLMail.Recipients.Count
-            x0190("RecipientCount", count.ToString)
+            LogValue("RecipientCount", count.ToString)
             ' AllesBehalveBCC takes precedence over AlleenAan: To recipients come first, then CC,
             ' and BCC is left out.
             If AllesBehalveBCC Then
@@ -748,15 +748,15 @@ Module EmailBewerkingen
                 Next
             End If
 
-            x0190("RecList.Count", RecList.Count.ToString)
+            LogValue("RecList.Count", RecList.Count.ToString)
             Return RecList
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return RecList
 
         Finally
-            x0188("OntvangersEMailWeergaveList", False)
+            LogMethod("OntvangersEMailWeergaveList", False)
 
         End Try
     End Function
@@ -770,9 +770,9 @@ Module EmailBewerkingen
         Dim ZoekStap As String = "a"
 
         Try
-            x0188("OntvangerWeergave (object)")
+            LogMethod("OntvangerWeergave (object)")
             If Ontvanger Is Nothing Then
-                x0668.ErrorR("Ontvanger Is Nothing", "")
+                Logger.ErrorR("Ontvanger Is Nothing", "")
                 Return ""
             End If
 
@@ -850,13 +850,13 @@ Module EmailBewerkingen
             Return Resultaat
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return ""
 
         Finally
-            x0190("Flow", ZoekStap)
-            x0190("OntvangerWeergave", Resultaat)
-            x0188("OntvangerWeergave", False)
+            LogValue("Flow", ZoekStap)
+            LogValue("OntvangerWeergave", Resultaat)
+            LogMethod("OntvangerWeergave", False)
 
         End Try
     End Function
@@ -870,9 +870,9 @@ Module EmailBewerkingen
         Dim ZoekStap As String = "a"
 
         Try
-            x0188("OntvangerWeergave (object)")
+            LogMethod("OntvangerWeergave (object)")
             If Ontvanger Is Nothing Then
-                x0668.ErrorR("Ontvanger Is Nothing", "")
+                Logger.ErrorR("Ontvanger Is Nothing", "")
                 Return ""
             End If
 
@@ -955,13 +955,13 @@ Module EmailBewerkingen
             Return Resultaat
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return ""
 
         Finally
-            x0190("Flow", ZoekStap)
-            x0190("OntvangerWeergave", Resultaat)
-            x0188("OntvangerWeergave", False)
+            LogValue("Flow", ZoekStap)
+            LogValue("OntvangerWeergave", Resultaat)
+            LogMethod("OntvangerWeergave", False)
 
         End Try
     End Function
@@ -975,9 +975,9 @@ Module EmailBewerkingen
         Dim ZoekStap As String = "a"
 
         Try
-            x0188("OntvangerWeergave (object)")
+            LogMethod("OntvangerWeergave (object)")
             If Ontvanger Is Nothing Then
-                x0668.ErrorR("Ontvanger Is Nothing", "")
+                Logger.ErrorR("Ontvanger Is Nothing", "")
                 Return ""
             End If
 
@@ -1061,13 +1061,13 @@ Module EmailBewerkingen
             Return Resultaat
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return ""
 
         Finally
-            x0190("Flow", ZoekStap)
-            x0190("OntvangerWeergave", Resultaat)
-            x0188("OntvangerWeergave", False)
+            LogValue("Flow", ZoekStap)
+            LogValue("OntvangerWeergave", Resultaat)
+            LogMethod("OntvangerWeergave", False)
 
         End Try
     End Function
@@ -1082,13 +1082,13 @@ Module EmailBewerkingen
         ' tests treat as empty.
         On Error GoTo Err_
 
-        x0188("AddressEntryWeergave")
+        LogMethod("AddressEntryWeergave")
 
         ' Taken when the entry has Members. It then yields the name for Naam and name plus address
         ' for Beide. For Adres it yields "", so the caller falls back to the recipient's own
         ' address.
         If Not AEMembersIsNothing(AE) Then
-            x0190("AE.Members", "Nothing")
+            LogValue("AE.Members", "Nothing")
             If Weergave = EMailWeergave.Naam Then
                 Resultaat = AE.Name
             ElseIf Weergave = EMailWeergave.Beide Then
@@ -1101,17 +1101,17 @@ Module EmailBewerkingen
             Else
                 Resultaat = ""
             End If
-            x0188("AddressEntryWeergave", False)
+            LogMethod("AddressEntryWeergave", False)
             Return Resultaat
         End If
 
         Dim Adr As OutlookMode = AdresMode(AE)
         If Adr = OutlookMode.IMO Then
-            x0189("AdresMode=IMO")
+            LogMessage("AdresMode=IMO")
             If Weergave = EMailWeergave.Naam Then
                 Resultaat = NoDefaultAddition(AE.Name)
                 If StrComp(Resultaat, "") <> 0 Then
-                    x0188("AddressEntryWeergave", False)
+                    LogMethod("AddressEntryWeergave", False)
                     Return Resultaat
                 End If
             ElseIf Weergave = EMailWeergave.Adres Then
@@ -1123,20 +1123,20 @@ Module EmailBewerkingen
                 Resultaat = SaveProcedures.JoinM2F(Naam, Address)
             End If
         ElseIf Adr = OutlookMode.Exchange Then
-            x0189("AdresMode=Exchange")
+            LogMessage("AdresMode=Exchange")
             ' In Exchange mode the SMTP address property is returned for every Weergave, Naam
             ' included.
             Resultaat = AE.Item(PR_SMTP_ADDRESS)
         Else
-            x0189("AdresMode=<unknown>")
+            LogMessage("AdresMode=<unknown>")
         End If
 
-        x0188("AddressEntryWeergave", False)
+        LogMethod("AddressEntryWeergave", False)
         Return Resultaat
 
 Err_:
-        x0668.ErrorR(Err.Description, Err.Number)
-        x0188("AddressEntryWeergave", False)
+        Logger.ErrorR(Err.Description, Err.Number)
+        LogMethod("AddressEntryWeergave", False)
         Exit Function
     End Function
 
@@ -1150,7 +1150,7 @@ Err_:
         Return AE.Members Is Nothing
 
 L0:
-        x0668.ErrorR("AEMembersIsNothing: " & Err.Description, Err.Number)
+        Logger.ErrorR("AEMembersIsNothing: " & Err.Description, Err.Number)
         Return True
     End Function
 
@@ -1167,7 +1167,7 @@ L0:
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "AdresMode")
+            LogError(ex.Message, "AdresMode")
             AdresMode = OutlookMode.Unknown
 
         End Try
@@ -1236,7 +1236,7 @@ L0:
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "Get_Reference_Token_M2F")
+            LogError(ex.Message, "Get_Reference_Token_M2F")
             Return ""
         End Try
     End Function
@@ -1264,7 +1264,7 @@ L0:
             Return Result
 
         Catch ex As Exception
-            x0187(ex.Message, "GetFlexDBPath")
+            LogError(ex.Message, "GetFlexDBPath")
             Return ""
         End Try
     End Function
@@ -1292,9 +1292,9 @@ L0:
         If mapimap Like "" Then Return ""
         On Error GoTo Err_
 
-        x0188("GetFolderMAPIFromReg")
-        x0190("MAPIFolderName", MAPIFolderName)
-        x0190("MapiFolderList", mapimap)
+        LogMethod("GetFolderMAPIFromReg")
+        LogValue("MAPIFolderName", MAPIFolderName)
+        LogValue("MapiFolderList", mapimap)
 
         MAPIFolderList = mapimap
         For Each Rentmp In Split(MAPIFolderList, MAPIDelimiter)
@@ -1332,19 +1332,19 @@ L0:
                         Result = ""
                     End If
                     GetFolderMAPIFromReg = Result
-                    x0188("GetFolderMAPIFromReg [" & GetFolderMAPIFromReg & "]", False)
+                    LogMethod("GetFolderMAPIFromReg [" & GetFolderMAPIFromReg & "]", False)
                     Exit Function
                 End If
             End If
         Next
         GetFolderMAPIFromReg = ""
-        x0188("GetFolderMAPIFromReg [empty]", False)
+        LogMethod("GetFolderMAPIFromReg [empty]", False)
         Exit Function
 
 Err_:
         ' The error path leaves the return value unset, so callers get Nothing.
-        x0668.ErrorR(Err.Description, Err.Number)
-        x0188("GetFolderMAPIFromReg", False)
+        Logger.ErrorR(Err.Description, Err.Number)
+        LogMethod("GetFolderMAPIFromReg", False)
         Exit Function
     End Function
 
@@ -1396,7 +1396,7 @@ Err_:
         Dim Stap As String = "a"
 
         Try
-            x0188("InternalMail")
+            LogMethod("InternalMail")
             Dim BedrijfsExtensie As String = M2FLib.GetBedrijfsExtensie()
             If BedrijfsExtensie Like "" Then Return False
 
@@ -1407,7 +1407,7 @@ Err_:
             Dim AdresToCheck As String
             Dim IsInternal As Boolean = False
 
-            x0190("GetBedrijfsExtensie", BedrijfsExtensie)
+            LogValue("GetBedrijfsExtensie", BedrijfsExtensie)
             BedrijfsDeel = Split(BedrijfsExtensie, AD)
             ' A failed ResolveAll does not stop the check; the recipients are read as they are.
             Try
@@ -1415,7 +1415,7 @@ Err_:
                 M2FMail.oRDOMail.Recipients.ResolveAll()
             Catch ex As Exception
                 Stap &= "c"
-                x0187(ex.Message, "M2FMail.oRDOMail.Recipients.ResolveAll()")
+                LogError(ex.Message, "M2FMail.oRDOMail.Recipients.ResolveAll()")
             End Try
 
             For Each Onvanger As Redemption.RDORecipient In M2FMail.oRDOMail.Recipients
@@ -1476,7 +1476,7 @@ Err_:
                     If InStr(Ontvanger(ID), "/O=") > 0 Or InStr(Ontvanger(ID), "/OU=") > 0 Or InStr(Ontvanger(ID), "/CN=") > 0 Then
                         'This is an exchange adress format, so it's always EXTERN!!
                         Stap &= "n"
-                        x0190("InternalMail>Exchange adres internal", Ontvanger(ID))
+                        LogValue("InternalMail>Exchange adres internal", Ontvanger(ID))
                         Internal = False
                     Else
                         Stap &= "o"
@@ -1485,7 +1485,7 @@ Err_:
                             Stap &= "p"
                             If StrComp(Ontvanger(ID), BedrijfsDeel(ID2), vbTextCompare) = 0 Then
                                 Stap &= "q"
-                                x0190("InternalMail>owndomain adres internal", Ontvanger(ID))
+                                LogValue("InternalMail>owndomain adres internal", Ontvanger(ID))
                                 Internal = False
                             End If
                         Next
@@ -1500,15 +1500,15 @@ Err_:
             Stap &= "s"
             IsInternal = Not Internal
 
-            x0190("InternalMail", IsInternal.ToString)
+            LogValue("InternalMail", IsInternal.ToString)
             Return IsInternal
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
 
         Finally
-            x0188("InternalMail (" & Stap & ")", False)
+            LogMethod("InternalMail (" & Stap & ")", False)
 
         End Try
     End Function
@@ -1521,7 +1521,7 @@ Err_:
         If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "MRUsChecked2", "").ToLower = "true" Then Exit Sub
         Dim STAP As String = "a"
         Try
-            x0188("CompressUpdateAndRepair")
+            LogMethod("CompressUpdateAndRepair")
             Dim FinalResult As Boolean = False
             Dim mapiInfo As String = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "EmailFolder", "-1", Nothing)
             Dim Stap1 As clsLargeRegVals
@@ -1531,7 +1531,7 @@ Err_:
                 'String reversal, see GetPrevious & AddPrevious
                 '[IN = FROM | OUT = TO]
                 STAP &= "b"
-                x0189("Compressing and saving 'EmailFolder'")
+                LogMessage("Compressing and saving 'EmailFolder'")
                 'Type 1 email part is followed by "*"
                 For Each OuterGroup In Split(mapiInfo, SepExternal, , vbTextCompare)
                     If OuterGroup = "" Then Continue For
@@ -1571,7 +1571,7 @@ Err_:
                 If Stap2.Count > 0 Then mapiInfo = mapiInfo.Substring(0, mapiInfo.Length - SepExternal.Length)
 
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "EmailFolder", mapiInfo, Microsoft.Win32.RegistryValueKind.String)
-                x0189("Ready")
+                LogMessage("Ready")
                 FinalResult = True
             End If
 
@@ -1579,7 +1579,7 @@ Err_:
 
             If Not mapiInfo = "-1" Then
                 STAP &= "c"
-                x0189("Compressing and saving 'Dir1Connection'")
+                LogMessage("Compressing and saving 'Dir1Connection'")
 
                 Stap2.Clear()
                 For Each OuterGroup In Split(mapiInfo, "@")
@@ -1612,7 +1612,7 @@ Err_:
                 Next
 
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "Dir1Connection", mapiInfo, Microsoft.Win32.RegistryValueKind.String)
-                x0189("Ready")
+                LogMessage("Ready")
                 FinalResult = True
             End If
 
@@ -1620,7 +1620,7 @@ Err_:
 
             If Not mapiInfo = "-1" Then
                 STAP &= "d"
-                x0189("Compressing and saving 'Dir2Connection'")
+                LogMessage("Compressing and saving 'Dir2Connection'")
 
                 Stap2.Clear()
                 ' Same format and rules as Dir1Connection.
@@ -1651,7 +1651,7 @@ Err_:
                 Next
 
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "Dir2Connection", mapiInfo, Microsoft.Win32.RegistryValueKind.String)
-                x0189("Ready")
+                LogMessage("Ready")
                 FinalResult = True
             End If
 
@@ -1659,7 +1659,7 @@ Err_:
 
             If Not mapiInfo = "-1" Then
                 STAP &= "i"
-                x0189("Compressing and saving 'MRUFolderList'")
+                LogMessage("Compressing and saving 'MRUFolderList'")
                 Dim PathIndex As Integer = -1
 
                 Stap2.Clear()
@@ -1696,19 +1696,19 @@ Err_:
                 If Stap2.Count > 0 Then mapiInfo = mapiInfo.Substring(0, mapiInfo.Length - AD.Length)
 
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "MRUFolderList", mapiInfo, Microsoft.Win32.RegistryValueKind.String)
-                x0189("Ready")
+                LogMessage("Ready")
                 FinalResult = True
             End If
 
-            x0189("End checks and saving 'MRUsChecked2'")
+            LogMessage("End checks and saving 'MRUsChecked2'")
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "MRUsChecked2", FinalResult.ToString, Microsoft.Win32.RegistryValueKind.String)
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
             ' Always cleared, also when the routine throws.
             Application.UseWaitCursor = False
-            x0188("CompressUpdateAndRepair (" & STAP & ")", False)
+            LogMethod("CompressUpdateAndRepair (" & STAP & ")", False)
         End Try
     End Sub
 
@@ -1734,7 +1734,7 @@ Err_:
             Return True
 
         Catch ex As Exception
-            x0187(ex.Message, "IsValidPath (" & FolderPath & ")")
+            LogError(ex.Message, "IsValidPath (" & FolderPath & ")")
             Return False
 
         End Try

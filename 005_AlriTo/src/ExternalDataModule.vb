@@ -1,7 +1,7 @@
 Module ExternalDataModule
 
     ''' <summary>
-    ''' Errors are reported through x0187 and not rethrown, so callers cannot tell whether the data
+    ''' Errors are reported through LogError and not rethrown, so callers cannot tell whether the data
     ''' was stored.
     ''' </summary>
     Public Sub writeMailData(ByRef EMail As M2F_Mail)
@@ -11,7 +11,7 @@ Module ExternalDataModule
             If Identifier = "" Then Exit Sub
             ExternalWrite(Identifier, EMail)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "writeMailData")
+            PublicValues.LogError(ex.Message, "writeMailData")
         End Try
     End Sub
 
@@ -30,7 +30,7 @@ Module ExternalDataModule
         Try
             Return EMail.MakeArchiveID(False).ToString()
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ExtractIdentifier")
+            PublicValues.LogError(ex.Message, "ExtractIdentifier")
             Return ""
         End Try
     End Function
@@ -44,7 +44,7 @@ Module ExternalDataModule
             ' The whole mail state is stored as one string value named by the archive id.
             INIRegistryLib.SetM2FRegValue((INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO), Identifier, Conversions.SaveInformation2Str(EMail), Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ExternalWrite")
+            PublicValues.LogError(ex.Message, "ExternalWrite")
         End Try
     End Sub
 
@@ -107,7 +107,7 @@ Module ExternalDataModule
             End If
 
         Catch ex As Exception
-            PublicValues.x0668.ErrorR("ExternalRead: " & ex.Message, CStr(ex.HResult))
+            PublicValues.Logger.ErrorR("ExternalRead: " & ex.Message, CStr(ex.HResult))
         End Try
     End Sub
 

@@ -371,7 +371,7 @@ Public Class ExternalFunctions
         Dim fiTmp As System.IO.FileInfo = Nothing
         Try
 
-            PublicValues.x0188("SaveFileAsXml", True)
+            PublicValues.LogMethod("SaveFileAsXml", True)
             ' The xml path is taken from _MsgFile before _SaveAsName replaces it, so the
             ' .m2fxml sits next to the original file while the mi_MsgFile value written inside
             ' holds the save-as name.
@@ -381,8 +381,8 @@ Public Class ExternalFunctions
                     _MsgFile = _SaveAsName
                 End If
             End If
-            PublicValues.x0190("FullMailName", FullMailName)
-            PublicValues.x0190("LegacyRunning", blnLegacy.ToString)
+            PublicValues.LogValue("FullMailName", FullMailName)
+            PublicValues.LogValue("LegacyRunning", blnLegacy.ToString)
 
             If FullMailName = "" Then
                 _ErrMsg = "No Filename given!"
@@ -426,7 +426,7 @@ Public Class ExternalFunctions
 
             If _MailSave.AddProperties(MakeProplist(), MailID) Then
 
-                PublicValues.x0190("MailID", MailID)
+                PublicValues.LogValue("MailID", MailID)
                 If _MailSave.SaveFile() Then
                     If EFLibrary.FileFound(NewFullMailName, _Flow) Then
                         ' File.Move throws when the target exists, so an older .m2fxml has to
@@ -449,7 +449,7 @@ Public Class ExternalFunctions
             _ErrMsg = ex.Message
             Return False
         Finally
-            PublicValues.x0188("SaveFileAsXml", False)
+            PublicValues.LogMethod("SaveFileAsXml", False)
             fiTmp = Nothing
             ' Keeping _MailSave while legacy is running lets later calls add to the same
             ' legacy file.
@@ -685,7 +685,7 @@ Public Class ExternalFunctions
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "SetDateTime (Directory=" & DirectoryName & ")")
+            PublicValues.LogError(ex.Message, "SetDateTime (Directory=" & DirectoryName & ")")
             Return False
         Finally
 
@@ -709,14 +709,14 @@ Public Class ExternalFunctions
             ' A leftover legacy.m2ftmp from an earlier run is deleted so the new session
             ' starts from an empty file.
             If fiTmp.Exists Then
-                x0189("Legacy file '" & _MailSave.LegacyFileName & "' already exists. Trying to delete it...")
+                LogMessage("Legacy file '" & _MailSave.LegacyFileName & "' already exists. Trying to delete it...")
                 fiTmp.Delete()
-                x0189("Legacy file '" & _MailSave.LegacyFileName & "' deleted")
+                LogMessage("Legacy file '" & _MailSave.LegacyFileName & "' deleted")
             End If
             fiTmp = Nothing
             If _MailSave.CreateLegacyXml() Then
 
-                x0189("Legacy file '" & _MailSave.LegacyFileName & "' created")
+                LogMessage("Legacy file '" & _MailSave.LegacyFileName & "' created")
                 ' Setting Legacy makes LegacyRunning True, which stops SaveFileAsXml from
                 ' discarding _MailSave.
                 _MailSave.Legacy = True
@@ -756,7 +756,7 @@ Public Class ExternalFunctions
                 ' A failed rename is only logged, and StopLegacy still returns True.
                 fiTmp.MoveTo(fiNew.FullName)
             Catch exMt As Exception
-                PublicValues.x0187("fiTmp.MoveTo (index file probably not updated): " + exMt.Message, -3829)
+                PublicValues.LogError("fiTmp.MoveTo (index file probably not updated): " + exMt.Message, -3829)
             End Try
             Thread.Sleep(100)
             fiTmp = Nothing
@@ -782,7 +782,7 @@ Public Class ExternalFunctions
 
         Try
             If _MailSave Is Nothing Then
-                x0189("_MailSave Is Nothing so cannot closexmlwriter and delete legacyfilename (if they exist)")
+                LogMessage("_MailSave Is Nothing so cannot closexmlwriter and delete legacyfilename (if they exist)")
                 Return True
             End If
 
@@ -820,7 +820,7 @@ Public Class ExternalFunctions
             If doLog.ToLower() = "true" Then
                 PublicValues.LOGFINDMAIL = True
             End If
-            PublicValues.x0188("FindMail", True)
+            PublicValues.LogMethod("FindMail", True)
             ResetErr()
             ResetMsg()
 
@@ -855,7 +855,7 @@ Public Class ExternalFunctions
             Else
                 SubFullName = _WatchDirectory & SubFullName
             End If
-            PublicValues.x0190("BasicFileName", SubFullName)
+            PublicValues.LogValue("BasicFileName", SubFullName)
             Dim REquestFullName As String = SubFullName + RequestExtension
             Dim ANswerFullName As String = SubFullName + AnswerExtension
 
@@ -868,12 +868,12 @@ Public Class ExternalFunctions
             Dim lngTimeOut As Integer = CInt(TimeOutInSecs)
 
             _Flow = "Voor CreateDB;"
-            x0189("Creating DBXml")
+            LogMessage("Creating DBXml")
             If EFLibrary.CreateDBXml(TempFullName, _MailID, _Title, _InOut) Then
 
                 Dim blnFound As Boolean = False
 
-                x0189("DBXml created")
+                LogMessage("DBXml created")
                 _Flow += "na CreateDB;"
 
                 'Eerst RequestFullName opleveren, zodat legacy reader datetime van de eerstvorige file kan overnemen
@@ -882,12 +882,12 @@ Public Class ExternalFunctions
                 fiDbr.MoveTo(REquestFullName)
                 fiDbr.Refresh()
                 Dim SubDirName As String = fiDbr.DirectoryName
-                x0189("Before sleep")
-                PublicValues.x0190("_Sleep", _Sleep.ToString)
+                LogMessage("Before sleep")
+                PublicValues.LogValue("_Sleep", _Sleep.ToString)
                 ' The answer is first checked only after SleepInMs (default 10 ms), to give
                 ' the service time to respond before polling starts.
                 System.Threading.Thread.Sleep(_Sleep)
-                x0189("After sleep")
+                LogMessage("After sleep")
                 Dim StartTime As Date = Now
                 Dim sTmp As String = ""
                 Dim intI As Integer = 1
@@ -899,16 +899,16 @@ Public Class ExternalFunctions
                     blnFound = True
                 Else
                     If m_UseSearchFunctions Then
-                        x0189("Before FileFound")
+                        LogMessage("Before FileFound")
                         blnFound = EFLibrary.FileFound(ANswerFullName, sTmp)
-                        x0189("After FileFound")
+                        LogMessage("After FileFound")
                         _Flow += sTmp
                     End If
                 End If
                 _Flow += "Before loop (" & Now.ToString("hh.mm.ss") & ");$ "
 
                 While blnFound = False
-                    x0189("Do While " & intI.ToString)
+                    LogMessage("Do While " & intI.ToString)
 
                     ' The timeout is checked before each 100 ms poll. A timeout of 0 leaves
                     ' only the checks made before the loop.
@@ -928,23 +928,23 @@ Public Class ExternalFunctions
                     End If
                 End While
 
-                x0189("After Do While")
+                LogMessage("After Do While")
 
                 _Flow += " $After loop (" & Now.ToString("hh.mm.ss") & ");"
 
                 If blnFound = True Then
                     _Flow += "before Using (" & Now.ToString("hh.mm.ss") & ");"
-                    x0189("Before Sleep(10) and GetRdr")
+                    LogMessage("Before Sleep(10) and GetRdr")
                     System.Threading.Thread.Sleep(10)
                     ' Fills _DBRef and _MsgFile from the answer and returns "" when no
                     ' exception occurred.
                     _ErrMsg = GetXmlValuesXRdr(ANswerFullName)
-                    x0189("After Sleep(10) and GetRdr")
+                    LogMessage("After Sleep(10) and GetRdr")
 
                     _Flow += "after Using (" & Now.ToString("hh.mm.ss") & ");"
 
                     'End Using, dus Reader nu gesloten en kan answer file verwijderd worden
-                    x0189("TryDelete answer file")
+                    LogMessage("TryDelete answer file")
                     ' The answer file is deleted only after the reader has been disposed,
                     ' because an open reader would keep it locked.
                     TryDelete(ANswerFullName)
@@ -977,7 +977,7 @@ Public Class ExternalFunctions
             _DBRef = ""
             Return False
         Finally
-            PublicValues.x0188("FindMail", False)
+            PublicValues.LogMethod("FindMail", False)
             ' Reset on every exit so logging from one FindMail call never carries over into
             ' later work.
             PublicValues.LOGFINDMAIL = False

@@ -52,7 +52,7 @@ Public Class IFileOpen
 			Call Shell(FileOpenPath & " " & LeftScreenValue.ToString, AppWinStyle.NormalFocus, False, -1)
 			Return True
 		Catch ex As Exception
-			x0187(ex.Message, "RunFileOpen: ")
+			LogError(ex.Message, "RunFileOpen: ")
 			Return False
 		End Try
 
@@ -115,7 +115,7 @@ Friend Class InspectorWrapper
 			MyIInspItem = Make_M2F_Mail(MyInsp.CurrentItem, Refresh)
 
 		Catch ex As Exception
-			x0187(ex.Message, "MyIInspItem")
+			LogError(ex.Message, "MyIInspItem")
 			MyIInspItem = Nothing
 		End Try
 	End Function
@@ -133,7 +133,7 @@ Friend Class InspectorWrapper
 		Dim StepTrace As String = "a"
 
 		Try
-			x0188("ExtraActiesInsp_Add (formerly inspector_activate)", True)
+			LogMethod("ExtraActiesInsp_Add (formerly inspector_activate)", True)
 
 			NoActiveExplorer = (x0747.Application.ActiveExplorer Is Nothing)
 			StepTrace &= "c"
@@ -146,13 +146,13 @@ Friend Class InspectorWrapper
 
 			If CV_Item Is Nothing Then
 				StepTrace &= "h"
-				x0187(".CV_Item Is Nothing In NewInspector", "")
+				LogError(".CV_Item Is Nothing In NewInspector", "")
 
 			Else
 				StepTrace &= "i"
 				' A mail counts as new only when it is unsent and has no entry ID yet.
 				CV_Item.NewMail = ((Not CV_Item.Sent) And (CV_Item.R_EntryID = ""))
-				x0190("IsMsgFile", CV_Item.IsMsgFile.ToString)
+				LogValue("IsMsgFile", CV_Item.IsMsgFile.ToString)
 				ItemEntryID = CV_Item.R_EntryID
 			End If
 
@@ -194,16 +194,16 @@ Friend Class InspectorWrapper
 			End If
 			StepTrace &= "r"
 			If ParentEntryID = "" Then
-				x0189("This email has NO parent mail (for the time being)", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("This email has NO parent mail (for the time being)", CLogger.LogCommandType.StandardLog_Command)
 			Else
-				x0189("This email DOES have a parent mail", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("This email DOES have a parent mail", CLogger.LogCommandType.StandardLog_Command)
 			End If
 
 		Catch ex As Exception
 			StepTrace &= "Y"
-			x0187(ex.Message, "")
+			LogError(ex.Message, "")
 		Finally
-			x0188("ExtraActiesInsp_Add (formerly inspector_activate) (" & StepTrace & ")", False)
+			LogMethod("ExtraActiesInsp_Add (formerly inspector_activate) (" & StepTrace & ")", False)
 			' In Finally so the flag is raised even after an exception.
 			m_RunNewInspFinished = True
 		End Try
@@ -217,15 +217,15 @@ Friend Class InspectorWrapper
 	Private Sub InspectorObject_Close() Handles InspectorObject.Close
 
 		Try
-			x0188("InspectorObject_Close", True)
+			LogMethod("InspectorObject_Close", True)
 			' When no item was ever loaded, the unread handling and the release below are both
 			' skipped.
 			If CV_Item Is Nothing Then
-				x0190("Me.CV_Item", "NOTHING, dus exit insp_close event, InspectorHandle" & InspectorHandle)
+				LogValue("Me.CV_Item", "NOTHING, dus exit insp_close event, InspectorHandle" & InspectorHandle)
 				Exit Sub
 			End If
-			x0190("Me.CV_Item.MySubject", CV_Item.MySubject(False))
-			x0190("InspectorHandle", InspectorHandle.ToString)
+			LogValue("Me.CV_Item.MySubject", CV_Item.MySubject(False))
+			LogValue("InspectorHandle", InspectorHandle.ToString)
 
 			' Outgoing items skip the unread handling, so a message being composed is not saved by
 			' closing it.
@@ -233,15 +233,15 @@ Friend Class InspectorWrapper
 				CV_Item_Close()
 			End If
 
-			x0190("IsFax", IsFax.ToString)
-			x0190("x0799", x0799.ToString)
+			LogValue("IsFax", IsFax.ToString)
+			LogValue("x0799", x0799.ToString)
 			' Runs after CV_Item_Close, which still needs x0383.
 			KillIInspObjects()
 
 		Catch ex As Exception
-			x0187(ex.Message, "")
+			LogError(ex.Message, "")
 		Finally
-			x0188("InspectorObject_Close", False)
+			LogMethod("InspectorObject_Close", False)
 		End Try
 	End Sub
 #End Region
@@ -254,8 +254,8 @@ Friend Class InspectorWrapper
 		Dim StepTrace As String = "a"
 
 		Try
-			x0188("Inspector_MailToFile", True)
-			x0668.TimerReset()
+			LogMethod("Inspector_MailToFile", True)
+			Logger.TimerReset()
 			StepTrace &= "b"
 			' Each guard exits quietly, but the Finally still logs and resets x0666.
 			If x0653 Then Exit Sub
@@ -269,20 +269,20 @@ Friend Class InspectorWrapper
 			' error box.
 			If CV_Item Is Nothing Then
 				StepTrace &= "e"
-				x0189("CV_Item is Nothing! Trying to create new CV_Item object", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("CV_Item is Nothing! Trying to create new CV_Item object", CLogger.LogCommandType.StandardLog_Command)
 				CV_Item = MyIInspItem(InspectorObject, True)
 			End If
 			StepTrace &= "f"
-			x0190("CV_Item.MySubject", CV_Item.MySubject(False))
+			LogValue("CV_Item.MySubject", CV_Item.MySubject(False))
 
-			x0190("CV_Item.Sent", CV_Item.Sent.ToString)
-			x0190("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
+			LogValue("CV_Item.Sent", CV_Item.Sent.ToString)
+			LogValue("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
 
 			Dim Meta = New mcInterface.FCMeta
 
 			If CV_Item.Sent Then
 				StepTrace &= "g"
-				x0190("InspectorObject.IsWordMail", InspectorObject.IsWordMail.ToString)
+				LogValue("InspectorObject.IsWordMail", InspectorObject.IsWordMail.ToString)
 
 				' Raised only around Mail2File, and also cleared in Finally so an exception inside
 				' Mail2File doesn't leave it set.
@@ -318,11 +318,11 @@ Friend Class InspectorWrapper
 			End If
 
 		Catch ex As Exception
-			x0187(ex.Message, "")
+			LogError(ex.Message, "")
 			MsgBox(LanReg.LAN.ResString(8, ILang.ResStringType.RSErrors) & vbCr & "Error: " & ex.HResult, MsgBoxStyle.OkOnly, Nothing)
 		Finally
 			x0666 = False
-			x0188("Inspector_MailToFile (" & StepTrace & ")", False)
+			LogMethod("Inspector_MailToFile (" & StepTrace & ")", False)
 		End Try
 
 	End Sub
@@ -360,25 +360,25 @@ Friend Class InspectorWrapper
 			' Items already marked with ">]" or "!" are left untouched, so closing them causes no
 			' save prompt.
 			If HasUserProperty(CV_Item, UserProp_ArchOK, ">]") Or HasUserProperty(CV_Item, UserProp_ArchOK, "!") Then
-				x0189("SaveUnread: UserProperty Found and has value", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("SaveUnread: UserProperty Found and has value", CLogger.LogCommandType.StandardLog_Command)
 			Else
 				x0784 = True
-				x0189("SaveUnread: Forcing events", CLogger.LogCommandType.StandardLog_Command)
-				x0189("SaveUnread: Unread=True", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("SaveUnread: Forcing events", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("SaveUnread: Unread=True", CLogger.LogCommandType.StandardLog_Command)
 				' Each toggle is followed by a save, so the item is never touched without being
 				' saved. It ends with UnRead False.
 				CV_Item.OLMail.UnRead = True
 				CV_Item.OLMail.Save()
-				x0189("SaveUnread: Unread=False", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("SaveUnread: Unread=False", CLogger.LogCommandType.StandardLog_Command)
 				System.Windows.Forms.Application.DoEvents()
 				CV_Item.OLMail.UnRead = False
 				CV_Item.OLMail.Save()
-				x0189("SaveUnread: Saved", CLogger.LogCommandType.StandardLog_Command)
+				LogMessage("SaveUnread: Saved", CLogger.LogCommandType.StandardLog_Command)
 				System.Windows.Forms.Application.DoEvents()
 				x0784 = False
 			End If
 		Catch ex As Exception
-			x0187(ex.Message, "CV_Item_Close")
+			LogError(ex.Message, "CV_Item_Close")
 		End Try
 	End Sub
 #End Region
@@ -435,7 +435,7 @@ Friend Class InspectorWrapper
 
 		Dim StepTrace As String = "a"
 		Try
-			x0188("KillIInspObjects", True)
+			LogMethod("KillIInspObjects", True)
 			' References are released only when pRunCollect is set. Otherwise CV_Item stays
 			' assigned.
 			If Me.CV_Item Is Nothing = False Then
@@ -457,7 +457,7 @@ Friend Class InspectorWrapper
 						End If
 					Catch ex As Exception
 						StepTrace &= "F"
-						x0189("error accessing CV_Item", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("error accessing CV_Item", CLogger.LogCommandType.StandardLog_Command)
 					End Try
 
 				End If
@@ -478,9 +478,9 @@ Friend Class InspectorWrapper
 
 		Catch ex As Exception
 			StepTrace &= "S"
-			x0187(ex.Message, "")
+			LogError(ex.Message, "")
 		Finally
-			x0188("KillIInspObjects (" & StepTrace & ")", False)
+			LogMethod("KillIInspObjects (" & StepTrace & ")", False)
 
 		End Try
 	End Sub

@@ -21,12 +21,12 @@ Module FCBewaar
     Public Sub BewaarKoppeling(ByRef Meta As mcInterface.FCMeta, ByRef EMail As M2F_Mail)
         Dim x As String = "a"
         Try
-            x0188("SaveConnection", True)
+            LogMethod("SaveConnection", True)
 
             With Meta.FCCommon
                 If EMail Is Nothing Then
                     x &= "b"
-                    x0190("EMail", "Nothing")
+                    LogValue("EMail", "Nothing")
                     Exit Sub
                 End If
 
@@ -44,10 +44,10 @@ Module FCBewaar
                 ' An empty address is only logged; the folder updates below still run with it.
                 If MailAdres = "" Then
                     x &= "c"
-                    x0189("Domain not updated. No address found. MailStatus=" & EMail.MailStatus.ToString, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Domain not updated. No address found. MailStatus=" & EMail.MailStatus.ToString, CLogger.LogCommandType.StandardLog_Command)
                 End If
 
-                x0189("Searching for " & MailAdres, CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Searching for " & MailAdres, CLogger.LogCommandType.StandardLog_Command)
 
                 ' A path lies under RootCorr when its first Len(RootCorr) characters match,
                 ' ignoring case. An empty RootCorr matches every path because Left(..., 0) is
@@ -56,7 +56,7 @@ Module FCBewaar
                 If StrComp(Left(Meta.FCOutput.Path, Len(.RootCorr)), .RootCorr, vbTextCompare) = 0 Then
                     x &= "i"
                     SubDir = GetSubDir(Meta.FCOutput.Path, .RootCorr)
-                    x0190("Subdir", SubDir)
+                    LogValue("Subdir", SubDir)
 
                     If SubDir <> "" Then
                         x &= "l"
@@ -73,7 +73,7 @@ Module FCBewaar
                 If StrComp(Left(Meta.FCOutput.Path, Len(.RootKlPr)), .RootKlPr, vbTextCompare) = 0 Then
                     x &= "k"
                     SubDir = GetSubDir(Meta.FCOutput.Path, .RootKlPr)
-                    x0190("Subdir", SubDir)
+                    LogValue("Subdir", SubDir)
 
                     If SubDir <> "" Then
                         x &= "l"
@@ -96,9 +96,9 @@ Module FCBewaar
                 AddPrevious(TempStr, Meta.FCOutput.Path)
             End With
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("SaveConnection (" & x & ")", False)
+            LogMethod("SaveConnection (" & x & ")", False)
         End Try
     End Sub
 
@@ -130,17 +130,17 @@ Module FCBewaar
         ' Order: status screen, then the parent when shown and SaveParent is set, then either each
         ' selected item or the single mail. A selection takes precedence over m2f.
         Try
-            x0188("Phase2", True)
+            LogMethod("Phase2", True)
 
             ' SkipLogging is turned back off in the Finally, also after an exception.
-            If bSkipLog Then x0669 = True
+            If bSkipLog Then LogMuted = True
 
             m_AbortSaving = False
 
-            x0190("CheckStatusSchermZichbaarheid", CheckStatusSchermZichbaarheid.ToString)
+            LogValue("CheckStatusSchermZichbaarheid", CheckStatusSchermZichbaarheid.ToString)
 
             If CheckStatusSchermZichbaarheid Then
-                x0190("Meta.ItemSending", Meta.ItemSending.ToString)
+                LogValue("Meta.ItemSending", Meta.ItemSending.ToString)
                 If (Not Meta.ItemSending OrElse Not m2fParent Is Nothing) Then 'When Meta.ItemSending is False, we're NOT dealing with item(s) in a Outlook-mail-form 
                     'hence, in that case we show the Status screen, but when Meta.ItemSending is True,
                     'we are dealing with Outlook-mail-form items, and in that case we do no show a status screen.
@@ -151,12 +151,12 @@ Module FCBewaar
                 End If
             End If
 
-            x0190("parent Is Nothing", (m2fParent Is Nothing).ToString)
-            x0190("Meta.FCCommon.OndwMail", Meta.FCCommon.OndwMail)
+            LogValue("parent Is Nothing", (m2fParent Is Nothing).ToString)
+            LogValue("Meta.FCCommon.OndwMail", Meta.FCCommon.OndwMail)
 
             If Not m2fParent Is Nothing Then
                 If Meta.FCInput.ShowReFw And Meta.FCCommon.SaveParent Then
-                    x0189(">Entering Phase2Peritem (1)", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage(">Entering Phase2Peritem (1)", CLogger.LogCommandType.StandardLog_Command)
                     Phase2PerItem(Meta, True, m2fParent, False, Nothing, True, "", False)
                 End If
 
@@ -171,11 +171,11 @@ Module FCBewaar
                     i = Selectie.Count
                 Catch ex As Exception
                     ' The count failure is logged and shown, and i stays -1.
-                    x0187(ex.Message, "Selectie.Count")
+                    LogError(ex.Message, "Selectie.Count")
                     MsgBox(LanReg.LAN().ResString(15, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.Exclamation)
                 End Try
 
-                x0189(">Entering Phase2Peritem (2): Selection.Count=" & i.ToString, CLogger.LogCommandType.StandardLog_Command)
+                LogMessage(">Entering Phase2Peritem (2): Selection.Count=" & i.ToString, CLogger.LogCommandType.StandardLog_Command)
                 ' Outlook collections are 1-based, so the loop runs from Count down to 1. If Count
                 ' failed, i stays -1 and no item is processed.
                 For j As Integer = i To 1 Step -1
@@ -186,8 +186,8 @@ Module FCBewaar
                         ' Each item's own subject becomes OndwMail before saving. A non-empty
                         ' TitelMail still overrides it as file title for every item.
                         Meta.FCCommon.OndwMail = MyM2fMail.MySubject(False)
-                        x0190("MyM2fMail.R_FolderName", MyM2fMail.R_FolderName)
-                        x0190("MyM2fMail.R_FolderPath", MyM2fMail.R_FolderPath)
+                        LogValue("MyM2fMail.R_FolderName", MyM2fMail.R_FolderName)
+                        LogValue("MyM2fMail.R_FolderPath", MyM2fMail.R_FolderPath)
                         ' Phase2PerItem returns False on a failed save as well as on an abort, so
                         ' one failing item stops the rest of the selection.
                         bStop = Not (Phase2PerItem(Meta, False, MyM2fMail, False, Nothing, True, "", False, bWithPropertyUpdates))
@@ -202,7 +202,7 @@ Module FCBewaar
                 ' A single mail is only processed when SaveMailItem is set.
                 If Meta.FCCommon.x0590 Then 'True if a mail is saved either an email
                     'is passed thru to this sub in the list Selectie
-                    x0189(">Entering Phase2Peritem (3)", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage(">Entering Phase2Peritem (3)", CLogger.LogCommandType.StandardLog_Command)
                     Phase2PerItem(Meta, False, m2f, False, Nothing, True, "", False, bWithPropertyUpdates)
                 End If
             End If
@@ -217,11 +217,11 @@ Module FCBewaar
 
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
-            If bSkipLog Then x0669 = False
-            x0188("Phase2", False)
+            If bSkipLog Then LogMuted = False
+            LogMethod("Phase2", False)
 
             ' The Finally also hides the status screen when an exception ends the run early.
             If CheckStatusSchermZichbaarheid Then StScr.Verberg()
@@ -237,10 +237,10 @@ Module FCBewaar
         Dim x As String = "" 'in geval van error hier de melding
         Dim bResult As Boolean = False
         Try
-            x0188("Phase2PerItem", True)
+            LogMethod("Phase2PerItem", True)
 
             If m_AbortSaving Then
-                x0189("x0495", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("x0495", CLogger.LogCommandType.StandardLog_Command)
                 Aborted = True
                 Return False
             End If
@@ -277,13 +277,13 @@ Module FCBewaar
 
             m2f.ProjectDir = ExtractProjectDir(Meta.FCOutput.Path, m2f.CentralDBRef, m2f.CentralDB).Trim
 
-            x0190("Email.ProjectDir", m2f.ProjectDir)
+            LogValue("Email.ProjectDir", m2f.ProjectDir)
 
             m2f.FilePath = AddSubDir(Meta.FCOutput.Path, isInMail(m2f), m2f.ProjectDir)
-            x0190("Email.Path", m2f.FilePath)
+            LogValue("Email.Path", m2f.FilePath)
 
-            x0190("Get_Reference_Token_M2F", RefTokenM2F)
-            x0190("m2f.MySender", m2f.MySender(True))
+            LogValue("Get_Reference_Token_M2F", RefTokenM2F)
+            LogValue("m2f.MySender", m2f.MySender(True))
 
             ' Reference source: the stored reference in resave mode; in database mode the XML
             ' lookup or the mail's own reference; in legacy mode it is parsed from the subject
@@ -294,7 +294,7 @@ Module FCBewaar
                 ' The XML lookup runs only when no reference was passed in, and never for an item
                 ' being sent unless it is the parent.
                 If NewRefStr = "" And UseXmlLookup And (Not Meta.ItemSending Or isParent) Then
-                    x0189("Zoek DBRef in Xml", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Zoek DBRef in Xml", CLogger.LogCommandType.StandardLog_Command)
                     x = "a"
                     EF.pMailID = GetMailIDFormat(m2f)
                     EF.pTitle = Meta.FCCommon.OndwMail
@@ -310,14 +310,14 @@ Module FCBewaar
                         EF.pInOut = "In"
                     End If
 
-                    x0190("EF.pMailID", EF.pMailID)
-                    x0190("EF.pSubject", EF.pSubject)
-                    x0190("EF.pTitle", EF.pTitle)
-                    x0190("EF.pInOut", EF.pInOut)
+                    LogValue("EF.pMailID", EF.pMailID)
+                    LogValue("EF.pSubject", EF.pSubject)
+                    LogValue("EF.pTitle", EF.pTitle)
+                    LogValue("EF.pInOut", EF.pInOut)
 
                     Dim UNC As String = EFLibrary.GetUNC(Meta.FCOutput.Path)
-                    x0190("Meta.FCOutput.Path", Meta.FCOutput.Path)
-                    x0190("GetUNC(Meta.output.Path)", UNC)
+                    LogValue("Meta.FCOutput.Path", Meta.FCOutput.Path)
+                    LogValue("GetUNC(Meta.output.Path)", UNC)
                     EF.SleepInMs = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "Sleep", "10")
 
                     x &= "b"
@@ -328,7 +328,7 @@ Module FCBewaar
                     Dim MaxWait As String = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "TimeOut", "5")
 
                     EF.WatchDirectory = WatchDir
-                    x0190("WatchDirectory", EF.WatchDirectory)
+                    LogValue("WatchDirectory", EF.WatchDirectory)
 
                     Dim bEFResult As Boolean
 
@@ -348,20 +348,20 @@ Module FCBewaar
                     End If
 
                     If bEFResult Then
-                        x0190("EF.LastMessage", EF.LastMessage)
+                        LogValue("EF.LastMessage", EF.LastMessage)
                         x &= "c"
                         ' A DBRef of "false", in any case, is treated the same as no DBRef, so
                         ' NewRefStr stays empty.
                         If EF.pDBRef = "" Or EF.pDBRef.ToLower = "false" Then
                             x &= "d"
-                            x0189("Wel gevonden in Xml maar geen DBRef bij deze mail! LastError=" & EF.LastError, CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Wel gevonden in Xml maar geen DBRef bij deze mail! LastError=" & EF.LastError, CLogger.LogCommandType.StandardLog_Command)
                         Else
                             x &= "e"
                             NewRefStr = TPBIToStr(DBRefToTPBIm2f(EF.pDBRef, Meta.ItemSending))
-                            x0189("EF.FindMail: Gevonden in Xml. Toegekende Ref: " & NewRefStr, CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("EF.FindMail: Gevonden in Xml. Toegekende Ref: " & NewRefStr, CLogger.LogCommandType.StandardLog_Command)
 
                             If EF.LastError <> "" Then
-                                x0187("Goed gegaan maar wel error opgetreden: " & EF.LastError, -59)
+                                LogError("Goed gegaan maar wel error opgetreden: " & EF.LastError, -59)
                             End If
 
                             x &= "f"
@@ -383,20 +383,20 @@ Module FCBewaar
                                 x &= "h"
                                 If TryMoveFile(NewFile, BakFile) Then
                                     x &= "i1"
-                                    x0189("msg hernoemd naar '" & BakFile, CLogger.LogCommandType.StandardLog_Command)
+                                    LogMessage("msg hernoemd naar '" & BakFile, CLogger.LogCommandType.StandardLog_Command)
                                     ' The literal True is a Boolean, so this binds to the
                                     ' single-attempt overload that takes Force, not to the one
                                     ' that takes an attempt count.
                                     If TryDeleteFile(BakFile, True) Then
                                         x &= "i2"
-                                        x0189(BakFile & "' is nu verwijderd", CLogger.LogCommandType.StandardLog_Command)
+                                        LogMessage(BakFile & "' is nu verwijderd", CLogger.LogCommandType.StandardLog_Command)
                                     Else
                                         x &= "i3"
-                                        x0189(BakFile & " kon niet verwijderd worden", CLogger.LogCommandType.StandardLog_Command)
+                                        LogMessage(BakFile & " kon niet verwijderd worden", CLogger.LogCommandType.StandardLog_Command)
                                     End If
                                 Else
                                     x &= "i4"
-                                    x0189(NewFile & " kon niet hernoemd worden", CLogger.LogCommandType.StandardLog_Command)
+                                    LogMessage(NewFile & " kon niet hernoemd worden", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             End If
                             x &= "j"
@@ -406,20 +406,20 @@ Module FCBewaar
 
                         x &= "k"
 
-                        x0189("EF.FindMail: Niet gevonden in Xml", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("EF.FindMail: Niet gevonden in Xml", CLogger.LogCommandType.StandardLog_Command)
                         If EF.LastError <> "" Then
-                            x0187("EF.FindMail: " & EF.LastError, -44)
+                            LogError("EF.FindMail: " & EF.LastError, -44)
 
                             If EF.LastMessage <> "" Then
-                                x0189("EF.FindMail: LastMessage=" & EF.LastMessage, CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("EF.FindMail: LastMessage=" & EF.LastMessage, CLogger.LogCommandType.StandardLog_Command)
                             End If
-                            x0190("EF.Flow", EF.Flow)
+                            LogValue("EF.Flow", EF.Flow)
                         End If
                     End If
 
                 ElseIf Not CentralDBOnly OrElse m2f.CentralDB <> "" Then
                     NewRefStr = TPBIToStr(m2f.Reference(True, ""))
-                    x0190("NewRefStr 1", NewRefStr)
+                    LogValue("NewRefStr 1", NewRefStr)
                 End If
             End If
 
@@ -448,7 +448,7 @@ Module FCBewaar
                     Dim RefInfo As M2F_Mail.TypPostBoekInfo = m2f.Reference(True, NewRefStr)
                 End If
             End If
-            x0190("NewRefStr 2", NewRefStr)
+            LogValue("NewRefStr 2", NewRefStr)
 
             If LanReg.REG().BrievenboekINI Or LanReg.REG().AddProject2Subject Then
                 ' Token plus FlexVoorloop is removed in all cases, so appending again does not
@@ -468,7 +468,7 @@ Module FCBewaar
                 End If
             End If
 
-            x0190("EMail.mySubject 1", (m2f.MySubject(False)))
+            LogValue("EMail.mySubject 1", (m2f.MySubject(False)))
 
             If Not (LanReg.REG().BrievenboekINI Or LanReg.REG().AddProject2Subject) Then
                 If NewRefStr <> "" Then
@@ -482,10 +482,10 @@ Module FCBewaar
                     If StrComp(m2f.MySubject(False), OldAuthor, vbTextCompare) = 0 Then
                     Else
                         m2f.MySubject(False) = OldAuthor
-                        x0190("EMail.mySubject 2 [Changed into]", (OldAuthor))
+                        LogValue("EMail.mySubject 2 [Changed into]", (OldAuthor))
                         If StrComp(m2f.MySubject(False), OldAuthor, vbTextCompare) = 0 Then
                         Else
-                            x0189("Subject NOT Changed!", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Subject NOT Changed!", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     End If
 
@@ -514,14 +514,14 @@ Module FCBewaar
             Else
 
                 m2f.MySubject(False) = OldAuthor
-                x0190("EMail.mySubject 3 [Changed into]", OldAuthor)
+                LogValue("EMail.mySubject 3 [Changed into]", OldAuthor)
             End If
 
             ' FileRef is left untouched when no reference was found.
             If NewRefStr <> "" Then m2f.FileRef = RefTokenM2F & NewRefStr
 
             If x <> "" Then
-                x0190("f(low)", x)
+                LogValue("f(low)", x)
             End If
 
             ' Without a database, the project directory serves as the reference in both subject
@@ -537,8 +537,8 @@ Module FCBewaar
                     m2f.MySubject(False) = Shorten255(m2f.MySubject(False), RefTokenM2F & TempDir) & RefTokenM2F & TempDir
 
                     m2f.FileRef = RefTokenM2F & TempDir
-                    x0190("x0408.Data.FileRef", m2f.FileRef)
-                    x0190("EMail.mySubject 4 [Changed into]", m2f.MySubject(False))
+                    LogValue("x0408.Data.FileRef", m2f.FileRef)
+                    LogValue("EMail.mySubject 4 [Changed into]", m2f.MySubject(False))
                 End If
             End If
 
@@ -550,7 +550,7 @@ Module FCBewaar
             ' missing.
             If Not isUitMail(m2f, False) Then
                 If Not (existsID(m2f) And existsDate(m2f)) Then
-                    x0189("Positie c", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Positie c", CLogger.LogCommandType.StandardLog_Command)
                     m2f.MakeArchiveID(False)
                 End If
             End If
@@ -595,12 +595,12 @@ Module FCBewaar
             End If
 
             If Meta.FCCommon.NameMailChange And Not isParent Then
-                x0189("Meta.FCCommon.NameMailChange And (Not isParent)", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Meta.FCCommon.NameMailChange And (Not isParent)", CLogger.LogCommandType.StandardLog_Command)
 
                 m2f.ChangeName = True
                 m2f.NewName = Meta.FCCommon.NameMailNew
             ElseIf Meta.FCCommon.NameParentChange And isParent Then
-                x0189("Meta.FCCommon.NameParentChange And isParent", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Meta.FCCommon.NameParentChange And isParent", CLogger.LogCommandType.StandardLog_Command)
 
                 m2f.ChangeName = True
                 m2f.NewName = Meta.FCCommon.NameParentNew
@@ -611,12 +611,12 @@ Module FCBewaar
 
 
             If m2f.IsMsgFile Then
-                x0190("m2f.IsMsgFile", "True")
-                x0190("m2f.MySender", m2f.MySender(False))
+                LogValue("m2f.IsMsgFile", "True")
+                LogValue("m2f.MySender", m2f.MySender(False))
                 If m2f.MyRecipients(False) Is Nothing Then
-                    x0190("m2f.MyRecipients", "Nothing !!")
+                    LogValue("m2f.MyRecipients", "Nothing !!")
                 Else
-                    x0190("m2f.MyRecipients.Count", m2f.MyRecipients(False).Count.ToString)
+                    LogValue("m2f.MyRecipients.Count", m2f.MyRecipients(False).Count.ToString)
                 End If
             Else
                 'Assign MySender
@@ -625,7 +625,7 @@ Module FCBewaar
                         m2f.MySender(False) = GetSender_L(m2f)
                     End If
                 Catch ex As Exception
-                    x0187(ex.Message, "Assign m2f.MySender")
+                    LogError(ex.Message, "Assign m2f.MySender")
                 End Try
                 'Assign MyRecipients
                 Try
@@ -635,16 +635,16 @@ Module FCBewaar
                         m2f.MyRecipients(False) = OntvangersEMailWeergaveList(m2f, EMailWeergave.Beide, True, False, False)
                     End If
                 Catch ex As Exception
-                    x0187(ex.Message, "Assign m2f.MyRecipients")
+                    LogError(ex.Message, "Assign m2f.MyRecipients")
                 End Try
 
             End If
             m2f.MyDateTime = SaveProcedures.EMailDate(m2f)
             Dim Buf_MyEmailDate As String = m2f.MyDateTime.ToString("yyyy-MM-ddThh:mm:ss")
-            x0190("EmailDate", Buf_MyEmailDate)
+            LogValue("EmailDate", Buf_MyEmailDate)
 
 
-            x0189("So far so good", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("So far so good", CLogger.LogCommandType.StandardLog_Command)
 
             If isParent Then
                 m2f.MyAttachments = SaveProcedures.CalcAttachmentList(m2f, Meta.FCCommon.SaveAttParent, m2f.ItemSending)
@@ -686,13 +686,13 @@ Module FCBewaar
                     If Not LegacyMode Then
                         Dim bBuf As Boolean = DatabaseController.UpdateDBRecord(NewRefStr, m2f, Meta)
 
-                        x0190("UpdateDBRecord", bBuf.ToString)
+                        LogValue("UpdateDBRecord", bBuf.ToString)
                     End If
                 End If
             End If
 
             'schrijf email gegevens
-            x0190("DontSaveMail", DontSaveMail.ToString)
+            LogValue("DontSaveMail", DontSaveMail.ToString)
             ' In this case only the mail data is written; bResult stays False, so the function
             ' reports failure.
             If DontSaveMail Then
@@ -702,7 +702,7 @@ Module FCBewaar
                 bResult = SaveProcedures.M2FSave(Meta, m2f, bWithPropertyUpdates)
 
             End If
-            x0190("stscr.CancelSaving (in Phase2PerItem)", StScr.CancelSaving.ToString)
+            LogValue("stscr.CancelSaving (in Phase2PerItem)", StScr.CancelSaving.ToString)
 
             ' ResetCancelSaving runs before the question so the same click is not handled again on
             ' the next item. Yes continues; No sets the abort flag for all remaining items.
@@ -721,15 +721,15 @@ Module FCBewaar
         Catch ex As Exception
             ' If the exception comes after M2FSave succeeded, bResult is already True and the item
             ' still counts as saved.
-            x0187(ex.Message, "(" & x & ")")
-            x0190("x0361", bResult.ToString)
+            LogError(ex.Message, "(" & x & ")")
+            LogValue("x0361", bResult.ToString)
             If LegacyMode Then
                 Legacy.AddToLog("Serious file error in: " & OldFilename)
             End If
 
             Return bResult
         Finally
-            x0188("Phase2PerItem", False)
+            LogMethod("Phase2PerItem", False)
         End Try
     End Function
 
@@ -756,7 +756,7 @@ Module FCBewaar
 
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "TryDeleteFile 1")
+            LogError(ex.Message, "TryDeleteFile 1")
             Return False
         Finally
         End Try
@@ -780,15 +780,15 @@ Module FCBewaar
             Done = System.IO.File.Exists(File2Delete)
 
             If Done Then
-                x0189("Legacy file '" & File2Delete & "' NOT deleted!", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Legacy file '" & File2Delete & "' NOT deleted!", CLogger.LogCommandType.StandardLog_Command)
             Else
-                x0189("Legacy file '" & File2Delete & "' deleted", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Legacy file '" & File2Delete & "' deleted", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             Return Not Done
 
         Catch ex As Exception
-            x0187(ex.Message, "TryDeleteFile 2")
+            LogError(ex.Message, "TryDeleteFile 2")
             Return False
         End Try
 
@@ -813,7 +813,7 @@ Module FCBewaar
             Dim Sender As String = EMail.MySenderAddress(False, False)
             x &= "b"
 
-            x0190("x0085.SenderName", Sender)
+            LogValue("x0085.SenderName", Sender)
             ' Fallback order: MySenderAddress, display name, sender address, on-behalf name, then
             ' the current user's address. Any exception returns "".
             If Sender Like "" Then
@@ -836,11 +836,11 @@ Module FCBewaar
 
                 Sender = GetSafeCurrentUser().Address 'Obtain the name of the current user in case there's no 'name' in the mailitem
             End If
-            x0190("GetSender", Sender)
+            LogValue("GetSender", Sender)
             Return Sender
 
         Catch ex As Exception
-            x0187(ex.Message, "GetSender (" & x & ")")
+            LogError(ex.Message, "GetSender (" & x & ")")
             Return ""
         End Try
     End Function
@@ -916,14 +916,14 @@ Module FCBewaar
         Exit Function
 
 Fouttest:
-        x0187("IsHTMLImage: " & Err.Description, Err.Number)
+        LogError("IsHTMLImage: " & Err.Description, Err.Number)
 
     End Function
 
     Public Function Phase4(ByRef EMail As M2F_Mail, Optional ByVal bWithPropertyUpdates As Boolean = True, Optional ByRef RemoveMailFromOL As Boolean = False) As Boolean
         Dim x As String = "a"
         Try
-            x0188("Phase4", True)
+            LogMethod("Phase4", True)
 
             Dim sSubj As String
             Dim MaakVariableLeeg As mcInterface.FCMeta
@@ -957,10 +957,10 @@ Fouttest:
             If Not m2f.FilePath.StartsWith("https") AndAlso Not System.IO.Directory.Exists(m2f.FilePath) Then
 
                 x &= "g"
-                x0189("Trying to create path '" & m2f.FilePath & "' in Phase4!", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Trying to create path '" & m2f.FilePath & "' in Phase4!", CLogger.LogCommandType.StandardLog_Command)
                 If Not MakeDirectory(m2f.FilePath, "", "", False, False) Then
                     x &= "h"
-                    x0189("Path '" & m2f.FilePath & "' no longer exists in Phase4!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Path '" & m2f.FilePath & "' no longer exists in Phase4!", CLogger.LogCommandType.StandardLog_Command)
 
                     Return False
                 End If
@@ -979,11 +979,11 @@ Fouttest:
                 INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO, sSubj)
             ElseIf m2f.FilePath.StartsWith("https") Then
                 x &= "m"
-                x0189("File not found using File.Exist but https, and so assuming it exists on Sharepoint", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("File not found using File.Exist but https, and so assuming it exists on Sharepoint", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             Else
                 x &= "k"
-                x0187("File not found (" & m2f.FilePath & SaveProcedures.GetFileName(EMail, "") & ")", "")
+                LogError("File not found (" & m2f.FilePath & SaveProcedures.GetFileName(EMail, "") & ")", "")
                 Return False
             End If
 
@@ -994,11 +994,11 @@ Fouttest:
             'Afronden
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
             InPhase4 = False
-            x0188("Phase4 (" & x & ")", False)
+            LogMethod("Phase4 (" & x & ")", False)
         End Try
     End Function
 
@@ -1071,7 +1071,7 @@ Fouttest:
             Return Dummy
 
         Catch ex As Exception
-            x0187(ex.Message, "ReadRegSettingsM2F")
+            LogError(ex.Message, "ReadRegSettingsM2F")
             Return Dummy
         End Try
     End Function
@@ -1100,11 +1100,11 @@ Fouttest:
 
             If i = UBound(Parts) Then
                 If InStr(Cleaned, "?") > 0 Then
-                    x0189("REMOVING '?' FROM FILENAMEPART!!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("REMOVING '?' FROM FILENAMEPART!!", CLogger.LogCommandType.StandardLog_Command)
                     Cleaned = MyReplace(Cleaned, "?", "", CompareMethod.Binary)
 
-                    x0190("Parts(UBound(Parts))", (Parts(UBound(Parts))))
-                    x0190("Cleaned", (Cleaned))
+                    LogValue("Parts(UBound(Parts))", (Parts(UBound(Parts))))
+                    LogValue("Cleaned", (Cleaned))
                 End If
             End If
 
@@ -1148,7 +1148,7 @@ Fouttest:
 
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "CleanFullName")
+            LogError(ex.Message, "CleanFullName")
             Return FullName
         End Try
     End Function
@@ -1163,10 +1163,10 @@ Fouttest:
                     m_GetUser = m_GetUser.Replace("  ", " ")
                 Loop
             End If
-            x0190("UserName", m_GetUser)
+            LogValue("UserName", m_GetUser)
             Return m_GetUser
         Catch ex As Exception
-            x0187(ex.Message, "UserName")
+            LogError(ex.Message, "UserName")
 
             Return ""
         End Try
@@ -1203,7 +1203,7 @@ Fouttest:
         ' Returns before the label, so the handler runs only on an error.
         Return Dummy
 Fouttest:
-        x0187("ExtractBodyTag: " & Err.Description, Err.Number)
+        LogError("ExtractBodyTag: " & Err.Description, Err.Number)
         Return ""
     End Function
 
@@ -1295,7 +1295,7 @@ Fouttest:
 
 
         Catch ex As Exception
-            x0187(ex.Message, "IsInlineAttachment (new)")
+            LogError(ex.Message, "IsInlineAttachment (new)")
             Return M2F_Attachment.InLineResult.ILError
         End Try
 

@@ -10,7 +10,7 @@ Module FileDirLib
             If info.FileVersion Is Nothing Then Return ""
             Return info.FileVersion
         Catch ex As Exception
-            x0668.ErrorR("GetFileVersion: " & ex.Message, CStr(ex.HResult))
+            Logger.ErrorR("GetFileVersion: " & ex.Message, CStr(ex.HResult))
             Return ""
         End Try
     End Function
@@ -19,7 +19,7 @@ Module FileDirLib
         Try
             Return System.IO.Directory.Exists(folderPath)
         Catch ex As Exception
-            x0187(ex.Message, "isFolder")
+            LogError(ex.Message, "isFolder")
             Return False
         End Try
 
@@ -41,7 +41,7 @@ Module FileDirLib
             ' No prefix exists as a folder, so only the drive letter is used.
             Return GoodPath(GetDriveLetter(path), True, "\")
         Catch ex As Exception
-            x0187(ex.Message, "DriveRoot")
+            LogError(ex.Message, "DriveRoot")
             Return ""
         End Try
     End Function
@@ -57,7 +57,7 @@ Module FileDirLib
             If upperCase Then Return UCase(letter)
             Return letter
         Catch ex As Exception
-            x0668.ErrorR("GetDriveLetter: " & ex.Message, CStr(ex.HResult))
+            Logger.ErrorR("GetDriveLetter: " & ex.Message, CStr(ex.HResult))
             Return ""
         End Try
     End Function

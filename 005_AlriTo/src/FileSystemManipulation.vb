@@ -111,7 +111,7 @@ Friend Module FileSystemManipulation
             End Select
 
         Catch ex As Exception
-            x0668.ErrorR("DriveExists: " & ex.Message, ex.HResult)
+            Logger.ErrorR("DriveExists: " & ex.Message, ex.HResult)
             Return False
         End Try
     End Function
@@ -134,11 +134,11 @@ Friend Module FileSystemManipulation
                 ' The result is cached even when it is the "C:\" fallback. Later calls return it
                 ' without scanning again.
                 x0767 = TargetDrive
-                x0190("FirstFixedDrive", x0767)
+                LogValue("FirstFixedDrive", x0767)
                 FirstFixedDrive = x0767
             End If
         Catch ex As System.Exception
-            x0187(ex.Message, "FirstFixedDrive")
+            LogError(ex.Message, "FirstFixedDrive")
             ' A failed scan also returns "C:\", but does not cache it.
             FirstFixedDrive = TargetDrive
         End Try
@@ -152,7 +152,7 @@ Friend Module FileSystemManipulation
             ' Any failure, including a missing file, is logged and reported as not read-only.
             isReadOnly = (GetAttr(fName) And FileAttribute.ReadOnly) = FileAttribute.ReadOnly
         Catch ex As System.Exception
-            x0187(ex.Message, "isReadOnly (" & fName & ")")
+            LogError(ex.Message, "isReadOnly (" & fName & ")")
             isReadOnly = False
         End Try
     End Function
@@ -200,7 +200,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             SetReadOnlyFSO = True
 
         Catch ex As System.Exception
-            x0187(ex.Message, "SetReadOnlyFSO")
+            LogError(ex.Message, "SetReadOnlyFSO")
             SetReadOnlyFSO = False
 
         Finally
@@ -229,7 +229,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             ClearReadOnlyFSO = True
 
         Catch ex As System.Exception
-            x0187(ex.Message, "ClearReadOnlyFSO")
+            LogError(ex.Message, "ClearReadOnlyFSO")
             ClearReadOnlyFSO = False
 
         Finally
@@ -259,7 +259,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             Return True
 
         Catch ex As System.Exception
-            x0187(ex.Message, "ClearReadOnlyNew")
+            LogError(ex.Message, "ClearReadOnlyNew")
             Return False
         End Try
     End Function
@@ -283,7 +283,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             File.SetAttributes(FullName, attributes)
             Return True
         Catch ex As System.Exception
-            x0187(ex.Message, "SetReadOnlyNew")
+            LogError(ex.Message, "SetReadOnlyNew")
             Return False
         End Try
     End Function
@@ -306,7 +306,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
         Catch ex As System.Exception
             tError = ex.Message
-            x0668.ErrorR("BestandsAttributen: " & tError, ex.HResult)
+            Logger.ErrorR("BestandsAttributen: " & tError, ex.HResult)
             BestandsAttributen = 0
 
         Finally
@@ -330,7 +330,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
         Catch ex As System.Exception
             tError = ex.Message
-            x0668.ErrorR("BestandsGrootte: " & tError, ex.HResult)
+            Logger.ErrorR("BestandsGrootte: " & tError, ex.HResult)
             BestandsGrootte = 0
 
         Finally
@@ -352,7 +352,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             ZetBestandsAttributen = True
 
         Catch ex As System.Exception
-            x0187(ex.Message, "ZetBestandsAttributen")
+            LogError(ex.Message, "ZetBestandsAttributen")
             ZetBestandsAttributen = False
 
         Finally
@@ -384,7 +384,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
     Public Function CheckPathLen(ByRef InputPath As String, Optional ByVal Proposed As Boolean = False, Optional ByRef Abort As Boolean = False) As Boolean
         Dim tMessage As String
         Try
-            x0188("CheckPathLen", True)
+            LogMethod("CheckPathLen", True)
             Dim tResult As Boolean = False
             Dim tPath As String
             tPath = InputPath
@@ -396,32 +396,32 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tPath = M2FLib.GoodPath(tPath, True, "\") & LanReg.REG().SubForPathIn
             End If
 
-            x0190("x0223", tPath)
-            x0190("Len(x0223)", Len(tPath))
+            LogValue("x0223", tPath)
+            LogValue("Len(x0223)", Len(tPath))
             If Len(tPath) > 195 Then ' Path to long
                 ' This condition reduces to x0653 Or Not ContinueLegacy. With ContinueLegacy set
                 ' and x0653 clear, an over-long path is rejected without any message.
                 If x0653 Or (Not x0653 And Not LanReg.REG().ContinueLegacy) Then
                     If x0653 Then       'Silent save
-                        x0189("MSGBOX (veel2file): 'Naam te lang'", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("MSGBOX (veel2file): 'Naam te lang'", CLogger.LogCommandType.StandardLog_Command)
                         tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & LTrim(tPath), "%&^"))
-                        x0187("Folder name too long: " & tPath, -131) 'This name is too long to use as a folder name.
+                        LogError("Folder name too long: " & tPath, -131) 'This name is too long to use as a folder name.
                         AddToManyToFileLog("Folder name too long: " & tPath)
                         ' In silent mode the problem is always logged. The dialog is skipped only
                         ' when x0800 is set.
                         If Not x0800 Then
                             MsgBox(tMessage, MsgBoxStyle.Exclamation, "MailToFile")
-                            x0189("Gebruikersmelding: " & tMessage, CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Gebruikersmelding: " & tMessage, CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Else
 
 
                         If Proposed Then
-                            x0189("MSGBOX '" & LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("MSGBOX '" & LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
                             If x0654 Then
                                 If x0756 Then
                                     tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
-                                    x0190("x0345", tMessage)
+                                    LogValue("x0345", tMessage)
                                     Select Case MsgBox(tMessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "MailToFile")
                                         Case MsgBoxResult.No
                                             ' Abort is only ever set to True, never cleared, so
@@ -439,11 +439,11 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                                 MsgBox(LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & vbCrLf & vbCrLf & tPath, MsgBoxStyle.Exclamation, "MailToFile")
                             End If
                         Else
-                            x0189("MSGBOX '" & LanReg.LAN().ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("MSGBOX '" & LanReg.LAN().ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
                             If x0654 Then
                                 If x0756 Then
                                     tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
-                                    x0190("x0345", tMessage)
+                                    LogValue("x0345", tMessage)
                                     Select Case MsgBox(tMessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "MailToFile")
                                         Case MsgBoxResult.No
                                             Abort = True
@@ -466,16 +466,16 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 CheckPathLen = True             'Return value
                 tResult = True
             End If
-            x0190("CheckPathLen", tResult)
+            LogValue("CheckPathLen", tResult)
             CheckPathLen = tResult
             Exit Function
 
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             CheckPathLen = False
         Finally
-            x0188("CheckPathLen", False)
+            LogMethod("CheckPathLen", False)
         End Try
     End Function
 
@@ -497,7 +497,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
         tStep = "a"
 
         Try
-            x0188("isPath", True)
+            LogMethod("isPath", True)
             EnteredPath = ""
             NonExistingDir = ""
             ExistingDir = ""
@@ -515,8 +515,8 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 EnteredPath = myPath
             End If
 
-            x0190("EnteredPath", EnteredPath)
-            x0190("askQuestion", askQuestion.ToString)
+            LogValue("EnteredPath", EnteredPath)
+            LogValue("askQuestion", askQuestion.ToString)
 
             ' A path starting with "https" is reported as existing without any check.
             If EnteredPath.ToLower.StartsWith("https") Then
@@ -564,12 +564,12 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
         Catch ex As System.Exception
             MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & myPath, "%&^")), MsgBoxStyle.Critical)
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return FileDirLib.isFolder(myPath)
 
         Finally
             ' tStep gains one letter per branch passed, so the log shows the route taken.
-            x0188("isPath (" & tStep & ") Then", False)
+            LogMethod("isPath (" & tStep & ") Then", False)
 
         End Try
 
@@ -592,7 +592,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
         Dim OpslagDir As String = PublicValues.ApplyAllowedChars(InputOpslagDir)
         Try
 
-            x0188("MakeDirectory", True)
+            LogMethod("MakeDirectory", True)
 
             Dim DriveList As List(Of String) = LocalNetwork.DriveList(OpslagDir, "", "", "", "")
             If Not LocalNetwork.CheckDrives(DriveList) Then
@@ -615,7 +615,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                         MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
 
                     End If
-                    x0187(ex.Message, "")
+                    LogError(ex.Message, "")
                     MakeDirectory = False
                     Exit Function
                 End Try
@@ -641,7 +641,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                                 MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, tError)
                             End If
                         End If
-                        x0187(ex.Message, "")
+                        LogError(ex.Message, "")
                         ' With OnlyOneMsg, the first failing level ends the call with False.
                         ' Otherwise the error is logged, the remaining levels are still tried, and
                         ' the function returns True. Callers must therefore check the folder
@@ -660,11 +660,11 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tStep = tStep & "h"
                 MsgBox(LanReg.LAN().ResString(14, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & OpslagDir, "%&^")), MsgBoxStyle.Critical, ex.Message)
             End If
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             MakeDirectory = False
 
         Finally
-            x0188("MakeDirectory (" & tStep & ")", False)
+            LogMethod("MakeDirectory (" & tStep & ")", False)
 
         End Try
     End Function
@@ -753,7 +753,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             AddSubDir = OutputPath
 
         Catch ex As System.Exception
-            x0187(ex.Message, "AddSubDir")
+            LogError(ex.Message, "AddSubDir")
             AddSubDir = ""
         End Try
 
@@ -775,10 +775,10 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
         Dim tStep As String = "a"
         Try
             Dim FLEXvoorloopDir As String = ""
-            x0188("ExtractProjectDir", True)
+            LogMethod("ExtractProjectDir", True)
 
-            x0190("x0753", x0753.ToString)
-            x0190("x0754", x0754)
+            LogValue("x0753", x0753.ToString)
+            LogValue("x0754", x0754)
 
             ' There are three modes. If x0753 is set and x0754 names a file, the ini file is
             ' searched for. If RefRootDir is empty, the FlexDB file is searched for. Otherwise the
@@ -798,7 +798,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                         tIniPath = M2FLib.GoodPath(tIniPath.Substring(0, tPos), True, "\")
                     End If
                 End While
-                x0190("Path to brievenboek.ini", tIniPath)
+                LogValue("Path to brievenboek.ini", tIniPath)
                 If tIniPath = "" Then
                     ExtractProjectDir = ""
                     Exit Function
@@ -807,7 +807,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tStep = tStep & "d"
 
                 tIniFile = tIniPath & x0754
-                x0190("INIFile", tIniFile)
+                LogValue("INIFile", tIniFile)
 
                 If System.IO.File.Exists(tIniFile) Then
                     tStep = tStep & "e"
@@ -817,9 +817,9 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 Else
                     'No brievenboek.ini?
                     tStep = tStep & "f"
-                    x0189("INIFILE NOT FOUND!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("INIFILE NOT FOUND!", CLogger.LogCommandType.StandardLog_Command)
                 End If
-                x0190("Return value (1)", FLEXvoorloopDir)
+                LogValue("Return value (1)", FLEXvoorloopDir)
                 ' In this mode the result is the FlexDBLocation value from the ini file, not the
                 ' folder where the file was found. CDBRef and CDBName are filled along the way,
                 ' and if the file cannot be read here, the result is an empty string.
@@ -836,7 +836,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 If LanReg.REG().RefRootDir = "" Then
                     tStep = tStep & "i"
                     tValue = LanReg.REG().FlexDB
-                    x0190("FlexDB", tValue)
+                    LogValue("FlexDB", tValue)
                     If tValue = "" Then
                         ExtractProjectDir = ""
                         Exit Function
@@ -851,19 +851,19 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                     ' an empty string.
                     While tPos > 0
                         tStep = tStep & "k"
-                        x0190("Left(strPath, i) & FlexDB", Left(tPath, tPos) & tValue)
+                        LogValue("Left(strPath, i) & FlexDB", Left(tPath, tPos) & tValue)
 
                         If FileFound(Left(tPath, tPos) & tValue, "") Then   'FLEX gevonden!
                             tStep = tStep & "l"
                             ExtractProjectDir = Left(tPath, tPos - 1)
-                            x0190("Return value (2)", ExtractProjectDir)
+                            LogValue("Return value (2)", ExtractProjectDir)
                             Exit Function
                         End If
                         tPath = Left(tPath, tPos - 1)
                         tPos = InStrRev(tPath, "\")
                     End While
                     tStep = tStep & "m"
-                    x0190("Return value (3)", FLEXvoorloopDir)
+                    LogValue("Return value (3)", FLEXvoorloopDir)
                     ExtractProjectDir = FLEXvoorloopDir
                     Exit Function
                 End If
@@ -871,20 +871,20 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 tValue = ""
 
                 FullPath = M2FLib.GoodPath(FullPath, True, "\")
-                x0190("FullPath", FullPath)
-                x0190("REG.RefRootDir", LanReg.REG().RefRootDir)
+                LogValue("FullPath", FullPath)
+                LogValue("REG.RefRootDir", LanReg.REG().RefRootDir)
                 ' Every root in the list is tried, and a later match overwrites an earlier one.
                 ' With overlapping roots, the last one listed wins.
                 For Each RootDir As String In LanReg.REG().RefRootDir.Split(";"c)
                     If RootDir <> "" Then
                         RootDir = M2FLib.GoodPath(RootDir, True, "\")
                         tStep = tStep & "n"
-                        x0190("RootDir", RootDir)
+                        LogValue("RootDir", RootDir)
                         If Len(FullPath) > Len(RootDir) Then
-                            x0190("Left(FullPath, Len(RootDir))", Left(FullPath, Len(RootDir)))
+                            LogValue("Left(FullPath, Len(RootDir))", Left(FullPath, Len(RootDir)))
                             If StrComp(Left(FullPath, Len(RootDir)), RootDir, vbTextCompare) = 0 Then
                                 tStep = tStep & "o"
-                                x0189("ExtractProjectDir 7", CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("ExtractProjectDir 7", CLogger.LogCommandType.StandardLog_Command)
                                 ' The text after the root is cut before its RefRootSubdirLevel-th
                                 ' separator and prefixed with a space. Example: RootDir
                                 ' "P:\Projects\", path "P:\Projects\Clients\P123 Name\Mail\",
@@ -900,22 +900,22 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                                 ' tSlashPos at 0. Left then receives -1 and raises, and the catch
                                 ' returns an empty string.
                                 tValue = Left(tValue, tSlashPos - 1)
-                                x0189("ExtractProjectDir 8", CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("ExtractProjectDir 8", CLogger.LogCommandType.StandardLog_Command)
                                 tValue = " " & Trim(tValue)
                             End If
                         End If
                     End If
                 Next
-                x0190("Return value (4)", tValue)
+                LogValue("Return value (4)", tValue)
                 ExtractProjectDir = tValue
             End If
 
         Catch ex As System.Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             ExtractProjectDir = ""
 
         Finally
-            x0188("ExtractProjectDir(" & tStep & ")", False)
+            LogMethod("ExtractProjectDir(" & tStep & ")", False)
         End Try
     End Function
 
@@ -983,7 +983,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
             Project2Subject = ProjectDir
         Catch ex As System.Exception
-            x0187(ex.Message, "Project2Subject")
+            LogError(ex.Message, "Project2Subject")
             Project2Subject = ProjectDir
         End Try
     End Function
@@ -1000,7 +1000,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
             FlexVoorloop = LanReg.REG().Voorloop
         Catch ex As System.Exception
-            x0187(ex.Message, "FlexVoorloop")
+            LogError(ex.Message, "FlexVoorloop")
             FlexVoorloop = ""
         End Try
     End Function
@@ -1028,7 +1028,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             Return True
 
         Catch ex As System.Exception
-            x0187(ex.Message, "RenameAFile")
+            LogError(ex.Message, "RenameAFile")
             Return False
 
         End Try
@@ -1051,7 +1051,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
         Try
 
-            x0188("EvaluatePathNET", True)
+            LogMethod("EvaluatePathNET", True)
             Dim DriveList As List(Of String) = LocalNetwork.DriveList(InputPath, "", "", "", "")
             ' An unavailable drive returns False before ExistingDir or NonExistingDir are changed.
             If Not LocalNetwork.CheckDrives(DriveList) Then Return False
@@ -1147,11 +1147,11 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
 
         Catch ex As System.Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
 
         Finally
-            x0188("EvaluatePathNET (" & tStep & ")", False)
+            LogMethod("EvaluatePathNET (" & tStep & ")", False)
         End Try
     End Function
 

@@ -26,7 +26,7 @@ Module FolderManipulation
                 Return Nothing
             End If
         Catch ex As Exception
-            x0187(ex.Message, "allocFolder")
+            LogError(ex.Message, "allocFolder")
             Return Nothing
         End Try
     End Function
@@ -38,7 +38,7 @@ Module FolderManipulation
                 ' value is returned.
                 oFolder = ParentFolder.Folders.Item(FolderName)
                 Dim folderAlreadyFound As Boolean = False
-                x0190("ParentFolder.Folders.Count", ParentFolder.Folders.Count.ToString)
+                LogValue("ParentFolder.Folders.Count", ParentFolder.Folders.Count.ToString)
 
                 ' Walks backwards so deleting an item never shifts the indices still to be
                 ' visited. The first match met from the end is kept and every other folder with
@@ -50,12 +50,12 @@ Module FolderManipulation
                             Try
 
                                 ParentFolder.Folders.Item(intFolder).Delete()
-                                x0189("MailToFile_Temp folder deleted..")
+                                LogMessage("MailToFile_Temp folder deleted..")
                                 ' A folder that fails to delete is only logged and stays in place,
                                 ' so duplicates can survive.
                                 Continue For
                             Catch ex As Exception
-                                x0187(ex.Message, "AllocFolder2>Trying to delete folder having same name")
+                                LogError(ex.Message, "AllocFolder2>Trying to delete folder having same name")
                             End Try
                         Else
                             folderAlreadyFound = True
@@ -72,7 +72,7 @@ Module FolderManipulation
             End If
             Return oFolder
         Catch ex As Exception
-            x0187(ex.Message, "AllocFolder2")
+            LogError(ex.Message, "AllocFolder2")
             Return Nothing
         End Try
     End Function
@@ -85,7 +85,7 @@ Module FolderManipulation
             Next
             Return ParentFolder.Folders.Add(FolderName)
         Catch ex As Exception
-            x0187(ex.Message, "AllocFolder3")
+            LogError(ex.Message, "AllocFolder3")
             Return Nothing
         End Try
     End Function
@@ -94,7 +94,7 @@ Module FolderManipulation
             Dim defaultFolder As Outlook.Folder = fStore.GetDefaultFolder(FolderID)
             Return defaultFolder
         Catch ex As Exception
-            x0189("Could not find default folder " & FolderID.ToString)
+            LogMessage("Could not find default folder " & FolderID.ToString)
             Return Nothing
         End Try
     End Function
@@ -104,7 +104,7 @@ Module FolderManipulation
         Dim rdoStore As Redemption.RDOStore = Nothing, rdoFolder As RDOFolder = Nothing
         ' Muting is switched off again in Finally on every exit, even if it was already on before
         ' the call.
-        If Not EnableLogging Then x0669 = True
+        If Not EnableLogging Then LogMuted = True
         ' Each step appends a letter. The string shows in the error log how far the call got.
         Dim stepTrace As String = "a"
         Try
@@ -117,7 +117,7 @@ Module FolderManipulation
                     Return getMAPI().GetDefaultFolder(FolderID)
                 Catch ex As Exception
                     stepTrace &= "D"
-                    x0189("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
+                    LogMessage("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
                     Return Nothing
                 End Try
 
@@ -127,7 +127,7 @@ Module FolderManipulation
             stepTrace &= "f"
             If rdoStore Is Nothing Then
                 stepTrace &= "g"
-                x0187("GetMAPIDefaultFolder > Store Is Nothing in spite of StoreID")
+                LogError("GetMAPIDefaultFolder > Store Is Nothing in spite of StoreID")
                 Return Nothing
 
             End If
@@ -137,7 +137,7 @@ Module FolderManipulation
                 rdoFolder = rdoStore.GetDefaultFolder(FolderID)
             Catch ex As Exception
                 stepTrace &= "I"
-                x0189("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
+                LogMessage("GetMAPIDefaultFolder > Could not find default folder " & FolderID.ToString)
                 rdoFolder = Nothing
             End Try
 
@@ -150,37 +150,37 @@ Module FolderManipulation
             ' store EntryIDs, so callers always get an Outlook object.
             Return getMAPI.GetFolderFromID(rdoFolder.EntryID, rdoFolder.Store.EntryID)
         Catch ex As Exception
-            x0187(ex.Message, "GetMAPIDefaultFolder<default x0450 not found> (" & stepTrace & ")")
+            LogError(ex.Message, "GetMAPIDefaultFolder<default x0450 not found> (" & stepTrace & ")")
             Return Nothing
         Finally
             rdoFolder = Nothing
             rdoStore = Nothing
-            x0669 = False
+            LogMuted = False
         End Try
     End Function
     Friend Function getMAPI() As Outlook.NameSpace
         Try
             Return x0747.Application.GetNamespace("MAPI")
         Catch ex As Exception
-            x0187(ex.Message, "GetMAPI")
+            LogError(ex.Message, "GetMAPI")
             Return Nothing
         End Try
     End Function
     Friend Function MAPIDefaultFolderExists(ByVal Store_ID As String, ByVal FolderID As Outlook.OlDefaultFolders) As Boolean
         Try
-            x0188("MAPIDefaultFolderExists", True)
+            LogMethod("MAPIDefaultFolderExists", True)
             LogHashCode(Store_ID, "StoreID")
             ' Returns False here rather than falling back to the default store, which an empty ID
             ' would do in GetMAPIDefaultFolder.
             If Store_ID = "" Then Return False
             Dim result As Boolean = GetMAPIDefaultFolder(FolderID, Store_ID) IsNot Nothing
-            x0190("Return value", CStr(result))
+            LogValue("Return value", CStr(result))
             Return result
         Catch ex As Exception
-            x0187(ex.Message, "MAPIDefaultFolderExists")
+            LogError(ex.Message, "MAPIDefaultFolderExists")
             Return False
         Finally
-            x0188("MAPIDefaultFolderExists", False)
+            LogMethod("MAPIDefaultFolderExists", False)
         End Try
     End Function
     Public Function RDO_S()
@@ -209,12 +209,12 @@ Module FolderManipulation
                 End If
             End If
             ' The outcome is logged only once, and not before LogEnable exists.
-            If Not bRDOSessionPosted AndAlso x0668 IsNot Nothing Then
+            If Not bRDOSessionPosted AndAlso Logger IsNot Nothing Then
                 sk &= "f"
                 If m_RDOSess Is Nothing Then
-                    x0187("RDOSession NOT succeeded!")
+                    LogError("RDOSession NOT succeeded!")
                 Else
-                    x0189("RDOSession succeeded!")
+                    LogMessage("RDOSession succeeded!")
                 End If
                 bRDOSessionPosted = True
             End If
@@ -223,7 +223,7 @@ Module FolderManipulation
             Return m_RDOSess
         Catch ex As Exception
             sk &= "g"
-            x0187(ex.Message, "RDOSession (" & sk & ")")
+            LogError(ex.Message, "RDOSession (" & sk & ")")
             Return Nothing
         End Try
 
@@ -249,7 +249,7 @@ Module FolderManipulation
             If RDO_S.Stores().Count > 0 Then Return M2FMain.GetDefaultStore
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "RDO>OutlookStores")
+            LogError(ex.Message, "RDO>OutlookStores")
             Return Nothing
         End Try
     End Function

@@ -15,7 +15,7 @@ Friend Class HwndPool
                 Return -1
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "InHandles")
+            PublicValues.LogError(ex.Message, "InHandles")
             Return -1
         End Try
     End Function
@@ -23,16 +23,16 @@ Friend Class HwndPool
     Sub AddToHandles(ByRef hWnd As Integer)
         Try
             If hWnd = 0 Then
-                PublicValues.x0187("hWnd is 0", "")
+                PublicValues.LogError("hWnd is 0", "")
                 Exit Sub
             End If
 
             If m_Handles.Contains(hWnd) = False Then
                 m_Handles.Add(hWnd)
-                PublicValues.x0189("OLHANDLES => Added new Handle: " & WindowAPICalls.LogHandle(hWnd), CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("OLHANDLES => Added new Handle: " & WindowAPICalls.LogHandle(hWnd), CLogger.LogCommandType.StandardLog_Command)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "AddToHandles")
+            PublicValues.LogError(ex.Message, "AddToHandles")
         End Try
 
     End Sub
@@ -42,7 +42,7 @@ Friend Class HwndPool
         ' handle fully.
         Dim index As Integer = InHandles(hWnd)
         If index >= 0 Then
-            PublicValues.x0189("OLHANDLES => Removing Handle: " & WindowAPICalls.LogHandle(hWnd), CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("OLHANDLES => Removing Handle: " & WindowAPICalls.LogHandle(hWnd), CLogger.LogCommandType.StandardLog_Command)
             m_Handles.RemoveAt(index)
 
         End If

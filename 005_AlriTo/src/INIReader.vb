@@ -80,7 +80,7 @@ Class INIReader
 			ReadStreamReader.Close()
 			Return True
 		Catch ex As Exception
-			x0187(ex.Message, "INIReader.Read")
+			LogError(ex.Message, "INIReader.Read")
 			Return False
 		End Try
 	End Function

@@ -73,7 +73,7 @@ Module INIRegistryLib
 
             Return DefaultValue
         Catch ex As Exception
-            x0187(ex.Message, "GetM2FRegINIValue")
+            LogError(ex.Message, "GetM2FRegINIValue")
             Return DefaultValue
         End Try
     End Function
@@ -84,7 +84,7 @@ Module INIRegistryLib
             ' Reads only HKEY_CURRENT_USER\Software\Policies, never HKEY_LOCAL_MACHINE.
             Return ReadRegString(Registry.CurrentUser, SubKeyName, ValueName)
         Catch ex As Exception
-            x0187(ex.Message, "GetPolicyRegValue (2)")
+            LogError(ex.Message, "GetPolicyRegValue (2)")
             Return ""
         End Try
     End Function
@@ -94,7 +94,7 @@ Module INIRegistryLib
             Return GetPolicyRegValue(M2FRegType.MailToFile_SETTINGS, ValueName)
 
         Catch ex As Exception
-            x0187(ex.Message, "GetPolicyRegValue (1)")
+            LogError(ex.Message, "GetPolicyRegValue (1)")
             Return ""
         End Try
     End Function
@@ -104,7 +104,7 @@ Module INIRegistryLib
         Try
             DelRegValue(RegKey, ValueName)
         Catch ex As Exception
-            x0187(ex.Message, "DeleteM2FRegValue")
+            LogError(ex.Message, "DeleteM2FRegValue")
         End Try
     End Sub
 
@@ -154,7 +154,7 @@ Module INIRegistryLib
             Return ValueString
 
         Catch ex As Exception
-            x0187(ex.Message, "GetM2FRegValue")
+            LogError(ex.Message, "GetM2FRegValue")
         Finally
             If KeyM2FRegKey IsNot Nothing Then
                 KeyM2FRegKey.Close()
@@ -183,7 +183,7 @@ Module INIRegistryLib
             Return RegValue.ToString
 
         Catch ex As Exception
-            x0187(ex.Message, "x0205")
+            LogError(ex.Message, "x0205")
         Finally
             If KeyM2FRegKey IsNot Nothing Then
                 KeyM2FRegKey.Close()
@@ -221,7 +221,7 @@ Module INIRegistryLib
             Return True
 
         Catch ex As Exception
-            x0187(ex.Message, "SetM2FRegValue")
+            LogError(ex.Message, "SetM2FRegValue")
             Return False
         Finally
             If (KeyM2FRegKey IsNot Nothing) Then
@@ -368,8 +368,8 @@ Module INIRegistryLib
             Return ReturnValue
 
         Catch ex As Exception
-            x0190("x0047", ValueName)
-            x0187(ex.Message, "GetM2FINIValue")
+            LogValue("x0047", ValueName)
+            LogError(ex.Message, "GetM2FINIValue")
             Return DefaultValue
 
         Finally
@@ -389,10 +389,10 @@ Module INIRegistryLib
             ' nothing, and the %NAME% part simply disappears.
             If ReturnValue.Contains("%") Then
                 '' Get environment variable from INI value
-                x0190("INIFileValue (1)", ReturnValue)
+                LogValue("INIFileValue (1)", ReturnValue)
                 '' Check number of '%' characters
                 If (ReturnValue.Length - ReturnValue.Replace("%", "").Length) <> 2 Then
-                    x0187("INI Value appears may only contain exactly 0 or 2 '%' characters (" & ReturnValue & ")", "")
+                    LogError("INI Value appears may only contain exactly 0 or 2 '%' characters (" & ReturnValue & ")", "")
                     Return ReturnValue
                 End If
                 '' Get substring
@@ -401,7 +401,7 @@ Module INIRegistryLib
                 Dim Env = ReturnValue.Substring(Start + 1)
                 Dim StopIndex = Env.IndexOf("%")
                 If StopIndex < 0 Then
-                    x0187("INI Value appears to be invalid: '" & ReturnValue & "'", "")
+                    LogError("INI Value appears to be invalid: '" & ReturnValue & "'", "")
                     Return ReturnValue
                 End If
                 Env = Env.Substring(0, StopIndex)
@@ -411,13 +411,13 @@ Module INIRegistryLib
                 ' Collapses the doubled backslashes that are left where the expanded text meets
                 ' the literal tail.
                 ReturnValue = ReturnValue.Replace("\\", "\")
-                x0190("INIFileValue (2)", ReturnValue)
+                LogValue("INIFileValue (2)", ReturnValue)
 
             End If
 
             Return ReturnValue
         Catch ex As Exception
-            x0187(ex.Message, "GetINIFileValue")
+            LogError(ex.Message, "GetINIFileValue")
             Return DefaultValue
         Finally
             Reader = Nothing
@@ -560,7 +560,7 @@ Module INIRegistryLib
             End If
             Return DefaultLanguage
         Catch ex As Exception
-            x0187(ex.Message, "GetLanguage")
+            LogError(ex.Message, "GetLanguage")
             Return DefaultLanguage
         End Try
 
@@ -572,7 +572,7 @@ Module INIRegistryLib
             Return GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, RegKey, CStr(IIf(DefaultValue, "True", "False"))).ToLower = "true"
 
         Catch ex As Exception
-            x0187(ex.Message, "M2FRegSetting")
+            LogError(ex.Message, "M2FRegSetting")
             Return False
         End Try
     End Function
@@ -590,7 +590,7 @@ Module INIRegistryLib
 
             Return SectionName
         Catch ex As Exception
-            x0187(ex.Message, "GetM2FSection")
+            LogError(ex.Message, "GetM2FSection")
             Return ""
         End Try
 
@@ -609,7 +609,7 @@ Module INIRegistryLib
             Return CType(GetRegistryValue(RegistryHive.CurrentUser, Key, "DOC-PATH"), String)
 
         Catch ex As Exception
-            x0187(ex.Message, "x0049")
+            LogError(ex.Message, "x0049")
             Return ""
         End Try
 
@@ -637,7 +637,7 @@ Module INIRegistryLib
                 Return sr.ReadToEnd()
             End Using
         Catch ex As Exception
-            x0187(ex.Message, "ReadTextFile")
+            LogError(ex.Message, "ReadTextFile")
             Return ""
         End Try
     End Function
@@ -652,7 +652,7 @@ Module INIRegistryLib
             End Using
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "WriteTextFile")
+            LogError(ex.Message, "WriteTextFile")
             Return False
         End Try
     End Function

@@ -3676,13 +3676,13 @@ Public Class IReg
                 Return strValue
 
             Catch ex As Exception
-                x0187(ex.Message, "Voorloop")
+                LogError(ex.Message, "Voorloop")
                 strValue = ""
                 Return strValue
             Finally
                 ' This also runs after each Return above, so every outcome is logged, including
                 ' the empty result of an error.
-                x0187("REG.Voorloop", strValue)
+                LogError("REG.Voorloop", strValue)
             End Try
 
         End Get
@@ -4331,7 +4331,7 @@ Public Class IReg
                 Return ClassVarRootKlPrValueDefault
 
             Catch ex As Exception
-                x0187(ex.Message, "RootKlPrValueDefault property")
+                LogError(ex.Message, "RootKlPrValueDefault property")
                 Return ClassVarRootKlPrValueDefault
 
             End Try
@@ -4360,7 +4360,7 @@ Public Class IReg
                 Return ClassVarRootFldrValueDefault
 
             Catch ex As Exception
-                x0187("Property RootFldrValueDefault: " & ex.Message, ex.HResult)
+                LogError("Property RootFldrValueDefault: " & ex.Message, ex.HResult)
                 Return ClassVarRootKlPrValueDefault
 
             End Try
@@ -4476,7 +4476,7 @@ Public Class IReg
             ' pdc brackets the setter, and the closing call receives the letters collected in
             ' ActionOnSendSetStep. "abce" means stored, "abde" means held under the demo clock,
             ' and "af" means rejected.
-            x0188("ActionOnSend", True)
+            LogMethod("ActionOnSend", True)
             Dim ActionOnSendSetStep As String = "a"
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case ActionOnSendValue1, ActionOnSendValue2
@@ -4499,7 +4499,7 @@ Public Class IReg
                 Case Else
                     ActionOnSendSetStep = ActionOnSendSetStep & "f"
             End Select
-            x0188("ActionOnSend (" & ActionOnSendSetStep & ")", False)
+            LogMethod("ActionOnSend (" & ActionOnSendSetStep & ")", False)
         End Set
     End Property
 
@@ -5040,11 +5040,11 @@ Public Class IReg
         Catch ex As Exception
             ' On failure the requested Value is returned as if it had been stored, so the caller's
             ' cached field follows the request.
-            x0187(ex.Message, "UpdateSetting (" & RegDoc & ")")
+            LogError(ex.Message, "UpdateSetting (" & RegDoc & ")")
             Return Value
         Finally
             ' This runs on every path, including the early return for a policy value.
-            x0189("UpdateSetting" & " - IDString=" & IDString & " (" & RegDoc & ")", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("UpdateSetting" & " - IDString=" & IDString & " (" & RegDoc & ")", CLogger.LogCommandType.StandardLog_Command)
         End Try
 
     End Function
@@ -5106,7 +5106,7 @@ Public Class IReg
             ' The validation message is shown, but registration goes on, so the license level
             ' below is still read and stored.
             If M2FLib.ExtLicense.ErrorMsg <> "" Then
-                x0187(M2FLib.ExtLicense.ErrorMsg,
+                LogError(M2FLib.ExtLicense.ErrorMsg,
                                 CStr(-557))
             End If
 
@@ -5127,7 +5127,7 @@ Public Class IReg
 
         Catch ex As Exception
 
-            x0187(ex.Message, "Register")
+            LogError(ex.Message, "Register")
         End Try
 
     End Sub
@@ -5250,7 +5250,7 @@ Public Class IReg
             Return ValueDefault
 
         Catch ex As Exception
-            x0187(ex.Message, "GetOverridingUserSetting")
+            LogError(ex.Message, "GetOverridingUserSetting")
             Return ValueDefault
 
         End Try
@@ -5276,7 +5276,7 @@ Public Class IReg
 
         Catch ex As Exception
 
-            x0187(ex.Message, "GetRegKeyValue")
+            LogError(ex.Message, "GetRegKeyValue")
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         End Try
@@ -5316,14 +5316,14 @@ Public Class IReg
             End Select
 
             ' If we got here, it is an exception code error
-            x0187("GetRegType > AppName", AppName)
-            x0187("GetRegType > Section", Section)
-            x0187("GetRegType > Section not found!", "")
+            LogError("GetRegType > AppName", AppName)
+            LogError("GetRegType > Section", Section)
+            LogError("GetRegType > Section not found!", "")
 
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         Catch ex As Exception
-            x0187(ex.Message, "GetRegType")
+            LogError(ex.Message, "GetRegType")
             Return INIRegistryLib.M2FRegType.MailToFile_SETTINGS
 
         End Try
@@ -5432,7 +5432,7 @@ Public Class IReg
             End Select
 
         Catch ex As Exception
-            x0187(ex.Message, "MaybeUpdated")
+            LogError(ex.Message, "MaybeUpdated")
             Return False
         End Try
 
@@ -5464,7 +5464,7 @@ Public Class IReg
             GetTimeIsUp = DateDiff(DateInterval.Second, GeneralTimer, Now) > MaxTime
 
         Catch ex As Exception
-            x0187(ex.Message, "GetTimeIsUp")
+            LogError(ex.Message, "GetTimeIsUp")
             Return False
 
         End Try

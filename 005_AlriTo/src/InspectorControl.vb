@@ -32,12 +32,12 @@ Module InspectorControl
         Dim ParentMail As Object = Nothing
 
         Try
-            PublicValues.x0188("GetM2FParent", True)
+            PublicValues.LogMethod("GetM2FParent", True)
             MailSubject = Inspector_Curr_MyItem.OutlookSubject
-            PublicValues.x0190("Subject (from Outlook)", MailSubject)
+            PublicValues.LogValue("Subject (from Outlook)", MailSubject)
             Try
                 strBreak = strBreak & "b"
-                PublicValues.x0190("Inspector_Curr_MyItem.IsExchange", Inspector_Curr_MyItem.IsExchange.ToString())
+                PublicValues.LogValue("Inspector_Curr_MyItem.IsExchange", Inspector_Curr_MyItem.IsExchange.ToString())
             Catch ex As Exception
                 strBreak = strBreak & "C"
             End Try
@@ -53,10 +53,10 @@ Module InspectorControl
                             ParentEntryID = PublicValues.pInlineParent.EntryID
                             ParentStoreID = PublicValues.pInlineParent.Parent.StoreID
                         Else
-                            PublicValues.x0187("InlineParent object Is Nothing", -3474)
+                            PublicValues.LogError("InlineParent object Is Nothing", -3474)
                         End If
                     Catch ex As Exception
-                        PublicValues.x0187(ex.Message, "InlineResponse")
+                        PublicValues.LogError(ex.Message, "InlineResponse")
                     Finally
                         ' Cleared on every path, so a later compose window does not inherit this
                         ' inline parent.
@@ -77,7 +77,7 @@ Module InspectorControl
                         ParentHandle = 0
                         ParentEntryID = ""
                         ParentStoreID = ""
-                        PublicValues.x0189("ItemFolderPath is empty or not found so has no Parent", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("ItemFolderPath is empty or not found so has no Parent", CLogger.LogCommandType.StandardLog_Command)
                         Exit Sub
                     End If
                     Try
@@ -92,12 +92,12 @@ Module InspectorControl
                         ParentHandle = 0
                         ParentEntryID = ""
                         ParentStoreID = ""
-                        PublicValues.x0189("Drafts folder not found so has no Parent", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Drafts folder not found so has no Parent", CLogger.LogCommandType.StandardLog_Command)
                         Exit Sub
                     End If
 
-                    PublicValues.x0190("Mail folderpath", ItemFolderPath)
-                    PublicValues.x0190("Drafts folderpath", DraftsFolderPath)
+                    PublicValues.LogValue("Mail folderpath", ItemFolderPath)
+                    PublicValues.LogValue("Drafts folderpath", DraftsFolderPath)
                     ' A compose item stored in Drafts gets no parent. The paths are compared
                     ' ignoring case.
                     If StrComp(ItemFolderPath, DraftsFolderPath, CompareMethod.Text) = 0 Then
@@ -105,7 +105,7 @@ Module InspectorControl
                         ParentHandle = 0
                         ParentEntryID = ""
                         ParentStoreID = ""
-                        PublicValues.x0189("Is in drafts folder so has no Parent", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Is in drafts folder so has no Parent", CLogger.LogCommandType.StandardLog_Command)
                         Exit Sub
                     End If
                 Else
@@ -120,7 +120,7 @@ Module InspectorControl
                 ParentHandle = 0
                 ParentEntryID = ""
                 ParentStoreID = ""
-                PublicValues.x0190("HasReplyForwardInspector so has no Parent", "False")
+                PublicValues.LogValue("HasReplyForwardInspector so has no Parent", "False")
                 Exit Sub
             End If
             strBreak = strBreak & "e"
@@ -138,13 +138,13 @@ Module InspectorControl
                         strBreak = strBreak & "g"
                         ParentStoreID = Inspector_Curr_MyItem.StoreIDOriginal
                         ' Only a hash of the store ID is logged.
-                        PublicValues.x0189("ParentStoreID set to " & ParentStoreID.GetHashCode, CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("ParentStoreID set to " & ParentStoreID.GetHashCode, CLogger.LogCommandType.StandardLog_Command)
                     End If
                     ParentMail = CType(FolderManipulation.getMAPI, Outlook._NameSpace).GetItemFromID(ParentEntryID, ParentStoreID)
                     blnParentFound = (ParentMail IsNot Nothing)
                 Catch ex As Exception
                     strBreak = strBreak & "H"
-                    PublicValues.x0189("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
+                    PublicValues.LogMessage("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
                     ParentEntryID = ""
                     ParentStoreID = ""
                     ParentMail = Nothing
@@ -194,14 +194,14 @@ Module InspectorControl
                             Exit For  ' break out of the For Loop
                         End If
                         strBreak = strBreak & "n"
-                        PublicValues.x0189("Parent found in Explorers", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Parent found in Explorers", CLogger.LogCommandType.StandardLog_Command)
                         strReturn = ParentMail.Parent.folderpath
                         ' Or evaluates both folder lookups. A candidate stored in Outbox or Drafts
                         ' is dismissed.
                         If strReturn = FolderManipulation.GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox, ParentStoreID, False).FolderPath Or _
                            strReturn = FolderManipulation.GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderDrafts, ParentStoreID, False).FolderPath Then
                             strBreak = strBreak & "o"
-                            PublicValues.x0189("Parent mail folder is outbox or drafts so parent mail dismissed", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Parent mail folder is outbox or drafts so parent mail dismissed", CLogger.LogCommandType.StandardLog_Command)
                             blnParentFound = True
                             ParentMail = Nothing
                             ParentEntryID = ""
@@ -252,14 +252,14 @@ Module InspectorControl
                                 ParentEntryID = ""
                                 ParentStoreID = ""
                                 ParentMail = Nothing
-                                PublicValues.x0187(ex.Message, "x0145.CurrentItem.EntryID")
+                                PublicValues.LogError(ex.Message, "x0145.CurrentItem.EntryID")
                             End Try
 
                             If Not blnParentFound Then
                                 Exit For
                             End If
                             strBreak = strBreak & "u"
-                            PublicValues.x0189("Parent found in IInspectors", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Parent found in IInspectors", CLogger.LogCommandType.StandardLog_Command)
                             strReturn = ParentMail.Parent.FolderPath
 
                             ' Same Outbox and Drafts rule as for explorers, but here only the loop
@@ -268,7 +268,7 @@ Module InspectorControl
                                strReturn = FolderManipulation.GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderDrafts, ParentStoreID, False).FolderPath Then
                                 'SENT items MUST come here (or further in)
                                 strBreak = strBreak & "v"
-                                PublicValues.x0189("Parent mail folder is outbox or drafts so parent mail dismissed", CLogger.LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Parent mail folder is outbox or drafts so parent mail dismissed", CLogger.LogCommandType.StandardLog_Command)
                                 blnParentFound = False
                                 ParentEntryID = ""
                                 ParentStoreID = ""
@@ -288,12 +288,12 @@ Module InspectorControl
             ' so only an actual item object lets the checks below run.
             blnParentFound = (ParentMail IsNot Nothing)
             If Not blnParentFound Then
-                PublicValues.x0189("x0444 not made", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("x0444 not made", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
 
             ' Logged as potential because the topic and index checks below can still reject it.
-            PublicValues.x0668.Value("(potential!) x0444.MySubject", ParentMail.Subject)
+            PublicValues.Logger.Value("(potential!) x0444.MySubject", ParentMail.Subject)
 
             Dim ReplyCI As String = "", ParentCI As String = "", ReplyCT As String = "", ParentCT As String = "", ReplyEID As String = "", ParentEID As String = ""
             If Inspector_Curr_MyItem IsNot Nothing Then
@@ -308,26 +308,26 @@ Module InspectorControl
                 ParentCT = ParentMail.ConversationTopic
                 ParentEID = ParentMail.EntryID
             End If
-            PublicValues.x0190("Reply Mail.ConversationIndex", ReplyCI)
-            PublicValues.x0190("ParentMail.ConversationIndex", ParentCI)
+            PublicValues.LogValue("Reply Mail.ConversationIndex", ReplyCI)
+            PublicValues.LogValue("ParentMail.ConversationIndex", ParentCI)
 
-            PublicValues.x0190("Reply Mail.ConversationTopic", ReplyCT)
-            PublicValues.x0190("ParentMail.ConversationTopic", ParentCT)
+            PublicValues.LogValue("Reply Mail.ConversationTopic", ReplyCT)
+            PublicValues.LogValue("ParentMail.ConversationTopic", ParentCT)
 
-            PublicValues.x0190("Reply Mail.EntryID", ReplyEID)
-            PublicValues.x0190("ParentMail.EntryID", ParentEID)
+            PublicValues.LogValue("Reply Mail.EntryID", ReplyEID)
+            PublicValues.LogValue("ParentMail.EntryID", ParentEID)
 
             Dim CICompare As Boolean
             Dim CTCompare As Boolean
             ' Both results are only logged. The decisions below use stricter tests.
             CICompare = CompareConversationIndices(ReplyCI, ParentCI)
             CTCompare = CompareConversationTopics(ReplyCT, ParentCT)
-            PublicValues.x0190("CompareConversationIndices", CICompare.ToString)
-            PublicValues.x0190("CompareConversationTopics (parent found)", CTCompare.ToString)
+            PublicValues.LogValue("CompareConversationIndices", CICompare.ToString)
+            PublicValues.LogValue("CompareConversationTopics (parent found)", CTCompare.ToString)
             ' This test decides; CTCompare only goes to the log. Topics must match in full,
             ' ignoring case, and an empty parent topic skips the test.
             If ParentCT <> "" AndAlso StrComp(ReplyCT, ParentCT, CompareMethod.Text) <> 0 Then
-                PublicValues.x0189("ConversationTopics (subjects) not equal", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("ConversationTopics (subjects) not equal", CLogger.LogCommandType.StandardLog_Command)
                 blnParentFound = False
                 ParentEntryID = ""
                 ParentStoreID = ""
@@ -342,7 +342,7 @@ Module InspectorControl
                 If ReplyCI.Length > ParentCI.Length Then
                     ReplyCI = ReplyCI.Substring(0, ParentCI.Length)
                     If StrComp(ReplyCI, ParentCI, CompareMethod.Text) <> 0 Then
-                        PublicValues.x0189("ConversationIndexes not equal", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("ConversationIndexes not equal", CLogger.LogCommandType.StandardLog_Command)
                         blnParentFound = False
                         ParentEntryID = ""
                         ParentStoreID = ""
@@ -358,21 +358,21 @@ Module InspectorControl
                 ParentMail = Nothing
                 ParentEntryID = ""
                 ParentStoreID = ""
-                PublicValues.x0189("Same EntryID as in inspector.Item, so parent is set to nothing", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Same EntryID as in inspector.Item, so parent is set to nothing", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             strBreak = strBreak & "-"
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
             If ParentEntryID = "" Then
-                PublicValues.x0189(">Parent Is Nothing<", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage(">Parent Is Nothing<", CLogger.LogCommandType.StandardLog_Command)
             Else
-                PublicValues.x0189(">Parent IsNOT Nothing<", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage(">Parent IsNOT Nothing<", CLogger.LogCommandType.StandardLog_Command)
             End If
             ' Runs on every exit, including each Exit Sub, so the path in strBreak is always
             ' reported.
-            PublicValues.x0188("GetM2FParent (" & strBreak & ")", False)
+            PublicValues.LogMethod("GetM2FParent (" & strBreak & ")", False)
         End Try
     End Sub
     ''' <summary>
@@ -386,15 +386,15 @@ Module InspectorControl
         Dim Explorer_Caption As String = ""
         Dim Inspector_Caption As String = ""
         Try
-            PublicValues.x0188("PreviousActiveOLWindow", True)
+            PublicValues.LogMethod("PreviousActiveOLWindow", True)
             ' Test whether "PreviousActiveOLWindow" is indeed an Outlook window
             PreviousWindow = CType(ObvoTor.APIs.GetForegroundWindow(), Integer)
             MyResult = PublicValues.OLHandles().InHandles(PreviousWindow)
             PreviousWindowCaption = WindowAPICalls.GetWindowCaption(PreviousWindow)
-            PublicValues.x0190("PreviousWindow", PreviousWindow.ToString & " [" & PreviousWindowCaption & "]")
+            PublicValues.LogValue("PreviousWindow", PreviousWindow.ToString & " [" & PreviousWindowCaption & "]")
             If MyResult >= 0 Then
                 ' We found the handle in our OLHandles list
-                PublicValues.x0189("It IS an Outlook window", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("It IS an Outlook window", CLogger.LogCommandType.StandardLog_Command)
                 Return PreviousWindow
             Else
                 Try
@@ -409,17 +409,17 @@ Module InspectorControl
                 End Try
                 If Inspector_Caption <> "" AndAlso PreviousWindowCaption = Inspector_Caption Then
                     ' It can still be a Reply/Forward window (with changed subject), not yet in OLHandles
-                    PublicValues.x0189("It an Outlook window, but not yet in OLhandles (will come later)", CLogger.LogCommandType.StandardLog_Command)
+                    PublicValues.LogMessage("It an Outlook window, but not yet in OLhandles (will come later)", CLogger.LogCommandType.StandardLog_Command)
                     Return PreviousWindow
                 End If
-                PublicValues.x0189("It's NOT an Outlook window", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("It's NOT an Outlook window", CLogger.LogCommandType.StandardLog_Command)
                 Return -99
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             Return 0
         Finally
-            PublicValues.x0188("PreviousActiveOLWindow", False)
+            PublicValues.LogMethod("PreviousActiveOLWindow", False)
         End Try
     End Function
     ''' <summary>
@@ -443,10 +443,10 @@ Module InspectorControl
                     returnType = InspectorType.NewMailInspector
                 End If
             End If
-            PublicValues.x0668.Value("GetInspectorType => GetInspectorType", InspType2String(returnType))
+            PublicValues.Logger.Value("GetInspectorType => GetInspectorType", InspType2String(returnType))
             Return returnType
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetInspectorType")
+            PublicValues.LogError(ex.Message, "GetInspectorType")
             Return InspectorType.NewMailInspector
         End Try
     End Function
@@ -469,10 +469,10 @@ Module InspectorControl
                     returnType = InspectorType.NewMailInspector
                 End If
             End If
-            PublicValues.x0668.Value("GetInspectorType => GetInspectorType", InspType2String(returnType))
+            PublicValues.Logger.Value("GetInspectorType => GetInspectorType", InspType2String(returnType))
             Return returnType
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetInspectorType")
+            PublicValues.LogError(ex.Message, "GetInspectorType")
             Return InspectorType.NewMailInspector
         End Try
     End Function
@@ -500,7 +500,7 @@ Module InspectorControl
                     Return "<Unknown>"
             End Select
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "InspType2String")
+            PublicValues.LogError(ex.Message, "InspType2String")
             Return 0
         End Try
     End Function
@@ -524,7 +524,7 @@ Module InspectorControl
             End If
             Return (CI1.Substring(0, iTestLength) = CI2.Substring(0, iTestLength))
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CompareConversationIndices")
+            PublicValues.LogError(ex.Message, "CompareConversationIndices")
             Return False
         End Try
     End Function
@@ -586,11 +586,11 @@ Module InspectorControl
             Dim blnTemp As Boolean = (strTemp1 = strTemp2)
             Return blnTemp
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CompareConversationTopics")
+            PublicValues.LogError(ex.Message, "CompareConversationTopics")
             Return False
         Finally
             ' strRoute shows how far the checks got. E marks a topic that could not be read.
-            PublicValues.x0189("CompareConversationTopics flow = " & strRoute, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("CompareConversationTopics flow = " & strRoute, CLogger.LogCommandType.StandardLog_Command)
         End Try
     End Function
     ''' <summary>
@@ -602,14 +602,14 @@ Module InspectorControl
         ' CI strings can be different length for the same reply chain
         Dim strRoute As String = "a"
         Try
-            PublicValues.x0188("CompareConversationTopics (3)", True)
+            PublicValues.LogMethod("CompareConversationTopics (3)", True)
             If CT1 = "" And CT2 = "" Then
                 Return True
             End If
             strRoute = strRoute & "b"
-            PublicValues.x0190("CT1", CT1)
+            PublicValues.LogValue("CT1", CT1)
             strRoute = strRoute & "c"
-            PublicValues.x0190("CT2", CT2)
+            PublicValues.LogValue("CT2", CT2)
             strRoute = strRoute & "d"
             If CT1 = "" Or CT2 = "" Then
                 Return False
@@ -633,10 +633,10 @@ Module InspectorControl
             strRoute = strRoute & "j"
             Return (CT1.Substring(0, iTestLength) = CT2.Substring(0, iTestLength))
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             Return False
         Finally
-            PublicValues.x0188("CompareConversationTopics (" & strRoute & ")", False)
+            PublicValues.LogMethod("CompareConversationTopics (" & strRoute & ")", False)
         End Try
     End Function
 

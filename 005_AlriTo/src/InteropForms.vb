@@ -87,7 +87,7 @@ Friend Module InteropForms
       Const ThisFunc As String = "RunManyToFileNET"
 
       Try
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          ' Declared without a type, so members bind at run time. clsManyToFile and clsManyToFileSP
          ' must both expose every property and method used below under the same names.
@@ -110,7 +110,7 @@ Friend Module InteropForms
          Dim Frm = ManyToFileScreen
 
          ' Strings
-         x0189("Language")
+         LogMessage("Language")
          Frm.SimpleFolderBrowser = x0786
          Frm.FormTitle = LanReg.LAN.ResString(57, ILang.ResStringType.RSCaptions)
          Frm.OutlookFolderButton = LanReg.LAN.ResString(8, ILang.ResStringType.RSCaptions)
@@ -134,7 +134,7 @@ Friend Module InteropForms
          Frm.RangeLabel = "Range"
          Frm.RangeVisible = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ManyToFileRange", "False").ToLower() = "true"
          ' Values
-         x0189("Values")
+         LogMessage("Values")
          Frm.PeriodChecked = ManyToFile.pPeriod
          Frm.PeriodDateFrom = ManyToFile.pPeriodFrom
          Frm.PeriodDateTill = ManyToFile.pPeriodTill
@@ -147,9 +147,9 @@ Friend Module InteropForms
          Frm.ShowDialog()
 
          If Frm.OK Then
-            x0189("OK pressed")
-            x0190(".PickedFolderInfo", Frm.PickedFolderInfo)
-            x0190("WindowsFolderPath", Frm.WindowsFolderPath)
+            LogMessage("OK pressed")
+            LogValue(".PickedFolderInfo", Frm.PickedFolderInfo)
+            LogValue("WindowsFolderPath", Frm.WindowsFolderPath)
             ' The folder is remembered only after OK.
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_USER_SETTINGS, "Many2FileSaveFolder", Frm.WindowsFolderPath, Microsoft.Win32.RegistryValueKind.String)
             ManyToFile.pPeriod = Frm.PeriodChecked
@@ -157,27 +157,27 @@ Friend Module InteropForms
             ManyToFile.pPeriodTill = Frm.PeriodDateTill
             ManyToFile.pSaveAtts = Frm.AttachmentsSave
             ManyToFile.pIncludeSubdirs = Frm.IncludeSubfolders
-            x0190("IncludeSubfolders", Frm.IncludeSubfolders)
-            x0190("PeriodChecked", Frm.PeriodChecked.ToString)
+            LogValue("IncludeSubfolders", Frm.IncludeSubfolders)
+            LogValue("PeriodChecked", Frm.PeriodChecked.ToString)
             If Frm.PeriodChecked Then
-               x0190("PeriodDateFrom", Frm.PeriodDateFrom)
-               x0190("PeriodDateTill", Frm.PeriodDateTill)
+               LogValue("PeriodDateFrom", Frm.PeriodDateFrom)
+               LogValue("PeriodDateTill", Frm.PeriodDateTill)
             End If
-            x0190("Save Attachments", Frm.AttachmentsSave.ToString)
+            LogValue("Save Attachments", Frm.AttachmentsSave.ToString)
             ManyToFile.VeelToFileInterrupted = False
             ' Nothing is only logged here. It comes back for empty or malformed PickedFolderInfo,
             ' or for a folder that cannot be found.
             ManyToFile.PickedFolder = GetPickedFolder(Frm.PickedFolderInfo)
-            If ManyToFile.PickedFolder Is Nothing Then x0187("PickedFolder Is Nothing")
-            x0190("Include Subdirectories", ManyToFile.pIncludeSubdirs.ToString)
-            x0190(".RangeVisible", Frm.RangeVisible.ToString)
-            x0190(".RangeChecked", Frm.RangeChecked.ToString)
+            If ManyToFile.PickedFolder Is Nothing Then LogError("PickedFolder Is Nothing")
+            LogValue("Include Subdirectories", ManyToFile.pIncludeSubdirs.ToString)
+            LogValue(".RangeVisible", Frm.RangeVisible.ToString)
+            LogValue(".RangeChecked", Frm.RangeChecked.ToString)
 
             ' Both conditions are required: a range left checked while the setting hides the range
             ' control falls back to a whole-folder save.
             If Frm.RangeVisible And Frm.RangeChecked And ManyToFile.PickedFolder IsNot Nothing Then
-               x0190("RangeFrom", Frm.RangeStart)
-               x0190("RangeTill", Frm.RangeEnd)
+               LogValue("RangeFrom", Frm.RangeStart)
+               LogValue("RangeTill", Frm.RangeEnd)
                ManyToFile.SaveMAPIFolder(Frm.WindowsFolderPath, Conversions.BoolToLong(True), ManyToFile.PickedFolder.FolderPath, Frm.RangeStart, Frm.RangeEnd)
             Else
                ManyToFile.SaveMAPIFolder(Frm.WindowsFolderPath, Conversions.BoolToLong(True))
@@ -186,15 +186,15 @@ Friend Module InteropForms
             ' Like "" matches only the empty string, so an error is raised only when the form left
             ' a message.
             If Not Frm.ErrorMsg Like "" Then
-               PublicValues.x0668.ErrorR(Frm.ErrorMsg, -617)    ' RunManyToFileNET
+               PublicValues.Logger.ErrorR(Frm.ErrorMsg, -617)    ' RunManyToFileNET
             End If
          End If
 
          Frm = Nothing
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Sub
@@ -205,7 +205,7 @@ Friend Module InteropForms
       Try
          If Not InteropFormAvailable(M2FForm.Legacy) Then Return False
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          With frmLegacy
             .SimpleFolderBrowser = x0786
@@ -250,10 +250,10 @@ Friend Module InteropForms
          End With
          Return True
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
          Return False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Function
@@ -267,7 +267,7 @@ Friend Module InteropForms
       ' the result at its default.
       If Not InteropFormAvailable(M2FForm.License) Then Return Nothing
 
-      x0188(ThisFunc)
+      LogMethod(ThisFunc)
 
       With frmLicense
          ' Teksten
@@ -283,17 +283,17 @@ Friend Module InteropForms
          If .ErrMsg Like "" Then
             RunLicenseScreenNET = True
          Else
-            PublicValues.x0668.ErrorR("RunLicenseScreenNET: " & .ErrMsg, -123)
+            PublicValues.Logger.ErrorR("RunLicenseScreenNET: " & .ErrMsg, -123)
             RunLicenseScreenNET = False
          End If
       End With
 
-      x0188(ThisFunc, False)
+      LogMethod(ThisFunc, False)
       Exit Function
 
 Err_Handler:
-      PublicValues.x0668.ErrorR(Err.Description, Err.Number)
-      x0188(ThisFunc, False)
+      PublicValues.Logger.ErrorR(Err.Description, Err.Number)
+      LogMethod(ThisFunc, False)
 
    End Function
 
@@ -303,7 +303,7 @@ Err_Handler:
       Try
          If Not InteropFormAvailable(M2FForm.Registration) Then Return Nothing
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          ' Bewaar de waarden tijdelijk
          Registratie.RegSaveValues()
@@ -335,7 +335,7 @@ Err_Handler:
             End If
             ' Bij LIC0010 ben je te ver gegaan, zet waarden terug
             If .ErrMsg <> "" Then
-               x0187(.ErrMsg, "-125")
+               LogError(.ErrMsg, "-125")
                Registratie.RegRestoreValues()
                Return False
             End If
@@ -345,10 +345,10 @@ Err_Handler:
          Return True
 
       Catch ex As Exception
-         x0187(Err.Description)
+         LogError(Err.Description)
          Return False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
    End Function
 
@@ -358,7 +358,7 @@ Err_Handler:
       Try
          If Not InteropFormAvailable(M2FForm.AutoArchive) Then Return Nothing
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          With frmAutoArchive
             .SimpleFolderBrowser = x0786
@@ -368,10 +368,10 @@ Err_Handler:
          End With
          Return True
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
          Return False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Function
@@ -386,7 +386,7 @@ Err_Handler:
       Try
          If Not InteropFormAvailable(M2FForm.Options) Then Return Nothing
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          With frmOptionsNET
 
@@ -394,7 +394,7 @@ Err_Handler:
                ' Teksten
                .FormTitle = LanReg.LAN.ResString(213, ILang.ResStringType.RSCaptions).Replace("&", "")
                .SimpleFolderBrowser = x0786
-               x0190("SetValues", "False")
+               LogValue("SetValues", "False")
                .gbxOLSettingsCaption = LanReg.LAN.ResString(37, ILang.ResStringType.RSConstants)
                .lblSaveScreenCaption = LanReg.LAN.ResString(95, ILang.ResStringType.RSCaptions)
                .cboSaveScreenTooltip = LanReg.LAN.ResString(145, ILang.ResStringType.RSCaptions)
@@ -552,17 +552,17 @@ Err_Handler:
             End If
             If .ErrorMsg <> "" Then
                ' Oeps
-               x0187(.ErrorMsg, "RunOptionsScreen after dialog")
+               LogError(.ErrorMsg, "RunOptionsScreen after dialog")
             End If
          End With
 
          Return True
 
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
          Return False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Function
@@ -578,7 +578,7 @@ Err_Handler:
       Try
          If Not InteropFormAvailable(M2FForm.Dialogs) Then Return Nothing
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
          bNoDlg = False
          SelectedPath = ""
 
@@ -601,7 +601,7 @@ Err_Handler:
             '###########################################################
             ' SaveAs-dialoog
             '###########################################################
-            x0189("SimpleSaveNET: SaveAs-dialoog")
+            LogMessage("SimpleSaveNET: SaveAs-dialoog")
             Dim FriendlyName As String = ""
             Dim Folder As String = ""
             Dim SelectedFileName As String = ""
@@ -619,14 +619,14 @@ Err_Handler:
                ' and permission checks and the dialog's initial directory all use this earlier
                ' value.
                Folder = .MapFldr
-               x0190(".UseFldr", .UseFldr.ToString)
+               LogValue(".UseFldr", .UseFldr.ToString)
                If Not Folder.StartsWith("https") Then
                   If .UseFldr Then
                      .MapFldr = ConstructPath(Meta, PathSource.AndereFolder)
                   Else
                      .MapFldr = ConstructPath(Meta)
                   End If
-                  x0190(".MapFldr ", .MapFldr)
+                  LogValue(".MapFldr ", .MapFldr)
                End If
                ' Untrimmed subject from RunSimpleSave
                DefaultFileName = StringManipulations.FilterFileASCII(.OndwMail)
@@ -766,7 +766,7 @@ Err_Handler:
             '###########################################################
             ' "Browse space denote folder" (SaveAttachments) dialog
             '###########################################################
-            x0189("SimpleSaveNET: 'Browse for Folder'-dialoog")
+            LogMessage("SimpleSaveNET: 'Browse for Folder'-dialoog")
 
             '#######################################
             ' Stap #200: default selectiedirectory
@@ -818,10 +818,10 @@ Err_Handler:
          RunSimpleSaveNET = True
 
       Catch ex As Exception
-         x0187(ex.Message, "RunSimpleSaveNET")
+         LogError(ex.Message, "RunSimpleSaveNET")
          RunSimpleSaveNET = False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
    End Function
    ''' <summary>
@@ -831,7 +831,7 @@ Err_Handler:
       Const ThisFunc As String = "RunInfoScreenNET"
 
       If Not InteropFormAvailable(M2FForm.M2FInfo) Then Return False
-      x0188(ThisFunc)
+      LogMethod(ThisFunc)
 
       On Error GoTo Err_Handler
 
@@ -842,12 +842,12 @@ Err_Handler:
          .ShowDialog()
       End With
 
-      x0188(ThisFunc, False)
+      LogMethod(ThisFunc, False)
       Return True
 
 Err_Handler:
-      PublicValues.x0668.ErrorR(Err.Description, Err.Number)
-      x0188(ThisFunc, False)
+      PublicValues.Logger.ErrorR(Err.Description, Err.Number)
+      LogMethod(ThisFunc, False)
 
    End Function
    ''' <summary>
@@ -860,12 +860,12 @@ Err_Handler:
 
       Try
 
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
          If Not InteropFormAvailable(M2FForm.DragDrop) Then Exit Sub
 
          With frmDragNDrop
             ' Teksten
-            x0189("Taal")
+            LogMessage("Taal")
             .lblDirSaveIn = LanReg.LAN.ResString(139, ILang.ResStringType.RSCaptions)
             .lblDirShortcuts = LanReg.LAN.ResString(63, ILang.ResStringType.RSCaptions) & ":"
             .OutlookKeepLabel = LanReg.LAN.ResString(50, ILang.ResStringType.RSCaptions)
@@ -887,7 +887,7 @@ Err_Handler:
             .txtTooManyItems = LanReg.LAN.ResString(48, ILang.ResStringType.RSCommon)
 
             ' Waarden
-            x0189("Waarden")
+            LogMessage("Waarden")
             ' Restore reuses the last drop folder and check boxes. Otherwise the defaults come
             ' from the settings and InitialPath is left as the form has it.
             If DDData.Restore Then
@@ -904,9 +904,9 @@ Err_Handler:
             .Show()
          End With
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Sub
@@ -922,7 +922,7 @@ Err_Handler:
       ' "abcd", and "M" marks a failed ResetTheScreen.
       Dim TraceSteps As String = "a"
       Try
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
 
          ' This must run before InteropFormAvailable builds a new instance, so that the captions
          ' are applied again to the new form.
@@ -938,12 +938,12 @@ Err_Handler:
 
          With frmInteractor
             'Beeldgrootte voor ondersteunen van tablets
-            x0190("FolderChooser Size (WxH)", .Size.Width.ToString & " x " & .Size.Height.ToString)
+            LogValue("FolderChooser Size (WxH)", .Size.Width.ToString & " x " & .Size.Height.ToString)
 
             ' Captions are set once per form instance.
             If Not m_Initialized Then
                TraceSteps &= "c"
-               x0189("Begin Initializing")
+               LogMessage("Begin Initializing")
                .SimpleFolderBrowser = x0786
                .lblDir1RadioButton = LanReg.LAN.ResString(189, ILang.ResStringType.RSCaptions)
                .lblDir2RadioButton = LanReg.LAN.ResString(190, ILang.ResStringType.RSCaptions)
@@ -999,18 +999,18 @@ Err_Handler:
                .InitialGrpSaveHeight = .grpSave.Size.Height
                .InitialScreenHeight = .Height
                m_Initialized = True
-               x0189("End Initializing")
+               LogMessage("End Initializing")
             End If
             TraceSteps &= "d"
             ' Returns with captions only: no values are loaded, nothing is shown and Meta is not
             ' changed.
             If OnlyInitialize Then Return True
             TraceSteps &= "e"
-            x0189("Begin Values")
+            LogMessage("Begin Values")
 
             ' Waarden
             .ResetValues()
-            x0189("(After ResetValues)")
+            LogMessage("(After ResetValues)")
             .SaveAsXml = x0748
             .LoadMRUList("|")
             .Sending = Meta.ItemSending
@@ -1051,7 +1051,7 @@ Err_Handler:
             Else
                .FolderFldrRoot = Meta.FCCommon.RootFldr
             End If
-            x0190("Meta.FCCommon.RootPrev", Meta.FCCommon.RootPrev)
+            LogValue("Meta.FCCommon.RootPrev", Meta.FCCommon.RootPrev)
             TraceSteps &= "f"
             .FolderPrevRoot = Meta.FCCommon.RootPrev
 
@@ -1091,7 +1091,7 @@ Err_Handler:
             TraceSteps &= "l"
             ' A failed reset is reported, but the dialog is still shown.
             If Not .ResetTheScreen() Then
-               PublicValues.x0668.ErrorR("InteropNET > ResetTheScreen: " & .LastError, -654)     ' RunInteractorNET (1)
+               PublicValues.Logger.ErrorR("InteropNET > ResetTheScreen: " & .LastError, -654)     ' RunInteractorNET (1)
                TraceSteps &= "M"
             End If
 
@@ -1106,11 +1106,11 @@ Err_Handler:
             End If
 
             ' Form operation
-            x0189("End Values")
+            LogMessage("End Values")
             .ShowDialog()
             If .LastError <> "" Then
                ' Oeps
-               x0187(.LastError, "[frmInteractor].LastError")
+               LogError(.LastError, "[frmInteractor].LastError")
             End If
 
             ' Dit is wel de informatie die er in moet!
@@ -1158,7 +1158,7 @@ Err_Handler:
                      System.IO.Directory.CreateDirectory(ExtraSubfolder)
                      Meta.FCOutput.Path = ExtraSubfolder
                   Catch ex As Exception
-                     x0187("Cannot create subdir: " & ExtraSubfolder, "-668")
+                     LogError("Cannot create subdir: " & ExtraSubfolder, "-668")
                   End Try
                End If
             End If
@@ -1167,8 +1167,8 @@ Err_Handler:
             Meta.FCOutput.x0429 = .DontSave
             Meta.FCOutput.Cancel = .Cancel
 
-            x0190("Meta.FCCommon.AttMailPath", Meta.FCCommon.AttMailPath)
-            x0190("Meta.FCCommon.AttParentPath", Meta.FCCommon.AttParentPath)
+            LogValue("Meta.FCCommon.AttMailPath", Meta.FCCommon.AttMailPath)
+            LogValue("Meta.FCCommon.AttParentPath", Meta.FCCommon.AttParentPath)
 
             ' InitialSelection is stored only when something is saved and the form reports a value
             ' of 0 or more.
@@ -1205,7 +1205,7 @@ Err_Handler:
 
             ' Oeps
             If .LastError <> "" Then
-               x0187("RunInteractor.NET: " & .LastError, -999)
+               LogError("RunInteractor.NET: " & .LastError, -999)
             End If
 
          End With
@@ -1216,10 +1216,10 @@ Err_Handler:
          ' On an exception, the mail and its parent are kept in Outlook whatever the user picked.
          Meta.FCCommon.SaveInOL = True
          Meta.FCCommon.SaveInOLParent = True
-         x0187(ex.Message)
+         LogError(ex.Message)
          Return False
       Finally
-         x0188(ThisFunc & " (" & TraceSteps & ")", False)
+         LogMethod(ThisFunc & " (" & TraceSteps & ")", False)
       End Try
 
    End Function
@@ -1227,7 +1227,7 @@ Err_Handler:
       Const ThisFunc As String = "RunBackupNET"
 
       Try
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
          If Not InteropFormAvailable(M2FForm.Backup) Then Return Nothing
 
          ' An error message left on the shared instance is reported before the texts are set and
@@ -1235,7 +1235,7 @@ Err_Handler:
          With frmBackup
             ' Check error
             If Not .ErrorMsg Like "" Then
-               PublicValues.x0668.ErrorR(.ErrorMsg, -122)   ' RunBackupNET
+               PublicValues.Logger.ErrorR(.ErrorMsg, -122)   ' RunBackupNET
             End If
 
             ' Teksten
@@ -1261,7 +1261,7 @@ Err_Handler:
 
             ' Check error
             If Not .ErrorMsg Like "" Then
-               PublicValues.x0187(.ErrorMsg, -126)   ' RunBackupNET (5)
+               PublicValues.LogError(.ErrorMsg, -126)   ' RunBackupNET (5)
                Return False
             End If
 
@@ -1269,10 +1269,10 @@ Err_Handler:
          Return True
 
       Catch ex As Exception
-         x0187(ex.Message)
+         LogError(ex.Message)
          Return False
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
 
    End Function
@@ -1284,7 +1284,7 @@ Err_Handler:
    Friend Function RunSharepointScreen(InitialPath As String) As String
       Const ThisFunc As String = "RunSharepointScreen"
       Try
-         x0188(ThisFunc)
+         LogMethod(ThisFunc)
          If Not InteropFormAvailable(M2FForm.Sharepoint) Then Return ""
 
          With frmSharepoint
@@ -1296,7 +1296,7 @@ Err_Handler:
             .InitialPath = InitialPath
             .ShowDialog()
             If .ErrorMsg <> "" Then
-               x0187(.ErrorMsg, "frmSharepoint form")
+               LogError(.ErrorMsg, "frmSharepoint form")
             End If
             If .IsOK Then
                Return .Destination
@@ -1306,10 +1306,10 @@ Err_Handler:
          End With
 
       Catch ex As Exception
-         x0187(ex.Message, ThisFunc)
+         LogError(ex.Message, ThisFunc)
          Return ""
       Finally
-         x0188(ThisFunc, False)
+         LogMethod(ThisFunc, False)
       End Try
    End Function
    ''' <summary>
@@ -1320,57 +1320,57 @@ Err_Handler:
       Try
          Select Case FormType
             Case M2FForm.Many2File
-               x0189("1 (many2file)")
+               LogMessage("1 (many2file)")
                If frmMany2File Is Nothing Then
                   frmMany2File = New clsManyToFile
                End If
             Case M2FForm.Many2FileSP
-               x0189("14 (many2fileSP)")
+               LogMessage("14 (many2fileSP)")
                If frmMany2FileSP Is Nothing Then
                   frmMany2FileSP = New clsManyToFileSP
                End If
             Case M2FForm.Legacy
-               x0189("2 (legacy)")
+               LogMessage("2 (legacy)")
                If frmLegacy Is Nothing Then
                   frmLegacy = New clsLecagy
                End If
             Case M2FForm.License
-               x0189("3 (license)")
+               LogMessage("3 (license)")
                If frmLicense Is Nothing Then
                   frmLicense = New clsLicenseInfo
                End If
             Case M2FForm.Registration
-               x0189("4 (registration)")
+               LogMessage("4 (registration)")
                If frmRegistration Is Nothing Then
                   frmRegistration = New clsRegistration
                End If
             Case M2FForm.Options
-               x0189("5 (options)")
+               LogMessage("5 (options)")
                If frmOptionsNET Is Nothing Then
                   frmOptionsNET = New clsOptions
                End If
             Case M2FForm.Dialogs
-               x0189("6 (dialogs)")
+               LogMessage("6 (dialogs)")
                If frmDialogs Is Nothing Then
                   frmDialogs = New clsDialogs
                End If
             Case M2FForm.M2FInfo
-               x0189("7 (M2FInfocreen)")
+               LogMessage("7 (M2FInfocreen)")
                If frmInfoScreen Is Nothing Then
                   frmInfoScreen = New clsInfoScreen
                End If
             Case M2FForm.Interact
-               x0189("8 (interact)")
+               LogMessage("8 (interact)")
                If frmInteractor Is Nothing Then
                   frmInteractor = New clsInteractor
                End If
             Case M2FForm.Backup
-               x0189("9 (backup)")
+               LogMessage("9 (backup)")
                If frmBackup Is Nothing Then
                   frmBackup = New clsBackup
                End If
             Case M2FForm.DragDrop
-               x0189("10 (Drag n drop)")
+               LogMessage("10 (Drag n drop)")
                ' While x0757 is True no new form is built; the existing one is refilled and shown
                ' again. While it is False, any existing instance is dropped, a new one built and
                ' x0757 set.
@@ -1384,7 +1384,7 @@ Err_Handler:
                   PublicValues.x0757 = True
                End If
             Case M2FForm.AutoArchive
-               x0189("11 (AutoArchive)")
+               LogMessage("11 (AutoArchive)")
                If frmAutoArchive Is Nothing Then
                   frmAutoArchive = New clsAutoArchive
                End If
@@ -1400,7 +1400,7 @@ Err_Handler:
 
          Return True
       Catch ex As Exception
-         x0187(ex.Message, "InteropFormAvailable")
+         LogError(ex.Message, "InteropFormAvailable")
          Return False
       End Try
    End Function
@@ -1502,7 +1502,7 @@ Err_Handler:
 
       Dim Msg As String
 
-      x0190("CheckPermissie > FolderNaam", FolderNaam)
+      LogValue("CheckPermissie > FolderNaam", FolderNaam)
       If FolderNaam.StartsWith("https://") Then
          CheckPermissie = True
          Exit Function
@@ -1533,14 +1533,14 @@ Err_Handler:
 
       On Error GoTo Err_Handler
 
-      x0188("hasPermission")
+      LogMethod("hasPermission")
       FolderName = M2FLib.GoodPath(FolderName, True)
       If Not System.IO.Directory.Exists(FolderName) Then
          ' Root
          FolderName = FileDirLib.DriveRoot(FolderName)
       End If
       FName = FolderName & M2F_TempFile
-      x0190("FName", FName)
+      LogValue("FName", FName)
       FNr = FreeFile()
       ' A m2f.tmp left from an earlier run is not rewritten; the delete below then decides on its
       ' own.
@@ -1555,8 +1555,8 @@ Err_Handler:
       '############################################################
       If TryDelete(FName) Then
          hasPermission = True
-         x0190("x0450", FolderName)
-         x0188("hasPermission (TryDelete=True)", False)
+         LogValue("x0450", FolderName)
+         LogMethod("hasPermission (TryDelete=True)", False)
          Exit Function
       End If
       '############################################################
@@ -1572,24 +1572,24 @@ Err_Handler:
          End If
          Wait(0.5)
       Next
-      x0190("Change", bChanged)
+      LogValue("Change", bChanged)
       If Not bChanged Then
          hasPermission = False
-         x0188("hasPermission (Change=False)", False)
+         LogMethod("hasPermission (Change=False)", False)
          Exit Function
       Else
          ' After a successful toggle the file is hidden again, and that result is the final
          ' answer.
          bDeleted = ChangeHidden(FName, True)
       End If
-      x0188("hasPermission", False)
+      LogMethod("hasPermission", False)
       hasPermission = bDeleted
       Exit Function
 
 Err_Handler:
       ' Bijv.u8: Device not ready
-      PublicValues.x0668.ErrorR(Err.Description, Err.Number)
-      x0188("hasPermission", False)
+      PublicValues.Logger.ErrorR(Err.Description, Err.Number)
+      LogMethod("hasPermission", False)
       hasPermission = False
    End Function
 
@@ -1670,7 +1670,7 @@ Err_Handler:
       ObvoTor.APIs.SetForegroundWindow(hWnd)
       Exit Sub
 Err_Handler:
-      PublicValues.x0668.ErrorR(Err.Description, Err.Number)
+      PublicValues.Logger.ErrorR(Err.Description, Err.Number)
    End Sub
 
    ''' <summary>
@@ -1689,7 +1689,7 @@ Err_Handler:
          GetExplorerHandle = GetWindowHandle(strCaption, WindowType)
 
       Catch ex As Exception
-         x0187(ex.Message, "GetExplorerHandle")
+         LogError(ex.Message, "GetExplorerHandle")
          Return Nothing
       End Try
    End Function
@@ -1705,7 +1705,7 @@ Err_Handler:
          End If
          Return m_RdmSafeExplorer
       Catch ex As Exception
-         x0187(ex.Message, "RdmSafeExplorer")
+         LogError(ex.Message, "RdmSafeExplorer")
          RdmSafeExplorer = Nothing
       End Try
    End Function
@@ -1717,7 +1717,7 @@ Err_Handler:
          End If
          Return m_RdmSafeInspector
       Catch ex As Exception
-         x0187(ex.Message, "RdmSafeInspector")
+         LogError(ex.Message, "RdmSafeInspector")
          RdmSafeInspector = Nothing
       End Try
    End Function
@@ -1726,7 +1726,7 @@ Err_Handler:
       Dim ExHWND As Integer
       Try
          If OLExplorer Is Nothing Then
-            x0189("GetSafeExplorerHandle: Explorer Is Nothing")
+            LogMessage("GetSafeExplorerHandle: Explorer Is Nothing")
             Return 0
          End If
 
@@ -1741,7 +1741,7 @@ Err_Handler:
          End If
          Return 0
       Catch ex As Exception
-         x0187(ex.Message, "GetSafeExplorerHandle")
+         LogError(ex.Message, "GetSafeExplorerHandle")
          Return 0
       End Try
 
@@ -1750,7 +1750,7 @@ Err_Handler:
       Dim ThisHWND As Integer
       Try
          If OLInspector Is Nothing Then
-            x0189("GetSafeInsporerHandle: Inspector Is Nothing")
+            LogMessage("GetSafeInsporerHandle: Inspector Is Nothing")
             Return 0
          End If
 
@@ -1758,8 +1758,8 @@ Err_Handler:
          SafeInsp.Item = OLInspector
          ThisHWND = SafeInsp.HWnd
 
-         x0190("SafeinspectorHandle", ThisHWND.ToString)
-         x0190("Inspector caption", OLInspector.Caption)
+         LogValue("SafeinspectorHandle", ThisHWND.ToString)
+         LogValue("Inspector caption", OLInspector.Caption)
 
          ' With bAddToHandles False, a positive handle is returned without being registered.
          If (SafeInsp IsNot Nothing AndAlso ThisHWND > 0) And bAddToHandles Then
@@ -1769,7 +1769,7 @@ Err_Handler:
          If ThisHWND > 0 Then Return ThisHWND
          Return 0
       Catch ex As Exception
-         x0187(ex.Message, "GetSafeInsporerHandle")
+         LogError(ex.Message, "GetSafeInsporerHandle")
          Return 0
       End Try
    End Function
@@ -1784,7 +1784,7 @@ Err_Handler:
          GetExplorerHandle = GetWindowHandle(strCaption, WindowType)
 
       Catch ex As Exception
-         x0187(ex.Message, "GetExplorerHandle")
+         LogError(ex.Message, "GetExplorerHandle")
          Return Nothing
       End Try
    End Function
@@ -1808,7 +1808,7 @@ Err_Handler:
 
       PickedFolderInfo = Split(PFInfo, ";")
       If UBound(PickedFolderInfo) - LBound(PickedFolderInfo) <> 2 Then
-         x0187("GetPickedFolder: Unexpected length of PickedFolderInfo (" & UBound(PickedFolderInfo) - LBound(PickedFolderInfo) & ")")
+         LogError("GetPickedFolder: Unexpected length of PickedFolderInfo (" & UBound(PickedFolderInfo) - LBound(PickedFolderInfo) & ")")
          Exit Function
       End If
 
@@ -1816,21 +1816,21 @@ Err_Handler:
       FldPath = PickedFolderInfo(LBound(PickedFolderInfo) + 1)
       FldEID = PickedFolderInfo(LBound(PickedFolderInfo) + 2)
 
-      x0190("FldName", FldName)
-      x0190("FldPath", FldPath)
-      x0190("FldEID", FldEID)
+      LogValue("FldName", FldName)
+      LogValue("FldPath", FldPath)
+      LogValue("FldEID", FldEID)
 
       mFolder = FolderManipulation.getMAPI.GetFolderFromID(FldEID)
       If mFolder IsNot Nothing Then
          GetPickedFolder = mFolder
          mFolder = Nothing
       Else
-         x0187("GetPickedFolder: folder " & FldEID & " niet gevonden")
+         LogError("GetPickedFolder: folder " & FldEID & " niet gevonden")
       End If
       Exit Function
 
 Err_Handler:
-      PublicValues.x0668.ErrorR("GetPickedFolder: " & Err.Description, Err.Number)
+      PublicValues.Logger.ErrorR("GetPickedFolder: " & Err.Description, Err.Number)
       mFolder = Nothing
 
    End Function
@@ -1875,13 +1875,13 @@ Err_Handler:
                ' Check
                Existing = ExistingDirectory
                If NonExistingDirectory = "" Then
-                  PublicValues.x0187("NonExistingDir is empty!")
+                  PublicValues.LogError("NonExistingDir is empty!")
                End If
                ' With no existing part nothing is asked, and the result of x0217 is returned
                ' directly.
                If ExistingDirectory = "" Then
                   ' Try to map once more
-                  x0189("ExistingDir is empty! Try mapping once more.")
+                  LogMessage("ExistingDir is empty! Try mapping once more.")
                   Return LocalNetwork.RepairDrive(NonExistingDirectory)
                End If
 
@@ -1896,7 +1896,7 @@ Err_Handler:
                End If
             End If
 
-            PublicValues.x0190("EvaluatePathNET", "False!!")
+            PublicValues.LogValue("EvaluatePathNET", "False!!")
             Return False
          End If
 
@@ -1946,7 +1946,7 @@ Err_Handler:
          If MaxLen < 30 Then MaxLen = 30
          x0231 = MaxLen
       Catch ex As Exception
-         x0187(ex.Message, "x0231")
+         LogError(ex.Message, "x0231")
          x0231 = 100
       End Try
    End Function

@@ -55,15 +55,15 @@ Module Legacy
                     End If
                 End If
             Next
-            x0190("ExcludeDirs.Count", ExcludeDirs.Count.ToString)
+            LogValue("ExcludeDirs.Count", ExcludeDirs.Count.ToString)
             m_From = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LegacyDirFrom", "")
             m_Till = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LegacyDirTill", "")
             If Right(m_From, 1) Like "\" Then m_From = Left(m_From, Len(m_From) - 1)
             If Right(m_Till, 1) Like "\" Then m_Till = Left(m_Till, Len(m_Till) - 1)
-            x0190("m_From", m_From)
-            x0190("m_Till", m_Till)
+            LogValue("m_From", m_From)
+            LogValue("m_Till", m_Till)
         Catch ex As Exception
-            x0187(ex.Message, "InitReadRegistry")
+            LogError(ex.Message, "InitReadRegistry")
         End Try
     End Sub
     ''' <summary>
@@ -96,7 +96,7 @@ Module Legacy
             End If
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "DoLegacy")
+            LogError(ex.Message, "DoLegacy")
             Return False
         End Try
     End Function
@@ -104,8 +104,8 @@ Module Legacy
         Try
             If LanReg.REG.DebugMode = False Then MailToFilePad.GetUserFolder(True, False, True)
 
-            x0190("x0748", x0748.ToString)
-            x0190("x0793", x0793.ToString)
+            LogValue("x0748", x0748.ToString)
+            LogValue("x0793", x0793.ToString)
             If LanReg.REG.UseDB = True Then LogDBError = True
             Mislukt = 0 : AccessErr = 0
             ' x0654 stays True only while the tree is processed. Many AddToLog calls in this
@@ -131,7 +131,7 @@ Module Legacy
                 MsgBox(LanReg.LAN.ResString(40, ILang.ResStringType.RSErrors, Split(vbNewLine & "%&^" & Trim(RTFName) & "%&^" & vbNewLine, "%&^")), MsgBoxStyle.Exclamation, LanReg.LAN.ResString(67, ILang.ResStringType.RSCaptions, Nothing))
             End If
         Catch ex As Exception
-            x0187(ex.Message, "RunLegacy")
+            LogError(ex.Message, "RunLegacy")
         End Try
     End Sub
     Private Sub OpenOLMailsFromRoot(Root As String, ByRef Recurse As Boolean)
@@ -147,7 +147,7 @@ Module Legacy
 
                 If m_Till <> "" Then StScr.UpdateStatus(LanReg.LAN.ResString(232, ILang.ResStringType.RSCaptions, Nothing))
             Catch ex As Exception
-                x0187(ex.Message, "OpenOLMailsFromRoot[1]")
+                LogError(ex.Message, "OpenOLMailsFromRoot[1]")
             End Try
 
             ' Recovery and the saved-list check run after the whole tree, even when the walk
@@ -159,10 +159,10 @@ Module Legacy
                 CheckSavedMsgs()
                 StScr.Verberg()
             Catch ex As Exception
-                x0187(ex.Message, "OpenOLMailsFromRoot[2]")
+                LogError(ex.Message, "OpenOLMailsFromRoot[2]")
             End Try
         Catch ex As Exception
-            x0187(ex.Message, "OpenOLMailsFromRoot")
+            LogError(ex.Message, "OpenOLMailsFromRoot")
         End Try
     End Sub
     ''' <summary>
@@ -180,12 +180,12 @@ Module Legacy
         Try
             Dim LC As Long = 0, MsgFile As String, Aborted As Boolean = False, RegenerateGz As Boolean = False, DirGzLijst As New List(Of String)
 
-            x0188("LegacyPerFolder", True)
-            x0190("x0404", FolderPath)
-            x0190("x0793", x0628(x0793))
+            LogMethod("LegacyPerFolder", True)
+            LogValue("x0404", FolderPath)
+            LogValue("x0793", x0628(x0793))
             If IO.Directory.Exists(FolderPath) = False Then
                 ' De gekozen Folder bestaat niet meer
-                x0187("Serious failure: Folder does not (or no longer) exist")
+                LogError("Serious failure: Folder does not (or no longer) exist")
                 MailInLijst = "Serious failure: Folder does not (or no longer) exist: " & FolderPath
                 AddToLog(MailInLijst)
                 ' A missing folder lets the walk go on only when ContinueLegacy is set.
@@ -209,7 +209,7 @@ Module Legacy
             ' Finally block can put the original timestamp back.
             FolderDate = GetFolderDate(FolderPath)
             DTString1 = GetFolderDateGeneral(FolderPath)
-            x0190("x0338", DTString1)
+            LogValue("x0338", DTString1)
             ' The index checks below run only when x0748 is set.
             If x0748 Then
                 If StScr.OnderbreekViaStatusScherm Then
@@ -224,14 +224,14 @@ Module Legacy
                 ' Without the vital fields the index cannot be trusted, so this folder is handled
                 ' as if x0793 were off.
                 If VitalFieldsMissing(FolderPath) Then
-                    x0189("Vital fields missing in '" & FolderPath & "' gz file")
+                    LogMessage("Vital fields missing in '" & FolderPath & "' gz file")
                     x0793 = False
                 End If
                 ' A folder with no message files only has its index files removed. The Finally
                 ' block still restores its timestamp.
                 If DirGzLijst.Count = 0 Then
                     ' Geen Gz bestand?
-                    x0189("No files found! Deleting GZ files if found.")
+                    LogMessage("No files found! Deleting GZ files if found.")
                     LegacyRootXmlName = MailToFileXmlDirFullname(FolderPath)
                     If IO.File.Exists(LegacyRootXmlName) Then
                         IO.File.Delete(LegacyRootXmlName)
@@ -268,18 +268,18 @@ Module Legacy
                                 If InStr(1, ThisList, MailInLijst & m_Sep, vbTextCompare) = 0 Then RegenerateGz = True : Exit For
                             Next
                         End If
-                        x0190("Difference", x0628(RegenerateGz))
+                        LogValue("Difference", x0628(RegenerateGz))
                     End If
                 End If
             End If
             If x0748 Then
-                x0189("Try to delete legacy.m2ftmp and legacy.m2fxml")
+                LogMessage("Try to delete legacy.m2ftmp and legacy.m2fxml")
                 LegacyRootXmlName = GoodPath(FolderPath, True, "\") & "legacy.m2ftmp"
                 If IO.File.Exists(LegacyRootXmlName) Then
                     ' If the temp file cannot be removed, the folder is skipped but the walk goes
                     ' on.
                     If TryDeleteFile(LegacyRootXmlName, True) = False Then
-                        x0187("Delete file: " & LegacyRootXmlName, -46)
+                        LogError("Delete file: " & LegacyRootXmlName, -46)
                         MailInLijst = "Could not delete file: '" & LegacyRootXmlName & "'"
                         AddToLog(MailInLijst)
                         Return Not Aborted
@@ -288,7 +288,7 @@ Module Legacy
                 LegacyRootXmlName = GoodPath(FolderPath, True, "\") & "legacy.m2fxml"
                 If IO.File.Exists(LegacyRootXmlName) Then
                     If TryDeleteFile(LegacyRootXmlName, True) = False Then
-                        x0187("Delete file: " & LegacyRootXmlName, -47)
+                        LogError("Delete file: " & LegacyRootXmlName, -47)
                     End If
                 End If
                 If DirGzLijst.Count > 0 Then DeleteXmlFiles(FolderPath)
@@ -298,22 +298,22 @@ Module Legacy
                 m_FileList = "" : m_IDList = ""
                 If GZDirFound(FolderPath) Then
                     If (EF.UpdateSubdirs(FolderPath)) Then
-                        x0190("EF.UpdateSubdirs", "True")
+                        LogValue("EF.UpdateSubdirs", "True")
                     ElseIf EF.LastError Like "" = False Then
-                        x0187(EF.LastError, -747)
+                        LogError(EF.LastError, -747)
                     ElseIf EF.LastMessage Like "" = False Then
-                        x0189(EF.LastMessage)
+                        LogMessage(EF.LastMessage)
                     Else
-                        x0190("EF.UpdateSubdirs", "False !")
+                        LogValue("EF.UpdateSubdirs", "False !")
                     End If
                 Else
                     If MakeSubdirXml(FolderPath, SubdirList) Then
-                        x0190("EF.MakeSubdirXml", "True")
+                        LogValue("EF.MakeSubdirXml", "True")
                     ElseIf EF.LastError Like "" = False Then
-                        x0187(EF.LastError, -748)
+                        LogError(EF.LastError, -748)
                     ElseIf EF.LastMessage Like "" = False Then
-                        x0189(EF.LastMessage)
-                    Else : x0190("EF.MakeSubdirXml", "False !")
+                        LogMessage(EF.LastMessage)
+                    Else : LogValue("EF.MakeSubdirXml", "False !")
                     End If
                 End If
                 ' The index matches the files, so the folder is not reprocessed. With x0794 set,
@@ -324,7 +324,7 @@ Module Legacy
                             LC = LC + 1
                             StScr.UpdateStatus(LanReg.LAN.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
 
-                            x0189("Checking File '" & MsgFile.ToString & "'...")
+                            LogMessage("Checking File '" & MsgFile.ToString & "'...")
                             If StScr.OnderbreekViaStatusScherm Then
                                 StScr.ResetCancelSaving()
                                 If MsgBox(LanReg.LAN.ResString(16, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = vbNo Then
@@ -360,27 +360,27 @@ Module Legacy
                     If GZFound(FolderPath) Then
                         m_FileList = EF.GetFieldValueList(FolderPath, "mi_MsgFile", "", False)
                         If EF.LastError <> "" Then
-                            x0187(EF.LastError, -834)
+                            LogError(EF.LastError, -834)
                         ElseIf EF.LastMessage <> "" Then
-                            x0189(EF.LastMessage)
+                            LogMessage(EF.LastMessage)
                         ElseIf m_FileList = "" Then
-                            x0189("FileList Is empty! No data in gz.")
+                            LogMessage("FileList Is empty! No data in gz.")
                         Else
                             ' Only a non-empty list enables the fast skip in UpdateFile.
                             m_FileList = m_Sep & m_FileList
                         End If
                         m_IDList = EF.GetFieldValueList(FolderPath, "mi_MailID", "", False)
                         If EF.LastError <> "" Then
-                            x0187(EF.LastError, -835)
+                            LogError(EF.LastError, -835)
                         ElseIf EF.LastMessage <> "" Then
-                            x0189(EF.LastMessage)
+                            LogMessage(EF.LastMessage)
                         ElseIf m_IDList = "" Then
-                            x0189("IDList Is empty! No data in gz.")
+                            LogMessage("IDList Is empty! No data in gz.")
                         Else
                             m_IDList = m_Sep & m_IDList
                         End If
                     Else
-                        x0189("Index file Not found!")
+                        LogMessage("Index file Not found!")
                     End If
                 End If
             End If
@@ -390,9 +390,9 @@ Module Legacy
             ' This condition must stay identical to the one in StopLgcy, so that every StartLegacy
             ' is matched by the stop or discard branch there.
             If x0748 And (x0793 = False Or (x0793 = True And GZFound(FolderPath) = False)) Then
-                x0189("Vlak voor 'StartLegacy()'")
+                LogMessage("Vlak voor 'StartLegacy()'")
                 If EF.StartLegacy(FolderPath) = False Then
-                    x0187(EF.LastError, -232)
+                    LogError(EF.LastError, -232)
                     Return Not Aborted
                 End If
             End If
@@ -417,7 +417,7 @@ Module Legacy
                     ' An abort reported by UpdateFile ends the folder and the walk. Other failures
                     ' are logged, or the user is asked whether to continue.
                     If UpdateFile(MetaData, MsgFile.ToString, Aborted) = False Then
-                            x0190("Aborted", Aborted)
+                            LogValue("Aborted", Aborted)
                             If Aborted = False Then
                                 If LanReg.REG.ContinueLegacy Then
                                     MailInLijst = "The file " & MsgFile.ToString & " could not be opened or processed."
@@ -443,7 +443,7 @@ Module Legacy
             StopLgcy(Aborted, FolderPath, DirGzLijst.Count)
             Return Not Aborted
         Catch ex As Exception
-            x0187(ex.Message, "LegacyPerFolder")
+            LogError(ex.Message, "LegacyPerFolder")
             Return False
         Finally
             ' x0793 may be cleared for this folder only (see VitalFieldsMissing). It is put back
@@ -451,7 +451,7 @@ Module Legacy
             If x0793 <> X0793Temp Then x0793 = X0793Temp
             ' DateTimeCode is placed in the Finally section in order to assure that the folder DateTime is reset, even though 'return' is issued in the Try
             DateTimeCode(FolderDate, DTString1, FolderPath)
-            x0188("LegacyPerFolder", False)
+            LogMethod("LegacyPerFolder", False)
         End Try
     End Function
     Private Function VitalFieldsMissing(FolderPath As String) As Boolean
@@ -461,7 +461,7 @@ Module Legacy
             ' An exception counts as no fields missing.
             Return EF.GetFieldValueList(FolderPath, FL, m_Sep)
         Catch ex As Exception
-            x0187(ex.Message, "VitalFieldsMissing")
+            LogError(ex.Message, "VitalFieldsMissing")
             Return False
         End Try
     End Function
@@ -473,41 +473,41 @@ Module Legacy
             ' runs and the temp file is removed afterwards. Outside the condition only
             ' legacy.m2ftmp is deleted.
             If x0748 And (x0793 = False Or (x0793 = True And GZFound(FolderPath) = False)) Then
-                x0190("Aborted", Aborted)
+                LogValue("Aborted", Aborted)
                 If Aborted Then
                     If EF.KillLegacyData Then
-                        x0189("Legacy tempfile removed by EF")
+                        LogMessage("Legacy tempfile removed by EF")
                     ElseIf IO.File.Exists(LegacyRootXmlName) Then
                         TryDeleteFile(LegacyRootXmlName, 5)
                         If IO.File.Exists(LegacyRootXmlName) Then
-                            x0187("Legacy file not removed (" & LegacyRootXmlName & ")")
+                            LogError("Legacy file not removed (" & LegacyRootXmlName & ")")
                         End If
                     Else
-                        x0187("(not a serious error) KillLegacy=False AND legacy.m2ftmp does not exist: " & EF.LastError, -14)
+                        LogError("(not a serious error) KillLegacy=False AND legacy.m2ftmp does not exist: " & EF.LastError, -14)
                     End If
                 Else
                     If FileCount = 0 Then
-                        x0189("Vlak voor 'Call EF.KillLegacyData'")
+                        LogMessage("Vlak voor 'Call EF.KillLegacyData'")
                         EF.KillLegacyData()
                     Else
-                        x0189("Vlak voor 'StopLegacy()'")
-                        If EF.StopLegacy() = False Then x0187(EF.LastError, -4)
+                        LogMessage("Vlak voor 'StopLegacy()'")
+                        If EF.StopLegacy() = False Then LogError(EF.LastError, -4)
                         ' Sometimes the KillLegacy doesn't work. That's why we have implemented this backup solution:
-                        x0189("Now try to remove legacy file (if exists) '" & LegacyRootXmlName & "'")
+                        LogMessage("Now try to remove legacy file (if exists) '" & LegacyRootXmlName & "'")
                         If EF.KillLegacyData() Then
-                            If x0793 Then x0189("Legacy tempfile removed by EF")
+                            If x0793 Then LogMessage("Legacy tempfile removed by EF")
                         ElseIf IO.File.Exists(LegacyRootXmlName) Then
-                            x0189("proberen '" & LegacyRootXmlName & "' te verwijderen...")
+                            LogMessage("proberen '" & LegacyRootXmlName & "' te verwijderen...")
                             TryDeleteFile(LegacyRootXmlName, 5)
                         End If
-                        If IO.File.Exists(LegacyRootXmlName) Then x0187("Niet gelukt")
+                        If IO.File.Exists(LegacyRootXmlName) Then LogError("Niet gelukt")
                     End If
                 End If
             ElseIf x0748 Then
                 TryDeleteFile(LegacyRootXmlName, 5)
             End If
         Catch ex As Exception
-            x0187(ex.Message, "StopLgcy")
+            LogError(ex.Message, "StopLgcy")
         End Try
     End Sub
     Private Sub DateTimeCode(fDateTime As Date, FolderDateString As String, FolderPath As String)
@@ -517,32 +517,32 @@ Module Legacy
             ' any other folder.
             If fDateTime Like Nothing Or fDateTime = #1/1/0100 12:00:01 AM# Then
                 If m_Root <> "" And StrComp(FolderPath, m_Root, vbTextCompare) = 0 Then
-                    x0189("DateTime1 not adjusted for this folder")
+                    LogMessage("DateTime1 not adjusted for this folder")
                 Else
-                    x0187("DateTime1 incorrect; not adjusted for this folder")
+                    LogError("DateTime1 incorrect; not adjusted for this folder")
                 End If
             Else
                 DTStringBestegen = GetFolderDateGeneral(FolderPath)
-                x0190("DTString2", DTStringBestegen)
+                LogValue("DTString2", DTStringBestegen)
                 ' The timestamp is rewritten only when both date strings exist and differ. If both
                 ' methods fail, the folder is queued for SetDirDateTime.
                 If FolderDateString Like "" = False And DTStringBestegen Like "" = False Then
                     If StrComp(FolderDateString, DTStringBestegen, vbTextCompare) <> 0 Then
                         If EF.WriteFolderDateTime(FolderPath, fDateTime) Then
-                            x0189("DateTime set to " & FolderDateString)
+                            LogMessage("DateTime set to " & FolderDateString)
                         ElseIf SetFolderDate(FolderPath, fDateTime) Then
-                            x0189("Folderdate of folder '" & FolderPath & "' set to '" & fDateTime & "'")
+                            LogMessage("Folderdate of folder '" & FolderPath & "' set to '" & fDateTime & "'")
                         Else
-                            If EF.LastError <> "" Then x0187(EF.LastError, -3)
+                            If EF.LastError <> "" Then LogError(EF.LastError, -3)
                             pDirDateTime.Add(New DirInfo(FolderPath, fDateTime))
                         End If
                     End If
                 Else
-                    x0187("At least one of the dirdates (x0338 or DTString2) is empty!")
+                    LogError("At least one of the dirdates (x0338 or DTString2) is empty!")
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message, "DateTimeCode")
+            LogError(ex.Message, "DateTimeCode")
         End Try
     End Sub
     Private Function MakeSubdirXml(ThisFolderName As String, SubdirList As List(Of String)) As Boolean
@@ -551,10 +551,10 @@ Module Legacy
         Static SendIt As Boolean
         If SendIt Then Return False
         Try
-            x0188("MakeSubdirXml", True)
+            LogMethod("MakeSubdirXml", True)
             If x0748 = False Then
                 SendIt = True
-                x0189("(x0748=False)")
+                LogMessage("(x0748=False)")
                 Return False
             End If
             Dim FolderName As String = ThisFolderName
@@ -573,25 +573,25 @@ Module Legacy
                 End If
             Next
             If ThisDirs Like "" = False Then If ThisDirs.EndsWith("|") Then ThisDirs = Left(ThisDirs, Len(ThisDirs) - 1)
-            x0190("Separated xml list", ThisDirs)
+            LogValue("Separated xml list", ThisDirs)
             If EF.WriteSubdirs(FolderName, ThisDirs) Then
-                x0189("Subdirs saved")
+                LogMessage("Subdirs saved")
                 Return True
             Else
-                x0187(EF.LastError, -6)
+                LogError(EF.LastError, -6)
                 Return False
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
         Finally
-            x0188("MakeSubdirXml", False)
+            LogMethod("MakeSubdirXml", False)
         End Try
     End Function
     Private Sub DeleteXmlFiles(ByRef FolderPath As String)
         Try
             If EF.DeleteFiles(FolderPath, "*.m2fxml*") Then
-                If EF.LastError <> "" Then x0187("DeleteXmlFiles: " & EF.LastError, -642)
+                If EF.LastError <> "" Then LogError("DeleteXmlFiles: " & EF.LastError, -642)
             End If
 
             ' Always delete from disk (if any are left)
@@ -599,7 +599,7 @@ Module Legacy
             ' When this deletion fails, the leftover *.m2fxml* files are removed directly: normal
             ' files first, then with vbHidden.
             If EF.DeleteFiles(FolderPath, "*.m2ftmp*") Then
-                If EF.LastError <> "" Then x0187("DeleteXmlFiles: " & EF.LastError, -643)
+                If EF.LastError <> "" Then LogError("DeleteXmlFiles: " & EF.LastError, -643)
             Else
                 Dim m2fxmlPad As String = GoodPath(FolderPath, True, "\")
                 m2fxmlFile = Dir(m2fxmlPad & "*.m2fxml*", vbNormal)
@@ -614,26 +614,26 @@ Module Legacy
                 Loop
             End If
         Catch ex As Exception
-            x0187(ex.Message, "DeleteXmlFiles")
+            LogError(ex.Message, "DeleteXmlFiles")
         End Try
     End Sub
     Private Sub RecreateDirGz(FolderName As String)
         Try
             Dim FolderPath As String = GoodPath(FolderName, False, "\")
             If Not FolderPath.Contains("\") Then
-                x0187("Unexpected folder: " & FolderName, -3938)
+                LogError("Unexpected folder: " & FolderName, -3938)
                 Return
             End If
             IO.File.Exists(FolderPath.Substring(0, FolderPath.LastIndexOf("\") + 1) & "mailtofiledir.xml.gz")
         Catch ex As Exception
-            x0187(ex.Message, "RecreateDirGz")
+            LogError(ex.Message, "RecreateDirGz")
         End Try
     End Sub
     Public Function UpdateFile(ByRef Meta As FCMeta, FullName As String, Optional ByRef Abort As Boolean = False, Optional IsBijlage As Boolean = False, Optional ByRef NewFullName As String = "") As Boolean
         Dim M As M2F_Mail = Nothing, BestandsOnderwerp As String = "", NewFolderPath As String, DBRef As String = "", Found As Boolean, PathTooLong As Boolean, Aborted As Boolean
         Try
-            x0188("UpdateFile", True)
-            x0190("FullName", FullName)
+            LogMethod("UpdateFile", True)
+            LogValue("FullName", FullName)
             Dim ProjectDir As String = "", FoundRef As String = ""
             Dim zFout As String = "", MSA As PropertiesToUpdate = Nothing
             Dim NieuwNaam As String, FileDateTime As String
@@ -641,7 +641,7 @@ Module Legacy
             If IO.File.Exists(FullName) = False Then
                 zFout = "File has disappeared! '" & FullName & "'"
                 If x0654 Then AddToLog(zFout)
-                x0189(zFout)
+                LogMessage(zFout)
                 Return False
             End If
 
@@ -652,7 +652,7 @@ Module Legacy
                     ' Fast skip: a file whose name, followed by the separator, appears in this
                     ' folder's index is counted as done. The match ignores case.
                     If InStr(1, m_FileList, CheckIfExists & m_Sep, vbTextCompare) > 0 Then
-                        x0189("Fast -> filename inindexfile")
+                        LogMessage("Fast -> filename inindexfile")
                         Return True
                     End If
                 End If
@@ -664,17 +664,17 @@ Module Legacy
                     If ThisMailID = "" Then
                         zFout = "No mailID found in '" & FullName & "'"
                         If x0654 Then AddToLog(zFout)
-                        x0187(zFout, -31515)
+                        LogError(zFout, -31515)
                         Return False
                     ElseIf InStr(1, m_IDList, ThisMailID & m_Sep, vbTextCompare) > 0 Then
-                        x0189("Fast -> MailID inindexfile")
+                        LogMessage("Fast -> MailID inindexfile")
                         Return True
                     End If
                 End If
                 If mlv = PropLevel.NoProps Then
                     zFout = "No custom properties possible in '" & FullName & "'"
                     If x0654 Then AddToLog(zFout)
-                    x0187(zFout, -31516)
+                    LogError(zFout, -31516)
                     Return False
                 ElseIf mlv = PropLevel.MailToFileProps Then
                     If x0748 Then
@@ -684,17 +684,17 @@ Module Legacy
                         ' legacy XML instead of being saved for this file alone.
                         If EF.LegacyRunning Then
                             SaveXml(FullName, MSA, True)
-                            x0189("UpdateFile (Added to LegacyXml)")
+                            LogMessage("UpdateFile (Added to LegacyXml)")
                             Return True
                         ElseIf EF.SaveFileAsXml(ThisMailID) Then
-                            x0189("UpdateFile (SaveAsXml)")
+                            LogMessage("UpdateFile (SaveAsXml)")
                             Return True
                         Else
-                            If EF.LastMessage <> "" Then x0189(EF.LastMessage)
-                            If EF.LastError <> "" Then x0187("Update file (Xml/Fast): " & EF.LastError, -45)
+                            If EF.LastMessage <> "" Then LogMessage(EF.LastMessage)
+                            If EF.LastError <> "" Then LogError("Update file (Xml/Fast): " & EF.LastError, -45)
                         End If
                     Else
-                        x0189("Fast/non-Xml")
+                        LogMessage("Fast/non-Xml")
                         Return True
                     End If
                 End If
@@ -703,7 +703,7 @@ Module Legacy
             If BestandsGrootte(FullName) = 0 Then
                 BestandsGrootte(FullName)
                 If x0654 Then AddToLog(FullName & vbNewLine & Space(4) & "-File size = 0")
-                x0189("Bestandsgrootte van '" & FullName & "' = 0")
+                LogMessage("Bestandsgrootte van '" & FullName & "' = 0")
                 Return False
             End If
 
@@ -713,14 +713,14 @@ Module Legacy
                 NewFolderPath = Left(FullName, pos)
                 If Not CheckPathLen(NewFolderPath, False, Abort) Then
                     If x0654 Then AddToLog(FullName & vbNewLine & Space(4) & "-Path name too long (" & NewFolderPath & ")")
-                    x0189("UpdateFile (Te lange padnaam '" & NewFolderPath & "')")
+                    LogMessage("UpdateFile (Te lange padnaam '" & NewFolderPath & "')")
                     Return False
                 End If
             End If
 
             ' Ensure the original file has the 'Archive' flag set.
             If ZetBestandsAttributen(FullName, System.IO.FileAttributes.Archive) = False Then
-                x0187("Archive Attribuut zetten x0524 niet gelukt")
+                LogError("Archive Attribuut zetten x0524 niet gelukt")
                 If x0654 Then AddToLog(FullName & "Archive Attribuut zetten x0524 niet gelukt")
                 Return False
             End If
@@ -733,7 +733,7 @@ Module Legacy
             If BestandsOnderwerp = "" & Chr(1) & Chr(1) Then BestandsOnderwerp = ""
             If zFout <> "" And x0654 Then AddToLog("Error for '" & FullName & "': " & zFout)
 
-            x0190("BestandsOnderwerp", BestandsOnderwerp)
+            LogValue("BestandsOnderwerp", BestandsOnderwerp)
             DBRef = GZProps.CP_DBRef
             If DBRef Is Nothing Then DBRef = ""
             ' A reference of "false", in any letter case, means no reference.
@@ -779,25 +779,25 @@ Module Legacy
 
             If StrComp(Meta.FCCommon.OndwMail, BestandsOnderwerp, vbTextCompare) = 0 Then
             Else
-                x0190(".FCCommon.OndwMail", Meta.FCCommon.OndwMail)
-                x0190("BestandsOnderwerp -1 [Changed into]", BestandsOnderwerp)
+                LogValue(".FCCommon.OndwMail", Meta.FCCommon.OndwMail)
+                LogValue("BestandsOnderwerp -1 [Changed into]", BestandsOnderwerp)
                 Meta.FCCommon.OndwMail = BestandsOnderwerp
             End If
             Meta.FCOutput.Path = RemoveFromWhereRev(FullName, "\", False)
             If StrComp(Meta.FCCommon.TitelMail, BestandsOnderwerp, vbTextCompare) <> 0 Then
-                x0190("Title 1 [Changed into]", BestandsOnderwerp)
+                LogValue("Title 1 [Changed into]", BestandsOnderwerp)
                 Meta.FCCommon.TitelMail = BestandsOnderwerp
             End If
-            x0190("Title", Meta.FCCommon.TitelMail)
+            LogValue("Title", Meta.FCCommon.TitelMail)
             M = New M2F_Mail
 
             If Not M.Make(FullName) Then
-                x0190("M.Make", "False")
+                LogValue("M.Make", "False")
                 If M.ErrorMsg <> "" And x0654 Then AddToLog("Could not make '" & FullName & "'. Error: " & M.ErrorMsg)
                 M = Nothing
                 Return False
             End If
-            x0190("M.Make", "True")
+            LogValue("M.Make", "True")
             If M.MySubject(False) Is Nothing Then
             Else
                 If StrComp(BestandsOnderwerp, M.MySubject(False), vbTextCompare) <> 0 Then
@@ -809,7 +809,7 @@ Module Legacy
                         BestandsOnderwerp = RemoveFromNew(BestandsOnderwerp, Chr(160) & ">]")
                         If StrComp(Meta.FCCommon.OndwMail, BestandsOnderwerp, vbTextCompare) <> 0 Then
                             Meta.FCCommon.OndwMail = BestandsOnderwerp
-                            x0190("BestandsOnderwerp 0 [Changed into]", BestandsOnderwerp)
+                            LogValue("BestandsOnderwerp 0 [Changed into]", BestandsOnderwerp)
                         End If
                     End If
                     M.FileTitle = BestandsOnderwerp
@@ -822,7 +822,7 @@ Module Legacy
                 Meta.FCCommon.TitelMail = GZProps.DP_Title
             End If
 
-            x0190("IsBijlage", IsBijlage.ToString)
+            LogValue("IsBijlage", IsBijlage.ToString)
             If IsBijlage Then M.IsMsgFile = True
             If IsBijlage = False Then
                 If LCase(DBRef) Like "false" Then DBRef = ""
@@ -838,21 +838,21 @@ Module Legacy
             ' Abort is set True only on a user abort: here, on the No answer to the path prompt,
             ' and after RenameFileToMsg.
             If Aborted Then
-                x0189("x0495")
+                LogMessage("x0495")
                 Abort = True
                 Return False
             End If
             If Not Saved Then
                 If x0654 Then AddToLog("Serious error in: " & FullName)
-                x0189("Serious error in: " & FullName)
+                LogMessage("Serious error in: " & FullName)
                 Return False
             End If
             readMailData(M, False)
             ProjectDir = M.ProjectDir : NieuwNaam = "" : FileDateTime = ""
             NieuwNaam = M.FilePath & GetFileName(M, "")
             NieuwNaam = CleanFileName(NieuwNaam)
-            x0189("Old filename : " & FullName)
-            x0189("New filename : " & NieuwNaam)
+            LogMessage("Old filename : " & FullName)
+            LogMessage("New filename : " & NieuwNaam)
             ' If the old name without its extension starts with the new one, the old name is kept.
             ' For example, old "C:\M\Offer (2).msg" and new "C:\M\Offer.msg" keep "Offer (2)".
             ' Both names must contain a dot; otherwise Substring throws and UpdateFile returns
@@ -876,7 +876,7 @@ Module Legacy
             ' RenameSavedFile returns "" when the rename did not happen.
             If StrComp(FullName, NieuwNaam, CompareMethod.Text) <> 0 Then NieuwNaam = RenameSavedFile(FullName, NieuwNaam, MSA.CP_MailID)
 
-            x0190("NieuwNaam", NieuwNaam)
+            LogValue("NieuwNaam", NieuwNaam)
             If NieuwNaam <> "" Then
                 NewFolderPath = Left(NieuwNaam, InStrRev(NieuwNaam, "\"))
                 If CheckPathLen(NewFolderPath, False, False) = False Then
@@ -891,11 +891,11 @@ Module Legacy
                     Found = False
                 Else
                     If IO.File.Exists(NieuwNaam) = False Then
-                        x0187("Bestand <NieuwNaam> niet gevonden!")
+                        LogError("Bestand <NieuwNaam> niet gevonden!")
                         Return False
                     End If
 
-                    x0189("Voor UpdateProperties en MySetFileTime")
+                    LogMessage("Voor UpdateProperties en MySetFileTime")
                     Dim BerichtMeld As String = ""
                     ' Read-only is cleared so the properties can be written, and the original flag
                     ' is put back right after.
@@ -914,7 +914,7 @@ Module Legacy
                     Else
                     End If
                     Found = True
-                    If EF.FileSetDateTime(NieuwNaam, FileDateTime) = False Then x0187("EF.FileSetDateTime is False!") : Found = False
+                    If EF.FileSetDateTime(NieuwNaam, FileDateTime) = False Then LogError("EF.FileSetDateTime is False!") : Found = False
                 End If
             Else
                 Found = EF.FileSetDateTime(NieuwNaam, FileDateTime)
@@ -923,11 +923,11 @@ Module Legacy
                 If Found AndAlso NieuwNaam <> "" Then
                     ' Just to be extra sure, let's find out whether attributes were not set yet
                     If ZetBestandsAttributen(NieuwNaam, IO.FileAttributes.ReadOnly Or IO.FileAttributes.Archive) = False Then
-                        x0189("Attributes Not set for file: " & NieuwNaam)
+                        LogMessage("Attributes Not set for file: " & NieuwNaam)
                     End If
                     Dim wisPrompt As Boolean = False
                     RenameFileToMsg(NieuwNaam, wisPrompt)
-                    If wisPrompt Then x0189("x0495 from User error message") : Abort = True : Return False
+                    If wisPrompt Then LogMessage("x0495 from User error message") : Abort = True : Return False
                     ' NewFullName is only set on this success path; on every other return it keeps
                     ' the caller's value.
                     NewFullName = NieuwNaam
@@ -947,33 +947,33 @@ Module Legacy
             End If
             Return Found
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
         Finally
             ' M is released on every exit path, including the early returns.
             If M IsNot Nothing Then KillM2F_Mail(M)
 
-            x0188("UpdateFile", False)
+            LogMethod("UpdateFile", False)
         End Try
     End Function
     Private Sub AllItemsRoot(ByVal Root As String, ByVal Recurse As Boolean)
         Try
-            x0188("AllItemsRoot", True)
-            x0190("Root", Root)
+            LogMethod("AllItemsRoot", True)
+            LogValue("Root", Root)
             If Root = "" Then Return
             If IO.Directory.Exists(Root) = False Then
                 MsgBox(LanReg.LAN.ResString(17, ILang.ResStringType.RSCaptions, Root))
-                x0187("User message: " & LanReg.LAN.ResString(17, ILang.ResStringType.RSCaptions, Root), -436)
+                LogError("User message: " & LanReg.LAN.ResString(17, ILang.ResStringType.RSCaptions, Root), -436)
                 Return
             End If
             cFilteredFiles = 0 : cFolders = 0
             AllItemsRecurse(Root, Recurse)
-            x0190("Total msg files processed", cFilteredFiles.ToString)
-            x0190("Total SubFolders processed", cFolders.ToString)
+            LogValue("Total msg files processed", cFilteredFiles.ToString)
+            LogValue("Total SubFolders processed", cFolders.ToString)
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("AllItemsRoot", False)
+            LogMethod("AllItemsRoot", False)
         End Try
     End Sub
     ''' <summary>
@@ -983,8 +983,8 @@ Module Legacy
     Private Sub AllItemsRecurse(ByVal Root As String, ByRef Recurse As Boolean)
         Dim SubdirList As New List(Of String)
         Try
-            x0188("AllItemsRecurse", True)
-            x0190("Root", Root)
+            LogMethod("AllItemsRecurse", True)
+            LogValue("Root", Root)
             Dim InExcludeDir As Boolean
             Dim IsLegacyRoot As Boolean
             StScr.UpdateStatus(LanReg.LAN.ResString(232, ILang.ResStringType.RSCaptions, Nothing) & vbNewLine & Root)
@@ -1056,10 +1056,10 @@ Module Legacy
             End If
         Catch ex As Exception
             ' An exception in one folder is logged and the siblings are still processed.
-            x0187("Folder: " & Root & ", Error: " & Err.Description, Err.Number)
+            LogError("Folder: " & Root & ", Error: " & Err.Description, Err.Number)
             AddToLog("Folder '" & Root & " could not be opened. Path too long? Error message: " & Err.Description)
         Finally
-            x0188("AllItemsRecurse", False)
+            LogMethod("AllItemsRecurse", False)
         End Try
     End Sub
     ''' <summary>
@@ -1089,7 +1089,7 @@ Module Legacy
             End If
             SmallerThan = StrComp(DirToTest, RootToTest, vbTextCompare) = 0
         Catch ex As Exception
-            x0187(ex.Message, "SmallerThan")
+            LogError(ex.Message, "SmallerThan")
             Return False
         End Try
     End Function
@@ -1120,7 +1120,7 @@ Module Legacy
             End If
             LargerThan = StrComp(DirToTest, RootToTest, vbTextCompare) > 0
         Catch ex As Exception
-            x0187(ex.Message, "LargerThan")
+            LogError(ex.Message, "LargerThan")
             Return False
         End Try
     End Function
@@ -1131,7 +1131,7 @@ Module Legacy
     ''' </summary>
     Private Function RenameSavedFile(ByRef SavedFile As String, ByRef NewFile As String, ByRef SavedMailID As String) As String
         Try
-            x0188("RenameSavedFile", True)
+            LogMethod("RenameSavedFile", True)
             Dim M2FFullName As String, NewMailID As String, FoundM2FFullName As Boolean, FoundName As String = ""
             M2FFullName = NewFile
             FoundM2FFullName = EFLibrary.FileFound(M2FFullName, FoundName)
@@ -1139,7 +1139,7 @@ Module Legacy
                 ' Then you can rename it to the new filename
                 RenameVariableToM2F(NewFile)
                 If MoveCopyFile2(SavedFile, NewFile) Then
-                    x0190("RenameSavedFile", NewFile)
+                    LogValue("RenameSavedFile", NewFile)
                     Return NewFile
                 End If
                 Return ""
@@ -1158,7 +1158,7 @@ Module Legacy
                     If System.IO.File.Exists(NewFile) Then System.IO.File.Delete(NewFile)
                     RenameVariableToM2F(NewFile)
                     RenameAFile(SavedFile, NewFile)
-                    x0190("RenameSavedFile", NewFile)
+                    LogValue("RenameSavedFile", NewFile)
                     Return NewFile
                 End If
             Else
@@ -1166,10 +1166,10 @@ Module Legacy
             End If
             Return ""
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return ""
         Finally
-            x0188("RenameSavedFile", False)
+            LogMethod("RenameSavedFile", False)
         End Try
     End Function
     ''' <summary>
@@ -1198,7 +1198,7 @@ Module Legacy
             End If
             ' After any failure, all logging is switched off until RunLegacy resets m_Overslaan.
             m_Overslaan = True
-            x0187(ex.Message, "AddToLog")
+            LogError(ex.Message, "AddToLog")
             Return ""
         End Try
     End Function
@@ -1229,7 +1229,7 @@ Module Legacy
                         End If
                         SetReadOnlyNew(FromFile, True)
                     Else
-                        x0187("ReadOnly not removed using 2 functions")
+                        LogError("ReadOnly not removed using 2 functions")
                     End If
                 End If
                 MoveCopyFile = False
@@ -1250,7 +1250,7 @@ Module Legacy
             FromFio.MoveTo(ToFio.FullName)
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "MoveCopyFile2")
+            LogError(ex.Message, "MoveCopyFile2")
             Return False
         Finally
             ToFio = Nothing
@@ -1285,7 +1285,7 @@ Module Legacy
             End If
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "MoveIO")
+            LogError(ex.Message, "MoveIO")
             Return False
         Finally
             If FromFio IsNot Nothing Then FromFio = Nothing
@@ -1299,12 +1299,12 @@ Module Legacy
     Public Function GZFound(ByVal FolderPath As String) As Boolean
         On Error GoTo GZFinite
         Return IO.File.Exists(MailToFileXmlMailFullname(FolderPath))
-GZFinite: x0187("GZFound: " & Err.Description, Err.Number) : Return False
+GZFinite: LogError("GZFound: " & Err.Description, Err.Number) : Return False
     End Function
     Public Function GZDirFound(ByVal FolderPath As String) As Boolean
         On Error GoTo GZFinite
         Return IO.File.Exists(MailToFileXmlDirFullname(FolderPath))
-GZFinite: x0187("GZDirFound: " & Err.Description, Err.Number) : Return False
+GZFinite: LogError("GZDirFound: " & Err.Description, Err.Number) : Return False
     End Function
     Private Function SortCollection(InColl As Microsoft.VisualBasic.Collection) As Microsoft.VisualBasic.Collection
         Dim lSortList As New List(Of String), lTwanasi As Microsoft.VisualBasic.Collection
@@ -1320,7 +1320,7 @@ GZFinite: x0187("GZDirFound: " & Err.Description, Err.Number) : Return False
             Next
             Return lTwanasi
         Catch ex As Exception
-            x0187("BubbleSortCollection: " & Err.Description, Err.Number)
+            LogError("BubbleSortCollection: " & Err.Description, Err.Number)
             Return InColl
         End Try
     End Function
@@ -1332,18 +1332,18 @@ GZFinite: x0187("GZDirFound: " & Err.Description, Err.Number) : Return False
             For i As Integer = pDirDateTime.Count - 1 To 0 Step -1
                 Subs = pDirDateTime(i).DirName : SubsDT = pDirDateTime(i).DirDateTime
                 If EF.WriteFolderDateTime(Subs, SubsDT) Then
-                    x0189("Folderdate of folder '" & Subs & "' set to " & SubsDT.ToString("yyyyMMddTHHmmss"))
+                    LogMessage("Folderdate of folder '" & Subs & "' set to " & SubsDT.ToString("yyyyMMddTHHmmss"))
                 ElseIf SetFolderDate(Subs, SubsDT) Then
-                    x0189("Folderdate of folder '" & Subs & "' set to " & SubsDT.ToString("yyyyMMddTHHmmss"))
+                    LogMessage("Folderdate of folder '" & Subs & "' set to " & SubsDT.ToString("yyyyMMddTHHmmss"))
                 Else
-                    If EF.LastError <> "" Then x0187(EF.LastError, -3)
-                    x0187("[" & sNumber & "] Folder DateTime not set to original value (" & SubsDT.ToString("yyyyMMddTHHmmss") & "): '" & Subs & "'. Try closing Windows Explorer and any msg file or attachment before starting Legacy.", -989)
+                    If EF.LastError <> "" Then LogError(EF.LastError, -3)
+                    LogError("[" & sNumber & "] Folder DateTime not set to original value (" & SubsDT.ToString("yyyyMMddTHHmmss") & "): '" & Subs & "'. Try closing Windows Explorer and any msg file or attachment before starting Legacy.", -989)
                     Continue For
                 End If
                 pDirDateTime.RemoveAt(i)
             Next
         Catch ex As Exception
-            x0187(ex.Message, "SetDirDateTime")
+            LogError(ex.Message, "SetDirDateTime")
         End Try
     End Sub
 End Module

@@ -31,13 +31,13 @@ Module List
             Dim EmailFolders As List(Of String)
             Dim mystring As String
             Dim Result As Boolean
-            x0189("voor opvragen x0620")
+            LogMessage("voor opvragen x0620")
             EmailFolders = RegToList(M2FRegType.MailToFile_USER_SETTINGS, "EmailFolderTest", "|")
-            x0189("na opvragen x0620")
+            LogMessage("na opvragen x0620")
             mystring = String.Join("|", EmailFolders.ToArray)
-            x0189("voor wegschrijven mystring in registry")
+            LogMessage("voor wegschrijven mystring in registry")
             Result = ListToReg(M2FRegType.MailToFile_USER_SETTINGS, "EmailFolderTest", "|", EmailFolders)
-            x0189("na wegschrijven mystring in registry")
+            LogMessage("na wegschrijven mystring in registry")
             MsgBox("x0620.Count=" & EmailFolders.Count & vbNewLine &
                    "myString.Length=" & mystring.Length.ToString &
                    "Wegschrijven gelukt=" & Result.ToString)
@@ -66,7 +66,7 @@ Module List
             Loop
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "TestLists")
+            PublicValues.LogError(ex.Message, "TestLists")
             MsgBox(ex.Message, MsgBoxStyle.Critical, "TestLists")
         End Try
     End Sub
@@ -79,7 +79,7 @@ Module List
         Try
             Return GetM2FRegINIValue(RegKey, KeyName, DefaultValue).Split(Separator).ToList
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RegToList")
+            PublicValues.LogError(ex.Message, "RegToList")
             ' On failure this returns Nothing rather than an empty list, so callers must check
             ' before using the result.
             RegToList = Nothing
@@ -98,7 +98,7 @@ Module List
             ' block and ends as False.
             Return SetM2FRegValue(RegKey, KeyName, String.Join(Separator, EmailFolders.ToArray), Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ListToReg")
+            PublicValues.LogError(ex.Message, "ListToReg")
             ListToReg = False
         End Try
     End Function 'ListToReg

@@ -20,7 +20,7 @@ Module LocalNetwork
             Dim AnyFoundOK As Boolean = False
             If DrivesAndPaths Is Nothing OrElse DrivesAndPaths.Count = 0 Then
                 ErrMsg = "Argument 'DrivesAndPaths' is Empty or Nothing!!"
-                x0189(ErrMsg)
+                LogMessage(ErrMsg)
                 Return False
             End If
 
@@ -37,7 +37,7 @@ Module LocalNetwork
                 ElseIf RootPathExists(Item) Then
                     AnyFoundOK = AnyFoundOK Or Result
                 Else
-                    PublicValues.x0190("CheckDrives > x0223 (DOES NOT EXIST)", Item)
+                    PublicValues.LogValue("CheckDrives > x0223 (DOES NOT EXIST)", Item)
                     ' Or evaluates both sides, so RepairDrive still runs for this drive after an
                     ' earlier entry already succeeded.
                     AnyFoundOK = AnyFoundOK Or RepairDrive(Item)
@@ -46,7 +46,7 @@ Module LocalNetwork
 
             Return AnyFoundOK
         Catch ex As Exception
-            PublicValues.x0187(ex.Message)
+            PublicValues.LogError(ex.Message)
             Return False
         Finally
 
@@ -68,7 +68,7 @@ Module LocalNetwork
             If Drive5 <> "" Then oDriveList.Add(M2FLib.ResolvePath(Drive5))
             Return oDriveList
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "DriveList")
+            PublicValues.LogError(ex.Message, "DriveList")
             Return New List(Of String)
         End Try
     End Function
@@ -83,10 +83,10 @@ Module LocalNetwork
             Dim RemotePath As String
             Dim TaskId As Double
             Dim attempts As Integer = 0
-            PublicValues.x0188("x0217", True)
-            PublicValues.x0190("x0223", FolderPath)
+            PublicValues.LogMethod("x0217", True)
+            PublicValues.LogValue("x0223", FolderPath)
             If Directory.Exists(FolderPath) Then
-                x0189("Folder '" & FolderPath & "' bestaat gewoon!!")
+                LogMessage("Folder '" & FolderPath & "' bestaat gewoon!!")
                 Return True
             End If
             If FolderPath.Length < 3 Then
@@ -95,10 +95,10 @@ Module LocalNetwork
             ' A UNC path has no drive letter to reconnect, so only its existence is reported.
             If FolderPath.StartsWith("\\") Then Return Directory.Exists(FolderPath)
             If FolderPath.Substring(1, 2) <> ":\" Then Return False
-            PublicValues.x0190("DriveLetter", DriveLetter)
+            PublicValues.LogValue("DriveLetter", DriveLetter)
             RemotePath = GetDriveRemotePath(DriveLetter)
             If RemotePath = "" Then
-                x0189("Drive '" & DriveLetter & "' niet gevonden in registry!!")
+                LogMessage("Drive '" & DriveLetter & "' niet gevonden in registry!!")
                 Return False
             End If
             ' Drive found; try to reconnect
@@ -107,7 +107,7 @@ Module LocalNetwork
             ' Quotes are stripped and the path is wrapped once, so a remote path with spaces stays
             ' one argument. Example: net.exe use H: "\\server\share".
             oCommand &= "net.exe use " & DriveLetter & ": " & ControlChars.Quote & RemotePath.Replace(ControlChars.Quote, "") & ControlChars.Quote
-            x0189("EXECUTING: " & oCommand)
+            LogMessage("EXECUTING: " & oCommand)
             ' GO
             Do
                 ' Shell does not wait for net.exe. The loop starts it once and checks every 100 ms,
@@ -119,19 +119,19 @@ Module LocalNetwork
                 System.Windows.Forms.Application.DoEvents()
                 attempts += 1
             Loop Until attempts = 300 OrElse (attempts >= 5 AndAlso Not Process.GetProcesses().Any(Function(p) p.Id = CInt(TaskId)))
-            PublicValues.x0190("TaskID", TaskId.ToString)
-            PublicValues.x0190("loops", (attempts + 1).ToString)
-            PublicValues.x0190("Directory.Exists(" & FolderPath.Substring(0, 3).ToString & ")", Directory.Exists(FolderPath.Substring(0, 3)).ToString)
+            PublicValues.LogValue("TaskID", TaskId.ToString)
+            PublicValues.LogValue("loops", (attempts + 1).ToString)
+            PublicValues.LogValue("Directory.Exists(" & FolderPath.Substring(0, 3).ToString & ")", Directory.Exists(FolderPath.Substring(0, 3)).ToString)
             ' The result depends only on the drive letter being listed, not on the folder itself
             ' existing.
             Dim DriveFound As Boolean = DriveExists(FolderPath.Substring(0, 1))
-            PublicValues.x0190("Drive.Exists(" & FolderPath.Substring(0, 1).ToString & ")", DriveFound.ToString)
+            PublicValues.LogValue("Drive.Exists(" & FolderPath.Substring(0, 1).ToString & ")", DriveFound.ToString)
             Return DriveFound
         Catch ex As Exception
-            PublicValues.x0187(ex.Message)
+            PublicValues.LogError(ex.Message)
             Return False
         Finally
-            PublicValues.x0188("x0217", False)
+            PublicValues.LogMethod("x0217", False)
         End Try
 
     End Function 'Repair Drive
@@ -144,7 +144,7 @@ Module LocalNetwork
             DriveLetter = Char.ToUpper(DriveLetter)
             Return System.Environment.GetLogicalDrives().Any(Function(drive) drive.StartsWith(DriveLetter))
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0218")
+            PublicValues.LogError(ex.Message, "x0218")
             Return False
         End Try
     End Function
@@ -175,7 +175,7 @@ Module LocalNetwork
             Return RemotePath
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0219")
+            PublicValues.LogError(ex.Message, "x0219")
             Return ""
         End Try
     End Function
@@ -200,7 +200,7 @@ Module LocalNetwork
             Return s1
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0220")
+            PublicValues.LogError(ex.Message, "x0220")
             Return ""
         End Try
     End Function
@@ -216,7 +216,7 @@ Module LocalNetwork
             Return Directory.Exists(Base)
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "x0221")
+            PublicValues.LogError(ex.Message, "x0221")
             Return False
         Finally
 
@@ -229,7 +229,7 @@ Module LocalNetwork
             Return Directory.Exists(RootPath(FullPath))
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RootPathExists")
+            PublicValues.LogError(ex.Message, "RootPathExists")
             Return False
         End Try
 
@@ -249,7 +249,7 @@ Module LocalNetwork
             End If
             Return MyPath
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RootPath")
+            PublicValues.LogError(ex.Message, "RootPath")
             Return ""
         End Try
 
@@ -290,7 +290,7 @@ Module LocalNetwork
             If OpenedKey Is Nothing Then Return DefaultValue
             Return CStr(OpenedKey.GetValue(Subkey_Name, DefaultValue))
         Catch ex As Exception
-            PublicValues.x0187("GetRegKeyValue: " & ex.Message, CType(ex.HResult, String))
+            PublicValues.LogError("GetRegKeyValue: " & ex.Message, CType(ex.HResult, String))
             Return DefaultValue
         Finally
             If OpenedKey IsNot Nothing Then

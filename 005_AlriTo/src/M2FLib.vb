@@ -29,7 +29,7 @@ Module M2FLib
             End If
             Return oShell
         Catch ex As System.Exception
-            PublicValues.x0187(ex.Message, "x0226")
+            PublicValues.LogError(ex.Message, "x0226")
             Return Nothing
         End Try
     End Function
@@ -129,7 +129,7 @@ Module M2FLib
             ' still gives True.
             Return Environment.Is64BitOperatingSystem
         Catch ex As Exception
-            x0187("Is64BitWindows: " & ex.Message, ex.HResult)
+            LogError("Is64BitWindows: " & ex.Message, ex.HResult)
             Return False 'Standard
         End Try
     End Function
@@ -178,7 +178,7 @@ Module M2FLib
             If PublicValues.pSharepoint Then sResult &= " [SP]"
             Return sResult
         Catch ex As System.Exception
-            PublicValues.x0187(ex.Message, "M2FLicenseString")
+            PublicValues.LogError(ex.Message, "M2FLicenseString")
             sResult &= "<Unknown/error> (" & MailToFileLicense().ToString & ")"
             Return sResult
         End Try
@@ -234,19 +234,19 @@ Module M2FLib
             Dim lPatched As String = lRCode
             If Not (ExtLicense.Init()) Then
                 'License error due to illegal registry update or demo expired
-                If ExtLicense.ErrorMsg() <> "" Then PublicValues.x0187(ExtLicense.ErrorMsg(), -554)
+                If ExtLicense.ErrorMsg() <> "" Then PublicValues.LogError(ExtLicense.ErrorMsg(), -554)
                 Dim sLogString As String = "> COULD NOT RETRIEVE LICENSE <"
-                PublicValues.x0189(sLogString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage(sLogString, CLogger.LogCommandType.StandardLog_Command)
 
                 Dim lLic As String = GetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "LicKey", "-1", Nothing)
                 ' The fallback key defaults to "-1". A non-numeric stored value makes CInt throw,
                 ' so the cache stays at -2 and the next call reads again.
                 m_MailToFileLicense = CInt(lLic)
                 Dim sValueString As String = "License key set to: " & lLic
-                PublicValues.x0189(sValueString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage(sValueString, CLogger.LogCommandType.StandardLog_Command)
             Else
                 m_MailToFileLicense = ExtLicense.IGetMailToFileLicense(lINaam, lPatched)
-                If ExtLicense.ErrorMsg() <> "" Then PublicValues.x0187(ExtLicense.ErrorMsg(), -555)
+                If ExtLicense.ErrorMsg() <> "" Then PublicValues.LogError(ExtLicense.ErrorMsg(), -555)
 
                 ' The expiry values and pSharepoint are refreshed only on this path. When Init
                 ' fails they keep whatever an earlier read left.
@@ -256,11 +256,11 @@ Module M2FLib
                 m_LicenseIsExpired = ExtLicense.HasExpired()
                 PublicValues.pSharepoint = ExtLicense.IsSharepoint()
 
-                If ExtLicense.ErrorMsg() <> "" Then PublicValues.x0187(ExtLicense.ErrorMsg(), -556)
+                If ExtLicense.ErrorMsg() <> "" Then PublicValues.LogError(ExtLicense.ErrorMsg(), -556)
             End If
             Return m_MailToFileLicense
         Catch ex As System.Exception
-            PublicValues.x0187(ex.Message, "MailToFileLicense")
+            PublicValues.LogError(ex.Message, "MailToFileLicense")
             Return m_MailToFileLicense
         End Try
     End Function
@@ -287,7 +287,7 @@ Module M2FLib
             m_RegINaam = LanReg.REG.GetOverridingUserSetting(LanReg.REG.StrRegAppName, LanReg.REG.StrRegSection, LanReg.REG.RegINaamIDString, LanReg.REG.RegINaamValueDefault)
             Return m_RegINaam
         Catch ex As System.Exception
-            PublicValues.x0187(ex.Message, "RegINaam")
+            PublicValues.LogError(ex.Message, "RegINaam")
             Return m_RegINaam
         End Try
     End Function
@@ -308,7 +308,7 @@ Module M2FLib
             m_RegRCode = LanReg.REG.GetOverridingUserSetting(LanReg.REG.StrRegAppName, LanReg.REG.StrRegSection, LanReg.REG.RegRCodeIDString, LanReg.REG.RegRCodeValueDefault)
             Return m_RegRCode
         Catch ex As System.Exception
-            PublicValues.x0187(ex.Message, "RegRCode")
+            PublicValues.LogError(ex.Message, "RegRCode")
             Return m_RegRCode
         End Try
     End Function
@@ -360,7 +360,7 @@ Module M2FLib
             End Select
             Return sMajor
         Catch ex As Exception
-            x0187("x0197: " & ex.Message, ex.HResult)
+            LogError("x0197: " & ex.Message, ex.HResult)
             Return "??.??"
         End Try
     End Function
@@ -371,7 +371,7 @@ Module M2FLib
             tmp = Nothing
             Return sVersion
         Catch ex As Exception
-            x0187("GetWindowsVersion: " & ex.Message, ex.HResult)
+            LogError("GetWindowsVersion: " & ex.Message, ex.HResult)
             Return "?.?.? [Error]"
         End Try
     End Function
@@ -412,7 +412,7 @@ Module M2FLib
             Dim folderInfo As DirectoryInfo = New DirectoryInfo(FolderPath)
             Return folderInfo.LastWriteTime
         Catch ex As Exception
-            x0187("GetFolderDate: " & ex.Message, ex.HResult)
+            LogError("GetFolderDate: " & ex.Message, ex.HResult)
             ' A far-future sentinel marks failure. A folder that does not exist does not throw
             ' here; .NET returns its fixed default time instead.
             Return #12/31/2222#
@@ -427,7 +427,7 @@ Module M2FLib
             folderInfo.Refresh()
             Return True
         Catch ex As Exception
-            x0187("SetFolderDate: " & ex.Message, ex.HResult)
+            LogError("SetFolderDate: " & ex.Message, ex.HResult)
             Return False
         Finally
             'ignored
@@ -446,13 +446,13 @@ Module M2FLib
                                     Minute(folderInfo).ToString(New String("0", 2)) &
                                     Second(folderInfo).ToString(New String("0", 2))
         Catch ex As Exception
-            x0187("GetFolderDateGeneral: " & ex.Message, ex.HResult)
+            LogError("GetFolderDateGeneral: " & ex.Message, ex.HResult)
             Return ""
         End Try
     End Function
 
     Friend Function ResolveShortcutFolder(ByVal ShortcutFullName As String) As String
-        x0190("ShortcutFullName", ShortcutFullName)
+        LogValue("ShortcutFullName", ShortcutFullName)
 
         ' Only .lnk files are resolved, compared case-insensitively; anything else gives "".
         If Not LCase(ShortcutFullName).EndsWith(".lnk") Then Return ""
@@ -466,11 +466,11 @@ Module M2FLib
                 If tmpLnk <> "" Then
                     Return tmpLnk
                 Else
-                    x0187("New shortcut function: " & ExtShell.ErrorMsg, -65655)
+                    LogError("New shortcut function: " & ExtShell.ErrorMsg, -65655)
                 End If
             Catch ex As Exception
                 'ignore and use plan B
-                x0187(ex.Message, "x0225 using New shortcut function")
+                LogError(ex.Message, "x0225 using New shortcut function")
             End Try
         End If
         'Apparently not win10 or second try failed
@@ -481,7 +481,7 @@ Module M2FLib
             Dim shortcut As Object = wsh.CreateShortcut(ShortcutFullName)
             ResolveShortcutFolder = shortcut.TargetPath
         Catch ex As System.Exception
-            x0187(ex.Message, "x0225")
+            LogError(ex.Message, "x0225")
             ResolveShortcutFolder = ""
         Finally
             'ignore
@@ -517,7 +517,7 @@ Module M2FLib
             tmp = SharepointManager.DisassembleSPLink(tmp, SiteURL, ListName, FolderNames)
             ReadSPShortcut = tmp
         Catch ex As System.Exception
-            x0187(ex.Message, "ReadSPShortcut")
+            LogError(ex.Message, "ReadSPShortcut")
             ReadSPShortcut = ""
         Finally
             If LinkStream IsNot Nothing Then
@@ -609,7 +609,7 @@ Module M2FLib
             Return lResult
 
         Catch ex As Exception
-            x0187(ex.Message, "GetShortcuts")
+            LogError(ex.Message, "GetShortcuts")
             Return Nothing
         End Try
     End Function
@@ -621,7 +621,7 @@ Module M2FLib
         Try
             GetBedrijfsExtensie = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "CompanyDomainNames", "")
         Catch ex As System.Exception
-            x0187(ex.Message, "GetBedrijfsExtensie")
+            LogError(ex.Message, "GetBedrijfsExtensie")
             GetBedrijfsExtensie = ""
         End Try
     End Function
@@ -680,7 +680,7 @@ Module M2FLib
             ' supplied default.
             Using rkDokumente As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SubKeyName, True)
                 tmpString = rkDokumente.GetValue(ValueName, KeyValue).ToString
-                PublicValues.x0190("ReadingPaneCompose (inline replies)", tmpString)
+                PublicValues.LogValue("ReadingPaneCompose (inline replies)", tmpString)
                 Return tmpString
             End Using
         Catch
@@ -691,21 +691,21 @@ Module M2FLib
         Try
             ' SkipReadingPaneCompose set to "true" leaves both keys untouched.
             If GetM2FRegValue(M2FRegType.MailToFile_SETTINGS, "SkipReadingPaneCompose", "false", Nothing).ToLower = "true" Then Exit Sub
-            PublicValues.x0190("Reading pane compose key", ReadingPaneComposeKey())
+            PublicValues.LogValue("Reading pane compose key", ReadingPaneComposeKey())
             If SetRegistryKeyValue(RegistryHive.CurrentUser, ReadingPaneComposeKey(), "DisableReadingPaneCompose", 1, RegistryValueKind.DWord) Then
-                PublicValues.x0189("DisableReadingPaneCompose set to 1 (inline replies = OFF)", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("DisableReadingPaneCompose set to 1 (inline replies = OFF)", CLogger.LogCommandType.StandardLog_Command)
             Else
-                PublicValues.x0187("New window for reply/forward mails not set (inline replies = still ON)", "")
+                PublicValues.LogError("New window for reply/forward mails not set (inline replies = still ON)", "")
             End If
             ' The Policies key is also tried; its failure is logged as a plain line, not as an
             ' error.
             If SetRegistryKeyValue(RegistryHive.CurrentUser, ReadingPaneComposePolicyKey(), "DisableReadingPaneCompose", 1, RegistryValueKind.DWord) Then
-                PublicValues.x0189("DisableReadingPaneCompose set to 1 via Policies (inline replies = OFF)", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("DisableReadingPaneCompose set to 1 via Policies (inline replies = OFF)", CLogger.LogCommandType.StandardLog_Command)
             Else
-                PublicValues.x0189("! New window for reply/forward mails not set via Policies (inline replies = still ON)", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("! New window for reply/forward mails not set via Policies (inline replies = still ON)", CLogger.LogCommandType.StandardLog_Command)
             End If
         Catch ex As Exception
-            PublicValues.x0187("New window for reply/forward mails: " & ex.Message, "x0275 [EF.x0814]")
+            PublicValues.LogError("New window for reply/forward mails: " & ex.Message, "x0275 [EF.x0814]")
         End Try
     End Sub
     Friend Function GetReadingPaneCompose() As Boolean
@@ -727,16 +727,16 @@ Module M2FLib
         If PublicValues.OutlookVersion(False) <> "16" Then Exit Sub
         ' Applies only to Outlook 16; the user can still turn New Outlook back on.
         If SetRegistryKeyValue(RegistryHive.CurrentUser, "Software\Microsoft\Office\16.0\Outlook\Options\General", "HideNewOutlookToggle", 1, RegistryValueKind.DWord) Then
-            PublicValues.x0189("HideNewOutlookToggle set to 1", CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("HideNewOutlookToggle set to 1", CLogger.LogCommandType.StandardLog_Command)
         Else
-            PublicValues.x0187("Failed to set HideNewOutlookToggle to 1!", "Hide New Outlook")
+            PublicValues.LogError("Failed to set HideNewOutlookToggle to 1!", "Hide New Outlook")
         End If
     End Sub
     Friend Function MyCompareEntryIDs(ByVal ID1 As String, ByVal ID2 As String) As Boolean
         Try
             Return ID1.Equals(ID2)
         Catch ex As Exception
-            x0187(ex.Message, "MyCompareEntryIDs")
+            LogError(ex.Message, "MyCompareEntryIDs")
             Return FolderManipulation.getMAPI().CompareEntryIDs(ID1, ID2)
         End Try
     End Function
@@ -758,7 +758,7 @@ Module M2FLib
                 End Try
             End If
         Catch ex As Exception
-            x0187(ex.Message, "FileInUse")
+            LogError(ex.Message, "FileInUse")
             Return True
         End Try
     End Function
@@ -795,7 +795,7 @@ Module M2FLib
                             IO.File.Move(MsgFullName, GoodPath(MsgFilePath) & MsgFileName)
                         End If
                     Catch ex As Exception
-                        x0187(ex.Message, "Rename failed. File=" & MsgFullName)
+                        LogError(ex.Message, "Rename failed. File=" & MsgFullName)
                     End Try
                     ' The shortened name is returned even when the file was absent or the move
                     ' failed; the failure is only logged.
@@ -804,7 +804,7 @@ Module M2FLib
             End If
             Return MsgFullName
         Catch ex As System.Exception
-            x0187(ex.Message, "FixMsgFileLength")
+            LogError(ex.Message, "FixMsgFileLength")
             Return MsgFullName
         End Try
     End Function
@@ -825,17 +825,17 @@ Module M2FLib
             ' either one on its own.
             modRegistryNew.SetRegistryValue(RegistryHive.CurrentUser, "SOFTWARE\Microsoft\Office\" & PublicValues.GetOLVersion4Reg & "\Outlook\Resiliency\DoNotDisableAddinList", "MailToFileManager.Connect", 1, RegistryValueKind.DWord)
         Catch ex As System.Exception
-            x0187(ex.Message, "SetResiliencyEtc")
+            LogError(ex.Message, "SetResiliencyEtc")
         End Try
     End Sub
     Friend Function MakeShortcut(ByVal scPath As String, ByVal scName As String, ByVal scTarget As String, Optional IsFolder As Boolean = False) As Boolean
         Try
-            PublicValues.x0188("MakeShortcut", True)
+            PublicValues.LogMethod("MakeShortcut", True)
 
-            x0190("scPath", scPath)
-            x0190("scName", scName)
-            x0190("scTarget", scTarget)
-            x0190("IsFolder", IsFolder.ToString())
+            LogValue("scPath", scPath)
+            LogValue("scName", scName)
+            LogValue("scTarget", scTarget)
+            LogValue("IsFolder", IsFolder.ToString())
 
             scName = ClearUnicodeChars(scName)
 
@@ -855,7 +855,7 @@ Module M2FLib
                     End Using
                     Return True
                 Catch ex As Exception
-                    x0187(ex.Message, "Create https shortcut")
+                    LogError(ex.Message, "Create https shortcut")
                     Return False
                 End Try
             Else
@@ -869,22 +869,22 @@ Module M2FLib
             ' The .lnk target always ends in a backslash. The SharePoint branch above stores its
             ' target unchanged.
             link.TargetPath = GoodPath(scTarget)
-            x0190("myLink.TargetPath", link.TargetPath)
+            LogValue("myLink.TargetPath", link.TargetPath)
             link.Save()
 
             Try
-                x0190("Link file", linkfile)
-                x0190("Link file exists", File.Exists(linkfile).ToString())
+                LogValue("Link file", linkfile)
+                LogValue("Link file exists", File.Exists(linkfile).ToString())
             Catch
                 'ignore
             End Try
 
             MakeShortcut = True
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             MakeShortcut = False
         Finally
-            PublicValues.x0188("MakeShortcut", False)
+            PublicValues.LogMethod("MakeShortcut", False)
         End Try
     End Function
     Friend Function ClearUnicodeChars(ByVal sInput As String) As String
@@ -904,7 +904,7 @@ Module M2FLib
             Return result
 
         Catch ex As Exception
-            x0187(ex.Message, "ClearUnicodeChars")
+            LogError(ex.Message, "ClearUnicodeChars")
             Return sInput
         End Try
     End Function
@@ -916,7 +916,7 @@ Module M2FLib
                 Return "\"
             End If
         Catch ex As Exception
-            x0187(ex.Message, "GetSlashChar")
+            LogError(ex.Message, "GetSlashChar")
             Return "\"
         End Try
     End Function
@@ -947,7 +947,7 @@ Module M2FLib
 
         Catch _Exception As Exception
             ' Error
-            x0187(_Exception.Message, "FileToByteArray")
+            LogError(_Exception.Message, "FileToByteArray")
             Return Nothing
         End Try
 
@@ -968,7 +968,7 @@ Module M2FLib
             m_DemoTime = CInt(Int((5 * Rnd()) + 1))
             Return m_DemoTime
         Catch ex As Exception
-            x0187(ex.Message, "GetDemoTime")
+            LogError(ex.Message, "GetDemoTime")
             Return 5
         End Try
     End Function
@@ -1101,7 +1101,7 @@ Module M2FLib
             Return result
 
         Catch ex As Exception
-            x0187(ex.Message, "LoadFavorites: (" & ph & ") " & ex.Message & " (Folder=" & FavsFolder & ")")
+            LogError(ex.Message, "LoadFavorites: (" & ph & ") " & ex.Message & " (Folder=" & FavsFolder & ")")
             Return Nothing
         End Try
     End Function
@@ -1194,7 +1194,7 @@ Module M2FLib
 
             Return ""
         Catch ex As Exception
-            x0187(ex.Message, "GetFavoritePath")
+            LogError(ex.Message, "GetFavoritePath")
             Return ""
         End Try
     End Function
@@ -1204,7 +1204,7 @@ Module M2FLib
             If m_InspectorStopwatch Is Nothing Then m_InspectorStopwatch = New StopWatch
             Return m_InspectorStopwatch
         Catch ex As Exception
-            x0187(ex.Message, "InspectorStopwatch")
+            LogError(ex.Message, "InspectorStopwatch")
             Return Nothing
         End Try
     End Function
@@ -1214,7 +1214,7 @@ Module M2FLib
             If m_ItemSendStopwatch Is Nothing Then m_ItemSendStopwatch = New StopWatch
             Return m_ItemSendStopwatch
         Catch ex As Exception
-            x0187(ex.Message, "ItemSendStopwatch")
+            LogError(ex.Message, "ItemSendStopwatch")
             Return Nothing
         End Try
     End Function
@@ -1239,7 +1239,7 @@ Module M2FLib
             If m_Phase2TimeStopwatch Is Nothing Then m_Phase2TimeStopwatch = New StopWatch
             Return m_Phase2TimeStopwatch
         Catch ex As Exception
-            x0187(ex.Message, "Phase2TimeStopwatch")
+            LogError(ex.Message, "Phase2TimeStopwatch")
             Return Nothing
         End Try
     End Function
@@ -1265,7 +1265,7 @@ Module M2FLib
             If sSuffix = "" Then Return sPath
             Return sPrefix & sSuffix & sMiddle
         Catch ex As System.Exception
-            x0187(ex.Message, "ResolvePath")
+            LogError(ex.Message, "ResolvePath")
             Return sPath
         End Try
     End Function

@@ -99,7 +99,7 @@ Module M2FMain
         ' resolved, and the meta is collected. The nag is computed before Interact so the dialog
         ' can show it, and the mail counter is only checked after a confirmed save.
         Try
-            PublicValues.x0188("Mail2File", True)
+            PublicValues.LogMethod("Mail2File", True)
             'Start with an empty FCMeta, ready for saving
             FCMeta.FCOutput.Save = False
             ' EmptyFCMeta below sets Cancel back to False. An exception before that point returns
@@ -123,15 +123,15 @@ Module M2FMain
                     ' continues without a parent.
                     tmpParent.Make(CType(getMAPI(), Outlook._NameSpace).GetItemFromID(ParentEntryID, ParentStoreID), False, False, "")
                 Catch ex As Exception
-                    x0189("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Make Parent via GetItemFromID not successful, parent may be deleted or moved", CLogger.LogCommandType.StandardLog_Command)
                     tmpParent = Nothing
                 End Try
             End If
             Collect(FCMeta, Selectie, EMail, tmpParent, ItemSending)
             FCMeta.FCInput.Nag = Reclame(CheckExtraFuncties:=True)
-            x0189("Meta screen owner is: " & Handle.ToString, CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("Meta screen owner is: " & Handle.ToString, CLogger.LogCommandType.StandardLog_Command)
             Interact(FCMeta, (EMail Is Nothing))
-            x0668.TimerReset()
+            Logger.TimerReset()
             Bewaar(FCMeta, Selectie, EMail, tmpParent)
 
             If FCMeta.FCOutput.Save Then
@@ -141,10 +141,10 @@ Module M2FMain
             Return FCMeta
         Catch ex2 As Exception
             MsgBox(LAN.ResString(9, 4000, ex2.HResult.ToString) & " (" & M2FSite() & ")", MsgBoxStyle.Exclamation, "MailToFile")
-            x0187(ex2.Message, "")
+            LogError(ex2.Message, "")
             Return FCMeta
         Finally
-            PublicValues.x0188("Mail2File", False)
+            PublicValues.LogMethod("Mail2File", False)
         End Try
     End Function
 
@@ -262,12 +262,12 @@ Module M2FMain
                           Optional ByRef InitMailCounter As Boolean = False) As mcInterface.NagScreen
         Dim NagDue As Boolean
         Try
-            x0188("Reclame", True)
+            LogMethod("Reclame", True)
             Dim i As Integer
             Dim r As Short
             Dim Ntz As New mcInterface.NagScreen
-            x0190("MailToFileLicense", MailToFileLicense(False).ToString)
-            x0190("x0488.Language", LAN.Language.ToString)
+            LogValue("MailToFileLicense", MailToFileLicense(False).ToString)
+            LogValue("x0488.Language", LAN.Language.ToString)
             ' Any license value in this list skips all reminder screens and returns an empty
             ' NagScreen. Reminders below only act for value 4096.
             If (MailToFileLicense(False) = 131072 Or MailToFileLicense(False) = 1 Or MailToFileLicense(False) = 0 Or MailToFileLicense(False) = 8 Or MailToFileLicense(False) = 128) Then
@@ -285,7 +285,7 @@ Module M2FMain
             End If
 
             If InitMailCounter And MailToFileLicense(False) = 4096 Then
-                x0189("InitMailCounter", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("InitMailCounter", CLogger.LogCommandType.StandardLog_Command)
                 ' Seeds the previous count so that the first later count check treats only the
                 ' newest mail as new. 0 means not seeded yet.
                 If mPrevCount = 0 Then
@@ -296,7 +296,7 @@ Module M2FMain
 
             Dim aantalMailsString As String = ""
             If CheckAantalMails Then
-                x0189("CheckAantalMails", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("CheckAantalMails", CLogger.LogCommandType.StandardLog_Command)
                 If MailToFileLicense(False) <> 4096 Then Return New mcInterface.NagScreen
                 i = REG.EmailCounter
                 If mPrevCount = 0 Then
@@ -307,12 +307,12 @@ Module M2FMain
                 ' Once the first date has passed, every counted mail from 2 upward shows the
                 ' screen, not just every tenth one.
                 If Date1Elapsed() Then
-                    x0190("Date1Elapsed", "True")
+                    LogValue("Date1Elapsed", "True")
                     NagDue = True
                 Else
-                    x0190("Date1Elapsed", "False")
-                    x0190("MCount", CStr(mPrevCount))
-                    x0190("Mails", CStr(i))
+                    LogValue("Date1Elapsed", "False")
+                    LogValue("MCount", CStr(mPrevCount))
+                    LogValue("Mails", CStr(i))
                     Dim k As Integer
                     ' Nags when any counter value since the last check is a multiple of 10. This
                     ' catches a step that jumps over it. With mPrevCount 18 and i 21, the value 20
@@ -355,11 +355,11 @@ Module M2FMain
             ' At most one message per call, in this order: the first tip, then the trial-start
             ' notice, then the time-up notice.
             If CheckExtraFuncties Then
-                x0189("CheckExtraFuncties", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("CheckExtraFuncties", CLogger.LogCommandType.StandardLog_Command)
                 ' The tip is shown once per add-in session, because OLSession stays True for the
                 ' life of the module.
                 If MailToFileLicense(False) = 4096 And REG.TOSeen = False And OLSession = False Then
-                    x0189("REG.HasSeenToolsOptions = False", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("REG.HasSeenToolsOptions = False", CLogger.LogCommandType.StandardLog_Command)
                     Ntz.RegisterLbl = True
                     r = RandomNumber(1, 6)
                     ' A stored tip number from 1 to 6 overrides the random choice. Either way the
@@ -367,7 +367,7 @@ Module M2FMain
                     If REG.Tip >= 1 And REG.Tip <= 6 Then
                         r = REG.Tip
                     End If
-                    x0190("Tip", CStr(r))
+                    LogValue("Tip", CStr(r))
                     Ntz.Line2 = LAN.ResString(154, ILang.ResStringType.RSCaptions, Nothing)
                     Ntz.Line1 = LAN.ResString(155, ILang.ResStringType.RSCaptions, Nothing) & vbCrLf & LAN.ResString(155 + r, ILang.ResStringType.RSCaptions, Nothing)
                     Ntz.Show = True
@@ -391,7 +391,7 @@ Module M2FMain
                 End If
 
                 If mTimeIsRunning = True Then
-                    x0190("TimeIsRunning", "True")
+                    LogValue("TimeIsRunning", "True")
                     ' The time-up notice clears mTimeIsRunning, so it appears once until TSet is
                     ' raised again.
                     If REG.TimeIsUp = True Then
@@ -407,10 +407,10 @@ Module M2FMain
 
             Return Ntz
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return New mcInterface.NagScreen
         Finally
-            x0188("Reclame", False)
+            LogMethod("Reclame", False)
         End Try
     End Function
 
@@ -443,7 +443,7 @@ Module M2FMain
             End If
         Catch ex As Exception
             s &= "G"
-            x0187(ex.Message, "EindDatumBereikt")
+            LogError(ex.Message, "EindDatumBereikt")
             Return True
         End Try
     End Function
@@ -503,7 +503,7 @@ Module M2FMain
 
     Public Function DefaultAccountInfo() As String
         Try
-            x0188("DefaultAccountInfo", True)
+            LogMethod("DefaultAccountInfo", True)
             ' The first result is cached for the whole session, including the UserName fallback
             ' used when no default account is listed yet.
             If m_WaardeBekend Then Return m_AccInfo
@@ -519,10 +519,10 @@ Module M2FMain
             m_WaardeBekend = True
             Return m_AccInfo
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return FCBewaar.UserName
         Finally
-            PublicValues.x0188("DefaultAccountInfo: [" & m_AccInfo & "]", False)
+            PublicValues.LogMethod("DefaultAccountInfo: [" & m_AccInfo & "]", False)
         End Try
     End Function
 #End Region
@@ -574,7 +574,7 @@ Module M2FMain
                 rdodefFldr = GetStore(Store_ID).GetDefaultFolder(defFldr)
             Catch ex As Exception
                 rdodefFldr = Nothing
-                x0189("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
             End Try
             If rdodefFldr Is Nothing Then Return False
 
@@ -590,7 +590,7 @@ Module M2FMain
 
             Return False
         Catch ex As Exception
-            x0187(ex.Message, "IsSubfolderOfDefaultFolder")
+            LogError(ex.Message, "IsSubfolderOfDefaultFolder")
             Return False
         End Try
 
@@ -606,7 +606,7 @@ Module M2FMain
                 rdodefFldr = GetStore(Store_ID).GetDefaultFolder(CType(defFldr, Redemption.rdoDefaultFolders))
             Catch ex As Exception
                 rdodefFldr = Nothing
-                x0189("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Could not find default folder " + defFldr.ToString, CLogger.LogCommandType.StandardLog_Command)
             End Try
             If rdodefFldr Is Nothing Then Return False
 
@@ -631,7 +631,7 @@ Module M2FMain
     'Display a list of all known Stores and Mail Accounts 
     Public Sub LogAllStoresAndAccounts()
         Try
-            x0188("LogAllStoresAndAccounts", True)
+            LogMethod("LogAllStoresAndAccounts", True)
             Dim NewActStore As ActiveStore
             Dim NewAccount As ActiveAccount
             Dim RAcc As RDOAccount
@@ -648,8 +648,8 @@ Module M2FMain
 
             NewActStore = Nothing
 
-            x0190("RDO_S.Profiles.Count", RDO_S().Profiles.Count.ToString)
-            x0190("RDO_S.Accounts.Count", RDO_S().Accounts.Count.ToString)
+            LogValue("RDO_S.Profiles.Count", RDO_S().Profiles.Count.ToString)
+            LogValue("RDO_S.Accounts.Count", RDO_S().Accounts.Count.ToString)
 
             GetTmpSavedir()
             ' RDO store objects
@@ -657,17 +657,17 @@ Module M2FMain
             Outlookstorecount = x0747.Application.Session.Stores.Count
 
 
-            x0190("RDO_S.Stores.Count", RStorecount.ToString)
-            x0190("x0058.Session.Stores.Count", Outlookstorecount.ToString)
+            LogValue("RDO_S.Stores.Count", RStorecount.ToString)
+            LogValue("x0058.Session.Stores.Count", Outlookstorecount.ToString)
             If RStorecount <> Outlookstorecount Then
-                x0187("StoreCount error!", "")
+                LogError("StoreCount error!", "")
             End If
 
 
             For p = 1 To RDO_S().Profiles.Count
-                x0190("  Profile " & p.ToString & " Name", RDO_S().Profiles.Item(p))
+                LogValue("  Profile " & p.ToString & " Name", RDO_S().Profiles.Item(p))
             Next
-            x0190("  Current Profile", RDO_S().ProfileName)
+            LogValue("  Current Profile", RDO_S().ProfileName)
 
             DefaultAccount = Nothing
             TempStore = True
@@ -745,13 +745,13 @@ Module M2FMain
 
                     AllAccounts.Add(NewAccount)
                 Catch ex As Exception
-                    x0187(ex.Message, "(Log 1 Single account)")
+                    LogError(ex.Message, "(Log 1 Single account)")
                 End Try
 
                 NewAccount = Nothing
             Next RAcc
 
-            x0189("----------------------STORES------------------------", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("----------------------STORES------------------------", CLogger.LogCommandType.StandardLog_Command)
 
             i = 0
             For Each RStore As RDOStore In RDO_S().Stores
@@ -764,7 +764,7 @@ Module M2FMain
                         NewActStore = New ActiveStore
                         lh &= "c"
                         NewActStore.StoreName = .Name
-                        x0190("RStore.Name (" & i.ToString & ")", NewActStore.StoreName)
+                        LogValue("RStore.Name (" & i.ToString & ")", NewActStore.StoreName)
                         lh &= "d"
                         Dim err As Boolean = False
                         Try
@@ -787,14 +787,14 @@ Module M2FMain
                                     lh &= "5"
                                     RStore.Remove()
                                     lh &= "6"
-                                    x0189("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
+                                    LogMessage("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
                                     Continue For
                                 End If
                             Catch ex As Exception
                                 lh &= "7"
                                 RStore.Remove()
                                 lh &= "8"
-                                x0189("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("STORE HAD BEEN REMOVED FROM OUTLOOK! (" & lh & ")", CLogger.LogCommandType.StandardLog_Command)
                                 Continue For
                             End Try
 
@@ -803,44 +803,44 @@ Module M2FMain
                         lh &= "9"
 
 
-                        x0190("  RStore.Type", NewActStore.StoreType)
+                        LogValue("  RStore.Type", NewActStore.StoreType)
                         NewActStore.IsDefaultStore = .Default
-                        x0190("  RStore.IsDefaultStore", NewActStore.IsDefaultStore.ToString)
+                        LogValue("  RStore.IsDefaultStore", NewActStore.IsDefaultStore.ToString)
                         ' Stores without an account are left out of MyStores. The temporary PST is
                         ' the exception; it is matched by display name, which is the file name
                         ' without ".pst".
                         If .StoreAccount Is Nothing Then
                             If .Name <> M2FTempStore.Replace(".pst", "") Then
-                                x0189("  >RDOStore.StoreAccount is Nothing so account is no longer valid! Recommendation: Check this account.", CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("  >RDOStore.StoreAccount is Nothing so account is no longer valid! Recommendation: Check this account.", CLogger.LogCommandType.StandardLog_Command)
                                 Continue For
                             End If
                         End If
 
                         lh &= "e"
                         NewActStore.AccountName = GetAccountName(.StoreAccount)
-                        x0190("  RStore.Account.Name", NewActStore.AccountName)
+                        LogValue("  RStore.Account.Name", NewActStore.AccountName)
 
                         lh &= "f"
                         NewActStore.AccountID = GetAccountID(.StoreAccount)
-                        x0190("  RStore.Account.ID", NewActStore.AccountID.ToString)
+                        LogValue("  RStore.Account.ID", NewActStore.AccountID.ToString)
 
                         lh &= "g"
                         Try
                             NewActStore.ConnectedAccount = .StoreAccount
                             If .StoreAccount Is Nothing Then
-                                x0190("  RStore.ConnectedAccount", "Nothing")
+                                LogValue("  RStore.ConnectedAccount", "Nothing")
                             Else
-                                x0190("  RStore.ConnectedAccount", NewActStore.ConnectedAccount.Name)
+                                LogValue("  RStore.ConnectedAccount", NewActStore.ConnectedAccount.Name)
                             End If
                         Catch ex As Exception
-                            x0190("  RStore.ConnectedAccount", "?? [Error]")
+                            LogValue("  RStore.ConnectedAccount", "?? [Error]")
                         End Try
 
                         NewActStore.StoreID = .EntryID
 
                         If NewActStore.StoreID = "" Then
                             lh &= "0"
-                            x0189("Before calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Before calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
                             Try
                                 ' Some stores report an empty EntryID. The root folder's StoreID
                                 ' is used as the fallback.
@@ -850,14 +850,14 @@ Module M2FMain
                                 lh &= "2"
                             End Try
 
-                            x0189("After calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("After calling IPMRootFolder", CLogger.LogCommandType.StandardLog_Command)
                         End If
 
-                        x0190("  RStore.StoreID", NewActStore.StoreID)
+                        LogValue("  RStore.StoreID", NewActStore.StoreID)
 
                         lh &= "h"
                         NewActStore.StoreIDHashcode = NewActStore.StoreID.GetHashCode()
-                        x0190("  RStore.Hashcode", NewActStore.StoreIDHashcode.ToString)
+                        LogValue("  RStore.Hashcode", NewActStore.StoreIDHashcode.ToString)
 
                         ' IMAP4 and EAS stores are flagged as IsHotmail together with Hotmail
                         ' stores.
@@ -869,7 +869,7 @@ Module M2FMain
                             NewActStore.IsHotmail = True
                         End If
 
-                        x0190("  RStore.IsHotmail", NewActStore.IsHotmail.ToString)
+                        LogValue("  RStore.IsHotmail", NewActStore.IsHotmail.ToString)
 
                         ' IMAP stores are marked DontSaveHere, so SaveAllowed returns False for
                         ' them.
@@ -881,7 +881,7 @@ Module M2FMain
                         lh &= "j"
                         NewActStore.StorePath = GetStorePath(RStore)
                         NewActStore.StorePath = GetUNCPath(NewActStore.StorePath)
-                        x0190("  RStore.StorePath", NewActStore.StorePath)
+                        LogValue("  RStore.StorePath", NewActStore.StorePath)
 
                         lh &= "k"
                         If NewActStore.StorePath <> "" Then
@@ -899,7 +899,7 @@ Module M2FMain
                                     If System.IO.File.Exists(NewActStore.StorePath) Then
                                         lh &= "1"
                                     Else
-                                        x0187("Impossible: store not found", "Store is supposed to be: " & NewActStore.StorePath)
+                                        LogError("Impossible: store not found", "Store is supposed to be: " & NewActStore.StorePath)
                                     End If
                                 End If
 
@@ -912,16 +912,16 @@ Module M2FMain
                                 End If
                                 lh &= "m"
                             End If
-                            x0190("  RStore.isReadOnly", NewActStore.isReadOnly.ToString)
+                            LogValue("  RStore.isReadOnly", NewActStore.isReadOnly.ToString)
                         Else
-                            x0190("  RStore.isReadOnly", "<not applicable>")
+                            LogValue("  RStore.isReadOnly", "<not applicable>")
                         End If
                         If .StoreAccount Is Nothing Then
                             NewActStore.IsExchange = False
                         Else
                             NewActStore.IsExchange = .StoreAccount.IsExchange
                         End If
-                        x0190("  RStore.IsExchange", NewActStore.IsExchange.ToString)
+                        LogValue("  RStore.IsExchange", NewActStore.IsExchange.ToString)
                         lh &= "x"
                         If NewActStore.IsExchange = True Then
                             lh &= "z"
@@ -930,19 +930,19 @@ Module M2FMain
                             Catch ex As Exception
                                 lh &= "0"
                             End Try
-                            x0190("  RStore.Account.ExchangeName", NewActStore.AccountExchangeName)
+                            LogValue("  RStore.Account.ExchangeName", NewActStore.AccountExchangeName)
                             Try
                                 NewActStore.ExchangeIsCached = CBool(CObj(RStore).IsCached)
-                                x0190("  RStore.Account.ExchangeIsCached", NewActStore.ExchangeIsCached.ToString)
+                                LogValue("  RStore.Account.ExchangeIsCached", NewActStore.ExchangeIsCached.ToString)
                             Catch
-                                x0190("  RStore.Account.ExchangeIsCached", "??")
+                                LogValue("  RStore.Account.ExchangeIsCached", "??")
                             End Try
                             lh &= "1"
                             Try
                                 NewActStore.ExchangeIsArchive = CBool(CObj(RStore).IsArchive)
-                                x0190("  RStore.Account.ExchangeIsArchive", NewActStore.ExchangeIsArchive.ToString)
+                                LogValue("  RStore.Account.ExchangeIsArchive", NewActStore.ExchangeIsArchive.ToString)
                             Catch
-                                x0190("  RStore.Account.ExchangeIsArchive", "??")
+                                LogValue("  RStore.Account.ExchangeIsArchive", "??")
                             End Try
                             ' Non-cached, online Exchange stores are marked DontSaveHere.
                             If Not NewActStore.ExchangeIsCached Then
@@ -964,48 +964,48 @@ Module M2FMain
                         If pM2FDefaultStoreID = "" Then
                             If .EntryID = RDO_S().Stores.DefaultStore.EntryID Then
                                 pM2FDefaultStoreID = NewActStore.StoreID
-                                x0190("M2FDefaultStoreID", CStr(pM2FDefaultStoreID.GetHashCode))
+                                LogValue("M2FDefaultStoreID", CStr(pM2FDefaultStoreID.GetHashCode))
                             End If
                         End If
                     End With
-                    x0190("  RStore.Account.DontSaveHere", NewActStore.DontSaveHere.ToString)
-                    x0190("  RStore.Account.Address", NewActStore.AccountAddress)
+                    LogValue("  RStore.Account.DontSaveHere", NewActStore.DontSaveHere.ToString)
+                    LogValue("  RStore.Account.Address", NewActStore.AccountAddress)
                     MyStores.Add(NewActStore)
                     lh &= "3"
                 Catch ex As Exception
-                    x0187("Stores " & i.ToString & " (" & lh & ") error: " & ex.Message, CStr(ex.HResult))
+                    LogError("Stores " & i.ToString & " (" & lh & ") error: " & ex.Message, CStr(ex.HResult))
                 Finally
                     NewActStore = Nothing
                 End Try
             Next RStore
 
-            x0189("----------------------ACCOUNTS----------------------", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("----------------------ACCOUNTS----------------------", CLogger.LogCommandType.StandardLog_Command)
             Dim j As Integer = 0
 
             For n As Integer = 0 To AllAccounts.Count - 1
                 j += 1
-                x0190("RAccount.Name (" & (n + 1).ToString & ")", AllAccounts(n).Name)
-                x0190("  RAccount.AccountType", AllAccounts(n).AccountType)
-                x0190("  RAccount.SMTPAddress", AllAccounts(n).SMTPAddress)
-                x0190("  RAccount.IsDefaultAccount", AllAccounts(n).IsDefaultAccount.ToString)
-                x0190("  RAccount.ID", AllAccounts(n).ID.ToString)
-                x0190("  RAccount.IsHotmail", AllAccounts(n).IsHotmail.ToString)
-                x0190("  RAccount.IsExchange", AllAccounts(n).IsExchange.ToString)
+                LogValue("RAccount.Name (" & (n + 1).ToString & ")", AllAccounts(n).Name)
+                LogValue("  RAccount.AccountType", AllAccounts(n).AccountType)
+                LogValue("  RAccount.SMTPAddress", AllAccounts(n).SMTPAddress)
+                LogValue("  RAccount.IsDefaultAccount", AllAccounts(n).IsDefaultAccount.ToString)
+                LogValue("  RAccount.ID", AllAccounts(n).ID.ToString)
+                LogValue("  RAccount.IsHotmail", AllAccounts(n).IsHotmail.ToString)
+                LogValue("  RAccount.IsExchange", AllAccounts(n).IsExchange.ToString)
                 If AllAccounts(n).IsExchange Then
-                    x0190("  RAccount.ExchangeName", AllAccounts(n).ExchangeName)
-                    x0190("  RAccount.IsCached", AllAccounts(n).IsCached.ToString)
-                    x0190("  RAccount.IsArchive", AllAccounts(n).IsArchive.ToString)
+                    LogValue("  RAccount.ExchangeName", AllAccounts(n).ExchangeName)
+                    LogValue("  RAccount.IsCached", AllAccounts(n).IsCached.ToString)
+                    LogValue("  RAccount.IsArchive", AllAccounts(n).IsArchive.ToString)
                 End If
-                x0190("  RAccount.StorePath", AllAccounts(n).StorePath)
-                x0190("  RAccount.StoreID", AllAccounts(n).StoreID)
-                x0190("  RAccount.Hashcode", AllAccounts(n).StoreIDHashcode.ToString)
+                LogValue("  RAccount.StorePath", AllAccounts(n).StorePath)
+                LogValue("  RAccount.StoreID", AllAccounts(n).StoreID)
+                LogValue("  RAccount.Hashcode", AllAccounts(n).StoreIDHashcode.ToString)
             Next
 
-            x0189("----------------------------------------------------", CLogger.LogCommandType.StandardLog_Command)
-            x0190("REG.ActionOnSend", REG.ActionOnSend.ToString)
-            x0190("ContainsIMAPAccOrStore", ContainsIMAPAccOrStore.ToString)
-            x0190("x0760", x0760.ToString)
-            x0190("Add_M2F_Pst", TempStore.ToString)
+            LogMessage("----------------------------------------------------", CLogger.LogCommandType.StandardLog_Command)
+            LogValue("REG.ActionOnSend", REG.ActionOnSend.ToString)
+            LogValue("ContainsIMAPAccOrStore", ContainsIMAPAccOrStore.ToString)
+            LogValue("x0760", x0760.ToString)
+            LogValue("Add_M2F_Pst", TempStore.ToString)
 
             ' Removed only after the loop, so the store collection is not changed while it is
             ' being enumerated.
@@ -1013,15 +1013,15 @@ Module M2FMain
                 RemoveM2FStore()
             End If
             If pM2FDefaultStoreID = "" Then
-                x0189("==> NB: Default StoreID not determined!", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("==> NB: Default StoreID not determined!", CLogger.LogCommandType.StandardLog_Command)
             Else
                 LogHashCode(pM2FDefaultStoreID, "StoreID", False)
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("LogAllStoresAndAccounts", False)
+            LogMethod("LogAllStoresAndAccounts", False)
         End Try
     End Sub
 
@@ -1065,7 +1065,7 @@ Module M2FMain
             End Try
             Return s
         Catch ex As Exception
-            x0187(ex.Message, "GetAccountName")
+            LogError(ex.Message, "GetAccountName")
             Return ""
         End Try
     End Function
@@ -1081,7 +1081,7 @@ Module M2FMain
             s = RAcc.ID
         Catch ex As Exception
             s = -1
-            x0187(ex.Message, "GetAccountID")
+            LogError(ex.Message, "GetAccountID")
         End Try
         Return s
     End Function
@@ -1129,7 +1129,7 @@ Module M2FMain
             Next
             Return Nothing
         Catch ex As Exception
-            x0187(ex.Message, "GetAccStore")
+            LogError(ex.Message, "GetAccStore")
             Return Nothing
         End Try
     End Function
@@ -1162,7 +1162,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            x0187(ex.Message, "GetStoreID")
+            LogError(ex.Message, "GetStoreID")
             Return ""
         End Try
     End Function
@@ -1192,7 +1192,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            x0187(ex.Message, "GetSMTPAddress")
+            LogError(ex.Message, "GetSMTPAddress")
             Return ""
         End Try
     End Function
@@ -1224,7 +1224,7 @@ Module M2FMain
                     Return ""
             End Select
         Catch ex As Exception
-            x0187(ex.Message, "GetAccountPath")
+            LogError(ex.Message, "GetAccountPath")
             Return ""
         End Try
     End Function
@@ -1316,11 +1316,11 @@ Module M2FMain
             End Try
 
             If RetVal = "" Then
-                x0189("GetStorePath <empty> (" + lh + ")", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("GetStorePath <empty> (" + lh + ")", CLogger.LogCommandType.StandardLog_Command)
             End If
             Return RetVal
         Catch ex As Exception
-            x0187(ex.Message, "GetStorePath (" + lh + ")")
+            LogError(ex.Message, "GetStorePath (" + lh + ")")
             Return RetVal
         End Try
     End Function
@@ -1337,7 +1337,7 @@ Module M2FMain
 
             Return RetVal
         Catch ex As Exception
-            x0187(ex.Message, "RAccPath")
+            LogError(ex.Message, "RAccPath")
             Return ""
         End Try
     End Function
@@ -1368,7 +1368,7 @@ Module M2FMain
             If Not ContainsDeliverToFolder(RAcc) Then Return ""
             Return CObj(RAcc).DeliverToStore.Name
         Catch ex As Exception
-            x0187(ex.Message, "RAccName")
+            LogError(ex.Message, "RAccName")
             Return ""
         End Try
     End Function
@@ -1380,7 +1380,7 @@ Module M2FMain
             If CObj(RAcc).DeliverToStore.RootFolder Is Nothing Then Return ""
             Return CObj(RAcc).DeliverToStore.RootFolder.StoreID
         Catch ex As Exception
-            x0187(ex.Message, "RAccStoreID")
+            LogError(ex.Message, "RAccStoreID")
             Return ""
         End Try
     End Function
@@ -1391,7 +1391,7 @@ Module M2FMain
             If Not ContainsDeliverToFolder(RAcc) Then Return False
             Return CObj(RAcc).DeliverToStore.Default
         Catch ex As Exception
-            x0187(ex.Message, "RAccDefault")
+            LogError(ex.Message, "RAccDefault")
             Return False
         End Try
     End Function
@@ -1404,7 +1404,7 @@ Module M2FMain
             If CObj(RAcc).DeliverToFolder.Store.EntryID = "" Then Return False
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "ContainsStore_EntryID")
+            LogError(ex.Message, "ContainsStore_EntryID")
             Return False
         End Try
     End Function
@@ -1439,7 +1439,7 @@ Module M2FMain
             Next
             Return MailAddress
         Catch ex As Exception
-            x0187(ex.Message, "GetValidAddress")
+            LogError(ex.Message, "GetValidAddress")
             Return MailAddress
         End Try
     End Function
@@ -1455,7 +1455,7 @@ Module M2FMain
             Next
             Return GetDefaultStore()
         Catch ex As Exception
-            x0187(ex.Message, "GetStore")
+            LogError(ex.Message, "GetStore")
             Return GetDefaultStore()
         End Try
     End Function
@@ -1464,7 +1464,7 @@ Module M2FMain
         Try
             Return CType(RDO_S.Stores.DefaultStore, RDOStore)
         Catch ex As Exception
-            x0187(ex.Message, "GetDefaultStore")
+            LogError(ex.Message, "GetDefaultStore")
             Return Nothing
         End Try
     End Function
@@ -1472,9 +1472,9 @@ Module M2FMain
     Public Sub LogDefaultAccount()
         Try
             Dim defAcc As String = CType(RDO_S.Accounts.GetOrder(Redemption.rdoAccountCategory.acMail), RDOAccountOrderList).Item(1).CurrentUser.SMTPAddress
-            x0190("Redemption Default Account", defAcc)
+            LogValue("Redemption Default Account", defAcc)
         Catch ex As Exception
-            x0189("Redemption Default Account could not be determined", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("Redemption Default Account could not be determined", CLogger.LogCommandType.StandardLog_Command)
         End Try
     End Sub
 
@@ -1492,7 +1492,7 @@ Module M2FMain
             Next
             Return False
         Catch ex As Exception
-            x0187(ex.Message, "IsExchangeAccount")
+            LogError(ex.Message, "IsExchangeAccount")
             Return False
         End Try
     End Function
@@ -1510,7 +1510,7 @@ Module M2FMain
             Next
             Return False
         Catch ex As Exception
-            x0187(ex.Message, "IsNonCachedExchangeAccount")
+            LogError(ex.Message, "IsNonCachedExchangeAccount")
             Return False
         End Try
     End Function
@@ -1529,7 +1529,7 @@ Module M2FMain
             Next
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "SaveAllowed")
+            LogError(ex.Message, "SaveAllowed")
             Return True
         End Try
     End Function
@@ -1543,7 +1543,7 @@ Module M2FMain
                 TempStore.Remove()
             End If
         Catch ex As Exception
-            x0187(ex.Message, "RemoveM2FStore")
+            LogError(ex.Message, "RemoveM2FStore")
         End Try
     End Sub
 
@@ -1560,7 +1560,7 @@ Module M2FMain
             Next
             Return ""
         Catch ex As Exception
-            x0187(ex.Message, "GetMailToFileTempStoreID")
+            LogError(ex.Message, "GetMailToFileTempStoreID")
             Return ""
         End Try
 
@@ -1582,7 +1582,7 @@ Module M2FMain
             End If
             EMail = Nothing
         Catch ex As Exception
-            x0187(ex.Message, "KillM2F_Item")
+            LogError(ex.Message, "KillM2F_Item")
         End Try
     End Sub
 
@@ -1601,7 +1601,7 @@ Module M2FMain
 
             If DoGarbage Then CollectGarbage()
         Catch ex As Exception
-            x0187(ex.Message, "KillObject [Object]")
+            LogError(ex.Message, "KillObject [Object]")
         End Try
     End Sub
 
@@ -1614,7 +1614,7 @@ Module M2FMain
             GC.Collect()
             Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            x0187(ex.Message, "CollectGarbage")
+            LogError(ex.Message, "CollectGarbage")
         End Try
     End Sub
 
@@ -1655,23 +1655,23 @@ Module M2FMain
             ' holds. If this fails the value stays "", and BlackListed(String) never matches "".
             ParentStoreID = m2f.OLMail.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            x0187(ex.Message, "SaveMailItem 2 > StoreIDHash")
+            LogError(ex.Message, "SaveMailItem 2 > StoreIDHash")
         End Try
         SaveFailed = False
         Try
             ' Items already saved, and items in stores that refused saving earlier, are skipped
             ' without a message.
-            If m2f.OLMail.Saved Then x0189("[MailItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then x0189("[MailItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLMail.Saved Then LogMessage("[MailItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then LogMessage("[MailItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 ' With pSkipSave the method exits without saving and without trying the Redemption
                 ' fallback.
                 If Not pSkipSave Then
                     m2f.OLMail.Save()
-                    x0189("[MailItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[MailItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    x0189("[MailItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[MailItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
@@ -1680,13 +1680,13 @@ Module M2FMain
             ' attempt.
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                x0189("[MailItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("[MailItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            x0187(ex.Message, "[SaveMailItem 2 / " & Origin & "]")
+            LogError(ex.Message, "[SaveMailItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
@@ -1694,15 +1694,15 @@ Module M2FMain
         ' After both attempts fail, the store is added to the list so later saves there are
         ' skipped silently. " (*)" marks that the store hash could not be determined.
         If SaveFailed Then
-            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
                 MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    x0189("!! Mailitem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("!! Mailitem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "SaveMailItem 2 > UserMessage")
+                LogError(ex.Message, "SaveMailItem 2 > UserMessage")
             End Try
 
         End If
@@ -1713,47 +1713,47 @@ Module M2FMain
         Try
             ParentStoreID = m2f.OLReport.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            x0187(ex.Message, "SaveReportItem 2 > StoreIDHash")
+            LogError(ex.Message, "SaveReportItem 2 > StoreIDHash")
         End Try
         SaveFailed = False
         Try
             ' Same save sequence and list handling as SaveMailItem, applied to a delivery report.
-            If m2f.OLReport.Saved Then x0189("[ReportItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then x0189("[ReportItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLReport.Saved Then LogMessage("[ReportItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then LogMessage("[ReportItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 If Not pSkipSave Then
                     m2f.OLReport.Save()
-                    x0189("[ReportItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[ReportItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    x0189("[ReportItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[ReportItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
             End Try
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                x0189("[ReportItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("[ReportItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            x0187(ex.Message, "[SaveReportItem 2 / " & Origin & "]")
+            LogError(ex.Message, "[SaveReportItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
 
         If SaveFailed Then
-            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
                 MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    x0189("!! ReportItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("!! ReportItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "SaveReportItem 2 > UserMessage")
+                LogError(ex.Message, "SaveReportItem 2 > UserMessage")
             End Try
 
         End If
@@ -1764,21 +1764,21 @@ Module M2FMain
         Try
             ParentStoreID = m2f.OLMeeting.Parent.StoreID.GetHashCode.ToString
         Catch ex As Exception
-            x0187(ex.Message, "SaveMeetingItem 2 > StoreIDHash")
+            LogError(ex.Message, "SaveMeetingItem 2 > StoreIDHash")
         End Try
 
         SaveFailed = False
         Try
             ' Same save sequence and list handling as SaveMailItem, applied to a meeting item.
-            If m2f.OLMeeting.Saved Then x0189("[MeetingItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
-            If BlackListed(ParentStoreID) Then x0189("[MeetingItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If m2f.OLMeeting.Saved Then LogMessage("[MeetingItem NOT saved because Saved=True / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If BlackListed(ParentStoreID) Then LogMessage("[MeetingItem NOT saved because in list of x0315 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Try
                 If Not pSkipSave Then
                     m2f.OLMeeting.Save()
-                    x0189("[MeetingItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[MeetingItem saved 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    x0189("[MeetingItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[MeetingItem NOT saved 2 (SkipSave=True) / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Exit Sub
             Catch
@@ -1786,26 +1786,26 @@ Module M2FMain
 
             Try
                 CType(m2f.oRDOMail, IRDOMail).SaveAs("", 4)
-                x0189("[MeetingItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("[MeetingItem saved via RDO 2 / " & Origin & "]", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             Catch
                 SaveFailed = True
             End Try
         Catch ex As Exception
-            x0187(ex.Message, "[SaveMeetingItem 2 / " & Origin & "]")
+            LogError(ex.Message, "[SaveMeetingItem 2 / " & Origin & "]")
             SaveFailed = True
         End Try
 
         If SaveFailed Then
-            x0189("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage("Showing user message about saving store that will be marked as readonly", CLogger.LogCommandType.StandardLog_Command)
             Try
                 MsgBox(LAN.ResString(56, ILang.ResStringType.RSErrors, Split(vbCrLf & vbCrLf, "%&^")) & IIf(ParentStoreID = "", " (*)", ""), MsgBoxStyle.Exclamation, "MailToFile")
                 If Not BlackListedStores.Contains(ParentStoreID) Then
                     BlackListedStores.Add(ParentStoreID)
-                    x0189("!! MeetingItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("!! MeetingItem store " & ParentStoreID & " added to list", CLogger.LogCommandType.StandardLog_Command)
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "SaveMeetingItem 2 > UserMessage")
+                LogError(ex.Message, "SaveMeetingItem 2 > UserMessage")
             End Try
 
         End If
@@ -1820,16 +1820,16 @@ Module M2FMain
             ' are treated the same.
             Return BlackListedStores.Contains(m2f.oRDOMail.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            x0187(ex.Message, "BlackListed [M2F_Mail]")
+            LogError(ex.Message, "BlackListed [M2F_Mail]")
             ' Logs which link in the chain was Nothing, for diagnosing the failure.
-            x0190("x0769 Is Nothing", (BlackListedStores Is Nothing).ToString)
-            x0190("m2f Is Nothing", (m2f Is Nothing).ToString)
+            LogValue("x0769 Is Nothing", (BlackListedStores Is Nothing).ToString)
+            LogValue("m2f Is Nothing", (m2f Is Nothing).ToString)
             If m2f IsNot Nothing Then
-                x0190("m2f.oRDOMail Is Nothing", (m2f.oRDOMail Is Nothing).ToString)
+                LogValue("m2f.oRDOMail Is Nothing", (m2f.oRDOMail Is Nothing).ToString)
                 If m2f.oRDOMail IsNot Nothing Then
-                    x0190("m2f.oRDOMail.Store Is Nothing", (m2f.oRDOMail.Store Is Nothing).ToString)
+                    LogValue("m2f.oRDOMail.Store Is Nothing", (m2f.oRDOMail.Store Is Nothing).ToString)
                     If m2f.oRDOMail.Store IsNot Nothing Then
-                        x0190("m2f.oRDOMail.Store.EntryID Is Nothing", (m2f.oRDOMail.Store.EntryID Is Nothing).ToString)
+                        LogValue("m2f.oRDOMail.Store.EntryID Is Nothing", (m2f.oRDOMail.Store.EntryID Is Nothing).ToString)
                     End If
                 End If
             End If
@@ -1847,7 +1847,7 @@ Module M2FMain
             If BlackListedStores.Count = 0 Then Return False
             Return BlackListedStores.Contains(m2fRDO.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            x0187(ex.Message, "BlackListed [RDOMail]")
+            LogError(ex.Message, "BlackListed [RDOMail]")
             Return False
         End Try
 
@@ -1868,7 +1868,7 @@ Module M2FMain
             End Try
             If ItemStore Is Nothing Then
                 If m2fObject.Parent Is Nothing Then
-                    x0190("m2fObject.Parent Is Nothing [BlackListed Object]", "True")
+                    LogValue("m2fObject.Parent Is Nothing [BlackListed Object]", "True")
                     Return False
                 Else
                     Return BlackListedStores.Contains(m2fObject.Parent.StoreID.GetHashCode.ToString)
@@ -1877,7 +1877,7 @@ Module M2FMain
 
             Return BlackListedStores.Contains(ItemStore.Store.EntryID.GetHashCode.ToString)
         Catch ex As Exception
-            x0187(ex.Message, "BlackListed [Object]")
+            LogError(ex.Message, "BlackListed [Object]")
             Return False
         End Try
     End Function
@@ -1890,7 +1890,7 @@ Module M2FMain
             If strHash = "" Then Return False
             Return BlackListedStores.Contains(strHash)
         Catch ex As Exception
-            x0187(ex.Message, "BlackListed [Hash]")
+            LogError(ex.Message, "BlackListed [Hash]")
             Return False
         End Try
     End Function

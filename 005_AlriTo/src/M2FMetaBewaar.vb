@@ -17,17 +17,17 @@ Module M2FMetaBewaar
 
         Try
 
-            x0188("Bewaar", True)
+            LogMethod("Bewaar", True)
 
-            x0190("Sharepoint", pSharepoint.ToString)
-            x0190("Meta.Output.Save", Meta.FCOutput.Save.ToString)
-            x0190("Meta.Output.Cancel", Meta.FCOutput.Cancel.ToString)
+            LogValue("Sharepoint", pSharepoint.ToString)
+            LogValue("Meta.Output.Save", Meta.FCOutput.Save.ToString)
+            LogValue("Meta.Output.Cancel", Meta.FCOutput.Cancel.ToString)
 
             ' A pending SaveParent alone is enough to enter the save path, even when Save is
             ' False.
             If Meta.FCOutput.Save Or Meta.FCCommon.SaveParent Then
                 'We zijn nog steeds bezig met bewaren, of we gaan het ophalen nog even wegschrijven.
-                x0190("Meta.output.Path", Meta.FCOutput.Path)
+                LogValue("Meta.output.Path", Meta.FCOutput.Path)
                 If Meta.FCOutput.Path.StartsWith("https") Then
                     ' A library URL needs licence 131072 with SharePoint enabled, or licence 4096;
                     ' otherwise the whole save is cancelled, including the parent.
@@ -41,13 +41,13 @@ Module M2FMetaBewaar
                 End If
 
                 ok = isPath(Meta.FCOutput.Path, False, True, True)
-                x0190("isPath", ok.ToString)
+                LogValue("isPath", ok.ToString)
 
                 If ok Then
                     x0616(Meta.FCOutput.Path)
 
                 Else
-                    x0189("{ERROR: path is not valid: " & Meta.FCOutput.Path & "}", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("{ERROR: path is not valid: " & Meta.FCOutput.Path & "}", CLogger.LogCommandType.StandardLog_Command)
                     Meta.FCOutput.Save = False
                     ' Only Save is cleared here, and Cancel keeps its value; Phase2 is skipped for
                     ' an invalid path.
@@ -83,7 +83,7 @@ Module M2FMetaBewaar
                                 ' The unread marker is added only when the SaveUnread setting is
                                 ' on and the parent itself is not being saved.
                                 If M2FRegSetting("SaveUnread", False) Then
-                                    x0189("Adding UserProperty '!'", CLogger.LogCommandType.StandardLog_Command)
+                                    LogMessage("Adding UserProperty '!'", CLogger.LogCommandType.StandardLog_Command)
                                     Dim found As Boolean
 
                                     If ParentMail.UserProperties Is Nothing Then
@@ -136,24 +136,24 @@ Module M2FMetaBewaar
                 Phase2(Meta, Selectie, EMail, ParentMail, True, True, False)
 
             Else
-                x0190("Meta.ItemSending", Meta.ItemSending.ToString)
+                LogValue("Meta.ItemSending", Meta.ItemSending.ToString)
                 If Not Meta.FCOutput.Cancel Then
                     ' The subject marker can follow a normal space or a non-breaking space
                     ' (Chr(160)), so both forms are removed.
                     If EMail IsNot Nothing AndAlso (EMail.MySubject(False).Contains(" >]") Or EMail.MySubject(False).Contains(Chr(160) & ">]")) Then
-                        x0189("Removing DirInfo from mail subject: " & EMail.MySubject(False), CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("Removing DirInfo from mail subject: " & EMail.MySubject(False), CLogger.LogCommandType.StandardLog_Command)
                         EMail.MySubject(False) = RemoveFromNew(EMail.MySubject(False), " >]")
                         EMail.MySubject(False) = RemoveFromNew(EMail.MySubject(False), Chr(160) & ">]")
                         EMail.Save(False, False)
                     End If
                 End If
                 If Meta.ItemSending Then
-                    x0189("Itemsending...", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Itemsending...", CLogger.LogCommandType.StandardLog_Command)
 
                     'If identifier requirement for this item no longer applies, delete its relevant registry key
                     If existsID(EMail) Then
                         Dim strEMailIdentifier As String = CStr(getID(EMail))
-                        x0190("Identifier", strEMailIdentifier)
+                        LogValue("Identifier", strEMailIdentifier)
                         ' The read returns StrRegDefReply when no value is stored, so only an
                         ' existing entry is deleted.
                         If Not (REG().GetUserSetting(REG().StrRegAppName, REG().StrRegInfoSection, strEMailIdentifier, StrRegDefReply) Like StrRegDefReply) Then
@@ -172,13 +172,13 @@ Module M2FMetaBewaar
         Catch ex As Exception
 
             ' Errors are only logged; the caller is not told that the step failed.
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
 
         Finally
 
             ' This runs on every exit, including each Exit Sub, so it always pairs with the
             ' opening call.
-            x0188("Bewaar", False)
+            LogMethod("Bewaar", False)
 
         End Try
     End Sub

@@ -26,7 +26,7 @@ Module M2FMetaCollect
 
         Try
 
-            PublicValues.x0188(functionname, True)
+            PublicValues.LogMethod(functionname, True)
 
             ' IIf evaluates both branches, so MovedOrDeleted always runs, even for Nothing. It
             ' returns True for Nothing, which matches the fallback value.
@@ -38,14 +38,14 @@ Module M2FMetaCollect
                 m2f.ItemSending = (ItemSendingStatus <> M2FMain.SendStatus.NotSending)
             End If
 
-            PublicValues.x0190("m2f Is Nothing", (m2f Is Nothing).ToString)
+            PublicValues.LogValue("m2f Is Nothing", (m2f Is Nothing).ToString)
 
             ' A missing REG is only logged here. Later reads sit inside their own Try blocks, so
             ' the method continues with defaults.
             Try
-                PublicValues.x0190("REG() Is Nothing", (LanReg.REG() Is Nothing).ToString)
+                PublicValues.LogValue("REG() Is Nothing", (LanReg.REG() Is Nothing).ToString)
                 If LanReg.REG() Is Nothing Then
-                    PublicValues.x0187("REG", LanReg.LastError)
+                    PublicValues.LogError("REG", LanReg.LastError)
                 End If
             Catch ex As Exception
             End Try
@@ -200,11 +200,11 @@ Module M2FMetaCollect
                     flow &= "V"
                 End Try
 
-                PublicValues.x0190(".RootKlPr (radiobtn1)", .RootKlPr)
-                PublicValues.x0190(".RootCorr (radiobtn2)", .RootCorr)
-                PublicValues.x0190(".RootFldr (radiobtn4)", .RootFldr)
-                PublicValues.x0190(".RootPrev", .RootPrev)
-                PublicValues.x0190("Selectie Is Nothing", BasicFunctions.x0628(Selectie Is Nothing))
+                PublicValues.LogValue(".RootKlPr (radiobtn1)", .RootKlPr)
+                PublicValues.LogValue(".RootCorr (radiobtn2)", .RootCorr)
+                PublicValues.LogValue(".RootFldr (radiobtn4)", .RootFldr)
+                PublicValues.LogValue(".RootPrev", .RootPrev)
+                PublicValues.LogValue("Selectie Is Nothing", BasicFunctions.x0628(Selectie Is Nothing))
 
                 If Selectie Is Nothing Then
                     flow &= "w"
@@ -279,7 +279,7 @@ Module M2FMetaCollect
                         End If
                         x = Nothing
                     Catch ex As Exception
-                        PublicValues.x0187(ex.Message, functionname & " > FirstMail")
+                        PublicValues.LogError(ex.Message, functionname & " > FirstMail")
                     End Try
                 End If
 
@@ -318,7 +318,7 @@ Module M2FMetaCollect
                         End If
                         flow &= "2"
                         m2f.RootPrevious = GoodPath(m2f.RootPrevious, False, "\")
-                        PublicValues.x0190("m2f.RootPrevious", m2f.RootPrevious)
+                        PublicValues.LogValue("m2f.RootPrevious", m2f.RootPrevious)
 
                         .RootPrev = m2f.RootPrevious
                     End If
@@ -444,9 +444,9 @@ Module M2FMetaCollect
                     flow &= "9"
                 End If
                 .RootPrev = GoodPath(.RootPrev, False, "\")
-                PublicValues.x0190(".RootPrev", .RootPrev)
-                PublicValues.x0190(".MapKlPr [1]", .MapKlPr)
-                PublicValues.x0190(".MapCorr [1]", .MapCorr)
+                PublicValues.LogValue(".RootPrev", .RootPrev)
+                PublicValues.LogValue(".MapKlPr [1]", .MapKlPr)
+                PublicValues.LogValue(".MapCorr [1]", .MapCorr)
 
                 ' A folder name is derived only when no suggestion came from VoorstelDomein. The
                 ' prefix comparison ignores case. Example: RootKlPr "D:\Clients" and RootPrev
@@ -465,7 +465,7 @@ Module M2FMetaCollect
                                 End If
                             End If
                         End If
-                        PublicValues.x0190(".MapKlPr [2]", .MapKlPr)
+                        PublicValues.LogValue(".MapKlPr [2]", .MapKlPr)
                     End If
                     If .MapCorr = "" Then
                         If .RootPrev.ToLower.StartsWith(.RootCorr.ToLower) Then
@@ -479,7 +479,7 @@ Module M2FMetaCollect
                                 End If
                             End If
                         End If
-                        PublicValues.x0190(".MapCorr [2]", .MapCorr)
+                        PublicValues.LogValue(".MapCorr [2]", .MapCorr)
                     End If
                 End If
 
@@ -566,9 +566,9 @@ Module M2FMetaCollect
             End With
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0188(functionname & " (" & flow & ")", False)
+            PublicValues.LogMethod(functionname & " (" & flow & ")", False)
         End Try
 
     End Sub
@@ -598,7 +598,7 @@ Module M2FMetaCollect
             Return False
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "MovedOrDeleted")
+            PublicValues.LogError(ex.Message, "MovedOrDeleted")
             ' Any failure counts as moved or deleted, so callers fall back to the no-parent
             ' behaviour.
             Return True
@@ -677,7 +677,7 @@ Module M2FMetaCollect
                 Return Conversions.BoolToInt(LanReg.REG.Behouden Like LanReg.REG.BehoudenValue2)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSaveInOLValue")
+            PublicValues.LogError(ex.Message, "GetSaveInOLValue")
             Return LanReg.REG.BehoudenValue2
         End Try
 
@@ -691,7 +691,7 @@ Module M2FMetaCollect
                 LanReg.REG.BewaarInOutlook = SetValue
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "SetSaveInOLValue")
+            PublicValues.LogError(ex.Message, "SetSaveInOLValue")
         End Try
     End Sub
 
@@ -705,7 +705,7 @@ Module M2FMetaCollect
                 Return LanReg.REG.AttachmentsOpslaan = LanReg.REG.AttachmentsOpslaanValue2
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSaveAttValue")
+            PublicValues.LogError(ex.Message, "GetSaveAttValue")
             Return False
         End Try
     End Function
@@ -715,7 +715,7 @@ Module M2FMetaCollect
                 LanReg.REG.SaveAtt = SetValue
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "SetSaveAttValue")
+            PublicValues.LogError(ex.Message, "SetSaveAttValue")
         End Try
     End Sub
 
@@ -725,21 +725,21 @@ Module M2FMetaCollect
         Dim BehoudDefault As String
 
         Try
-            PublicValues.x0188("TIJDELIJK " & "SaveInOLParentValue", True)
+            PublicValues.LogMethod("TIJDELIJK " & "SaveInOLParentValue", True)
 
             BehoudValue = LanReg.REG.BehoudParent
             BehoudDefault = LanReg.REG.BehoudParentValueDefault
 
             flow &= "b"
-            PublicValues.x0190("REG.BehoudParent", BehoudValue)
-            PublicValues.x0190("REG.BehoudParentValueDefault", BehoudDefault)
+            PublicValues.LogValue("REG.BehoudParent", BehoudValue)
+            PublicValues.LogValue("REG.BehoudParentValueDefault", BehoudDefault)
 
             ' In the default mode, the parent follows the mail's keep-in-Outlook value.
             If (BehoudValue Like BehoudDefault) Then
                 flow &= "c"
                 Dim cReturn As Integer = GetSaveInOLValue()
-                PublicValues.x0190("GetSaveInOLValue()", cReturn.ToString)
-                PublicValues.x0189("Return value = " & cReturn.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogValue("GetSaveInOLValue()", cReturn.ToString)
+                PublicValues.LogMessage("Return value = " & cReturn.ToString, CLogger.LogCommandType.StandardLog_Command)
                 flow &= "d"
                 Return cReturn
             End If
@@ -750,30 +750,30 @@ Module M2FMetaCollect
             Dim waarde2 As String = LanReg.REG.BehoudParentValue2
             Dim LeenWaarde As Integer = LanReg.REG.BewaarParentInOutlook
 
-            PublicValues.x0190("REG.BehoudParentValue1", waarde1)
-            PublicValues.x0190("REG.BehoudParentValue2", waarde2)
-            PublicValues.x0190("REG.BewaarParentInOutlook", LeenWaarde.ToString)
+            PublicValues.LogValue("REG.BehoudParentValue1", waarde1)
+            PublicValues.LogValue("REG.BehoudParentValue2", waarde2)
+            PublicValues.LogValue("REG.BewaarParentInOutlook", LeenWaarde.ToString)
 
             ' In the first mode, the stored parent choice is returned. Otherwise the result is
             ' whether the mode matches BehoudParentValue2.
             If LanReg.REG.BehoudParent Like waarde1 Then
                 flow &= "e"
-                PublicValues.x0189("Return value = " & LeenWaarde.ToString, CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Return value = " & LeenWaarde.ToString, CLogger.LogCommandType.StandardLog_Command)
                 Return LeenWaarde
             End If
 
             flow &= "f"
             Dim xx As Boolean = LanReg.REG.BehoudParent Like waarde2
             Dim x As Boolean = Conversions.BoolToInt(xx)
-            PublicValues.x0189("Return value = 'REG.BehoudParent Like REG.BehoudParentValue2' = " & x.ToString, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("Return value = 'REG.BehoudParent Like REG.BehoudParentValue2' = " & x.ToString, CLogger.LogCommandType.StandardLog_Command)
             Return Conversions.BoolToInt(x)
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "TIJDELIJK " & "SaveInOLParentValue")
+            PublicValues.LogError(ex.Message, "TIJDELIJK " & "SaveInOLParentValue")
             Dim xx As Boolean = False
             Return Conversions.BoolToInt(xx)
         Finally
-            PublicValues.x0188("TIJDELIJK " & "SaveInOLParentValue" & " (" & flow & ")", False)
+            PublicValues.LogMethod("TIJDELIJK " & "SaveInOLParentValue" & " (" & flow & ")", False)
         End Try
     End Function
     Public Function SaveAttParentValue() As Boolean
@@ -816,11 +816,11 @@ Module M2FMetaCollect
             ' parent is ByRef, so an error clears the caller's parent reference as well as
             ' returning False. Collect passes its own ByRef argument here, so the clearing reaches
             ' Collect's caller.
-            PublicValues.x0187(ex.Message, "SaveOrigValue")
+            PublicValues.LogError(ex.Message, "SaveOrigValue")
             parent = Nothing
             Return False
         Finally
-            PublicValues.x0190("SaveOrigValue flow", flow)
+            PublicValues.LogValue("SaveOrigValue flow", flow)
         End Try
     End Function
 
@@ -836,7 +836,7 @@ Module M2FMetaCollect
             End If
             Return Dir
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetShortcutFolder")
+            PublicValues.LogError(ex.Message, "GetShortcutFolder")
             ' On error, the user's Favorites folder is used instead.
             Return GoodPath(Environment.GetFolderPath(Environment.SpecialFolder.Favorites), True, "\")
         End Try
@@ -849,15 +849,15 @@ Module M2FMetaCollect
                 Try
                     My.Computer.FileSystem.CreateDirectory(DefaultDir)
                 Catch ex As Exception
-                    PublicValues.x0187(ex.Message, "GetM2FShortcutFolder->Create directory '" & DefaultDir & "'")
+                    PublicValues.LogError(ex.Message, "GetM2FShortcutFolder->Create directory '" & DefaultDir & "'")
                     ' "" tells the caller the default shortcut folder could not be created.
                     Return ""
                 End Try
             End If
-            PublicValues.x0190("m2f ShortcutDir [created]", DefaultDir)
+            PublicValues.LogValue("m2f ShortcutDir [created]", DefaultDir)
             Return DefaultDir
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetM2FShortcutFolder")
+            PublicValues.LogError(ex.Message, "GetM2FShortcutFolder")
             Return ""
         End Try
 
@@ -883,7 +883,7 @@ Module M2FMetaCollect
                 Try
                     My.Computer.FileSystem.CreateDirectory(DefaultDir)
                 Catch ex As Exception
-                    PublicValues.x0187(ex.Message, "Create directory '" & DefaultDir & "'")
+                    PublicValues.LogError(ex.Message, "Create directory '" & DefaultDir & "'")
                     ' This fallback folder is not created here. If it does not exist, the check
                     ' after UNC conversion returns "".
                     DefaultDir = GoodPath(MailToFilePad.GetUserFolder(False, True, MailToFilePad.GetSendDirValue()), True, "\") & "Tmp\"
@@ -892,14 +892,14 @@ Module M2FMetaCollect
 
             m_TempDir = DefaultDir
             m_TempDir = EFLibrary.GetUNCPath(m_TempDir)
-            PublicValues.x0190("Temp folder", m_TempDir)
+            PublicValues.LogValue("Temp folder", m_TempDir)
             ' Existence is tested on the UNC form, because that is the path callers receive.
             If My.Computer.FileSystem.DirectoryExists(m_TempDir) = False Then
                 m_TempDir = ""
             End If
             Return m_TempDir
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetTmpSavedir '" & m_TempDir & "'")
+            PublicValues.LogError(ex.Message, "GetTmpSavedir '" & m_TempDir & "'")
             m_TempDir = ""
             Return ""
         End Try
@@ -955,7 +955,7 @@ Module M2FMetaCollect
 
             Return m_SavedFilesDir
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetTmpSavedir '" & m_SavedFilesDir & "'")
+            PublicValues.LogError(ex.Message, "GetTmpSavedir '" & m_SavedFilesDir & "'")
             m_SavedFilesDir = ""
             Return m_SavedFilesDir
         End Try

@@ -6,11 +6,11 @@ Module M2FMetaInteract
 	''' </summary>
 	Friend Sub Interact(ByRef Meta As mcInterface.FCMeta, ByRef IsMultiSelect As Boolean)
 		Try
-            PublicValues.x0188("Interact", True)
+            PublicValues.LogMethod("Interact", True)
             Dim TestList As List(Of String) = DriveList(LanReg.REG.RootKlPr, LanReg.REG.RootCorr,
                                                     LanReg.REG.RootFldr, LanReg.REG.ShortcutFolder, "")
             CheckDrives(TestList)
-            PublicValues.x0190("PublicValues.MCI Is Nothing", (PublicValues.MCI Is Nothing).ToString)
+            PublicValues.LogValue("PublicValues.MCI Is Nothing", (PublicValues.MCI Is Nothing).ToString)
             ' Answering No to the date warning ends the call here, so no dialog opens.
             If DateTimeWarning() Then Exit Try
             PublicValues.M2FFFLogFromScript = True
@@ -21,9 +21,9 @@ Module M2FMetaInteract
                 InteropForms.RunInteractorNET(Meta, IsMultiSelect, Nothing, "", False)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0188("Interact", False)
+            PublicValues.LogMethod("Interact", False)
         End Try
 	End Sub
 	Private Function DateTimeWarning() As Boolean
@@ -48,7 +48,7 @@ Module M2FMetaInteract
             End If
         Catch ex As Exception
             ' A failed check lets the filing go on.
-            PublicValues.x0187(ex.Message, "DateTimeWarning")
+            PublicValues.LogError(ex.Message, "DateTimeWarning")
             Return False
         End Try
     End Function

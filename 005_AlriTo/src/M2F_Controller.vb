@@ -28,7 +28,7 @@ Friend Module M2F_Controller
                 Return OutlookBitness.OB_32bit
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "OLBitness_Registry")
+            PublicValues.LogError(ex.Message, "OLBitness_Registry")
             Return OutlookBitness.OB_Unknown
         End Try
     End Function

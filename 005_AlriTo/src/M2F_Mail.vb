@@ -302,11 +302,11 @@ Public Class M2F_Mail
 
             If CreateNew Then
                 Try
-                    x0189("Make with CreateNew argument set to True", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Make with CreateNew argument set to True", CLogger.LogCommandType.StandardLog_Command)
                     m_RDOItem = RDO_S.GetMessageFromMsgFile(FullName, True)
                 Catch ex As Exception
                     m_ErrorMsg = ex.Message
-                    x0187(ex.Message, "Make (FullName) [2nd time]")
+                    LogError(ex.Message, "Make (FullName) [2nd time]")
                     Return False
                 End Try
             End If
@@ -347,7 +347,7 @@ Public Class M2F_Mail
 
         Catch ex As Exception
             m_ErrorMsg = ex.Message
-            x0187(ex.Message, "Make (FullName)")
+            LogError(ex.Message, "Make (FullName)")
             Return False
         End Try
 
@@ -369,8 +369,8 @@ Public Class M2F_Mail
         Dim lFlow As String = "a"
 
         Try
-            x0188("Make(Object)", True)
-            x0190("Object Is Nothing", (olObject Is Nothing).ToString)
+            LogMethod("Make(Object)", True)
+            LogValue("Object Is Nothing", (olObject Is Nothing).ToString)
 
             ' Saving is skipped when DontSave is set, the item is blacklisted, or SkipCopyAndSave
             ' is on. pSkipSave suppresses just the Save call. A failed save is logged and Make
@@ -378,14 +378,14 @@ Public Class M2F_Mail
             If Not DontSave And Not M2FMain.BlackListed(olObject) And Not AddInCode.x0307 Then
                 Try
                     lFlow &= "b"
-                    x0189("> Saving Object", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("> Saving Object", CLogger.LogCommandType.StandardLog_Command)
                     If Not PublicValues.pSkipSave Then
                         olObject.Save()
                     End If
                     lFlow &= "c"
                 Catch ex As Exception
                     lFlow &= "D"
-                    x0187(ex.Message, "Make(object).Save [is not critical]")
+                    LogError(ex.Message, "Make(object).Save [is not critical]")
                 End Try
             End If
 
@@ -393,10 +393,10 @@ Public Class M2F_Mail
             Try
                 ObjSubject = olObject.Subject
                 lFlow &= "x"
-                x0190("Subject", ObjSubject)
+                LogValue("Subject", ObjSubject)
             Catch ex As Exception
                 lFlow &= "Y"
-                x0187(ex.Message, "Get object subject")
+                LogError(ex.Message, "Get object subject")
             End Try
 
             Try
@@ -474,7 +474,7 @@ Public Class M2F_Mail
                         Me.m_RDOItem = RDO_S.GetRDOObjectFromOutlookObject(olObject, True)
                         lFlow &= "4"
                     Catch ex As Exception
-                        x0187(ex.Message, "Make RDOItem from Object")
+                        LogError(ex.Message, "Make RDOItem from Object")
                     End Try
                 End If
 
@@ -516,13 +516,13 @@ Public Class M2F_Mail
 
                     If olOutlookMailItem Is Nothing Then
                         lFlow &= "m"
-                        x0189("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = CType(olObject, Outlook.MailItem)
                     End If
 
                 Else
                     lFlow &= "n"
-                    x0189("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("LATE BINDING! (Email object)", CLogger.LogCommandType.StandardLog_Command)
                     olOutlookMailItem = CType(olObject, Outlook.MailItem)
                 End If
 
@@ -536,7 +536,7 @@ Public Class M2F_Mail
                     ' fails or the item is not a ReportItem, Make returns False.
                     olOutlookReportItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.ReportItem)
                 Else
-                    x0189("LATE BINDING! (Report object)", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("LATE BINDING! (Report object)", CLogger.LogCommandType.StandardLog_Command)
                     olOutlookReportItem = CType(olObject, Outlook.ReportItem)
                 End If
 
@@ -548,7 +548,7 @@ Public Class M2F_Mail
                         Me.m_RDOItem = RDO_S.GetRDOObjectFromOutlookObject(olOutlookReportItem)
                         lFlow &= "3"
                     Catch ex As Exception
-                        x0187(ex.Message, "Make -> IsReport (trying to create RDOItem)")
+                        LogError(ex.Message, "Make -> IsReport (trying to create RDOItem)")
                     End Try
 
                 End If
@@ -558,8 +558,8 @@ Public Class M2F_Mail
 
                 m_CurrentObjectType = ObjectType.OutlookMeeting
 
-                x0190("m_RDOItem_EntryID", m_RDOItem_EntryID)
-                x0190("m_RDOItem_StoreID", m_RDOItem_StoreID)
+                LogValue("m_RDOItem_EntryID", m_RDOItem_EntryID)
+                LogValue("m_RDOItem_StoreID", m_RDOItem_StoreID)
                 If m_RDOItem_EntryID <> "" And Not IsNewItem Then
                     lFlow &= "1"
                     ' Both branches end with the same object; the first assigns it late-bound,
@@ -568,7 +568,7 @@ Public Class M2F_Mail
                     lFlow &= "2"
                 Else
                     lFlow &= "3"
-                    x0189("LATE BINDING! (Meeting object)", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("LATE BINDING! (Meeting object)", CLogger.LogCommandType.StandardLog_Command)
                     lFlow &= "4"
                     olOutlookMeetingItem = CType(olObject, Outlook.MeetingItem)
                 End If
@@ -576,7 +576,7 @@ Public Class M2F_Mail
 
             Try
                 lFlow &= "q"
-                x0190("EmailDate initial", olObject.SentOn.ToString)
+                LogValue("EmailDate initial", olObject.SentOn.ToString)
             Catch ex As Exception
                 lFlow &= "R"
             End Try
@@ -587,9 +587,9 @@ Public Class M2F_Mail
                 M2FMain.KillObject(olObject, True)
             Else
                 If m_RDOItem Is Nothing Then
-                    x0187("Should not happen: RDOMail Is Nothing", "")
+                    LogError("Should not happen: RDOMail Is Nothing", "")
                 Else
-                    x0190("Me.R_FolderPath", Me.R_FolderPath)
+                    LogValue("Me.R_FolderPath", Me.R_FolderPath)
                 End If
 
             End If
@@ -598,11 +598,11 @@ Public Class M2F_Mail
         Catch ex As Exception
             lFlow &= "U"
             m_ErrorMsg = ex.Message
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             RetVal = False
         Finally
             flow = lFlow
-            x0188("Make(Object) (" & lFlow & ")", False)
+            LogMethod("Make(Object) (" & lFlow & ")", False)
         End Try
 
         Return RetVal
@@ -655,7 +655,7 @@ Public Class M2F_Mail
                 Try
                     Flow &= "m"
                     If m_CurrentObjectType <> ObjectType.OutlookEmail Then
-                        Call x0187("Current Item not saved because type=" & m_CurrentObjectType.ToString, "CopyToTempStore")
+                        Call LogError("Current Item not saved because type=" & m_CurrentObjectType.ToString, "CopyToTempStore")
                         Flow &= "N"
                         Return False
                     End If
@@ -677,14 +677,14 @@ Public Class M2F_Mail
 
             If Not NewSaved Then
                 Flow &= "s"
-                Call x0187("Unable to move RDO mailitem to MailToFileTempStore", "CopyToTempStore (" & Flow & ")")
+                Call LogError("Unable to move RDO mailitem to MailToFileTempStore", "CopyToTempStore (" & Flow & ")")
                 Return False
             Else
                 Return True
             End If
 
         Catch ex As Exception
-            Call x0187(ex.Message, "CopyToTempStore (" & Flow & ")")
+            Call LogError(ex.Message, "CopyToTempStore (" & Flow & ")")
             Return False
         End Try
 
@@ -712,7 +712,7 @@ Public Class M2F_Mail
                 Select Case m_CurrentObjectType
                     Case ObjectType.OutlookReport
                         If olOutlookReportItem Is Nothing Then
-                            Call x0189("TRYCAST! (Report object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Report object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookReportItem = TryCast(olOutlookMailItem, Outlook.ReportItem)
                         End If
                         If olOutlookReportItem Is Nothing Then
@@ -720,7 +720,7 @@ Public Class M2F_Mail
                         End If
                     Case ObjectType.OutlookMeeting
                         If olOutlookMeetingItem Is Nothing Then
-                            Call x0189("TRYCAST! (Meeting object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Meeting object in M2F_ObjectType)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMeetingItem = TryCast(olOutlookMailItem, Outlook.MeetingItem)
                         End If
                         If olOutlookMeetingItem Is Nothing Then
@@ -746,7 +746,7 @@ Public Class M2F_Mail
                         Flow &= "b"
                         If olOutlookMailItem Is Nothing Then
                             Flow &= "c"
-                            Call x0189("TRYCAST! (Mail object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Mail object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                         End If
                         If Not olOutlookMailItem Is Nothing Then
@@ -758,7 +758,7 @@ Public Class M2F_Mail
                         Flow &= "e"
                         If olOutlookReportItem Is Nothing Then
                             Flow &= "k"
-                            Call x0189("TRYCAST! (Report object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Report object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                         End If
                         If Not olOutlookReportItem Is Nothing Then
@@ -769,7 +769,7 @@ Public Class M2F_Mail
                         Flow &= "f"
                         If olOutlookMeetingItem Is Nothing Then
                             Flow &= "l"
-                            Call x0189("TRYCAST! (Meeting object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Meeting object in UserProperties)", CLogger.LogCommandType.StandardLog_Command)
                             olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                         End If
                         If Not olOutlookMeetingItem Is Nothing Then
@@ -792,7 +792,7 @@ Public Class M2F_Mail
                 Return Nothing
 
             Catch ex As Exception
-                x0187(ex.Message, "M2F_Item > UserProperties [GET] (" & Flow & ")")
+                LogError(ex.Message, "M2F_Item > UserProperties [GET] (" & Flow & ")")
                 Return Nothing
             End Try
         End Get
@@ -810,7 +810,7 @@ Public Class M2F_Mail
             Select Case m_CurrentObjectType
                 Case ObjectType.OutlookEmail
                     If olOutlookMailItem Is Nothing Then
-                        Call x0189("TRYCAST! (Mail object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Mail object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                     End If
                     If Not olOutlookMailItem Is Nothing Then
@@ -823,7 +823,7 @@ Public Class M2F_Mail
 
                 Case ObjectType.OutlookReport
                     If olOutlookReportItem Is Nothing Then
-                        Call x0189("TRYCAST! (Report object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Report object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                     End If
                     If Not olOutlookReportItem Is Nothing Then
@@ -836,7 +836,7 @@ Public Class M2F_Mail
 
                 Case ObjectType.OutlookMeeting
                     If olOutlookMeetingItem Is Nothing Then
-                        Call x0189("TRYCAST! (Meeting object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Meeting object in AddUserProperty)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                     End If
                     If Not olOutlookMeetingItem Is Nothing Then
@@ -852,8 +852,8 @@ Public Class M2F_Mail
             End Select
 
         Catch ex As Exception
-            Call x0189("Userprop '" & PropName & "' (value=" & PropValue.ToString & ") not added to Outlook item", CLogger.LogCommandType.StandardLog_Command)
-            Call x0187(ex.Message, "AddUserProperty")
+            Call LogMessage("Userprop '" & PropName & "' (value=" & PropValue.ToString & ") not added to Outlook item", CLogger.LogCommandType.StandardLog_Command)
+            Call LogError(ex.Message, "AddUserProperty")
             Return False
         End Try
 
@@ -871,7 +871,7 @@ Public Class M2F_Mail
                 ' string.
                 Return CObj(m_RDOItem).Location
             Catch ex As Exception
-                Call x0187(ex.Message, "GetMeetingLocation")
+                Call LogError(ex.Message, "GetMeetingLocation")
                 Return ""
             End Try
         End Get
@@ -948,7 +948,7 @@ Public Class M2F_Mail
                 End If
 
             Catch ex As Exception
-                Call x0187(ex.Message, "M2F_Mail > Sent")
+                Call LogError(ex.Message, "M2F_Mail > Sent")
                 Return True
             End Try
         End Get
@@ -1113,7 +1113,7 @@ Public Class M2F_Mail
 
                 Return m_M2F_MailStatus
             Catch ex As Exception
-                x0187(ex.Message, "GetMailStatus")
+                LogError(ex.Message, "GetMailStatus")
                 m_M2F_MailStatus = M2F_MailStatus.Unknown
                 Return m_M2F_MailStatus
             End Try
@@ -1154,7 +1154,7 @@ Public Class M2F_Mail
                 ReceivedByName = RDOItem.ReceivedByName.ToString
             End If
 
-            x0190("RDOItem.ReceivedByName", ReceivedByName)
+            LogValue("RDOItem.ReceivedByName", ReceivedByName)
 
             ' Direction rests only on ReceivedByName: empty means Outgoing, any value means
             ' Incoming. Reports short-circuit to Incoming, and an exception gives Unknown.
@@ -1164,7 +1164,7 @@ Public Class M2F_Mail
                 Return M2F_MailStatus.Incoming
             End If
         Catch ex As Exception
-            x0187(ex.Message, "GetMailStatus [RDO]")
+            LogError(ex.Message, "GetMailStatus [RDO]")
             Return M2F_MailStatus.Unknown
         End Try
     End Function
@@ -1183,7 +1183,7 @@ Public Class M2F_Mail
                 ReceivedByName = OLMItem.ReceivedByName.ToString
             End If
 
-            x0190("EMail.ReceivedByName", ReceivedByName)
+            LogValue("EMail.ReceivedByName", ReceivedByName)
 
             If ReceivedByName = "" Then
                 Return M2F_MailStatus.Outgoing
@@ -1191,7 +1191,7 @@ Public Class M2F_Mail
                 Return M2F_MailStatus.Incoming
             End If
         Catch ex As Exception
-            x0187(ex.Message, "GetMailStatus [OL]")
+            LogError(ex.Message, "GetMailStatus [OL]")
             Return M2F_MailStatus.Unknown
         End Try
     End Function
@@ -1214,9 +1214,9 @@ Public Class M2F_Mail
                     Dim MessageID As String = olOutlookMailItem.PropertyAccessor.GetProperty(PR_InternetMessageId)
                     m_InternalID = MessageID.GetHashCode()
 
-                    x0189("InternalID set to: " & m_InternalID, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("InternalID set to: " & m_InternalID, CLogger.LogCommandType.StandardLog_Command)
                 Catch ex As Exception
-                    Call x0187(ex.Message, "InternalID [GET]")
+                    Call LogError(ex.Message, "InternalID [GET]")
                 End Try
             End If
             Return m_InternalID
@@ -1237,7 +1237,7 @@ Public Class M2F_Mail
                 Try
                     m_MailID = Conversions.M2FDateFormat(SaveProcedures.EMailDate(Me), False) & " " & SaveProcedures.GetFromFormat(Me)
                 Catch ex As Exception
-                    Call x0187(ex.Message, "MailID [GET]")
+                    Call LogError(ex.Message, "MailID [GET]")
                 End Try
             End If
             Return m_MailID
@@ -1557,14 +1557,14 @@ Public Class M2F_Mail
                                     If StrComp(m_MySender, OLMail.SendUsingAccount.SmtpAddress, vbTextCompare) <> 0 Then
                                         Flow &= "e"
                                         NewSender = OLMail.SendUsingAccount.SmtpAddress
-                                        Call x0189("Sender address Changed from " & m_MySender & " to " & NewSender, CLogger.LogCommandType.StandardLog_Command)
+                                        Call LogMessage("Sender address Changed from " & m_MySender & " to " & NewSender, CLogger.LogCommandType.StandardLog_Command)
                                         m_MySender = NewSender
                                     End If
                                 Else
-                                    Call x0189("Sender address not checked because SendUsingAccount Is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                                    Call LogMessage("Sender address not checked because SendUsingAccount Is Nothing", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             Else
-                                Call x0189("Sender address not checked because x0383 Is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                                Call LogMessage("Sender address not checked because x0383 Is Nothing", CLogger.LogCommandType.StandardLog_Command)
                             End If
                         End If
                     Catch ex As Exception
@@ -1576,7 +1576,7 @@ Public Class M2F_Mail
                 Return m_MySender
 
             Catch ex As Exception
-                Call x0187(ex.Message, "MySender (" & Flow & ")")
+                Call LogError(ex.Message, "MySender (" & Flow & ")")
                 Return m_MySender
             End Try
         End Get
@@ -1634,7 +1634,7 @@ Public Class M2F_Mail
                 Return m_MySenderName
 
             Catch ex As Exception
-                Call x0187(ex.Message, "MySenderName")
+                Call LogError(ex.Message, "MySenderName")
                 m_MySenderName = ""
                 Return m_MySenderName
             End Try
@@ -1650,7 +1650,7 @@ Public Class M2F_Mail
         Get
             Dim Flow As String = "a"
             Try
-                x0188("MySenderAddress", True)
+                LogMethod("MySenderAddress", True)
 
                 If Redetermine Then m_MySenderAddress = ""
 
@@ -1676,7 +1676,7 @@ Public Class M2F_Mail
                             m_MySenderAddress = olOutlookMailItem.SenderEmailAddress
                         End If
 
-                        x0190("m_MySenderAddress (1)", m_MySenderAddress)
+                        LogValue("m_MySenderAddress (1)", m_MySenderAddress)
 
                         ' Every candidate goes through the same filter. If it is not a valid
                         ' address, PossibleExchange may map an Exchange "/o" name to that
@@ -1699,7 +1699,7 @@ Public Class M2F_Mail
                         Flow &= "c"
                         m_MySenderAddress = m_RDOItem.SenderEmailAddress
 
-                        x0190("m_MySenderAddress (2)", m_MySenderAddress)
+                        LogValue("m_MySenderAddress (2)", m_MySenderAddress)
 
                         If IsValidEmailFormat(m_MySenderAddress) = False Then
                             m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1720,7 +1720,7 @@ Public Class M2F_Mail
                                                 Flow &= "e"
                                                 m_MySenderAddress = m_RDOItem.Store.StoreAccount.CurrentUser.SMTPAddress
 
-                                                x0190("m_MySenderAddress (3)", m_MySenderAddress)
+                                                LogValue("m_MySenderAddress (3)", m_MySenderAddress)
                                                 If IsValidEmailFormat(m_MySenderAddress) = False Then
                                                     m_MySenderAddress = PossibleExchange(m_MySenderAddress)
                                                     If IsValidEmailFormat(m_MySenderAddress) = False Then
@@ -1742,7 +1742,7 @@ Public Class M2F_Mail
                                 If Not m_RDOItem.Sender Is Nothing Then
                                     Flow &= "g"
                                     m_MySenderAddress = m_RDOItem.Sender.SMTPAddress
-                                    x0190("m_MySenderAddress (4)", m_MySenderAddress)
+                                    LogValue("m_MySenderAddress (4)", m_MySenderAddress)
 
                                     If IsValidEmailFormat(m_MySenderAddress) = False Then
                                         m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1780,7 +1780,7 @@ Public Class M2F_Mail
                                 m_MySenderAddress = olOutlookMailItem.SenderEmailAddress
                             End If
 
-                            x0190("m_MySenderAddress (6)", m_MySenderAddress)
+                            LogValue("m_MySenderAddress (6)", m_MySenderAddress)
 
                             If Not IsValidEmailFormat(m_MySenderAddress) Then
                                 m_MySenderAddress = PossibleExchange(m_MySenderAddress)
@@ -1803,13 +1803,13 @@ Public Class M2F_Mail
                 Return m_MySenderAddress
 
             Catch ex As Exception
-                Call x0187(ex.Message, "")
+                Call LogError(ex.Message, "")
                 m_MySenderAddress = ""
                 Return m_MySenderAddress
 
             Finally
-                x0190("m_MySenderAddress", m_MySenderAddress)
-                x0188("MySenderAddress (" & Flow & ")", False)
+                LogValue("m_MySenderAddress", m_MySenderAddress)
+                LogMethod("MySenderAddress (" & Flow & ")", False)
 
             End Try
         End Get
@@ -1841,7 +1841,7 @@ Public Class M2F_Mail
 
                 Return RetVal
             Catch ex As Exception
-                x0187(ex.Message, "[M2F_Mail].SentOnBehalfOfName")
+                LogError(ex.Message, "[M2F_Mail].SentOnBehalfOfName")
                 Return ""
             End Try
 
@@ -1875,7 +1875,7 @@ Public Class M2F_Mail
 
                 Return Outlook.OlBodyFormat.olFormatUnspecified
             Catch ex As Exception
-                x0187(ex.Message, "[M2F_Mail].BodyFormat")
+                LogError(ex.Message, "[M2F_Mail].BodyFormat")
                 Return Outlook.OlBodyFormat.olFormatUnspecified
             End Try
 
@@ -1888,7 +1888,7 @@ Public Class M2F_Mail
         Get
             Dim Flow As String = "a"
             Try
-                x0188("MyRecipients [GET]", True)
+                LogMethod("MyRecipients [GET]", True)
                 Dim Rcp As String = ""
 
                 ' Reports and unknown items always yield an empty list, and any recipients cached
@@ -1986,17 +1986,17 @@ Public Class M2F_Mail
                 Flow &= "u"
 
                 If m_MyRecipients.Count > 0 Then
-                    x0190("m_MyRecipients.Item(0)", m_MyRecipients(0))
+                    LogValue("m_MyRecipients.Item(0)", m_MyRecipients(0))
 
                 End If
 
                 Return m_MyRecipients
             Catch ex As Exception
-                Call x0187(ex.Message, "")
+                Call LogError(ex.Message, "")
                 ' A failure returns Nothing, not an empty list, so callers have to handle both.
                 Return Nothing
             Finally
-                x0188("MyRecipients [GET] (" & Flow & ")", False)
+                LogMethod("MyRecipients [GET] (" & Flow & ")", False)
 
             End Try
         End Get
@@ -2019,7 +2019,7 @@ Public Class M2F_Mail
 
             m_MyRecipients.Add(Recip)
         Catch ex As Exception
-            Call x0187(ex.Message, "AddRecipients")
+            Call LogError(ex.Message, "AddRecipients")
         End Try
     End Sub
 
@@ -2028,11 +2028,11 @@ Public Class M2F_Mail
         Dim Flow As String = "a"
         Try
             Dim TestAddress As String = ""
-            x0188("GetRecipientOL", True)
+            LogMethod("GetRecipientOL", True)
 
             Flow &= "b"
             TestAddress = GetRecipNameOL(Recip)
-            x0190("Recip.Name", TestAddress)
+            LogValue("Recip.Name", TestAddress)
             ' Name is checked first and again last, the second time without the RetVal = "" guard.
             ' So a Name that is itself a valid address wins over both address fields.
             If IsValidEmailFormat(TestAddress) Then RetVal = TestAddress
@@ -2040,24 +2040,24 @@ Public Class M2F_Mail
 
             Flow &= "c"
             TestAddress = GetRecipAddressEntryAddressOL(Recip)
-            x0190("Recip.AddressEntry.Address", TestAddress)
+            LogValue("Recip.AddressEntry.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "d"
             TestAddress = GetRecipAddressOL(Recip)
-            x0190("Recip.Address", TestAddress)
+            LogValue("Recip.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "e"
             TestAddress = GetRecipNameOL(Recip)
-            x0190("Recip.Name", TestAddress)
+            LogValue("Recip.Name", TestAddress)
             If IsValidEmailFormat(TestAddress) Then RetVal = TestAddress
 
             Flow &= "f"
 
             Flow &= "g"
             TestAddress = GetExchangeMailAddressOL(Recip.AddressEntry)
-            x0190("GetExchangeMailAddressOL", TestAddress)
+            LogValue("GetExchangeMailAddressOL", TestAddress)
             ' The bracket parse is the last resort, and its result is not format-checked.
             If TestAddress <> "" AndAlso RetVal = "" Then RetVal = TestAddress
 
@@ -2065,12 +2065,12 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             Return ""
 
         Finally
-            x0190("GetRecipientOL", RetVal)
-            x0188("GetRecipientOL (" & Flow & ")", False)
+            LogValue("GetRecipientOL", RetVal)
+            LogMethod("GetRecipientOL (" & Flow & ")", False)
         End Try
     End Function
 
@@ -2081,7 +2081,7 @@ Public Class M2F_Mail
         Try
             Dim TestAddress As String = ""
 
-            x0188("GetRecipientRdm", True)
+            LogMethod("GetRecipientRdm", True)
 
             Try
                 ' AddressEntry.SMTPAddress is tried first. A failure reading it leaves TestAddress
@@ -2096,7 +2096,7 @@ Public Class M2F_Mail
                     Flow &= "d"
                     TestAddress = Recip.AddressEntry.SMTPAddress
                 End If
-                x0190("Recip.AddressEntry.SMTPAddress", TestAddress)
+                LogValue("Recip.AddressEntry.SMTPAddress", TestAddress)
 
                 Flow &= "e"
             Catch ex As Exception
@@ -2107,28 +2107,28 @@ Public Class M2F_Mail
 
             Flow &= "g"
             TestAddress = GetRecipSMTPAddressRdm(Recip)
-            x0190("Recip.SMTPAddress", TestAddress)
+            LogValue("Recip.SMTPAddress", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "h"
             TestAddress = GetRecipAddressRdm(Recip)
-            x0190("Recip.Address", TestAddress)
+            LogValue("Recip.Address", TestAddress)
 
             Flow &= "i"
             TestAddress = GetRecipNameRdm(Recip)
-            x0190("Recip.Name", TestAddress)
+            LogValue("Recip.Name", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
-            Call x0189("Start of temporary logging", CLogger.LogCommandType.StandardLog_Command)
+            Call LogMessage("Start of temporary logging", CLogger.LogCommandType.StandardLog_Command)
 
             Flow &= "j"
             TestAddress = GetRecipAddressEntryAddressRdm(Recip)
-            x0190("Recip.AddressEntry.Address", TestAddress)
+            LogValue("Recip.AddressEntry.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "k"
             TestAddress = GetRecipAddressRdm(Recip)
-            x0190("Recip.Address", TestAddress)
+            LogValue("Recip.Address", TestAddress)
             If IsValidEmailFormat(TestAddress) AndAlso RetVal = "" Then RetVal = TestAddress
 
             Flow &= "l"
@@ -2137,12 +2137,12 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             Return ""
 
         Finally
-            x0190("GetRecipientRdm", RetVal)
-            x0188("GetRecipientRdm (" & Flow & ")", False)
+            LogValue("GetRecipientRdm", RetVal)
+            LogMethod("GetRecipientRdm (" & Flow & ")", False)
         End Try
     End Function
 
@@ -2171,7 +2171,7 @@ Public Class M2F_Mail
             Return RetVal
 
         Catch ex As Exception
-            Call x0187(ex.Message, "GetExchangeMailAddressOL")
+            Call LogError(ex.Message, "GetExchangeMailAddressOL")
             Return ""
         End Try
     End Function
@@ -2182,7 +2182,7 @@ Public Class M2F_Mail
         Try
             Return Recip.SMTPAddress
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipSMTPAddressRdm")
+            Call LogError(ex.Message, "GetRecipSMTPAddressRdm")
             Return ""
         End Try
     End Function
@@ -2191,7 +2191,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Address
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipAddressRdm")
+            Call LogError(ex.Message, "GetRecipAddressRdm")
             Return ""
         End Try
     End Function
@@ -2200,7 +2200,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Address
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipAddressOL")
+            Call LogError(ex.Message, "GetRecipAddressOL")
             Return ""
         End Try
     End Function
@@ -2209,7 +2209,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Name
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipNameRdm")
+            Call LogError(ex.Message, "GetRecipNameRdm")
             Return ""
         End Try
     End Function
@@ -2218,7 +2218,7 @@ Public Class M2F_Mail
         Try
             Return Recip.Name
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipNameOL")
+            Call LogError(ex.Message, "GetRecipNameOL")
             Return ""
         End Try
     End Function
@@ -2228,7 +2228,7 @@ Public Class M2F_Mail
         Try
             Return Recip.AddressEntry.Address
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipAddressEntryAddressRdm")
+            Call LogError(ex.Message, "GetRecipAddressEntryAddressRdm")
             Return ""
         End Try
     End Function
@@ -2236,7 +2236,7 @@ Public Class M2F_Mail
         Try
             Return Recip.AddressEntry.Address
         Catch ex As Exception
-            Call x0187(ex.Message, "GetRecipAddressEntryAddressOL")
+            Call LogError(ex.Message, "GetRecipAddressEntryAddressOL")
             Return ""
         End Try
     End Function
@@ -2247,21 +2247,21 @@ Public Class M2F_Mail
     ''' </summary>
     Private Sub LogPropertyAccessorRdm(Recip As Redemption.RDORecipient)
         Try
-            x0188("LogPropertyAccessorRdm", True)
+            LogMethod("LogPropertyAccessorRdm", True)
             Dim ResString As String = ""
 
             Dim PC As Outlook.PropertyAccessor = CObj(Recip.AddressEntry).PropertyAccessor
             Try
                 Const PR_REPLY_RECIPIENT_ENTRIES = "http://schemas.microsoft.com/mapi/proptag/0x004F0102"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_ENTRIES))
-                x0190("PR_REPLY_RECIPIENT_ENTRIES", ResString)
+                LogValue("PR_REPLY_RECIPIENT_ENTRIES", ResString)
             Catch ex As Exception
             End Try
 
             Try
                 Const PR_REPLY_RECIPIENT_NAMES = "http://schemas.microsoft.com/mapi/proptag/0x0050001E"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_NAMES))
-                x0190("PR_REPLY_RECIPIENT_NAMES", ResString)
+                LogValue("PR_REPLY_RECIPIENT_NAMES", ResString)
             Catch ex As Exception
             End Try
 
@@ -2269,36 +2269,36 @@ Public Class M2F_Mail
             Try
                 Const PR_MESSAGE_RECIPIENTS = "http://schemas.microsoft.com/mapi/proptag/0x0E12000D"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_MESSAGE_RECIPIENTS))
-                x0190("PR_MESSAGE_RECIPIENTS", ResString)
+                LogValue("PR_MESSAGE_RECIPIENTS", ResString)
             Catch ex As Exception
             End Try
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
 
         Finally
-            x0188("LogPropertyAccessorRdm", False)
+            LogMethod("LogPropertyAccessorRdm", False)
 
         End Try
     End Sub
 
     Private Sub LogPropertyAccessorOL(Recip As Outlook.Recipient)
         Try
-            x0188("LogPropertyAccessorOL", True)
+            LogMethod("LogPropertyAccessorOL", True)
             Dim ResString As String = ""
 
             Dim PC As Outlook.PropertyAccessor = Recip.AddressEntry.PropertyAccessor
             Try
                 Const PR_REPLY_RECIPIENT_ENTRIES = "http://schemas.microsoft.com/mapi/proptag/0x004F0102"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_ENTRIES))
-                x0190("PR_REPLY_RECIPIENT_ENTRIES", ResString)
+                LogValue("PR_REPLY_RECIPIENT_ENTRIES", ResString)
             Catch ex As Exception
             End Try
 
             Try
                 Const PR_REPLY_RECIPIENT_NAMES = "http://schemas.microsoft.com/mapi/proptag/0x0050001E"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_REPLY_RECIPIENT_NAMES))
-                x0190("PR_REPLY_RECIPIENT_NAMES", ResString)
+                LogValue("PR_REPLY_RECIPIENT_NAMES", ResString)
             Catch ex As Exception
             End Try
 
@@ -2306,15 +2306,15 @@ Public Class M2F_Mail
             Try
                 Const PR_MESSAGE_RECIPIENTS = "http://schemas.microsoft.com/mapi/proptag/0x0E12000D"
                 ResString = PC.BinaryToString(PC.GetProperty(PR_MESSAGE_RECIPIENTS))
-                x0190("PR_MESSAGE_RECIPIENTS", ResString)
+                LogValue("PR_MESSAGE_RECIPIENTS", ResString)
             Catch ex As Exception
             End Try
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
 
         Finally
-            x0188("LogPropertyAccessorOL", False)
+            LogMethod("LogPropertyAccessorOL", False)
 
         End Try
     End Sub
@@ -2351,7 +2351,7 @@ Public Class M2F_Mail
                         Flow &= "b"
                         If OLMail Is Nothing Then
                             Flow &= "c"
-                            Call x0189("TRYCAST! (Mail object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Mail object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
                             ' TryCast yields Nothing when the Redemption collection does not
                             ' expose the Outlook interface.
                             Return TryCast(m_RDOItem.Attachments, Outlook.Attachments)
@@ -2369,7 +2369,7 @@ Public Class M2F_Mail
                         Flow &= "f"
                         If OLReport Is Nothing Then
                             Flow &= "g"
-                            Call x0189("TRYCAST! (Report object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("TRYCAST! (Report object in Attachments)", CLogger.LogCommandType.StandardLog_Command)
                             Return (TryCast(m_RDOItem.Attachments, Outlook.Attachments))
                         Else
                             Flow &= "h"
@@ -2380,7 +2380,7 @@ Public Class M2F_Mail
                         Return Nothing
                 End Select
             Catch ex As Exception
-                Call x0187(ex.Message, "Attachments (" & Flow & ")")
+                Call LogError(ex.Message, "Attachments (" & Flow & ")")
                 Return Nothing
             End Try
         End Get
@@ -2472,7 +2472,7 @@ Public Class M2F_Mail
                     Return Nothing
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "SentOn")
+                Call LogError(ex.Message, "SentOn")
                 Return Nothing
             End Try
         End Get
@@ -2503,7 +2503,7 @@ Public Class M2F_Mail
                     Return Nothing
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "ReceivedOn")
+                Call LogError(ex.Message, "ReceivedOn")
                 Return Nothing
             End Try
         End Get
@@ -2550,7 +2550,7 @@ Public Class M2F_Mail
 
                 Return RetVal
             Catch ex As Exception
-                Call x0187(ex.Message, "SaveSentMessageFolder Get")
+                Call LogError(ex.Message, "SaveSentMessageFolder Get")
                 Return RetVal
             End Try
         End Get
@@ -2568,27 +2568,27 @@ Public Class M2F_Mail
                             Flow &= "d"
                             Try
                                 Flow &= "e"
-                                Call x0190("RDOMail.SaveSentMessageFolder (before)", m_RDOItem.SaveSentMessageFolder.FolderPath)
+                                Call LogValue("RDOMail.SaveSentMessageFolder (before)", m_RDOItem.SaveSentMessageFolder.FolderPath)
                             Catch ex As Exception
                                 Flow &= "F"
-                                Call x0187(ex.Message, "SaveSentMessageFolder Set RDOMail 1")
+                                Call LogError(ex.Message, "SaveSentMessageFolder Set RDOMail 1")
                             End Try
 
                             Try
                                 Flow &= "g"
                                 m_RDOItem.SaveSentMessageFolder = Value
                                 Flow &= "h"
-                                Call x0190("RDOMail.SaveSentMessageFolder (after)", m_RDOItem.SaveSentMessageFolder.FolderPath)
+                                Call LogValue("RDOMail.SaveSentMessageFolder (after)", m_RDOItem.SaveSentMessageFolder.FolderPath)
                             Catch ex As Exception
                                 Flow &= "I"
-                                Call x0187(ex.Message, "SaveSentMessageFolder Set RDOMail 2")
+                                Call LogError(ex.Message, "SaveSentMessageFolder Set RDOMail 2")
                             End Try
                         End If
                     Else
                         Flow &= "j"
                         Try
                             Flow &= "k"
-                            Call x0190("OLMailItem.SaveSentMessageFolder (before)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
+                            Call LogValue("OLMailItem.SaveSentMessageFolder (before)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
                         Catch ex As Exception
                             Flow &= "L"
                         End Try
@@ -2598,14 +2598,14 @@ Public Class M2F_Mail
                             olOutlookMailItem.SaveSentMessageFolder = Value
                             Flow &= "n"
 
-                            Call x0190("OLMailItem.SaveSentMessageFolder (after)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
+                            Call LogValue("OLMailItem.SaveSentMessageFolder (after)", olOutlookMailItem.SaveSentMessageFolder.FolderPath)
                         Catch ex As Exception
                             Flow &= "O"
                         End Try
                     End If
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "SaveSentMessageFolder Set (" & Flow & ")")
+                Call LogError(ex.Message, "SaveSentMessageFolder Set (" & Flow & ")")
             End Try
         End Set
     End Property
@@ -2618,12 +2618,12 @@ Public Class M2F_Mail
         Set(value As Outlook.MAPIFolder)
             Try
                 If value Is Nothing Then
-                    x0190("ItemDefaultSaveSentMessageFolder [SET]", "Nothing")
+                    LogValue("ItemDefaultSaveSentMessageFolder [SET]", "Nothing")
                 Else
-                    x0190("ItemDefaultSaveSentMessageFolder [SET]", value.FolderPath)
+                    LogValue("ItemDefaultSaveSentMessageFolder [SET]", value.FolderPath)
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "ItemDefaultSaveSentMessageFolder [SET]")
+                Call LogError(ex.Message, "ItemDefaultSaveSentMessageFolder [SET]")
             End Try
             m_DefaultSaveSentMessageFolder = value
         End Set
@@ -2650,7 +2650,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call x0187(ex.Message, "MyTo")
+                Call LogError(ex.Message, "MyTo")
                 Return ""
             End Try
         End Get
@@ -2673,7 +2673,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call x0187(ex.Message, "MyCC")
+                Call LogError(ex.Message, "MyCC")
                 Return ""
             End Try
         End Get
@@ -2696,7 +2696,7 @@ Public Class M2F_Mail
 
                 Return ""
             Catch ex As Exception
-                Call x0187(ex.Message, "MyBCC")
+                Call LogError(ex.Message, "MyBCC")
                 Return ""
             End Try
         End Get
@@ -2888,7 +2888,7 @@ Public Class M2F_Mail
             End If
 
         Catch ex As Exception
-            Call x0187(ex.Message, "PrintOLMail")
+            Call LogError(ex.Message, "PrintOLMail")
             Return False
         End Try
     End Function
@@ -2969,7 +2969,7 @@ Public Class M2F_Mail
                     Return ""
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "M2F_Mail.OutlookSubject")
+                Call LogError(ex.Message, "M2F_Mail.OutlookSubject")
                 Return ""
             End Try
         End Get
@@ -3013,7 +3013,7 @@ Public Class M2F_Mail
             Return True
 
         Catch ex As Exception
-            Call x0187(ex.Message, "IsRead")
+            Call LogError(ex.Message, "IsRead")
             Return False
         End Try
     End Function
@@ -3048,7 +3048,7 @@ Public Class M2F_Mail
                 m_RDOItem.Delete()
             End If
         Catch ex As Exception
-            Call x0187(ex.Message, "Delete")
+            Call LogError(ex.Message, "Delete")
         End Try
     End Sub
 
@@ -3082,7 +3082,7 @@ Public Class M2F_Mail
             Flow &= "e"
 
         Catch ex As Exception
-            Call x0187(ex.Message, "M2F_Mail.KillAllObjects (" & Flow & ")")
+            Call LogError(ex.Message, "M2F_Mail.KillAllObjects (" & Flow & ")")
         End Try
     End Sub
 
@@ -3107,13 +3107,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookMailItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.MailItem)
                     Else
-                        Call x0189("TRYCAST! (Mail object in x0383)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Mail object in x0383)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMailItem = TryCast(m_RDOItem, Outlook.MailItem)
                     End If
                     Return olOutlookMailItem
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "Property M2F_Mail>x0383")
+                Call LogError(ex.Message, "Property M2F_Mail>x0383")
                 Return Nothing
             End Try
         End Get
@@ -3134,13 +3134,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookReportItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.ReportItem)
                     Else
-                        Call x0189("TRYCAST! (Report object in OLReport)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Report object in OLReport)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookReportItem = TryCast(m_RDOItem, Outlook.ReportItem)
                     End If
                     Return olOutlookReportItem
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "Property M2F_Mail>OLReport")
+                Call LogError(ex.Message, "Property M2F_Mail>OLReport")
                 Return Nothing
             End Try
         End Get
@@ -3157,13 +3157,13 @@ Public Class M2F_Mail
                         m_RDOItem_StoreID = Get_RDOMail_StoreID()
                         olOutlookMeetingItem = CType(FolderManipulation.getMAPI().GetItemFromID(m_RDOItem_EntryID, m_RDOItem_StoreID), Outlook.MeetingItem)
                     Else
-                        Call x0189("TRYCAST! (Meeting object in OLMeeting)", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("TRYCAST! (Meeting object in OLMeeting)", CLogger.LogCommandType.StandardLog_Command)
                         olOutlookMeetingItem = TryCast(m_RDOItem, Outlook.MeetingItem)
                     End If
                     Return olOutlookMeetingItem
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "Property M2F_Mail>OLMeeting")
+                Call LogError(ex.Message, "Property M2F_Mail>OLMeeting")
                 Return Nothing
             End Try
         End Get
@@ -3204,23 +3204,23 @@ Public Class M2F_Mail
     'Don't perform adaptatons to this function as it is in use in the migration
     Friend Function SenderDomainKnown() As Boolean
         Try
-            x0188("SenderDomainKnown", True)
+            LogMethod("SenderDomainKnown", True)
             Dim SenderAddress As String = ""
             If m_RDOItem.Sender IsNot Nothing Then
                 SenderAddress = m_RDOItem.Sender.Address
             End If
-            x0190("SenderAddress", SenderAddress)
+            LogValue("SenderAddress", SenderAddress)
 
             ' Any sender address containing "/o" or "/cn=" in any case counts as internal, before
             ' any domain check. A missing m_RDOItem ends in the Catch with False.
             If SenderAddress.ToLower.Contains("/o") Or SenderAddress.ToLower.Contains("/cn=") Then
-                x0189("Sender has company exchange address so this is an internal mail", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Sender has company exchange address so this is an internal mail", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             End If
 
             Dim AddressDomain As String = StringManipulations.GetFromWhereRev(SenderAddress, "@", True)
-            x0190("AddressDomain", AddressDomain)
-            x0190("GetBedrijfsExtensie", M2FLib.GetBedrijfsExtensie())
+            LogValue("AddressDomain", AddressDomain)
+            LogValue("GetBedrijfsExtensie", M2FLib.GetBedrijfsExtensie())
             ' With no own domains configured, every sender counts as unknown. The list is
             ' ";"-separated, empty entries are skipped, and the match ignores case.
             If M2FLib.GetBedrijfsExtensie() = "" Then
@@ -3228,15 +3228,15 @@ Public Class M2F_Mail
                 Exit Function
             Else
                 Dim OwnDomains() As String = Split(M2FLib.GetBedrijfsExtensie(), ";")
-                x0189("After OwnDomains", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("After OwnDomains", CLogger.LogCommandType.StandardLog_Command)
                 SenderDomainKnown = InSArray(AddressDomain, OwnDomains)
             End If
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             Return False
         Finally
-            x0188("SenderDomainKnown", False)
+            LogMethod("SenderDomainKnown", False)
 
         End Try
     End Function
@@ -3290,29 +3290,29 @@ Public Class M2F_Mail
                 Flow &= "d"
                 If UserPropsModule.existsReference(Me) Then
 
-                    x0190("existsReference", "True")
+                    LogValue("existsReference", "True")
 
                     If UserPropsModule.IsEmptyReference(Me) Or MakeNewRef Then
                         Flow &= "e"
                         UserPropsModule.DeleteReference(Me)
-                        x0189("Delete Ref en Add Ref", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("Delete Ref en Add Ref", CLogger.LogCommandType.StandardLog_Command)
                         Return UserPropsModule.addReference(Me, NewRefString)
                     End If
                     Flow &= "f"
 
-                    x0189("Get Ref", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Get Ref", CLogger.LogCommandType.StandardLog_Command)
                     Return UserPropsModule.getReference(Me)
 
                 Else
 
-                    x0190("existsReference", "False")
-                    x0189("Add Ref", CLogger.LogCommandType.StandardLog_Command)
+                    LogValue("existsReference", "False")
+                    LogMessage("Add Ref", CLogger.LogCommandType.StandardLog_Command)
                     Return UserPropsModule.addReference(Me, NewRefString)
 
                 End If
 
             Catch ex As Exception
-                Call x0187(ex.Message, "Reference (" & Flow & ")")
+                Call LogError(ex.Message, "Reference (" & Flow & ")")
                 Return EmptyReference()
             End Try
         End Get
@@ -3354,7 +3354,7 @@ Public Class M2F_Mail
             Return UserPropsModule.addID(Me, -1)
 
         Catch ex As Exception
-            Call x0187(ex.Message, "MakeArchiveID [M2F_Mail]")
+            Call LogError(ex.Message, "MakeArchiveID [M2F_Mail]")
             Return NoID
         End Try
     End Function
@@ -3367,7 +3367,7 @@ Public Class M2F_Mail
     Friend Function Move(ByRef DestFldr As Outlook.MAPIFolder) As Object
         Dim Flow As String = "a"
         Try
-            x0188("Move", True)
+            LogMethod("Move", True)
 
             Flow &= "b"
             Select Case m_CurrentObjectType
@@ -3397,10 +3397,10 @@ Public Class M2F_Mail
             Return Nothing
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             Return Nothing
         Finally
-            x0188("Move (" & Flow & ")", False)
+            LogMethod("Move (" & Flow & ")", False)
 
         End Try
     End Function
@@ -3414,10 +3414,10 @@ Public Class M2F_Mail
         Dim Flow As String = "a"
 
         Try
-            x0188("SaveAs", True)
+            LogMethod("SaveAs", True)
             If m_CurrentObjectType = ObjectType.Unknown Then
                 Flow &= "b"
-                Call x0189("m_CurrentObjectType Unknown! ([err]?)", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("m_CurrentObjectType Unknown! ([err]?)", CLogger.LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
 
@@ -3434,7 +3434,7 @@ Public Class M2F_Mail
                     Flow &= "e"
                     m_SaveAsType = Redemption.rdoSaveAsType.olMSGUnicode
                 End If
-                Call x0189("SaveAsType = " & m_SaveAsType.ToString & " (" & (CInt(m_SaveAsType) * 1).ToString & ")", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("SaveAsType = " & m_SaveAsType.ToString & " (" & (CInt(m_SaveAsType) * 1).ToString & ")", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             FullName = PublicValues.ApplyAllowedChars(FullName)
@@ -3445,10 +3445,10 @@ Public Class M2F_Mail
                 ' Read-only removal is tried three ways in turn. The file is deleted only once it
                 ' is no longer read-only.
                 Dim isReadOnlyFSO As Boolean = FileSystemManipulation.isReadOnly(FullName)
-                x0190("isReadOnlyFSO (1)", isReadOnlyFSO.ToString)
+                LogValue("isReadOnlyFSO (1)", isReadOnlyFSO.ToString)
                 If isReadOnlyFSO Then
                     Flow &= "h"
-                    Call x0189("Remove ReadOnly attribute...", CLogger.LogCommandType.StandardLog_Command)
+                    Call LogMessage("Remove ReadOnly attribute...", CLogger.LogCommandType.StandardLog_Command)
                     Dim ReadOnlyCleared As Boolean = FileSystemManipulation.ClearReadOnlyNew(FullName)
                     If Not ReadOnlyCleared Then
                         ReadOnlyCleared = FileSystemManipulation.ClearReadOnlyFSO(FullName)
@@ -3456,18 +3456,18 @@ Public Class M2F_Mail
 
                     If Not ReadOnlyCleared Then
                         Flow &= "i"
-                        Call x0189("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
+                        Call LogMessage("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
 
                         If Not FileSystemManipulation.x0154(FullName) Then
                             Flow &= "j"
-                            Call x0189("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
                         End If
 
                     End If
 
                     isReadOnlyFSO = FileSystemManipulation.isReadOnly(FullName)
                     Flow &= "k"
-                    x0190("isReadOnlyFSO (2)", isReadOnlyFSO.ToString)
+                    LogValue("isReadOnlyFSO (2)", isReadOnlyFSO.ToString)
                 End If
 
                 If Not isReadOnlyFSO Then
@@ -3488,7 +3488,7 @@ Public Class M2F_Mail
 
             If System.IO.File.Exists(FullName) Then
                 Flow &= "q"
-                Call x0187("File not removed (" & FullName & ")", "")
+                Call LogError("File not removed (" & FullName & ")", "")
 
             Else
                 If Not m_RDOItem Is Nothing Then
@@ -3519,9 +3519,9 @@ Public Class M2F_Mail
             End If
 
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
         Finally
-            x0188("SaveAs (" & Flow & ")", False)
+            LogMethod("SaveAs (" & Flow & ")", False)
         End Try
     End Sub
 
@@ -3551,7 +3551,7 @@ Public Class M2F_Mail
                 Return False
 
             Catch ex As Exception
-                Call x0187(ex.Message, "Saved [M2F_Mail]")
+                Call LogError(ex.Message, "Saved [M2F_Mail]")
                 Return False
             End Try
         End Get
@@ -3597,7 +3597,7 @@ Public Class M2F_Mail
 
                 Return m_HTMLBody
             Catch ex As Exception
-                Call x0187(ex.Message, "HTMLBody [GET]")
+                Call LogError(ex.Message, "HTMLBody [GET]")
                 Return ""
             End Try
         End Get
@@ -3614,7 +3614,7 @@ Public Class M2F_Mail
                     m_RDOItem.HTMLBody = m_HTMLBody
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "HTMLBody [SET]")
+                Call LogError(ex.Message, "HTMLBody [SET]")
             End Try
         End Set
     End Property
@@ -3652,7 +3652,7 @@ Public Class M2F_Mail
                     End If
                 End If
             Catch ex As Exception
-                Call x0187(ex.Message, "Body [GET]")
+                Call LogError(ex.Message, "Body [GET]")
                 m_Body = ""
             End Try
             Return m_Body
@@ -3680,7 +3680,7 @@ Public Class M2F_Mail
                 End If
                 Return False
             Catch ex As Exception
-                Call x0187(ex.Message, "Property IsExchange")
+                Call LogError(ex.Message, "Property IsExchange")
                 Return False
             End Try
         End Get
@@ -3694,13 +3694,13 @@ Public Class M2F_Mail
         Try
             If DontSaveMail Then
                 If m_AccountType = AccountType.ExchangeNoncached Then
-                    x0189(">>Exchange > [IsEXMail or IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage(">>Exchange > [IsEXMail or IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
 
                 ElseIf m_IsMsgFile Then
-                    x0189("[IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[IsMsgFile, not saved!]", CLogger.LogCommandType.StandardLog_Command)
 
                 Else
-                    x0189("[not saved!]", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("[not saved!]", CLogger.LogCommandType.StandardLog_Command)
                 End If
                 Return True
             End If
@@ -3731,7 +3731,7 @@ Public Class M2F_Mail
 
             Return True
         Catch ex As Exception
-            Call x0187(ex.Message, "x0590 [M2F_Mail]")
+            Call LogError(ex.Message, "x0590 [M2F_Mail]")
             Return False
         End Try
     End Function
@@ -3839,7 +3839,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call x0187(ex.Message, "FillProps (" & Flow & ")")
+            Call LogError(ex.Message, "FillProps (" & Flow & ")")
         End Try
     End Sub
 
@@ -3883,7 +3883,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call x0187(ex.Message, "FillAttachments")
+            Call LogError(ex.Message, "FillAttachments")
         End Try
     End Sub
 
@@ -3894,7 +3894,7 @@ Public Class M2F_Mail
         Try
             Return CStr(m_RDOItem.EntryID)
         Catch ex As Exception
-            Call x0187(ex.Message, "Get_RDOMail_EntryID")
+            Call LogError(ex.Message, "Get_RDOMail_EntryID")
             Return ""
         End Try
     End Function
@@ -3911,7 +3911,7 @@ Public Class M2F_Mail
             End With
 
         Catch ex As Exception
-            Call x0187(ex.Message, "Get_RDOMail_StoreID")
+            Call LogError(ex.Message, "Get_RDOMail_StoreID")
             Return ""
         End Try
     End Function
@@ -3930,7 +3930,7 @@ Public Class M2F_Mail
 
                 Return m_RDOItem.Store.EntryID
             Catch ex As Exception
-                Call x0187(ex.Message, "Property R_StoreID")
+                Call LogError(ex.Message, "Property R_StoreID")
                 Return ""
             End Try
         End Get
@@ -3942,7 +3942,7 @@ Public Class M2F_Mail
 
                 Return m_RDOItem.Parent.EntryID
             Catch ex As Exception
-                Call x0187(ex.Message, "Property R_FolderID")
+                Call LogError(ex.Message, "Property R_FolderID")
                 Return ""
             End Try
         End Get
@@ -3970,7 +3970,7 @@ Public Class M2F_Mail
                 End If
                 Return m_RDOItem.Parent.FolderPath
             Catch ex As Exception
-                Call x0187(ex.Message, "Property R_FolderPath")
+                Call LogError(ex.Message, "Property R_FolderPath")
                 Return ""
             End Try
         End Get
@@ -3981,7 +3981,7 @@ Public Class M2F_Mail
             Try
                 Return m_RDOItem.Parent.Name
             Catch ex As Exception
-                Call x0187(ex.Message, "Property R_FolderName")
+                Call LogError(ex.Message, "Property R_FolderName")
                 Return ""
             End Try
         End Get
@@ -3992,7 +3992,7 @@ Public Class M2F_Mail
             Try
                 Return m_RDOItem.EntryID
             Catch ex As Exception
-                Call x0187(ex.Message, "Property R_EntryID")
+                Call LogError(ex.Message, "Property R_EntryID")
                 Return ""
             End Try
         End Get
@@ -4014,21 +4014,21 @@ Public Class M2F_Mail
     Friend Sub RemoveTempStoreMail()
         Try
             If PublicValues.pM2FDefaultStoreID = "" Then
-                Call x0187("Cannot remove emails permanently because StoreID of M2FTempStorage store in unknown", "DoRemove")
+                Call LogError("Cannot remove emails permanently because StoreID of M2FTempStorage store in unknown", "DoRemove")
                 Exit Sub
             Else
                 Try
                     If m_RDOItem.Store.EntryID <> PublicValues.pM2FDefaultStoreID Then
-                        Call x0187("NOT REMOVING MAIL BECAUSE MAIL.StoreID = " & m_RDOItem.Store.EntryID.GetHashCode.ToString, "RemoveTempStoreMail")
+                        Call LogError("NOT REMOVING MAIL BECAUSE MAIL.StoreID = " & m_RDOItem.Store.EntryID.GetHashCode.ToString, "RemoveTempStoreMail")
                         Exit Sub
                     End If
 
                 Catch ex As Exception
-                    Call x0187(ex.Message, "RemoveTempStoreMail 1")
+                    Call LogError(ex.Message, "RemoveTempStoreMail 1")
                 End Try
             End If
         Catch ex As Exception
-            Call x0187(ex.Message, "RemoveTempStoreMail 2")
+            Call LogError(ex.Message, "RemoveTempStoreMail 2")
         End Try
     End Sub
 
@@ -4060,7 +4060,7 @@ Public Class M2F_Mail
 
             Return MBody = MLatestBody
         Catch ex As Exception
-            Call x0187(ex.Message, "SameBody")
+            Call LogError(ex.Message, "SameBody")
             Return False
         End Try
     End Function
@@ -4087,7 +4087,7 @@ Public Class M2F_Mail
             End If
             Return AddressIn
         Catch ex As Exception
-            Call x0187(ex.Message, "PossibleExchange")
+            Call LogError(ex.Message, "PossibleExchange")
             Return AddressIn
         End Try
     End Function
@@ -4162,17 +4162,17 @@ Public Class M2F_Mail
             Dim rNames As String = CStr(olOutlookMailItem.ItemProperties(cName).Value)
 
             If rNames <> "" Then
-                x0190(cName & " recipient", rNames)
-                x0189("Resolve before", CLogger.LogCommandType.StandardLog_Command)
+                LogValue(cName & " recipient", rNames)
+                LogMessage("Resolve before", CLogger.LogCommandType.StandardLog_Command)
                 For Each MyRecipient As String In rNames.Split(";")
                     MyRecipient = MyRecipient.Trim
                     olOutlookMailItem.Recipients.Item(MyRecipient).Resolve()
                 Next
-                x0189("Resolve after", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Resolve after", CLogger.LogCommandType.StandardLog_Command)
 
             End If
         Catch ex As Exception
-            Call x0187(ex.Message, "Resolving " & cName & " recipient")
+            Call LogError(ex.Message, "Resolving " & cName & " recipient")
         End Try
     End Sub
 

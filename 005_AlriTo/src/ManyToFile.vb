@@ -33,7 +33,7 @@ Module ManyToFile
                     )
         Dim sa As String
         Try
-            x0188("SaveMAPIFolder", True)
+            LogMethod("SaveMAPIFolder", True)
             x0653 = True
             sa = "\"
             If TargetDirectory.StartsWith("https") Then sa = "/"
@@ -46,10 +46,10 @@ Module ManyToFile
                 End If
             End If
 
-            x0190("PickedFolder Is Nothing", PickedFolder Is Nothing)
-            x0190("TargetDirectory", TargetDirectory)
+            LogValue("PickedFolder Is Nothing", PickedFolder Is Nothing)
+            LogValue("TargetDirectory", TargetDirectory)
             If PickedFolder Is Nothing Then Exit Sub
-            x0190("PickedFolder.FolderPath", PickedFolder.FolderPath)
+            LogValue("PickedFolder.FolderPath", PickedFolder.FolderPath)
 
             ResetDBErrors()
 
@@ -84,11 +84,11 @@ Module ManyToFile
                 MsgBox(LanReg.LAN.ResString(54, ILang.ResStringType.RSErrors, Split(vbCrLf & "%&^" & Trim(m_LogFileName) & "%&^" & vbCrLf, "%&^")), MsgBoxStyle.Exclamation, LanReg.LAN.ResString(78, ILang.ResStringType.RSCaptions).Replace("&", ""))
             End If
         Catch ex As System.Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
             ' Cleared in Finally so the flag is reset even when the run throws.
             x0653 = False
-            x0188("SaveMAPIFolder", False)
+            LogMethod("SaveMAPIFolder", False)
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Module ManyToFile
         Dim oOLItem = Nothing
 
         Try
-            x0188("RecursiveSavePSTM2F", True)
+            LogMethod("RecursiveSavePSTM2F", True)
 
             Dim Phase2Succeeded As Boolean = False
             Dim MetaVeilig As mcInterface.FCMeta
@@ -138,15 +138,15 @@ Module ManyToFile
                 LanReg.LAN.ResString(9, ILang.ResStringType.RSCommon, FName) & vbCrLf &
                 LanReg.LAN.ResString(10, ILang.ResStringType.RSCommon, CurrentDirectory))
 
-            x0190("CurrentFolder.Name", FName)
-            x0190("CurrentDirectory", CurrentDirectory)
+            LogValue("CurrentFolder.Name", FName)
+            LogValue("CurrentDirectory", CurrentDirectory)
             Dim CheckFailed As Boolean = False
             Dim OK As Boolean = True
 
             ' Returning False here also ends the caller's loop, so all remaining siblings and
             ' ancestors are skipped.
             If Not CheckPathLen(CurrentDirectory, OK, CheckFailed) Then
-                x0189("x0223 too long: " & CurrentDirectory, CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("x0223 too long: " & CurrentDirectory, CLogger.LogCommandType.StandardLog_Command)
                 AddToManyToFileLog("x0223 too long: " & CurrentDirectory)
                 Return False
             End If
@@ -173,7 +173,7 @@ Module ManyToFile
                     ' Not in subfolder...
                 End If
             End If
-            x0190("SaveThisFolder", SaveThisFolder.ToString())
+            LogValue("SaveThisFolder", SaveThisFolder.ToString())
             ' This only skips the folder's own items. Its subfolders are still walked and tested
             ' one by one, so a folder out of range can have saved children.
             If SaveThisFolder Then
@@ -192,11 +192,11 @@ Module ManyToFile
                         If IsEmail(oOLItem) Or IsReport(oOLItem) Or IsMeetingItem(oOLItem) Then
                             m_InSentItems = ObjectInSentItems(oOLItem)
                             m_InSentItemsDetermined = True
-                            x0190("InSentItems", m_InSentItems.ToString)
+                            LogValue("InSentItems", m_InSentItems.ToString)
                         End If
                         oOLItem = Nothing
                     Catch ex As Exception
-                        x0187(ex.Message, "Determining InSentItems")
+                        LogError(ex.Message, "Determining InSentItems")
                     End Try
                 End If
 
@@ -214,10 +214,10 @@ Module ManyToFile
                     ' short date and time without seconds.
                     Dim restrictCriteria As String = what & "<=""" & t.ToString("g") & """ AND " _
                                                     & what & ">=""" & f.ToString("g") & """"
-                    x0190("restrictCriteria", restrictCriteria)
-                    x0189("temp: before Restrict", CLogger.LogCommandType.StandardLog_Command)
+                    LogValue("restrictCriteria", restrictCriteria)
+                    LogMessage("temp: before Restrict", CLogger.LogCommandType.StandardLog_Command)
                     FilteredItems = FolderItems.Restrict(restrictCriteria)
-                    x0189("temp: after Restrict", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("temp: after Restrict", CLogger.LogCommandType.StandardLog_Command)
                 End If
 
                 LoopItem = 1
@@ -226,7 +226,7 @@ Module ManyToFile
                     Try
                         If VeelToFileInterrupted Then Exit Do
 
-                        x0189("Item(" & LoopItem.ToString & ")", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("Item(" & LoopItem.ToString & ")", CLogger.LogCommandType.StandardLog_Command)
                         sItem = oOLItem.Subject
 
                         If oOLItem Is Nothing Then
@@ -236,7 +236,7 @@ Module ManyToFile
                             ' Save is called on the item itself. Any error from it counts as
                             ' missing permission, and the item is logged and skipped.
                             If Not CanBeSaved(oOLItem, FName) Then
-                                x0189("No permission to save EMail in Outlook!! Added to logfile.", CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("No permission to save EMail in Outlook!! Added to logfile.", CLogger.LogCommandType.StandardLog_Command)
                                 AddToManyToFileLog("No permission to save EMail in Outlook!! '" & sItem & "'")
                                 Fail = True
                             Else
@@ -259,9 +259,9 @@ Module ManyToFile
                                             x0657 = True
                                         End If
                                     End If
-                                    x0190("Phase2Result", Phase2Succeeded.ToString)
+                                    LogValue("Phase2Result", Phase2Succeeded.ToString)
                                 Else
-                                    x0187("EMail.Make mislukt!!")
+                                    LogError("EMail.Make mislukt!!")
                                     Fail = True
                                 End If
                             End If
@@ -299,7 +299,7 @@ Module ManyToFile
                             End If
                         End If
                     Catch ex As Exception
-                        x0187(ex.Message, "(Item " & LoopItem.ToString)
+                        LogError(ex.Message, "(Item " & LoopItem.ToString)
                     Finally
                         oOLItem = Nothing
                     End Try
@@ -312,7 +312,7 @@ Module ManyToFile
             ' SaveMAPIFolder ignores this result, so False here does not signal an error.
             If Not pIncludeSubdirs Then Return False
 
-            x0190("VeelToFileInterrupted", VeelToFileInterrupted)
+            LogValue("VeelToFileInterrupted", VeelToFileInterrupted)
             Dim lOLFldrs As New List(Of Outlook.MAPIFolder)
             If VeelToFileInterrupted = False Then
                 ' now, next level...
@@ -333,7 +333,7 @@ Module ManyToFile
                             SubDir = GoodPath(SubDir, True) & FilterFileASCII(SubFolder.Name).Trim
 
                             '  ... kill illegal characters...
-                            x0190("NextDirectory", SubDir)
+                            LogValue("NextDirectory", SubDir)
                             Try
                                 Dim CheckLen As Boolean = True
                                 CheckFailed = False
@@ -341,12 +341,12 @@ Module ManyToFile
                                 ' long here skips only this subfolder and its subtree. Its
                                 ' siblings continue.
                                 If Not CheckPathLen(SubDir, CheckLen, CheckFailed) Then
-                                    x0189("(Not CheckPathLen), continuing to next dir...", CLogger.LogCommandType.StandardLog_Command)
+                                    LogMessage("(Not CheckPathLen), continuing to next dir...", CLogger.LogCommandType.StandardLog_Command)
                                     Continue For
                                 End If
 
                             Catch ex As Exception
-                                x0187(ex.Message, "CheckPathLen error. Continuing to next dir...")
+                                LogError(ex.Message, "CheckPathLen error. Continuing to next dir...")
                                 Continue For
                             End Try
                         End If
@@ -364,7 +364,7 @@ Module ManyToFile
                 Return False
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
         Finally
             If Not oOLItem Is Nothing Then
@@ -372,7 +372,7 @@ Module ManyToFile
             End If
             oEmail2F = Nothing
 
-            x0188("RecursiveSavePSTM2F", False)
+            LogMethod("RecursiveSavePSTM2F", False)
         End Try
     End Function
 
@@ -442,7 +442,7 @@ L0:
             Return Format(Now, "yyyyHHmm")
 
         Catch ex As Exception
-            x0187(ex.Message, "GetFormattedDate")
+            LogError(ex.Message, "GetFormattedDate")
             Return Format(Now, "yyyyHHmm")
         End Try
     End Function
@@ -481,7 +481,7 @@ L0:
             End Try
             Return Format(Now, "yyyyHHmm")
         Catch ex As Exception
-            x0187(ex.Message, "GetFormattedDate")
+            LogError(ex.Message, "GetFormattedDate")
             Return Format(Now, "yyyyHHmm")
         End Try
 
@@ -490,9 +490,9 @@ L0:
     Private Sub LogPSTVanMail(ByRef EMail As M2F_Mail)
         Try
             Dim PSTVanMail As String = EMail.R_FolderPath
-            x0190("EMail.OutlookItemObject.parent.FolderPath", PSTVanMail)
+            LogValue("EMail.OutlookItemObject.parent.FolderPath", PSTVanMail)
         Catch ex As Exception
-            x0187(ex.Message, "LogPSTVanMail")
+            LogError(ex.Message, "LogPSTVanMail")
         End Try
     End Sub
 
@@ -527,7 +527,7 @@ L0:
                 m_ErrorLogManyToF = Nothing
             End If
             m_Overslaan = True
-            x0187(ex.Message, "AddToManyToFileLog")
+            LogError(ex.Message, "AddToManyToFileLog")
             Return ""
         End Try
     End Function
@@ -582,7 +582,7 @@ L99:
             Return True
         Catch ex As Exception
             ' An error excludes the item.
-            x0187(ex.Message, "CheckDate")
+            LogError(ex.Message, "CheckDate")
             Return False
         End Try
 
@@ -599,7 +599,7 @@ L99:
         Try
             Dim Result As Boolean = False
 
-            x0190("ObjectInSentItems > x0426.parent.EntryID", OLItem.parent.EntryID)
+            LogValue("ObjectInSentItems > x0426.parent.EntryID", OLItem.parent.EntryID)
             flow = "a"
 
             If OLItem.parent Is GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail) Then
@@ -634,13 +634,13 @@ L99:
                 flow = flow & "i"
             End If
 
-            x0190("ObjectInSentItems", x0628(Result))
+            LogValue("ObjectInSentItems", x0628(Result))
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "ObjectInSentItems")
+            LogError(ex.Message, "ObjectInSentItems")
             Return False
         Finally
-            x0190("ObjectInSentItems > Flow", flow)
+            LogValue("ObjectInSentItems > Flow", flow)
         End Try
     End Function
 

@@ -289,7 +289,7 @@ Friend Module MenuBarMgr
             End If
             M2FMenCaption = S
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "M2FMenCaption")
+            PublicValues.LogError(ex.Message, "M2FMenCaption")
             M2FMenCaption = M2FMenDefaultCaption
         End Try
     End Function

@@ -24,7 +24,7 @@ Module Options
         Dim KKey As String = "a"
 
         Try
-            PublicValues.x0188("SaveOptions", True)
+            PublicValues.LogMethod("SaveOptions", True)
             oldConfig_Key = REG().ConfigKey
             newConfig_Key = DisplayString2ConfigKey(CbSaveScreenListIndex)
             REG().ConfigKey = newConfig_Key
@@ -33,7 +33,7 @@ Module Options
             REG().ConfigKeyChanged = StrComp(newConfig_Key, oldConfig_Key, CompareMethod.Text) <> 0
             Dim Test = REG().ConfigKeyChanged
 
-            PublicValues.x0190("CbActionOnSendListIndex", CbActionOnSendListIndex.ToString)
+            PublicValues.LogValue("CbActionOnSendListIndex", CbActionOnSendListIndex.ToString)
             ' CBool(1 - index) makes index 0 True and index 1 False. Any other index, such as 2
             ' giving -1, is also True.
             REG().ActionOnSend = CBool(1 - CbActionOnSendListIndex)
@@ -51,7 +51,7 @@ Module Options
                 KKey = KKey & "f"
                 REG().Behouden = REG().BehoudenValueDefault
             End If
-            PublicValues.x0190("REG.Behouden", REG().Behouden.ToString)
+            PublicValues.LogValue("REG.Behouden", REG().Behouden.ToString)
 
             REG().InitialSelection = CbInitialSelectionListIndex.ToString
 
@@ -96,7 +96,7 @@ Module Options
                 KKey = KKey & "n"
                 REG().AttachmentsOpslaan = REG().AttachmentsOpslaanValueDefault
             End If
-            PublicValues.x0190("REG.AttachmentsOpslaan", REG().AttachmentsOpslaan.ToString)
+            PublicValues.LogValue("REG.AttachmentsOpslaan", REG().AttachmentsOpslaan.ToString)
 
             REG().HernoemAttachments = CBool(1 - CbRenameAttachmentsListIndex)
 
@@ -149,10 +149,10 @@ Module Options
             ' <message>".
             SaveOptions = ""
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             SaveOptions = Key & ex.HResult & Key5 & ex.Message
         Finally
-            PublicValues.x0188("SaveOptions (" & KKey & ")", False)
+            PublicValues.LogMethod("SaveOptions (" & KKey & ")", False)
         End Try
 
     End Function
@@ -168,8 +168,8 @@ Module Options
         Dim Behouden As String = REG().Behouden
 
         Try
-            PublicValues.x0189(KeyA, CLogger.LogCommandType.StandardLog_Command)
-            PublicValues.x0190("REG.Behouden", Behouden)
+            PublicValues.LogMessage(KeyA, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogValue("REG.Behouden", Behouden)
 
             If REGFixed Then
                 Exit Sub
@@ -199,7 +199,7 @@ Module Options
             End If
             REGFixed = True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "FixSpecificRegValues")
+            PublicValues.LogError(ex.Message, "FixSpecificRegValues")
         End Try
 
     End Sub

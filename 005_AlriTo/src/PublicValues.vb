@@ -20,8 +20,8 @@ Module PublicValues
     Public x0665 As Boolean 'DebugDDE for DB-problems
     Public x0666 As Boolean 'RecalcTimes; True to see counters and timers
     Public Const x0667 As Boolean = True
-    Public x0668 As CLogger
-    Friend x0669 As Boolean = False
+    Public Logger As CLogger
+    Friend LogMuted As Boolean = False
 
     Private m_MCI As mcInterface                'Als MasterClass wordt dit de mci()-object
     Private m_OLHandles As HwndPool = Nothing   'lijst met gesloten Outlook-handles, enkel voor retrieval in class M2FForm
@@ -249,7 +249,7 @@ Module PublicValues
         Unregister_Object(x0357)
         ' Logs the literal "Nothing" under the object's name, to record that the object was
         ' released.
-        x0190(ObjName, "Nothing")
+        LogValue(ObjName, "Nothing")
     End Sub
 
     Public Function UseSimpleSave() As Boolean
@@ -280,53 +280,53 @@ Module PublicValues
         x0665 = False
     End Sub
 
-    Public Sub x0182()       'Creates x0668-object, enables Logging
-        Dim sMessage As String = "" 'Trace the x0182 message to x0668 after the behaviour is established
+    Public Sub StartLogging()       'Creates Logger-object, enables Logging
+        Dim sMessage As String = "" 'Trace the StartLogging message to Logger after the behaviour is established
         Try
             ' Creates the logger only once per session. A logger that reports a creation error is
             ' replaced by exactly one more attempt.
-            If x0668 IsNot Nothing Then Exit Sub
-            x0668 = New CLogger
-            If CBool(x0668.CreationError) Then
-                x0668 = Nothing
-                x0668 = New CLogger
+            If Logger IsNot Nothing Then Exit Sub
+            Logger = New CLogger
+            If CBool(Logger.CreationError) Then
+                Logger = Nothing
+                Logger = New CLogger
             End If
             sMessage = "MailToFile Version " & CurrentAppVersion() & " " & M2FLanguage(True).ToUpper & " " & x0768 & "-bit - " & M2FLicenseString()
             sMessage &= " - Windows " & WindowsVersion().ToString() & " (" & M2FLib.GetOSVersion() & ")"
             sMessage &= " " & x0198(False, True, True)
             sMessage &= " - Outlook " & x0203(False, True, True) & " " & OutlookLanguageID(True)
-            x0189(sMessage)
-            x0189("x0668 switched on!")
-            If x0668.Flushing Then
-                x0189("Flushing switched on")
+            LogMessage(sMessage)
+            LogMessage("Logger switched on!")
+            If Logger.Flushing Then
+                LogMessage("Flushing switched on")
             Else
-                x0189("Flushing switched off")
+                LogMessage("Flushing switched off")
             End If
-            x0189("The location of log files is: " & MailToFilePad.GetLogDir)
+            LogMessage("The location of log files is: " & MailToFilePad.GetLogDir)
 
         Catch ex As Exception
-            x0187(ex.Message, "x0182")
+            LogError(ex.Message, "StartLogging")
             ' The error is added to whatever part of the startup message was built, and logged
-            ' through x0189. x0189 is a no-op if the logger itself could not be created.
+            ' through LogMessage. LogMessage is a no-op if the logger itself could not be created.
             sMessage &= vbNewLine & " - [Error] " & ex.Message
-            x0189(sMessage)
+            LogMessage(sMessage)
         End Try
     End Sub
 
-    Public Sub x0186(Optional Waar As String = "x0276") 'wordt aangeroepen bij x0276
+    Public Sub StopLogging(Optional Waar As String = "x0276") 'wordt aangeroepen bij x0276
         Try
-            ' Logs before closing, because x0189 does nothing once x0668 is Nothing.
-            x0189("Closing logfile, this time inside " & Waar)
-            If x0668 IsNot Nothing Then x0668.Close()
-            x0668 = Nothing
+            ' Logs before closing, because LogMessage does nothing once Logger is Nothing.
+            LogMessage("Closing logfile, this time inside " & Waar)
+            If Logger IsNot Nothing Then Logger.Close()
+            Logger = Nothing
         Catch ex As Exception
         End Try
     End Sub
 
     Public Sub InitRegEnLan()
         Try
-            If LAN() Is Nothing Then x0187("x0488 Is Nothing!", 13)
-            If REG() Is Nothing Then x0187("REG Is Nothing!", 13)
+            If LAN() Is Nothing Then LogError("x0488 Is Nothing!", 13)
+            If REG() Is Nothing Then LogError("REG Is Nothing!", 13)
             CheckDebugMode()
         Catch ex As Exception
         End Try
@@ -339,7 +339,7 @@ Module PublicValues
             If REG() Is Nothing Then Exit Sub
             Dim sTimestamp As String
             If BasicFunctions.x0629(GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckDebugMode", "false")) Then
-                x0189("calling CheckDebugMode...")
+                LogMessage("calling CheckDebugMode...")
                 ' On the first run with CheckDebugMode on, the current DebugMode is only stored.
                 ' On later runs a difference from the stored value shows a message, stores the new
                 ' value and adds a stamp to DebugChanges.
@@ -359,7 +359,7 @@ Module PublicValues
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message, "CheckDebugMode")
+            LogError(ex.Message, "CheckDebugMode")
         End Try
     End Sub
 
@@ -369,7 +369,7 @@ Module PublicValues
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "SaveDebugMode", CStr(REG.DebugMode), RegistryValueKind.String)
             End If
         Catch ex As Exception
-            x0187(ex.Message, "SetCheckDebugMode")
+            LogError(ex.Message, "SetCheckDebugMode")
         End Try
     End Sub
 
@@ -380,7 +380,7 @@ Module PublicValues
             cGetOLVersion = GetOLVersionMainAddin()
             If cGetOLVersion = "" Or FullVersion Then cGetOLVersion = GetOLVersionRegistry(FullVersion)
         Catch ex As Exception
-            x0187(ex.Message, "cGetOLVersion")
+            LogError(ex.Message, "cGetOLVersion")
             cGetOLVersion = "0"
         End Try
     End Function
@@ -391,7 +391,7 @@ Module PublicValues
             ' Catch and gives 0.
             Return cGetOLVersion()
         Catch ex As Exception
-            x0187(ex.Message, "iGetOLVersion")
+            LogError(ex.Message, "iGetOLVersion")
             Return 0
         End Try
     End Function
@@ -403,7 +403,7 @@ Module PublicValues
             If m_WindowsVersion = "" Then m_WindowsVersion = GetWindowsVersion()
             Return m_WindowsVersion
         Catch ex As Exception
-            x0187(ex.Message, "WindowsVersion")
+            LogError(ex.Message, "WindowsVersion")
             m_WindowsVersion = ""
             Return m_WindowsVersion
         End Try
@@ -419,7 +419,7 @@ Module PublicValues
                 Return m_OutlookVersion
             End If
         Catch ex As Exception
-            x0187(ex.Message, "OutlookVersion")
+            LogError(ex.Message, "OutlookVersion")
             m_OutlookVersion = ""
             Return m_OutlookVersion
         End Try
@@ -432,7 +432,7 @@ Module PublicValues
             If m_OLVersionShort = 0 Then m_OLVersionShort = iGetOLVersion()
             Return m_OLVersionShort
         Catch ex As Exception
-            x0187(ex.Message, "x0232")
+            LogError(ex.Message, "x0232")
             m_OLVersionShort = 0
             Return m_OLVersionShort
         End Try
@@ -474,7 +474,7 @@ Module PublicValues
             End If
             Return sD
         Catch ex As Exception
-            x0187(ex.Message, "GetOLVersionRegistry")
+            LogError(ex.Message, "GetOLVersionRegistry")
             Return ""
         End Try
     End Function
@@ -491,7 +491,7 @@ Module PublicValues
             End If
             Return sD
         Catch ex As Exception
-            x0187(ex.Message, "GetOLVersionMainAddin")
+            LogError(ex.Message, "GetOLVersionMainAddin")
             Return ""
         End Try
     End Function
@@ -505,7 +505,7 @@ Module PublicValues
             Return m_OLVersion4Reg
 
         Catch ex As Exception
-            x0187(ex.Message, "GetOLVersion4Reg")
+            LogError(ex.Message, "GetOLVersion4Reg")
             Return ""
         End Try
     End Function
@@ -559,7 +559,7 @@ Module PublicValues
 
             Return sReturn
         Catch ex As Exception
-            x0187(ex.Message, "x0203")
+            LogError(ex.Message, "x0203")
             Return "OL??"
         End Try
     End Function
@@ -594,7 +594,7 @@ Module PublicValues
                 Return COVersion
             End If
         Catch ex As Exception
-            x0187(ex.Message, "x0204")
+            LogError(ex.Message, "x0204")
             Return ""
         End Try
     End Function
@@ -628,7 +628,7 @@ Module PublicValues
                 M2FLanguage = x0723 & GTaal
             End If
         Catch ex As Exception
-            x0187(ex.Message, "M2FLanguage")
+            LogError(ex.Message, "M2FLanguage")
             Return "??"
         End Try
     End Function
@@ -660,7 +660,7 @@ Module PublicValues
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "x0198")
+            LogError(ex.Message, "x0198")
             Return ""
         End Try
     End Function
@@ -709,7 +709,7 @@ Module PublicValues
         If x0748 = False Then Exit Sub
 
         Try
-            x0188("SaveXml", True)
+            LogMethod("SaveXml", True)
 
             Dim iFullName As String = FullName
             If PropsAlreadySet = False Then
@@ -733,26 +733,26 @@ Module PublicValues
             ' Otherwise the folder index is written.
             If x0654 And (Not x0793 Or x0793 And Not Legacy.GZFound(FileName)) Then
                 If AlreadySaved(FullName) Then 'This msg has already been saved
-                    x0189("File already saved, not added to Legacy.xml: " & FullName)
+                    LogMessage("File already saved, not added to Legacy.xml: " & FullName)
                 Else
                     If EF.LegacyRunning() = True Then
                         If EF.SaveAsXmlLegacy() = True Then
                             ' Only the file name is recorded, so a later message with the same
                             ' name in another folder counts as already saved.
                             Call AddToSavedList(FullName)
-                            x0189("SaveXmlLegacy > Saved in memory!")
-                            x0190(FullName, FullName)
+                            LogMessage("SaveXmlLegacy > Saved in memory!")
+                            LogValue(FullName, FullName)
                         End If
                     End If
                     If EF.LastError <> "" Then
-                        x0187("SaveXML > error: " & EF.LastError)
+                        LogError("SaveXML > error: " & EF.LastError)
                     End If
                 End If
             Else
                 Dim sSubDir As String = StringManipulations.RemoveFromWhereRev(FullName, "\", False)
                 Dim sXmlDirName As String = MailToFileXmlDirFullname(sSubDir)
-                x0190("SaveXml > Subdir", sSubDir)
-                x0190("SaveXml > mailtofile.xml.gz", sXmlDirName)
+                LogValue("SaveXml > Subdir", sSubDir)
+                LogValue("SaveXml > mailtofile.xml.gz", sXmlDirName)
 
                 ' Subfolders are written only when no destination name is set and the folder has
                 ' no mailtofiledir.xml.gz yet.
@@ -760,23 +760,23 @@ Module PublicValues
                     ' MailToFileXmlDirFullname returns "" when the folder does not exist, and
                     ' File.Exists("") is False, so WriteSubdirs also runs for a missing folder.
                     If System.IO.File.Exists(sXmlDirName) = False Then
-                        x0189("SaveXml > voor 'EF.WriteSubdirs'")
+                        LogMessage("SaveXml > voor 'EF.WriteSubdirs'")
                         If EF.WriteSubdirs(sSubDir, "") = False Then
-                            x0187(EF.LastError)
+                            LogError(EF.LastError)
                         End If
                     End If
                 End If
 
                 EF.LoadProps(Props, FullName)
                 If EF.SaveFileAsXml("") = False Then
-                    x0187("SaveXml > SaveAsXml: " & EF.LastError)
+                    LogError("SaveXml > SaveAsXml: " & EF.LastError)
                 End If
-                x0189("SaveXml >   na 'EF.SaveAsXml'")
+                LogMessage("SaveXml >   na 'EF.SaveAsXml'")
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("SaveXml", False)
+            LogMethod("SaveXml", False)
         End Try
     End Sub
 
@@ -789,7 +789,7 @@ Module PublicValues
             sPath &= "mailtofileindex.xml.gz"
             Return sPath
         Catch ex As Exception
-            x0187(ex.Message, "MailToFileXmlMailFullname")
+            LogError(ex.Message, "MailToFileXmlMailFullname")
             Return ""
         End Try
     End Function
@@ -801,7 +801,7 @@ Module PublicValues
             sPath &= "mailtofiledir.xml.gz"
             Return sPath
         Catch ex As Exception
-            x0187(ex.Message, "MailToFileXmlDirFullname")
+            LogError(ex.Message, "MailToFileXmlDirFullname")
             Return ""
         End Try
     End Function
@@ -871,11 +871,11 @@ Module PublicValues
 
     Public Function IsOffline() As Boolean
         Try
-            x0190("RDO_S.Offline", FolderManipulation.RDO_S.Offline.ToString)
-            x0190("RDO_S.ExchangeConnectionMode", FolderManipulation.RDO_S.ExchangeConnectionMode.ToString)
+            LogValue("RDO_S.Offline", FolderManipulation.RDO_S.Offline.ToString)
+            LogValue("RDO_S.ExchangeConnectionMode", FolderManipulation.RDO_S.ExchangeConnectionMode.ToString)
             Return FolderManipulation.RDO_S.Offline
         Catch ex As Exception
-            x0187(ex.Message, "IsOffline")
+            LogError(ex.Message, "IsOffline")
             Return False
         End Try
     End Function
@@ -908,18 +908,18 @@ Module PublicValues
 
     Public Function SaveAsXml() As Boolean
         Try
-            x0188("SaveAsXml", True)
+            LogMethod("SaveAsXml", True)
             If INIRegistryLib.M2FRegSetting("SaveXml", False) Then
-                x0190("RegSetting('SaveXml')", True.ToString)
+                LogValue("RegSetting('SaveXml')", True.ToString)
                 Return True
             End If
-            x0190("RegSetting('SaveXml')", False.ToString)
+            LogValue("RegSetting('SaveXml')", False.ToString)
             Return False
         Catch ex As Exception
-            x0187(ex.Message, "SaveAsXml")
+            LogError(ex.Message, "SaveAsXml")
             Return False
         Finally
-            x0188("SaveAsXml", False)
+            LogMethod("SaveAsXml", False)
         End Try
     End Function
 
@@ -930,12 +930,12 @@ Module PublicValues
             ' The default is 500. The value is logged only on the first call in a session.
             Dim iDiff As Integer = GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "TimeDifference", "500")
             If m_Logged = False Then
-                x0190("TimeDifference", iDiff.ToString)
+                LogValue("TimeDifference", iDiff.ToString)
                 m_Logged = True
             End If
             Return iDiff
         Catch ex As Exception
-            x0187(ex.Message, "GetTimeDifference")
+            LogError(ex.Message, "GetTimeDifference")
             Return 0
         End Try
     End Function
@@ -945,10 +945,10 @@ Module PublicValues
             ' With no stopwatch the elapsed time is not "very quick", so False is returned.
             If sw Is Nothing Then Return False
             Dim lElapsed As Integer = sw.Elapsed()
-            x0190("Elapsed", lElapsed.ToString)
+            LogValue("Elapsed", lElapsed.ToString)
             Return lElapsed < timeDiff
         Catch ex As Exception
-            x0187(ex.Message, "VeryQuickly")
+            LogError(ex.Message, "VeryQuickly")
             Return False
         End Try
     End Function
@@ -973,7 +973,7 @@ Module PublicValues
             Return sR
 
         Catch ex As Exception
-            x0187(ex.Message, "OutlookLanguage")
+            LogError(ex.Message, "OutlookLanguage")
             Return ""
         End Try
     End Function
@@ -988,7 +988,7 @@ Module PublicValues
         Catch ex As Exception
             ' If the Office language settings cannot be read, the answer falls back to the
             ' registry-based lookup in OutlookLanguage.
-            x0187(ex.Message, "OutlookLanguageID (now trying old function)")
+            LogError(ex.Message, "OutlookLanguageID (now trying old function)")
             Return OutlookLanguage(True, Brackets)
         End Try
     End Function
@@ -1009,7 +1009,7 @@ Module PublicValues
             End Using
             Return sValueName
         Catch ex As Exception
-            x0187(ex.Message, "ReadUIs")
+            LogError(ex.Message, "ReadUIs")
             Return -1
         End Try
     End Function
@@ -1049,7 +1049,7 @@ Module PublicValues
             End If
             Return sResult
         Catch ex As Exception
-            x0187(ex.Message, "ApplyAllowedChars")
+            LogError(ex.Message, "ApplyAllowedChars")
             Return FullName
         End Try
     End Function
@@ -1085,7 +1085,7 @@ Module PublicValues
         Exit Function
 L0:
         ' On any runtime error the segment is returned unfiltered.
-        x0187("RemoveChars: " & Err.Description, Err.Number)
+        LogError("RemoveChars: " & Err.Description, Err.Number)
         RemoveChars = sInput
     End Function
 
@@ -1094,7 +1094,7 @@ L0:
             If m_InfoScreen Is Nothing Then m_InfoScreen = New clsInfoScreen
             Return m_InfoScreen
         Catch ex As Exception
-            x0187(ex.Message, "SScr")
+            LogError(ex.Message, "SScr")
             Return m_InfoScreen
         End Try
     End Function
@@ -1114,7 +1114,7 @@ L0:
             If m_StatusScreen Is Nothing Then m_StatusScreen = New clsStatusScreen
             Return m_StatusScreen
         Catch ex As Exception
-            x0187(ex.Message, "New clsStatusScreen")
+            LogError(ex.Message, "New clsStatusScreen")
             ' Unlike SScr, this returns Nothing on failure, so callers have to check for it.
             Return Nothing
         End Try
@@ -1162,7 +1162,7 @@ L0:
             DestroyREG()
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "DestroyLanReg")
+            LogError(ex.Message, "DestroyLanReg")
             Return False
         End Try
     End Function
@@ -1172,7 +1172,7 @@ L0:
             If m_EF Is Nothing Then m_EF = New ExternalFunctions
             Return m_EF
         Catch ex As Exception
-            x0187(ex.Message, "EF")
+            LogError(ex.Message, "EF")
             Return Nothing
         End Try
     End Function
@@ -1182,7 +1182,7 @@ L0:
             If m_MCI Is Nothing Then m_MCI = New mcInterface
             Return m_MCI
         Catch ex As Exception
-            x0187(ex.Message, "MCI")
+            LogError(ex.Message, "MCI")
             Return Nothing
         End Try
     End Function
@@ -1192,46 +1192,46 @@ L0:
             ' This only drops the reference. A later MCI call creates a new instance.
             If m_MCI Is Nothing = False Then m_MCI = Nothing
         Catch ex As Exception
-            x0187(ex.Message, "DestroyMCI")
+            LogError(ex.Message, "DestroyMCI")
         End Try
     End Sub
 
     ''' <summary>
-    ''' x0187 to x0190 do nothing while no logger exists or x0669 is True. They swallow their own
+    ''' LogError to LogValue do nothing while no logger exists or LogMuted is True. They swallow their own
     ''' exceptions so that logging never breaks the caller.
     ''' </summary>
-    Public Sub x0187(ErrorMsg As String, Optional FunctionName As String = "")
+    Public Sub LogError(ErrorMsg As String, Optional FunctionName As String = "")
         Try
-            If x0668 Is Nothing Then Exit Sub
-            If x0669 = True Then Exit Sub
-            x0668.ErrorR(ErrorMsg, FunctionName)
+            If Logger Is Nothing Then Exit Sub
+            If LogMuted = True Then Exit Sub
+            Logger.ErrorR(ErrorMsg, FunctionName)
         Catch ex As Exception
         End Try
     End Sub
 
-    Public Sub x0188(ProcName As String, Optional Start As Boolean = True)
+    Public Sub LogMethod(ProcName As String, Optional Start As Boolean = True)
         Try
-            If x0668 Is Nothing Then Exit Sub
-            If x0669 = True Then Exit Sub
-            x0668.MethodTrace(ProcName, Start)
+            If Logger Is Nothing Then Exit Sub
+            If LogMuted = True Then Exit Sub
+            Logger.MethodTrace(ProcName, Start)
         Catch ex As Exception
         End Try
     End Sub
 
-    Public Sub x0189(Message As String, Optional ByRef CommandType As CLogger.LogCommandType = CLogger.LogCommandType.StandardLog_Command)
+    Public Sub LogMessage(Message As String, Optional ByRef CommandType As CLogger.LogCommandType = CLogger.LogCommandType.StandardLog_Command)
         Try
-            If x0668 Is Nothing Then Exit Sub
-            If x0669 = True Then Exit Sub
-            x0668.Log(Message, CommandType)
+            If Logger Is Nothing Then Exit Sub
+            If LogMuted = True Then Exit Sub
+            Logger.Log(Message, CommandType)
         Catch ex As Exception
         End Try
     End Sub
 
-    Public Sub x0190(Variabele As String, Waarde As String)
+    Public Sub LogValue(Variabele As String, Waarde As String)
         Try
-            If x0668 Is Nothing Then Exit Sub
-            If x0669 = True Then Exit Sub
-            x0668.Value(Variabele, Waarde)
+            If Logger Is Nothing Then Exit Sub
+            If LogMuted = True Then Exit Sub
+            Logger.Value(Variabele, Waarde)
         Catch ex As Exception
         End Try
     End Sub
@@ -1244,12 +1244,12 @@ L0:
             ' An empty ID is logged with an empty value. Otherwise only the hash of the ID is
             ' logged, not the ID itself.
             If ID = "" Then
-                x0190("Hashcode of " & IDName, "")
+                LogValue("Hashcode of " & IDName, "")
             Else
-                x0190("Hashcode of " & IDName, "[" & ID.GetHashCode.ToString & "]")
+                LogValue("Hashcode of " & IDName, "[" & ID.GetHashCode.ToString & "]")
             End If
         Catch ex As Exception
-            x0187(ex.Message, "LogHashCode")
+            LogError(ex.Message, "LogHashCode")
         End Try
     End Sub
 
@@ -1267,7 +1267,7 @@ L0:
             Dim bytStr() As Byte = System.Text.Encoding.Unicode.GetBytes(sInput)
             Return System.Text.Encoding.Unicode.GetString(bytStr)
         Catch ex As Exception
-            x0187(ex.Message, "ConvertToUnicode")
+            LogError(ex.Message, "ConvertToUnicode")
             Return sInput 'No change
         End Try
     End Function
@@ -1283,7 +1283,7 @@ L0:
             If m_OLHandles Is Nothing Then m_OLHandles = New HwndPool
             Return m_OLHandles
         Catch ex As Exception
-            x0187(ex.Message, "OLHandles")
+            LogError(ex.Message, "OLHandles")
             Return Nothing
         End Try
     End Function

@@ -17,7 +17,7 @@ Module Registratie
             LanReg.REG.Restore(m_SavedRCode, m_SavedINaam)
             M2FLib.MailToFileLicense(True)
         Catch ex As Exception
-            x0187(ex.Message, "RegRestoreValues")
+            LogError(ex.Message, "RegRestoreValues")
         End Try
     End Sub
 End Module

@@ -87,7 +87,7 @@ Public Class RibbonM2F
             ' Only the inspector button may go on without an active explorer, since it works from
             ' the active inspector and never indexes gObjInOutExpl. Every other control would
             ' index the explorer list with a negative value, so the click is logged and dropped.
-            If activeID < 0 And Not control.Id = "M2F_M2F_Insp" Then x0189("ActiveExplorerID niet gevonden > EXIT", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
+            If activeID < 0 And Not control.Id = "M2F_M2F_Insp" Then LogMessage("ActiveExplorerID niet gevonden > EXIT", CLogger.LogCommandType.StandardLog_Command) : Exit Sub
 
             Select Case control.Id
 
@@ -97,7 +97,7 @@ Public Class RibbonM2F
                 Case "M2F_M2F_Insp"
                     Dim errSTEP As String = "a"
                     Try
-                        x0189("R_Action>InspectorButton_Click START", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("R_Action>InspectorButton_Click START", CLogger.LogCommandType.StandardLog_Command)
 
                         expl = x0747.Application.ActiveInspector()
                         ' The window handle is taken once, before the loop, and every wrapper is
@@ -136,9 +136,9 @@ Public Class RibbonM2F
                         errSTEP &= "k"
                     Catch ex As Exception
                         errSTEP &= "L"
-                        x0187(ex.Message, "R_Action > InspectorButton_Click")
+                        LogError(ex.Message, "R_Action > InspectorButton_Click")
                     Finally
-                        x0189("R_Action>InspectorButton_Click END", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("R_Action>InspectorButton_Click END", CLogger.LogCommandType.StandardLog_Command)
                     End Try
                 Case "M2F_Open", "M2F_Open2"
                     x0747.GetOLActiveIExplorers(False)(activeID).StartFileOpen()
@@ -182,7 +182,7 @@ Public Class RibbonM2F
         Catch ex As Exception
             ' Any failure in a command is logged and then reported to the user with a generic
             ' message, so no exception reaches Outlook.
-            x0187(ex.Message, "R_Action")
+            LogError(ex.Message, "R_Action")
             MsgBox(LanReg.LAN().ResString(206, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Exclamation, "MailToFile")
         End Try
     End Sub
@@ -241,7 +241,7 @@ Public Class RibbonM2F
             End Select
 
         Catch ex As Exception
-            x0187(ex.Message, "R_Label")
+            LogError(ex.Message, "R_Label")
             ' If a label lookup fails, the control shows "<unknown>" instead of going blank.
             ' Separators and unlisted IDs get an empty label.
             R_Label = "<unknown>"
@@ -347,7 +347,7 @@ Public Class RibbonM2F
                     R_Visible = True
             End Select
         Catch ex As Exception
-            x0187(ex.Message, "R_Visible")
+            LogError(ex.Message, "R_Visible")
             R_Visible = True
         End Try
     End Function
@@ -363,7 +363,7 @@ Public Class RibbonM2F
             pRibbonload = True
             R_Enable = True
         Catch ex As Exception
-            x0187(ex.Message, "R_Enable")
+            LogError(ex.Message, "R_Enable")
             pRibbonload = True
             R_Enable = True
         End Try

@@ -24,11 +24,11 @@ Partial Module SaveProcedures
         Dim usesharepoint As Boolean
         Try
             'NOTE: This routine only runs if all IO from tempfile to file has NOT yet taken place!!!
-            PublicValues.x0188("MoveFromTempToDestination", True)
+            PublicValues.LogMethod("MoveFromTempToDestination", True)
             '>>Files to be moved should be registered using Register_Temp_Mail, and it should be checked if they exist before calling this line!!!   (Done in MoveTo_Destination())
             If PublicValues.x0765 = "" Then
                 err = err & "b"
-                PublicValues.x0189("x0765 = <empty>!!", LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("x0765 = <empty>!!", LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
             ' This is the same list the HTML region below edits. If it is Nothing, the attachment
@@ -47,8 +47,8 @@ Partial Module SaveProcedures
 
                 SourcePath = GetFileName(Meta.FCOutput.SourcePath, Meta.FCOutput.FileName)
                 DestinationPath = GetFileName(Meta.FCOutput.DestinationPath, Meta.FCOutput.FileName)
-                PublicValues.x0190("SourceFile", SourcePath)
-                PublicValues.x0190("DestinationFile", DestinationPath)
+                PublicValues.LogValue("SourceFile", SourcePath)
+                PublicValues.LogValue("DestinationFile", DestinationPath)
 
                 Try
                     ''Start doing IO actions
@@ -68,11 +68,11 @@ Partial Module SaveProcedures
                         ' failure is not registered by AddTempMsgToReg.
                         If Not SharepointManager.UploadFileToSP(objClientContext, SourcePath, serverUrl, serverRelativeUrl) Then
                             If PublicValues.pm2fShowLog Then ManyToFile.AddToManyToFileLog("Mail could not be uploaded to Sharepoint: " & Meta.FCOutput.FileName)
-                            PublicValues.x0189("Upload failed", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Upload failed", LogCommandType.StandardLog_Command)
                             ' Answering Cancel clears pSPUploadUserMsg, so later failed uploads
                             ' are only logged until the flag is set again.
                             If PublicValues.pSPUploadUserMsg = True Then
-                                PublicValues.x0189("User message", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("User message", LogCommandType.StandardLog_Command)
                                 If MsgBox(LanReg.LAN().ResString(242, ILang.ResStringType.RSCaptions, Nothing), MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, "MailToFile") = MsgBoxResult.Cancel Then
                                     PublicValues.pSPUploadUserMsg = False
                                 End If
@@ -91,12 +91,12 @@ Partial Module SaveProcedures
                                     If fi.IsReadOnly Then fi.IsReadOnly = False
                                     fi.Delete()
                                 Catch ex As Exception
-                                    PublicValues.x0187(ex.Message, "MoveFromTempToDestination after successful SP upload, trying to delete sourcefile: " & SourcePath)
+                                    PublicValues.LogError(ex.Message, "MoveFromTempToDestination after successful SP upload, trying to delete sourcefile: " & SourcePath)
                                 Finally
                                     fi = Nothing
                                 End Try
                             Else
-                                PublicValues.x0187("Sourcefile Not found: " & SourcePath, "MoveFromTempToDestination after successful SP upload")
+                                PublicValues.LogError("Sourcefile Not found: " & SourcePath, "MoveFromTempToDestination after successful SP upload")
                             End If
                         End If
 
@@ -117,7 +117,7 @@ Partial Module SaveProcedures
                                                 If fi.IsReadOnly Then fi.IsReadOnly = False
                                                 fi.Delete()
                                             Catch ex As Exception
-                                                PublicValues.x0187(ex.Message, "Trying to delete attachment: " & Att.Filename)
+                                                PublicValues.LogError(ex.Message, "Trying to delete attachment: " & Att.Filename)
                                             Finally
                                                 fi = Nothing
                                             End Try
@@ -128,7 +128,7 @@ Partial Module SaveProcedures
                                 End If
                             Next
                             If FailedAttachments > 0 Then
-                                PublicValues.x0187("Failed to upload " & FailedAttachments.ToString() & " attachments", "")
+                                PublicValues.LogError("Failed to upload " & FailedAttachments.ToString() & " attachments", "")
                             End If
                         End If
                     Else
@@ -175,7 +175,7 @@ Partial Module SaveProcedures
                                 File.Delete(DestinationPath)
                             Else
                                 err = err & "I"
-                                PublicValues.x0187("Destination File NOT cleared readonly (" & err & ")", "")
+                                PublicValues.LogError("Destination File NOT cleared readonly (" & err & ")", "")
                                 NotSuccess = False
                             End If
 
@@ -183,8 +183,8 @@ Partial Module SaveProcedures
                             ' below then fails and the copy-with-overwrite fallback takes over.
                             If NotSuccess = False Then
                                 err = err & "j"
-                                PublicValues.x0187("Existing destination file that must be replaced cannot be deleted for some reason! (" & DestinationPath & ")", "")
-                                PublicValues.x0189("  (New msg file still exists on local tmp folder)", LogCommandType.StandardLog_Command)
+                                PublicValues.LogError("Existing destination file that must be replaced cannot be deleted for some reason! (" & DestinationPath & ")", "")
+                                PublicValues.LogMessage("  (New msg file still exists on local tmp folder)", LogCommandType.StandardLog_Command)
                             End If
                         End If
 #End Region
@@ -206,7 +206,7 @@ Partial Module SaveProcedures
                             fi.Refresh()
                         Catch ex As Exception
                             err = err & "M"
-                            PublicValues.x0187(ex.Message, "Moving file to destination using FileInfo")
+                            PublicValues.LogError(ex.Message, "Moving file to destination using FileInfo")
                             NotSuccess = False
                         End Try
                         fi = Nothing
@@ -217,7 +217,7 @@ Partial Module SaveProcedures
                             NotSuccess = FileSystemManipulation.ClearReadOnlyNew(SourcePath)
                             If NotSuccess = False Then
                                 err = err & "o"
-                                PublicValues.x0189("Clearing Readonly failed! Continuing..", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Clearing Readonly failed! Continuing..", LogCommandType.StandardLog_Command)
                             End If
 
                             'Use this older?? copy+delete routine to preserve creationdate:
@@ -228,7 +228,7 @@ Partial Module SaveProcedures
                                 File.Move(SourcePath, DestinationPath)
                             Catch ex As Exception
                                 err = err & "Q"
-                                PublicValues.x0187(ex.Message, "[MoveToDestination] File copied instead of moved, so DateCreated value is incorrect")
+                                PublicValues.LogError(ex.Message, "[MoveToDestination] File copied instead of moved, so DateCreated value is incorrect")
                                 ' Copy overwrites, so it also replaces a destination that could
                                 ' not be deleted above. The copy gets a new creation date, which
                                 ' is why that date was read before the move.
@@ -247,24 +247,24 @@ Partial Module SaveProcedures
                                 System.IO.File.SetCreationTime(DestinationPath, SourceCreationDate)
                             Catch ex As Exception
                                 err = err & "T"
-                                PublicValues.x0187(ex.Message, "[SetCreationTime] DateCreated value is incorrect")
+                                PublicValues.LogError(ex.Message, "[SetCreationTime] DateCreated value is incorrect")
                             End Try
 
                             ' A False result is only logged. The moved file is kept either way.
                             If FileSystemManipulation.SetReadOnlyNew(DestinationPath, False) = False Then
                                 err = err & "u"
-                                PublicValues.x0189("Destination file not made readonly", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Destination file not made readonly", LogCommandType.StandardLog_Command)
                             End If
                         End If
                     End If
                 Catch ex As Exception
                     err = err & "V"
-                    PublicValues.x0187(ex.Message, "Move msg from source to destination (" & err & ")")
+                    PublicValues.LogError(ex.Message, "Move msg from source to destination (" & err & ")")
                     ' Any exception here skips the .m2fxml move and registers the temp/destination
                     ' pair through AddTempMsgToReg below.
                     MailSaveFailed = True
                 Finally
-                    PublicValues.x0189("After move msg from temp to destination", LogCommandType.StandardLog_Command)
+                    PublicValues.LogMessage("After move msg from temp to destination", LogCommandType.StandardLog_Command)
                 End Try
             End If
             'bSourceFile and bMoveTo shall be used for *.m2fxml files if set in preferences
@@ -292,7 +292,7 @@ Partial Module SaveProcedures
                                     fi.Refresh()
                                     NotSuccess = True
                                 Catch ex As Exception
-                                    PublicValues.x0187(ex.Message, "Moving attachmentdestination using FileInfo")
+                                    PublicValues.LogError(ex.Message, "Moving attachmentdestination using FileInfo")
                                     NotSuccess = False
                                 Finally
                                     fi = Nothing
@@ -316,10 +316,10 @@ Partial Module SaveProcedures
                 Next
             Catch ex As Exception
                 err = err & "V"
-                PublicValues.x0187(ex.Message, "Move msg from source to destination (" & err & ")")
+                PublicValues.LogError(ex.Message, "Move msg from source to destination (" & err & ")")
                 MailSaveFailed = True
             Finally
-                PublicValues.x0189("After move msg from temp to destination", LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("After move msg from temp to destination", LogCommandType.StandardLog_Command)
             End Try
 
             ' The sidecar path swaps the text after the last dot. For example, "C:\Tmp\mail.msg"
@@ -335,20 +335,20 @@ Partial Module SaveProcedures
                         ' tried.
                         If File.Exists(DestinationPath.Substring(0, DestinationPath.LastIndexOf(".") + 1) & "m2fxml") Then
                             Try
-                                PublicValues.x0189("First try to remove existing destination file", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("First try to remove existing destination file", LogCommandType.StandardLog_Command)
                                 File.Delete(DestinationPath.Substring(0, DestinationPath.LastIndexOf(".") + 1) & "m2fxml")
                             Catch ex As Exception
-                                PublicValues.x0187(ex.Message, "remove m2fxml destination file")
+                                PublicValues.LogError(ex.Message, "remove m2fxml destination file")
                             End Try
                         End If
                         Try
-                            PublicValues.x0189("Before move m2fxml from temp to destination", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Before move m2fxml from temp to destination", LogCommandType.StandardLog_Command)
                             File.Move(SourcePath.Substring(0, SourcePath.LastIndexOf(".") + 1) & "m2fxml", DestinationPath.Substring(0, DestinationPath.LastIndexOf(".") + 1) & "m2fxml")
                             err = err & "k"
                         Catch ex As Exception
-                            PublicValues.x0187(ex.Message, "move m2fxml file to destination (run Lagacy!)")
+                            PublicValues.LogError(ex.Message, "move m2fxml file to destination (run Lagacy!)")
                         Finally
-                            PublicValues.x0189("After move m2fxml from temp to destination", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("After move m2fxml from temp to destination", LogCommandType.StandardLog_Command)
                         End Try
                     End If
                 End If
@@ -358,10 +358,10 @@ Partial Module SaveProcedures
             If MailSaveFailed Then
                 ' This registers the pair only after an exception in the message or attachment
                 ' moves.
-                PublicValues.x0189("Before add temp to reg", LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("Before add temp to reg", LogCommandType.StandardLog_Command)
                 err = err & "m"
                 AddTempMsgToReg(SourcePath, DestinationPath)
-                PublicValues.x0189("After add temp to reg", LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("After add temp to reg", LogCommandType.StandardLog_Command)
             End If
 
 
@@ -370,7 +370,7 @@ Partial Module SaveProcedures
             ' Errors inside it are logged only and never set MailSaveFailed.
             If PublicValues.pIxtetro And Not EMail.IsMsgFile Then
                 Try
-                    PublicValues.x0188("Ixtetro", True)
+                    PublicValues.LogMethod("Ixtetro", True)
                     err += "<Mrk>"
 
                     Dim MyCurrentMAD As M2F_Mail = EMail
@@ -407,7 +407,7 @@ Partial Module SaveProcedures
                                     'Get attachment filename for inclusion in log notification:
                                     sTempFilteredAttachmentFullname = MyCurrentMAD.MyAttachments(i).Filename
                                     If sTempFilteredAttachmentFullname = "" Then
-                                        PublicValues.x0187("Cannot find attachment filename! (" & i.ToString & ")", "Add attachment names to list")
+                                        PublicValues.LogError("Cannot find attachment filename! (" & i.ToString & ")", "Add attachment names to list")
                                     Else
                                         ' Any folder part is dropped before joining with the
                                         ' attachment's destination folder. For example,
@@ -426,17 +426,17 @@ Partial Module SaveProcedures
                         err += "y"
                     End If
 
-                    PublicValues.x0190("MailStatus", MyCurrentMAD.MailStatusLiteral)
-                    PublicValues.x0190("AttFullnames.Count", AttFullnames.Count.ToString)
+                    PublicValues.LogValue("MailStatus", MyCurrentMAD.MailStatusLiteral)
+                    PublicValues.LogValue("AttFullnames.Count", AttFullnames.Count.ToString)
 
-                    PublicValues.x0190("FilePath 1", MyCurrentMAD.FilePath)
+                    PublicValues.LogValue("FilePath 1", MyCurrentMAD.FilePath)
                     'Construct temporary HTML file to be used as a/the attachment
                     If MyCurrentMAD.FilePath = "" Then
 
                         'This is the path that will be added to the item
                         MyCurrentMAD.FilePath = DestinationPath.Substring(0, DestinationPath.LastIndexOf("\") + 1)
 
-                        PublicValues.x0190("FilePath 2", MyCurrentMAD.FilePath)
+                        PublicValues.LogValue("FilePath 2", MyCurrentMAD.FilePath)
                     End If
 
                     ' The returned HTML file is attached below and deleted at the end, whether or
@@ -452,14 +452,14 @@ Partial Module SaveProcedures
                         'Don't remove regualr Attachments, or the attachment will be saved as MailToFileAttachment.html
                         err += "4"
 
-                        PublicValues.x0190("HTMLFile", sHtmlFileNameWithPath)
+                        PublicValues.LogValue("HTMLFile", sHtmlFileNameWithPath)
 
                         ' The loop goes backwards, so RemoveAt(i) never shifts an entry that has
                         ' not been visited yet. Deletion is by OriginalName, not by position.
                         For i = MyAttachmentsCount - 1 To 0 Step -1
-                            PublicValues.x0189("Remove Attachment '" & MyCurrentMAD.MyAttachments(i).OriginalName & "'?", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Remove Attachment '" & MyCurrentMAD.MyAttachments(i).OriginalName & "'?", LogCommandType.StandardLog_Command)
                             If MyCurrentMAD.MyAttachments(i).InlineStatus = M2F_Attachment.InLineResult.ILIsAttachment Then
-                                PublicValues.x0189("Yes", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Yes", LogCommandType.StandardLog_Command)
                                 MyBoolean = True
                                 Try
                                     MailItem.Attachments.Item(MyCurrentMAD.MyAttachments(i).OriginalName).Delete()
@@ -468,35 +468,35 @@ Partial Module SaveProcedures
                                 End Try
 
                                 If MyBoolean = False Then
-                                    PublicValues.x0189("Removing this attachment failed:", LogCommandType.StandardLog_Command)
-                                    PublicValues.x0190("Attachment number ", (i + 1).ToString & "/" & MyAttachmentsCount.ToString)
-                                    PublicValues.x0190("EMail.Attachments.Item(i+1).DisplayName", EMail.Attachments.Item(i + 1).DisplayName)
-                                    PublicValues.x0190("EMail.Attachments.Item(i+1).filename", EMail.Attachments.Item(i + 1).FileName)
+                                    PublicValues.LogMessage("Removing this attachment failed:", LogCommandType.StandardLog_Command)
+                                    PublicValues.LogValue("Attachment number ", (i + 1).ToString & "/" & MyAttachmentsCount.ToString)
+                                    PublicValues.LogValue("EMail.Attachments.Item(i+1).DisplayName", EMail.Attachments.Item(i + 1).DisplayName)
+                                    PublicValues.LogValue("EMail.Attachments.Item(i+1).filename", EMail.Attachments.Item(i + 1).FileName)
 
                                     ' The second retry below is reached only when MailItem is
                                     ' Nothing. When it is set, both GoTo paths jump past that
                                     ' retry.
                                     If Not MailItem Is Nothing Then
                                         'Unable to remove attachment, trying to renew MailItem
-                                        PublicValues.x0189("Before renewed attempt at removing (1)", LogCommandType.StandardLog_Command)
+                                        PublicValues.LogMessage("Before renewed attempt at removing (1)", LogCommandType.StandardLog_Command)
                                         Try
                                             MailItem.attachments(MyCurrentMAD.MyAttachments(i).OriginalName).Delete()
                                             MyBoolean = True
-                                            PublicValues.x0189("Removing succeeded !", LogCommandType.StandardLog_Command)
+                                            PublicValues.LogMessage("Removing succeeded !", LogCommandType.StandardLog_Command)
                                             GoTo AfterRemoveAttachment
                                         Catch ex As System.Exception
-                                            PublicValues.x0189("Removing failed !", LogCommandType.StandardLog_Command)
+                                            PublicValues.LogMessage("Removing failed !", LogCommandType.StandardLog_Command)
                                             GoTo AfterRemoveAttachment
                                         End Try
                                     End If
 
-                                    PublicValues.x0189("Before renewed attempt at removing (2)", LogCommandType.StandardLog_Command)
+                                    PublicValues.LogMessage("Before renewed attempt at removing (2)", LogCommandType.StandardLog_Command)
                                     Try
                                         MailItem.attachments(MyCurrentMAD.MyAttachments(i).OriginalName).Delete()
-                                        PublicValues.x0189("Removing succeeded !", LogCommandType.StandardLog_Command)
+                                        PublicValues.LogMessage("Removing succeeded !", LogCommandType.StandardLog_Command)
                                         MyBoolean = True
                                     Catch ex As System.Exception
-                                        PublicValues.x0189("Removing failed !", LogCommandType.StandardLog_Command)
+                                        PublicValues.LogMessage("Removing failed !", LogCommandType.StandardLog_Command)
                                     End Try
 ' The tracked entry is dropped only when the mail attachment was actually deleted, so
 ' MyAttachments keeps matching the mail.
@@ -505,7 +505,7 @@ AfterRemoveAttachment:
                                     If MyBoolean Then MyCurrentMAD.MyAttachments.RemoveAt(i)
                                 End If
                             Else
-                                PublicValues.x0189("No", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("No", LogCommandType.StandardLog_Command)
                             End If
                         Next i
 
@@ -520,7 +520,7 @@ AfterRemoveAttachment:
                             End Try
                         End If
                     Else
-                        PublicValues.x0189("Attachments not removed from file", LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Attachments not removed from file", LogCommandType.StandardLog_Command)
                     End If
 
                     ' The HTML file is attached even when RemoveAttachments is off or no names
@@ -534,34 +534,34 @@ AfterRemoveAttachment:
                     End Try
 
                     If MyBoolean = False Then
-                        PublicValues.x0189("Adding this attachment failed: '" & sHtmlFileNameWithPath & "'", LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Adding this attachment failed: '" & sHtmlFileNameWithPath & "'", LogCommandType.StandardLog_Command)
                         Dim ef As String = ""
 
                         If Not MailItem Is Nothing Then
                             'Unable to add attachment, trying to renew MailItem
-                            PublicValues.x0189("Before renewed attempt at adding (1)", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Before renewed attempt at adding (1)", LogCommandType.StandardLog_Command)
                             Try
                                 MailItem.Attachments.Add(sHtmlFileNameWithPath)
                                 MyBoolean = True
-                                PublicValues.x0189("Adding succeeded ! (1)", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Adding succeeded ! (1)", LogCommandType.StandardLog_Command)
                                 GoTo AfterAdHTML
                             Catch ex As System.Exception
                                 ef = ex.Message
-                                PublicValues.x0189("Adding failed ! (1)", LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("Adding failed ! (1)", LogCommandType.StandardLog_Command)
                                 GoTo AfterAdHTML
                             End Try
                         End If
 
                         ' This is reached only when MailItem is Nothing. It adds to the M2F_Mail's
                         ' own Attachments instead.
-                        PublicValues.x0189("Before renewed attempt at adding (2)", LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("Before renewed attempt at adding (2)", LogCommandType.StandardLog_Command)
                         Try
                             MyCurrentMAD.Attachments.Add(sHtmlFileNameWithPath)
-                            PublicValues.x0189("Adding succeeded ! (2)", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Adding succeeded ! (2)", LogCommandType.StandardLog_Command)
                             MyBoolean = True
                         Catch ex As System.Exception
                             ef = ex.Message
-                            PublicValues.x0189("Adding failed ! (2)", LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Adding failed ! (2)", LogCommandType.StandardLog_Command)
                         End Try
 AfterAdHTML:
                         ' The HTML file is added to MyAttachments, so the tracked list includes it
@@ -570,7 +570,7 @@ AfterAdHTML:
                             'Handler save action had access to ORIGINAL mailitem, which shouldn't have been suddenly added to!!! Therefore, we must add to the MAD explicitly (now):
                             MyCurrentMAD.MyAttachments.Add(New M2F_Attachment(sHtmlFileNameWithPath, sHtmlFileNameWithPath))
                         Else
-                            PublicValues.x0187("Adding attachment '" & sHtmlFileNameWithPath & "' failed: " & ef, "Add special HTML attachment [User message]")
+                            PublicValues.LogError("Adding attachment '" & sHtmlFileNameWithPath & "' failed: " & ef, "Add special HTML attachment [User message]")
                             ' The arguments are split on "%&^" into three parts:
                             ' "MailToFileAttachments.html", a newline, and a newline followed by
                             ' the error text.
@@ -580,7 +580,7 @@ AfterAdHTML:
                     ' The mail is saved only after the HTML attachment was added. A failed save is
                     ' logged and the routine goes on.
                     If MyBoolean Then
-                        PublicValues.x0189("HTML attachment added", LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("HTML attachment added", LogCommandType.StandardLog_Command)
                         err += "6"
                         Try
                             If Not MailItem Is Nothing Then
@@ -589,7 +589,7 @@ AfterAdHTML:
                             End If
                             System.Windows.Forms.Application.DoEvents()
                         Catch ex As System.Exception
-                            PublicValues.x0187(ex.Message, "Trying to save email after adding HTML File as attachment")
+                            PublicValues.LogError(ex.Message, "Trying to save email after adding HTML File as attachment")
                         End Try
                     End If
 
@@ -599,22 +599,22 @@ AfterAdHTML:
                         ' logged.
                         File.Delete(sHtmlFileNameWithPath)
                     Catch ex As System.Exception
-                        PublicValues.x0187(ex.Message, "Deleting '" & sHtmlFileNameWithPath & "'")
+                        PublicValues.LogError(ex.Message, "Deleting '" & sHtmlFileNameWithPath & "'")
                     End Try
                     MyCurrentMAD = Nothing
                 Catch ex As System.Exception
-                    PublicValues.x0187(ex.Message, "")
+                    PublicValues.LogError(ex.Message, "")
                 Finally
-                    PublicValues.x0188("Ixtetro (" & err & ")", False)
+                    PublicValues.LogMethod("Ixtetro (" & err & ")", False)
                 End Try
             End If
 #End Region
         Catch ex As System.Exception
             ' Nothing is rethrown. Callers learn of failures only through the log and the
             ' AddTempMsgToReg entry. The Finally writes the full err trail.
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0188("MoveFromTempToDestination (" & err & ")", False)
+            PublicValues.LogMethod("MoveFromTempToDestination (" & err & ")", False)
         End Try
     End Sub
 #End Region

@@ -15,9 +15,9 @@ Partial Module SaveProcedures
         Dim aFile As System.IO.FileInfo = Nothing
         Dim bFile As System.IO.FileInfo = Nothing
         Try
-            x0188("MoveAllFromTempToDestination", True)
+            LogMethod("MoveAllFromTempToDestination", True)
             Dim TempFiles As String = GetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing)
-            x0190("TempMsgFiles (registry)", TempFiles)
+            LogValue("TempMsgFiles (registry)", TempFiles)
             ' Nothing is pending. The Finally block still logs the method exit.
             If TempFiles = "" Then Exit Sub
             Progress = Progress & "b"
@@ -43,8 +43,8 @@ Partial Module SaveProcedures
                             aFile = New FileInfo(FilePair(0))
                             bFile = New FileInfo(FilePair(1))
 
-                            x0190("FilePair(0)", FilePair(0))
-                            x0190("FilePair(1)", FilePair(1))
+                            LogValue("FilePair(0)", FilePair(0))
+                            LogValue("FilePair(1)", FilePair(1))
                             Progress = Progress & "4"
                             If aFile.Exists Then
                                 Progress = Progress & "d"
@@ -60,12 +60,12 @@ Partial Module SaveProcedures
                                     Try
                                         Const NewAttr As FileAttributes = FileAttributes.Archive Or FileAttributes.ReadOnly
                                         If (Not bFile.Attributes = FileAttributes.Archive) Or 1 = 1 Then
-                                            x0189("Changing target file attributes from " & bFile.Attributes.ToString & " to " & NewAttr.ToString, CLogger.LogCommandType.StandardLog_Command)
+                                            LogMessage("Changing target file attributes from " & bFile.Attributes.ToString & " to " & NewAttr.ToString, CLogger.LogCommandType.StandardLog_Command)
                                             bFile.Attributes = NewAttr
                                             bFile.Refresh()
                                         End If
                                     Catch ex As Exception
-                                        x0187(ex.Message, "Set file attributes of targetfile. Could be hidden!")
+                                        LogError(ex.Message, "Set file attributes of targetfile. Could be hidden!")
                                     End Try
                                     Try
                                         aFile.IsReadOnly = False
@@ -73,15 +73,15 @@ Partial Module SaveProcedures
                                         aFile.Delete()
                                         aFile.Refresh()
                                     Catch ex As Exception
-                                        x0187(ex.Message, "Trying to delete sourcefile")
+                                        LogError(ex.Message, "Trying to delete sourcefile")
                                         ' The info file then stays in the temp folder with nothing
                                         ' pointing to it.
                                         Continue For 'otherwise move info file
                                     End Try
                                 Else
                                     Progress = Progress & "f"
-                                    x0190("FileTo.DirectoryName", bFile.DirectoryName)
-                                    x0190("Directory.Exists(FileTo.DirectoryName)", Directory.Exists(bFile.DirectoryName).ToString)
+                                    LogValue("FileTo.DirectoryName", bFile.DirectoryName)
+                                    LogValue("Directory.Exists(FileTo.DirectoryName)", Directory.Exists(bFile.DirectoryName).ToString)
                                     ' Failed directories are collected for one warning. fromdir
                                     ' keeps only the last source folder, so the warning names a
                                     ' single location.
@@ -115,15 +115,15 @@ Partial Module SaveProcedures
                                                     aFile.Refresh()
                                                     Progress = Progress & "j"
                                                 Catch ex As Exception
-                                                    x0187(ex.Message, "Source file not deleted but Copy successful")
+                                                    LogError(ex.Message, "Source file not deleted but Copy successful")
                                                 End Try
                                             Else
                                                 Progress = Progress & "k"
-                                                x0187("Target file not found, Copy failed", "")
+                                                LogError("Target file not found, Copy failed", "")
                                                 Continue For
                                             End If
                                         Catch ex As Exception
-                                            x0187(ex.Message, "Copy error")
+                                            LogError(ex.Message, "Copy error")
                                             Continue For 'otherwise more loss
                                         End Try
 
@@ -149,7 +149,7 @@ Partial Module SaveProcedures
                                         aFile.Refresh()
                                         Progress = Progress & "o"
                                     Catch ex As Exception
-                                        x0187(ex.Message, "Trying to move " & FilePair(0))
+                                        LogError(ex.Message, "Trying to move " & FilePair(0))
                                         Continue For
                                     End Try
                                 End If
@@ -160,13 +160,13 @@ Partial Module SaveProcedures
                                     End If
                                 Catch ex As Exception
                                     Progress = Progress & "p"
-                                    x0187(ex.Message, "Trying to delete " & FilePair(0))
+                                    LogError(ex.Message, "Trying to delete " & FilePair(0))
                                 End Try
 
                                 Progress = Progress & "q"
                             Else
                                 Progress = Progress & "r"
-                                x0189("Source file not found: " & aFile.Name, CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("Source file not found: " & aFile.Name, CLogger.LogCommandType.StandardLog_Command)
                             End If
                         End If
                     End If
@@ -183,13 +183,13 @@ Partial Module SaveProcedures
             LogTempData()
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             LogTempData()
 
         Finally
             aFile = Nothing
             bFile = Nothing
-            x0188("MoveAllFromTempToDestination (" & Progress & ")", False)
+            LogMethod("MoveAllFromTempToDestination (" & Progress & ")", False)
         End Try
     End Sub
 
@@ -205,15 +205,15 @@ Partial Module SaveProcedures
             Catch ex As Exception
                 Temp = "<Nothing>"
             End Try
-            x0190("x0085.SaveSentMessageFolder", Temp)
+            LogValue("x0085.SaveSentMessageFolder", Temp)
             Try
                 Temp = EMail.R_FolderPath
             Catch ex As Exception
                 Temp = "<Nothing>"
             End Try
-            x0190("EMail.Parent.FolderPath", Temp)
+            LogValue("EMail.Parent.FolderPath", Temp)
         Catch ex As Exception
-            x0187(ex.Message, "LogMailInfo")
+            LogError(ex.Message, "LogMailInfo")
         End Try
     End Sub
     ''' <summary>

@@ -66,7 +66,7 @@ Partial Module SaveProcedures
             ' ManyToFile run clears it, no shown line sets it back to True, and later failures
             ' only get logged.
             Static blnShow As Boolean = True
-            PublicValues.x0188("M2FSingleSaveDotNET", True)
+            PublicValues.LogMethod("M2FSingleSaveDotNET", True)
             With EMail
                 If Not IsAttachment Then
                     startTask &= "b"
@@ -76,14 +76,14 @@ Partial Module SaveProcedures
                     startTask &= "c"
                 End If
 
-                PublicValues.x0190("EMail.UserProperties.Count 1", .UserProperties.Count.ToString)
+                PublicValues.LogValue("EMail.UserProperties.Count 1", .UserProperties.Count.ToString)
                 If .MyAttachments Is Nothing Then
                     nAtts = 0
                 Else
                     nAtts = .MyAttachments.Count
                 End If
 
-                PublicValues.x0190("EMail.MyAttachments.Count", nAtts.ToString)
+                PublicValues.LogValue("EMail.MyAttachments.Count", nAtts.ToString)
 
                 ' The .msg name is built before the attachments, with the same fldrNr the
                 ' attachment names use below.
@@ -175,7 +175,7 @@ Partial Module SaveProcedures
 
                     FNbase = 240 - FnfL
                     If FNbase < 45 Then
-                        PublicValues.x0189("File name length will be " & FNbase.ToString & "!", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("File name length will be " & FNbase.ToString & "!", CLogger.LogCommandType.StandardLog_Command)
                     End If
                 End If
                 extN = 1
@@ -259,7 +259,7 @@ Partial Module SaveProcedures
 
                             If oRDOAttachment Is Nothing Then
                                 startTask &= "E"
-                                PublicValues.x0189("[Err???] Item " & n + 1 & ": Att Is Nothing !!", CLogger.LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("[Err???] Item " & n + 1 & ": Att Is Nothing !!", CLogger.LogCommandType.StandardLog_Command)
                             Else
                                 startTask &= "F"
                                 If .MyAttachments(n).Filename = "" Then
@@ -274,7 +274,7 @@ Partial Module SaveProcedures
                                 .MyAttachments(n).Filename = fullPathAndName.Substring(fullPathAndName.LastIndexOf("\") + 1)
                                 startTask &= "G"
                                 fnp = GetAttFileNameParts(.MyAttachments(n))
-                                PublicValues.x0190("Attachment FullName", fullPathAndName)
+                                PublicValues.LogValue("Attachment FullName", fullPathAndName)
 
                                 ' Splitting on "%&^" turns the file name and a line break into the
                                 ' two arguments of the resource caption.
@@ -310,7 +310,7 @@ Partial Module SaveProcedures
                                         .MyAttachments(n).DestinationPath = fullPathAndName.Substring(0, fullPathAndName.LastIndexOf(slash))
                                         fullPathAndName = PublicValues.TmpSaveDir & Path.GetFileName(fullPathAndName)
                                     End If
-                                    PublicValues.x0189("Attachment fullname Changed to: " & fullPathAndName, CLogger.LogCommandType.StandardLog_Command)
+                                    PublicValues.LogMessage("Attachment fullname Changed to: " & fullPathAndName, CLogger.LogCommandType.StandardLog_Command)
                                     ItemSaved = TrySaveAtt(oRDOAttachment, fullPathAndName)
                                     If ItemSaved Then
                                         startTask &= "L"
@@ -328,7 +328,7 @@ Partial Module SaveProcedures
                                             startTask &= "N"
                                             'Change attachments save date
                                             If Not PublicValues.EF.FileSetDateTime(fullPathAndName, saveDateTime) Then
-                                                PublicValues.x0187("EF.FileSetDateTime is False!", "")
+                                                PublicValues.LogError("EF.FileSetDateTime is False!", "")
                                             Else
                                                 fdtIsSaved = True
                                             End If
@@ -354,7 +354,7 @@ Partial Module SaveProcedures
                                             M2FMetaData = New mcInterface.FCMeta
                                             binaryM2F = Legacy.UpdateFile(M2FMetaData, fullPathAndName, False, True, FullNameM2F)
                                             .MyAttachments(n).FullName = FullNameM2F
-                                            PublicValues.x0190("UpdateFile of msg attachment", binaryM2F.ToString)
+                                            PublicValues.LogValue("UpdateFile of msg attachment", binaryM2F.ToString)
                                         End If
 
                                         If Not PublicValues.SkipAttachments And Not PublicValues.ManyToFileMode Then
@@ -366,7 +366,7 @@ Partial Module SaveProcedures
                                                 If ItemSaved And System.IO.File.Exists(fullPathAndName) And backupPath <> "" Then
                                                     LnkFileName = M2FMetaCollect.GetSavedFilesDir()
                                                     If LnkFileName = "" Then
-                                                        PublicValues.x0187("SERIOUS ERROR: Cannot find or create SavedFiles folder", "")
+                                                        PublicValues.LogError("SERIOUS ERROR: Cannot find or create SavedFiles folder", "")
                                                         ' Without a SavedFiles folder, the rest of this
                                                         ' attachment's steps are skipped and the loop goes
                                                         ' on with the next attachment.
@@ -388,20 +388,20 @@ Partial Module SaveProcedures
                                                         linkMade = True
                                                     End If
                                                 Else
-                                                    PublicValues.x0187("Shortcut not made", "")
-                                                    PublicValues.x0190("ItemSaved", ItemSaved.ToString)
-                                                    PublicValues.x0190("FullName", backupLnkPath)
-                                                    PublicValues.x0190("SaveFile", backupPath)
+                                                    PublicValues.LogError("Shortcut not made", "")
+                                                    PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
+                                                    PublicValues.LogValue("FullName", backupLnkPath)
+                                                    PublicValues.LogValue("SaveFile", backupPath)
                                                 End If
                                             Catch ex As Exception
-                                                PublicValues.x0187(ex.Message, "create shortcut of saved file")
+                                                PublicValues.LogError(ex.Message, "create shortcut of saved file")
                                             End Try
                                         End If
 
                                     Else
                                         startTask &= "R"
                                         .MyAttachments(n).Status = M2F_Attachment.AttachmentSaveIO.IOError
-                                        PublicValues.x0187("Attachment '" & fullPathAndName & "' not saved!", "")
+                                        PublicValues.LogError("Attachment '" & fullPathAndName & "' not saved!", "")
                                     End If ' ItemSaved
                                 End If ' IOWant
                                 startTask &= "S"
@@ -424,8 +424,8 @@ Partial Module SaveProcedures
                 GetMailIDFormat(EMail)
                 startTask &= "k"
                 ConversationIndex = .Conversation_Index
-                PublicValues.x0190("ConversationIndex", ConversationIndex)
-                PublicValues.x0190("InternalID", EMail.InternalID)
+                PublicValues.LogValue("ConversationIndex", ConversationIndex)
+                PublicValues.LogValue("InternalID", EMail.InternalID)
 
                 ' The reference is taken before the .msg is written. The same DbRef goes into the
                 ' file properties and into the database record.
@@ -440,13 +440,13 @@ Partial Module SaveProcedures
                 For i = nAtts - 1 To 0 Step -1
                     If .MyAttachments(i) IsNot Nothing AndAlso .MyAttachments(i).RenameToZip <> "" Then
                         If Not File.Exists(.MyAttachments(i).RenameToZip) Then
-                            PublicValues.x0187("Attachment '" & .MyAttachments(i).RenameToZip & "' not found!", "")
+                            PublicValues.LogError("Attachment '" & .MyAttachments(i).RenameToZip & "' not found!", "")
                         Else
                             Try
                                 .oRDOMail.Attachments.Add(.MyAttachments(i).RenameToZip)
                                 .oRDOMail.Attachments.Item(i + 1).Delete()
                             Catch ex As Exception
-                                PublicValues.x0187("Replace Attachment '" & .MyAttachments(i).RenameToZip & "' with zip!", "")
+                                PublicValues.LogError("Replace Attachment '" & .MyAttachments(i).RenameToZip & "' with zip!", "")
                             End Try
                             Kill(.MyAttachments(i).RenameToZip)
                             deletedZIP = True
@@ -466,11 +466,11 @@ Partial Module SaveProcedures
                 ' This is the name the mail would have with a forced .msg extension. Further down,
                 ' a different-named copy under this name is deleted.
                 ExtractFullName = .FilePath & GetFileName(EMail, ".msg")
-                PublicValues.x0190(".FileName.DateTimePart", .FileName.DateTimePart)
-                PublicValues.x0190("SaveDate", saveDateTime.ToString)
+                PublicValues.LogValue(".FileName.DateTimePart", .FileName.DateTimePart)
+                PublicValues.LogValue("SaveDate", saveDateTime.ToString)
 
                 fullPathAndName = .FilePath & GetFileName(EMail, "")
-                PublicValues.x0190("FullName (1)", fullPathAndName)
+                PublicValues.LogValue("FullName (1)", fullPathAndName)
 
                 Meta.FCOutput.SaveDateTime = .MyDateTime
 
@@ -486,20 +486,20 @@ Partial Module SaveProcedures
                             fullPathAndName = Left(.FilePath & GetFileName(EMail, ""), Len(.FilePath & GetFileName(EMail, "")) - Len(.FileName.Extension)) & _
                             "_#" & IncementChar & .FileName.Extension
                         Loop
-                        PublicValues.x0190("FullName (2)", fullPathAndName)
+                        PublicValues.LogValue("FullName (2)", fullPathAndName)
                         If IncementChar > 0 Then
                             fnData = .FileName
                             fnData.AttSupPart = "_#" & IncementChar
                             .FileName = fnData
                         End If
                     End If
-                    PublicValues.x0190("FullName (3)", fullPathAndName)
+                    PublicValues.LogValue("FullName (3)", fullPathAndName)
                     ' The allowed-character filter is applied once more to the full path. The
                     ' result is adopted only when it differs, ignoring case.
                     Dim fnNew As String = PublicValues.ApplyAllowedChars(fullPathAndName)
                     If StrComp(fullPathAndName, fnNew, CompareMethod.Text) <> 0 Then
                         fullPathAndName = fnNew
-                        PublicValues.x0190("FullName (3/2)", fullPathAndName)
+                        PublicValues.LogValue("FullName (3/2)", fullPathAndName)
                     End If
 
                     If fullPathAndName <> "" Then
@@ -514,7 +514,7 @@ Partial Module SaveProcedures
                             PublicValues.UpdateCountersOnly = True
                             EmailBewerkingen.EMailSave(EMail, False, False)
 
-                            PublicValues.x0190("FullName (4)", fullPathAndName)
+                            PublicValues.LogValue("FullName (4)", fullPathAndName)
                             If Not fullPathAndName.StartsWith("https") And Not EMail.IsMsgFile _
                                         AndAlso .Settings.DateInFileName AndAlso ExtractFullName <> "" And ExtractFullName <> fullPathAndName AndAlso System.IO.File.Exists(ExtractFullName) Then
                                 If Not InteropForms.TryDelete(ExtractFullName) And EMail.IsMsgFile Then
@@ -546,27 +546,27 @@ Partial Module SaveProcedures
                                     ' it.
                                     If Not System.IO.Directory.Exists(PublicValues.TmpSaveDir) Then
                                         Try
-                                            PublicValues.x0189("tmp dir not found, trying to recreate", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.LogMessage("tmp dir not found, trying to recreate", CLogger.LogCommandType.StandardLog_Command)
                                             PublicValues.TmpSaveDir = M2FMetaCollect.GetTmpSavedir()
                                         Catch ex As Exception
-                                            PublicValues.x0187(ex.Message, "Trying to create dir '" & PublicValues.TmpSaveDir & "'")
+                                            PublicValues.LogError(ex.Message, "Trying to create dir '" & PublicValues.TmpSaveDir & "'")
                                         End Try
                                     End If
                                     EMail.SaveAs(fullPathAndName)
-                                    PublicValues.x0190("FullName(5)", fullPathAndName)
+                                    PublicValues.LogValue("FullName(5)", fullPathAndName)
                                 End If
                                 ' Success is judged by the file existing, not by SaveAs returning.
                                 ItemSaved = System.IO.File.Exists(fullPathAndName)
                             Else
                                 ItemSaved = EMail.IsMsgFile
                             End If
-                            PublicValues.x0190("ItemSaved", ItemSaved.ToString)
+                            PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
 
                             If PublicValues.ManyToFileMode And Not ItemSaved Then
                                 ManyToFile.AddToManyToFileLog("File not saved: " & fullPathAndName)
                             End If
                             If ItemSaved Then
-                                PublicValues.x0190("EMail.NewMail", .NewMail)
+                                PublicValues.LogValue("EMail.NewMail", .NewMail)
                                 ' New mails get M2F info only when AddM2FInfo is set. Other items
                                 ' that are not .msg files always get it.
                                 If .NewMail Then
@@ -576,7 +576,7 @@ Partial Module SaveProcedures
                                 ElseIf Not EMail.IsMsgFile Then
                                     UserPropsModule.add_M2FInfo(EMail)
                                 End If
-                                PublicValues.x0190("FullName (6)", fullPathAndName)
+                                PublicValues.LogValue("FullName (6)", fullPathAndName)
                                 dboProps = DSO21Properties.PropertiesToUpdateFrom(EMail)
 
                                 ' A read-only file gets no property update and no suffix change.
@@ -592,7 +592,7 @@ Partial Module SaveProcedures
                                     ' the suffix is appended, the old→new pair goes into the
                                     ' recovery list, and the path is rebuilt from the new name.
                                     DSO21Properties.UpdateProperties(dboProps, FnfMsgL, "")
-                                    PublicValues.x0190("FullName (7)", fullPathAndName)
+                                    PublicValues.LogValue("FullName (7)", fullPathAndName)
                                     If FnfMsgL <> "" Then
                                         fnData = .FileName
                                         fnData.AttSupPart &= FnfMsgL
@@ -605,40 +605,40 @@ Partial Module SaveProcedures
                                             fullPathAndName = PublicValues.TmpSaveDir & newFileName
                                             Meta.FCOutput.FileName = newFileName
                                         End If
-                                        PublicValues.x0190("FullName (8)", fullPathAndName)
+                                        PublicValues.LogValue("FullName (8)", fullPathAndName)
                                     End If
                                 End If
                                 'Change message save date
-                                PublicValues.x0190(".Data.DateTime [Before MySetFileTime]", .MyDateTime.ToString)
+                                PublicValues.LogValue(".Data.DateTime [Before MySetFileTime]", .MyDateTime.ToString)
                                 ' The date is set before RenameFileToMsg2 and tried once more
                                 ' after it, only if the first attempt failed.
                                 fdtIsSaved = False
                                 If Not PublicValues.EF.FileSetDateTime(fullPathAndName, .MyDateTime) Then
-                                    PublicValues.x0187("EF.FileSetDateTime is False!", "")
+                                    PublicValues.LogError("EF.FileSetDateTime is False!", "")
                                     fdtIsSaved = False
                                 Else
                                     fdtIsSaved = True
                                 End If
-                                PublicValues.x0190("fDTIsSet", fdtIsSaved.ToString)
-                                PublicValues.x0190("FullName (9)", fullPathAndName)
+                                PublicValues.LogValue("fDTIsSet", fdtIsSaved.ToString)
+                                PublicValues.LogValue("FullName (9)", fullPathAndName)
                                 Dim renamedToMsg As Boolean = RenameFileToMsg2(fullPathAndName, False)
-                                PublicValues.x0190("RenameFileToMsg2", renamedToMsg.ToString)
-                                PublicValues.x0190("FullName (10)", fullPathAndName)
+                                PublicValues.LogValue("RenameFileToMsg2", renamedToMsg.ToString)
+                                PublicValues.LogValue("FullName (10)", fullPathAndName)
 
                                 If Not fdtIsSaved AndAlso Not PublicValues.EF.FileSetDateTime(fullPathAndName, .MyDateTime) Then
-                                    PublicValues.x0187("EF.FileSetDateTime is False!", "")
+                                    PublicValues.LogError("EF.FileSetDateTime is False!", "")
                                 End If
-                                PublicValues.x0190("FullName (11)", fullPathAndName)
+                                PublicValues.LogValue("FullName (11)", fullPathAndName)
                                 ' ItemSaved is checked again afterwards because the file may have
                                 ' been renamed since SaveAs.
                                 PublicValues.SaveXml(fullPathAndName, dboProps, False)
                                 ItemSaved = System.IO.File.Exists(fullPathAndName)
-                                PublicValues.x0190("ItemSaved", ItemSaved)
+                                PublicValues.LogValue("ItemSaved", ItemSaved)
 
                                 If LanReg.REG.UseDB And Not PublicValues.ManyToFileMode Then
                                     ' The record stores the destination path, not the tmp copy.
                                     DatabaseController.UpdateRefRecord(DbRef, backupPath, .MyDateTime, .ProjectDir)
-                                    PublicValues.x0190("FullName (12)", fullPathAndName)
+                                    PublicValues.LogValue("FullName (12)", fullPathAndName)
                                 End If
                                 AddToSavedMsgList(GetFileName(Meta.FCOutput.DestinationPath, Meta.FCOutput.FileName), Meta.FCOutput.SaveDateTime)
                             Else
@@ -657,9 +657,9 @@ Partial Module SaveProcedures
 
                                     ' The box is shown only while the logger is on. Otherwise the
                                     ' failure is only logged, under code -778.
-                                    If PublicValues.x0668?.LoggerOn Then
+                                    If PublicValues.Logger?.LoggerOn Then
                                         PublicValues.StScr.Verberg()
-                                        PublicValues.x0187("Item not saved. User message: " & msgtext, -777)
+                                        PublicValues.LogError("Item not saved. User message: " & msgtext, -777)
                                         If Not PublicValues.SilentMode Then
                                             If PublicValues.ManyToFileMode And PublicValues.ManyToFileQuiet Then
                                                 blnShow = False
@@ -671,25 +671,25 @@ Partial Module SaveProcedures
                                             End If
                                         End If
                                     Else
-                                        PublicValues.x0187("Item not saved. (geen gebruikersmelding): " & msgtext, -778)
+                                        PublicValues.LogError("Item not saved. (geen gebruikersmelding): " & msgtext, -778)
                                     End If
                                 Else
-                                    PublicValues.x0189("No action. Don't save msg second time", CLogger.LogCommandType.StandardLog_Command)
+                                    PublicValues.LogMessage("No action. Don't save msg second time", CLogger.LogCommandType.StandardLog_Command)
                                 End If
                             End If
                         Else
-                            PublicValues.x0189("Could not safely delete existing file", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("Could not safely delete existing file", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Else
-                        PublicValues.x0187("Should not happen: FullName is empty!", "SingleSave > If FullName ...")
+                        PublicValues.LogError("Should not happen: FullName is empty!", "SingleSave > If FullName ...")
                     End If
                 End If
 
                 LogRecipients(EMail, " b")
 
-                PublicValues.x0190("EMail.OLItemIsNotNothing 1", BasicFunctions.x0628(.OriginalOLItem Is Nothing))
+                PublicValues.LogValue("EMail.OLItemIsNotNothing 1", BasicFunctions.x0628(.OriginalOLItem Is Nothing))
                 Dim mailMoved As Boolean = False
-                PublicValues.x0190("EMail.UserProperties.Count 2", EMail.UserProperties.Count.ToString)
+                PublicValues.LogValue("EMail.UserProperties.Count 2", EMail.UserProperties.Count.ToString)
                 ' The steps below run only after a successful save to an existing path.
                 If ItemSaved Then
                     If FileSystemManipulation.isPath(.FilePath, False, False, False) Then
@@ -708,10 +708,10 @@ Partial Module SaveProcedures
                                 End If
                                 startTask &= "1"
                             Catch ex As Exception
-                                PublicValues.x0187(ex.Message, "[Add user properties to mailitem]")
+                                PublicValues.LogError(ex.Message, "[Add user properties to mailitem]")
                             End Try
                         End If
-                        PublicValues.x0190("EMail.UserProperties.Count 3", EMail.UserProperties.Count.ToString)
+                        PublicValues.LogValue("EMail.UserProperties.Count 3", EMail.UserProperties.Count.ToString)
                         If Not EMail.IsMsgFile Then
                             ' A subject already holding a tag is passed through RemoveFromNew
                             ' before the new tag is added. A subject that starts with ">]" is
@@ -719,7 +719,7 @@ Partial Module SaveProcedures
                             ' subject gets a non-breaking space before ">]" instead.
                             If INIRegistryLib.M2FRegSetting("AddInternalDirToSubject", False) Then
                                 startTask &= "v"
-                                PublicValues.x0190(".MySubject 1", .MySubject(False))
+                                PublicValues.LogValue(".MySubject 1", .MySubject(False))
                                 If .MySubject(False) Is Nothing Then
                                     .MySubject(False) = ""
                                 End If
@@ -734,7 +734,7 @@ Partial Module SaveProcedures
                                         .MySubject(False) = ""
                                     End If
                                 End If
-                                PublicValues.x0190(".MySubject 2", .MySubject(False))
+                                PublicValues.LogValue(".MySubject 2", .MySubject(False))
                                 If EmailBewerkingen.InternalMail(EMail, False) AndAlso .FilePath <> "" Then
                                     If .MySubject(False) = "" Then
                                         .MySubject(False) = .MySubject(False) & Chr(160) & ">]" & .FilePath
@@ -742,14 +742,14 @@ Partial Module SaveProcedures
                                         .MySubject(False) = .MySubject(False) & " >]" & .FilePath
                                     End If
                                 End If
-                                PublicValues.x0190(".MySubject 3", .MySubject(False))
+                                PublicValues.LogValue(".MySubject 3", .MySubject(False))
                                 .Save(False, False)
                             End If
                         End If
 
                         ' A mail still being sent is not moved or printed.
                         If Not .ItemSending Then
-                            PublicValues.x0190("EMail.OLItemIsNotNothing 2", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
+                            PublicValues.LogValue("EMail.OLItemIsNotNothing 2", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
                             savedIn = .FilePath & GetFileName(EMail, "")
                             ' With a tmp folder, the check has to look at the tmp copy, because
                             ' the file is not at FilePath yet.
@@ -757,8 +757,8 @@ Partial Module SaveProcedures
                                 savedIn = fullPathAndName
                             End If
                             If System.IO.File.Exists(savedIn) Then
-                                PublicValues.x0190("file.exists(" & savedIn & ")", "True")
-                                PublicValues.x0190("EMail.OLItemIsNotNothing 3", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
+                                PublicValues.LogValue("file.exists(" & savedIn & ")", "True")
+                                PublicValues.LogValue("EMail.OLItemIsNotNothing 3", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
                                 AddInCode.x0303(EMail, "4")
                                 Dim OutMail As Object = Nothing
                                 ' The move is tried twice. The error box appears only when both
@@ -780,15 +780,15 @@ Partial Module SaveProcedures
                                     ' ManyToFile or SkipAttachments runs.
                                     If Not PublicValues.ManyToFileMode And Not PublicValues.SkipAttachments AndAlso .PrintMail Then
                                         If .PrintOLMail() Then
-                                            PublicValues.x0189("Printing success", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.LogMessage("Printing success", CLogger.LogCommandType.StandardLog_Command)
                                         Else
-                                            PublicValues.x0189("Printing NOT success", CLogger.LogCommandType.StandardLog_Command)
+                                            PublicValues.LogMessage("Printing NOT success", CLogger.LogCommandType.StandardLog_Command)
                                         End If
                                     End If
                                 End If
                                 AddInCode.x0303(EMail, "5")
                             Else
-                                PublicValues.x0190("file.exists(" & savedIn & ")", "FALSE!")
+                                PublicValues.LogValue("file.exists(" & savedIn & ")", "FALSE!")
                             End If
                         End If
 
@@ -815,7 +815,7 @@ Partial Module SaveProcedures
                         Else
                             fullPathAndName = TestDir
                         End If
-                        PublicValues.x0190("FullName (13)", fullPathAndName)
+                        PublicValues.LogValue("FullName (13)", fullPathAndName)
                         If EMail.IsMsgFile Then
                             fullPathAndName = backupLnkPath.Substring(0, backupLnkPath.LastIndexOf(slash) + 1)
                             If Directory.Exists(LnkFileName) AndAlso M2FLib.MakeShortcut(LnkFileName, TestDir, fullPathAndName, False) Then
@@ -827,13 +827,13 @@ Partial Module SaveProcedures
                             End If
                         End If
                     Else
-                        PublicValues.x0187("Shortcut not made", "")
-                        PublicValues.x0190("ItemSaved", ItemSaved.ToString)
-                        PublicValues.x0190("FullName", backupLnkPath)
-                        PublicValues.x0190("SaveFile", backupPath)
+                        PublicValues.LogError("Shortcut not made", "")
+                        PublicValues.LogValue("ItemSaved", ItemSaved.ToString)
+                        PublicValues.LogValue("FullName", backupLnkPath)
+                        PublicValues.LogValue("SaveFile", backupPath)
                     End If
                 Catch ex As Exception
-                    PublicValues.x0187(ex.Message, "create shortcut of saved file")
+                    PublicValues.LogError(ex.Message, "create shortcut of saved file")
                 End Try
             End If
 
@@ -843,12 +843,12 @@ Partial Module SaveProcedures
                 Try
                     EMail.OriginalOLItem.Save()
                 Catch ex As Exception
-                    PublicValues.x0187(ex.Message, "M2FSingleSaveDotNET>Save OriginalOLItem. THERE WILL PROBABLY BE A SAVE QUSTION FROM OUTLOOK ON SHUTDOWN")
+                    PublicValues.LogError(ex.Message, "M2FSingleSaveDotNET>Save OriginalOLItem. THERE WILL PROBABLY BE A SAVE QUSTION FROM OUTLOOK ON SHUTDOWN")
                 End Try
             End If
 
-            PublicValues.x0190("AttSaved", linkMade)
-            PublicValues.x0190("MsgSaved", msgLinkMade)
+            PublicValues.LogValue("AttSaved", linkMade)
+            PublicValues.LogValue("MsgSaved", msgLinkMade)
 
             ' Only the newest MaxShortcuts links are kept. Each key starts with the 14-character
             ' yyyyMMddHHmmss write time, so a plain string sort is chronological, and
@@ -876,7 +876,7 @@ Partial Module SaveProcedures
                         Next
                     End If
                 Catch ex As Exception
-                    PublicValues.x0187("clean up lnk files", "")
+                    PublicValues.LogError("clean up lnk files", "")
                 End Try
             End If
 
@@ -885,14 +885,14 @@ Partial Module SaveProcedures
         Catch ex As Exception
             ' On any error the mail is kept in Outlook by clearing RemoveFromOL and saving it, and
             ' False is returned.
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             If Not EMail Is Nothing Then
                 EMail.RemoveFromOL = False
                 EMail.Save(False, False)
             End If
             M2FSingleSaveDotNET = False
         Finally
-            PublicValues.x0188("M2FSingleSaveDotNET (" & startTask & ")", False)
+            PublicValues.LogMethod("M2FSingleSaveDotNET (" & startTask & ")", False)
         End Try
     End Function
 End Module

@@ -36,7 +36,7 @@ Partial Module SaveProcedures
 
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "GetAttFileNameParts")
+            LogError(ex.Message, "GetAttFileNameParts")
             Return Nothing
         End Try
     End Function
@@ -93,7 +93,7 @@ Partial Module SaveProcedures
             End With
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "GetFileName [1]")
+            LogError(ex.Message, "GetFileName [1]")
             ' On an error the result is "", which callers must treat as no name.
             GetFileName = ""
         End Try
@@ -108,7 +108,7 @@ Partial Module SaveProcedures
 
             GetFileName = GoodPath(DirName, True, "\") & FileName
         Catch ex As Exception
-            x0187(ex.Message, "GetFileName [2]")
+            LogError(ex.Message, "GetFileName [2]")
             GetFileName = ""
         End Try
     End Function
@@ -133,12 +133,12 @@ Partial Module SaveProcedures
 
             If m2f.oRDOMail Is Nothing Then
                 dbgstr &= "c1"
-                x0189("[Err???]: RDOMail Object is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("[Err???]: RDOMail Object is Nothing", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
             If m2f.oRDOMail.Attachments Is Nothing Then
                 dbgstr &= "c2"
-                x0189("[Err???]: RDOMail.Attachments is Nothing", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("[Err???]: RDOMail.Attachments is Nothing", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
 
@@ -147,10 +147,10 @@ Partial Module SaveProcedures
                 MaybeList.Add(m2f.oRDOMail.Attachments.Item(Counter).FileName)
             Next
 
-            x0190("m2f.MyAttachments.Count", m2f.MyAttachments.Count.ToString)
+            LogValue("m2f.MyAttachments.Count", m2f.MyAttachments.Count.ToString)
             If m2f.MyAttachments.Count > 0 Then
                 dbgstr &= "e"
-                x0190("m2f.MyAttachments(0) Is Nothing", (m2f.MyAttachments(0) Is Nothing).ToString)
+                LogValue("m2f.MyAttachments(0) Is Nothing", (m2f.MyAttachments(0) Is Nothing).ToString)
             End If
             For Nr As Integer = 0 To m2f.MyAttachments.Count - 1
                 dbgstr &= "f"
@@ -181,7 +181,7 @@ Partial Module SaveProcedures
             dbgstr &= "k"
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "CheckAttachments (" & dbgstr & ")")
+            LogError(ex.Message, "CheckAttachments (" & dbgstr & ")")
             Return False
         End Try
     End Function
@@ -239,7 +239,7 @@ Partial Module SaveProcedures
             System.Windows.Forms.Application.DoEvents()
             Return System.IO.File.Exists(FullName)
         Catch ex As Exception
-            x0187(ex.Message, "TrySaveAtt (FullName= " & FullName & ")")
+            LogError(ex.Message, "TrySaveAtt (FullName= " & FullName & ")")
             Return False
         End Try
     End Function
@@ -250,7 +250,7 @@ Partial Module SaveProcedures
             System.Windows.Forms.Application.DoEvents()
             Return System.IO.File.Exists(FullName)
         Catch ex As Exception
-            x0187(ex.Message, "TrySaveAtt (FullName= " & FullName & ")")
+            LogError(ex.Message, "TrySaveAtt (FullName= " & FullName & ")")
             Return False
         End Try
     End Function
@@ -280,13 +280,13 @@ Partial Module SaveProcedures
         Dim dbgstr As String = "a"
 
         Try
-            x0188("MoveMail", True)
+            LogMethod("MoveMail", True)
 
             Dim StoreId = ""
             Dim newVar As Object = Nothing
 
             If M2FItem Is Nothing Then
-                x0187("MoveMail->M2FItem Is Nothing", "")
+                LogError("MoveMail->M2FItem Is Nothing", "")
                 Return False
             End If
 
@@ -298,14 +298,14 @@ Partial Module SaveProcedures
             Dim Insp As Outlook.Inspector = GetInspector(M2FItem)
             If Insp Is Nothing Then
                 dbgstr &= "b"
-                x0189("No inspector found", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("No inspector found", CLogger.LogCommandType.StandardLog_Command)
             Else
                 dbgstr = dbgstr + "c"
-                x0189("Now call inspector.Close..", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Now call inspector.Close..", CLogger.LogCommandType.StandardLog_Command)
                 ' A failed close is only logged and the method goes on.
                 If Not TryCloseInspector(Insp, M2FItem) Then
                     dbgstr &= "e"
-                    x0189("Closing Inspector FAILED!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Closing Inspector FAILED!", CLogger.LogCommandType.StandardLog_Command)
                 End If
             End If
             Insp = Nothing
@@ -316,7 +316,7 @@ Partial Module SaveProcedures
                 M2FItem.Make(GetMAPI.GetItemFromID(OK_Objectid), False, False, "")
             End If
 
-            x0190("M2FItem.IsMsgFile", M2FItem.IsMsgFile.ToString)
+            LogValue("M2FItem.IsMsgFile", M2FItem.IsMsgFile.ToString)
 
             dbgstr &= "i"
             If M2FItem.IsMsgFile Then Return True
@@ -337,13 +337,13 @@ Partial Module SaveProcedures
 
             If StoreId = "" Then
                 Try
-                    x0189("StoreViaFolder is empty, now assigning Store_ID var to StoreViaRDO", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("StoreViaFolder is empty, now assigning Store_ID var to StoreViaRDO", CLogger.LogCommandType.StandardLog_Command)
                     dbgstr &= "l"
                     StoreId = M2FItem.StoreIDViaRDO
                     LogHashCode(M2FItem.R_StoreID, "M2FItem.R_StoreID", False)
                     If StoreId = "" Then
                         dbgstr &= "m"
-                        x0189("ParentMAPIFolder.StoreID is empty, now assigning Store_ID var to M2FItem.ParentMAPIFolder.StoreID", CLogger.LogCommandType.StandardLog_Command)
+                        LogMessage("ParentMAPIFolder.StoreID is empty, now assigning Store_ID var to M2FItem.ParentMAPIFolder.StoreID", CLogger.LogCommandType.StandardLog_Command)
                         StoreId = M2FItem.R_StoreID
                         LogHashCode(StoreId, "StoreID", False)
                     End If
@@ -362,16 +362,16 @@ Partial Module SaveProcedures
                         If Not System.IO.File.Exists(FullName) Then
                             dbgstr &= "p"
                             .RemoveFromOL = False
-                            x0189("Changed remove value: FILE NOT FOUND SO DON'T REMOVE FROM OUTLOOK!", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Changed remove value: FILE NOT FOUND SO DON'T REMOVE FROM OUTLOOK!", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Catch ex As Exception
                         dbgstr &= "Q"
-                        x0187(ex.Message, "FileExists of this file: '" & FullName & "'")
+                        LogError(ex.Message, "FileExists of this file: '" & FullName & "'")
                     End Try
                 End If
 
                 LogHashCode(StoreId, "Store_ID", False)
-                x0190(".RemoveFromOL", BasicFunctions.x0628(.RemoveFromOL))
+                LogValue(".RemoveFromOL", BasicFunctions.x0628(.RemoveFromOL))
                 If .RemoveFromOL Then
                     dbgstr &= "r"
                     DestFldr = GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems, StoreId, True)
@@ -397,14 +397,14 @@ Partial Module SaveProcedures
                 If .ItemSending Then
                     dbgstr &= "v"
                     DestFldr = Nothing
-                    x0187("ItemSending=True inside MoveMail", "MoveMail")
+                    LogError("ItemSending=True inside MoveMail", "MoveMail")
                 End If
 
                 Try
                     If DestFldr Is Nothing Then
-                        x0190("DestFldr", "Nothing")
+                        LogValue("DestFldr", "Nothing")
                     Else
-                        x0190("DestFldr.FolderPath", DestFldr.FolderPath)
+                        LogValue("DestFldr.FolderPath", DestFldr.FolderPath)
                     End If
                 Catch ex As Exception
                     dbgstr &= "W"
@@ -412,7 +412,7 @@ Partial Module SaveProcedures
 
                 ' Blacklisted items return before any user property is written.
                 If BlackListed(M2FItem) Then
-                    x0189("==> Item is BlackListed and will not continue saving", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("==> Item is BlackListed and will not continue saving", CLogger.LogCommandType.StandardLog_Command)
                     Return False
                 End If
 
@@ -449,13 +449,13 @@ Partial Module SaveProcedures
                         newSubject = .OLReport.Subject
                         If newSubject <> .MySubject(False) Then
                             .OLReport.Subject = newSubject
-                            x0189("Report Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Report Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Case M2F_Mail.ObjectType.OutlookMeeting
                         newSubject = .OLMeeting.Subject
                         If newSubject <> .MySubject(False) Then
                             .OLMeeting.Subject = newSubject
-                            x0189("Meeting Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Meeting Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     ' For mail items the Outlook subject is replaced by MySubject(False) whenever
                     ' the two differ.
@@ -464,7 +464,7 @@ Partial Module SaveProcedures
                         If newSubject <> .MySubject(False) Then
                             dbgstr &= "z"
                             .OLMail.Subject = .MySubject(False)
-                            x0189("MailItem Subject Changed into '" & .OLMail.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("MailItem Subject Changed into '" & .OLMail.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                 End Select
 
@@ -480,11 +480,11 @@ Partial Module SaveProcedures
                         .OriginalOLItem.Save()
                     End If
                 Catch ex As Exception
-                    x0187(ex.Message, "Save OriginalOLItem")
+                    LogError(ex.Message, "Save OriginalOLItem")
                 End Try
 
                 If DestFldr Is Nothing Then
-                    x0187("Destination folder is empty", CStr(-9911))
+                    LogError("Destination folder is empty", CStr(-9911))
                     Return False
                 End If
 
@@ -493,7 +493,7 @@ Partial Module SaveProcedures
                 Try
                     Try
                         Dim PATH As String = .OriginalOLItem.Parent.FolderPath
-                        x0190("Item location before possible move", PATH)
+                        LogValue("Item location before possible move", PATH)
                         ' An item whose folder path already matches is not moved; the original
                         ' object is passed back and WasMoved is False.
                         If PATH <> DestFldr.FolderPath Then
@@ -508,17 +508,17 @@ Partial Module SaveProcedures
                             WasMoved = False
                         End If
                     Catch ex As Exception
-                        x0187(ex.Message, "Move Item to destination")
+                        LogError(ex.Message, "Move Item to destination")
                     End Try
                 Catch e As Exception
                     dbgstr &= "N"
-                    x0187(e.Message, "Move mail to " & DestFldr.FolderPath)
+                    LogError(e.Message, "Move mail to " & DestFldr.FolderPath)
                 End Try
 
                 If WasMoved Then
-                    x0189("Mail moved to " & DestFldr.FolderPath, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Mail moved to " & DestFldr.FolderPath, CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    x0189("Mail remained in " & DestFldr.FolderPath, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Mail remained in " & DestFldr.FolderPath, CLogger.LogCommandType.StandardLog_Command)
                 End If
 
                 NewMailObject = newVar  'assign late in case there is another error
@@ -526,11 +526,11 @@ Partial Module SaveProcedures
             dbgstr &= "!"
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return False
         Finally
             DestFldr = Nothing
-            x0188("MoveMail (" & dbgstr & ")", False)
+            LogMethod("MoveMail (" & dbgstr & ")", False)
         End Try
     End Function
 
@@ -545,7 +545,7 @@ Partial Module SaveProcedures
             Insp.CurrentItem.Close(close_state)
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "TryCloseInspector")
+            LogError(ex.Message, "TryCloseInspector")
             Return False
         End Try
     End Function

@@ -21,7 +21,7 @@ Partial Module SaveProcedures
                 ' An empty Store_ID is never taken as a match, even if a store has an empty ID.
                 If Store_ID <> "" AndAlso M2FMain.MyStores(n).StoreID = Store_ID Then
                     Result &= "b"
-                    x0189("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
                     Return Store_ID
                 End If
             Next
@@ -94,14 +94,14 @@ Partial Module SaveProcedures
                     For i = 0 To M2FMain.MyStores.Count - 1
                         MyStores = MyStores & M2FMain.MyStores(i).StoreName & ";"
                     Next
-                    x0189("Looking in stores " & MyStores, CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Looking in stores " & MyStores, CLogger.LogCommandType.StandardLog_Command)
                     Dim j As Integer = 1
                     ' Store names are joined with ";" and each lookup appends ";", so a folder
                     ' name only matches when it ends at a separator in the list.
                     While Not f Is Nothing AndAlso MyStores.Contains(f.Name & ";") = False
                         Result &= "i"
                         Try
-                            x0190("x0450.Name (" & j.ToString & ")", f.Name)
+                            LogValue("x0450.Name (" & j.ToString & ")", f.Name)
                         Catch ex As Exception
                         End Try
                         j = j + 1
@@ -140,14 +140,14 @@ Partial Module SaveProcedures
             If MyStoreID = "" Then MyStoreID = Store_ID
             If MyStoreID = Store_ID Then
                 Result &= "n"
-                x0189("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("Store_ID NOT Changed", CLogger.LogCommandType.StandardLog_Command)
             Else
                 Result &= "o"
                 LogHashCode(MyStoreID, "Changed-into Store_ID", False)
             End If
             Return MyStoreID
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return CheckStoreID_Err
         Finally
             LogHashCode("CheckStoreID (" & Result & ")", False)
@@ -177,7 +177,7 @@ Partial Module SaveProcedures
         Next
         Return Nothing
 ReturnError:
-        x0187("GetOLStoreFolder: " & Err.Description, CStr(Err.Number))
+        LogError("GetOLStoreFolder: " & Err.Description, CStr(Err.Number))
         ' The function's implicit return variable is never assigned, so errors return Nothing.
         Return GetOLStoreFolder
     End Function
@@ -234,13 +234,13 @@ ReturnError:
                         Dim RDOAtt As Redemption.RDOAttachment = EMail.oRDOMail.Attachments.Item(n + 1)
                         Result &= "i"
                         InLineR = IsInlineAttachmentM2F_Item(RDOAtt, BodyFormat, HTMLBody)
-                        x0190("IsInLineResult", InLineR.ToString)
+                        LogValue("IsInLineResult", InLineR.ToString)
                     End If
                 Catch ex As Exception
                     Result &= "J"
                     InLineR = M2F_Attachment.InLineResult.ILError
                 End Try
-                x0190("IsInLineResult", InLineR.ToString)
+                LogValue("IsInLineResult", InLineR.ToString)
                 ' ILUnknown is handled the same as ILError. The attachment is marked IOError and
                 ' its inline status becomes ILError.
                 If InLineR = M2F_Attachment.InLineResult.ILError Or InLineR = M2F_Attachment.InLineResult.ILUnknown Then
@@ -277,7 +277,7 @@ ReturnError:
             AttList = Nothing
             Return EMail.MyAttachments
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             ' On error the caller gets a new empty list, not EMail.MyAttachments.
             Return New List(Of M2F_Attachment)
         Finally
@@ -307,7 +307,7 @@ ReturnError:
             A1 = EMail.MyAttachments(l)
             InLineR = IsInlineAttachmentM2F_Item(EMail.oRDOMail.Attachments.Item(l + 1), OlBodyFormat, HTMLBody)
 
-            x0190("IsInLineResult", InLineR.ToString)
+            LogValue("IsInLineResult", InLineR.ToString)
             If InLineR = M2F_Attachment.InLineResult.ILError Or InLineR = M2F_Attachment.InLineResult.ILUnknown Then
                 A1.Status = M2F_Attachment.AttachmentSaveIO.IOError
                 A1.InlineStatus = M2F_Attachment.InLineResult.ILError
@@ -331,10 +331,10 @@ ReturnError:
             If SaveAtt = False Then
                 A1.Status = M2F_Attachment.AttachmentSaveIO.IODont
             End If
-            x0190("CalcSingleAttachment.Status", A1.Status.ToString)
+            LogValue("CalcSingleAttachment.Status", A1.Status.ToString)
             Return A1
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             A1.Filename = ""
             A1.OriginalName = ""
             A1.Status = M2F_Attachment.AttachmentSaveIO.IOError
@@ -348,7 +348,7 @@ ReturnError:
             If M2FMail Is Nothing Then Return ""
             Return AddRecipientAddress(M2FMail, M2FMail.MyTo(False))
         Catch ex As Exception
-            x0187(ex.Message, "GetToFormat")
+            LogError(ex.Message, "GetToFormat")
             Return ""
         End Try
     End Function
@@ -357,7 +357,7 @@ ReturnError:
             If EMail Is Nothing Then Return ""
             Return AddRecipientAddress(EMail, EMail.MyCC(False))
         Catch ex As Exception
-            x0187(ex.Message, "GetCCFormat")
+            LogError(ex.Message, "GetCCFormat")
             Return ""
         End Try
     End Function
@@ -366,7 +366,7 @@ ReturnError:
             If EMail Is Nothing Then Return ""
             Return AddRecipientAddress(EMail, EMail.MyBCC(False))
         Catch ex As Exception
-            x0187(ex.Message, "GetBCCFormat")
+            LogError(ex.Message, "GetBCCFormat")
             Return ""
         End Try
     End Function
@@ -434,7 +434,7 @@ ReturnError:
             End If
             Return CalcAddress
         Catch ex As Exception
-            x0187(ex.Message, "AddRecipientAddress")
+            LogError(ex.Message, "AddRecipientAddress")
             Return RecipientName
         End Try
     End Function
@@ -449,7 +449,7 @@ ReturnError:
             End If
             Return naam2
         Catch ex As Exception
-            x0187(ex.Message, "JoinM2F")
+            LogError(ex.Message, "JoinM2F")
             Return Naam
         End Try
     End Function
@@ -461,7 +461,7 @@ ReturnError:
             Dim result As String = Trim(Joined)
             Return result
         Catch ex As Exception
-            x0187(ex.Message, "GetFromFormat")
+            LogError(ex.Message, "GetFromFormat")
             Return ""
         End Try
     End Function
@@ -484,10 +484,10 @@ ReturnError:
                     End If
                 End If
             Next
-            x0190("GetAttachmentsFormat", Result)
+            LogValue("GetAttachmentsFormat", Result)
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "GetAttachmentsFormat")
+            LogError(ex.Message, "GetAttachmentsFormat")
             Return ""
         End Try
     End Function
@@ -522,7 +522,7 @@ ReturnError:
             End If
             Return S
         Catch ex As Exception
-            x0187(ex.Message, "GetSenderName [M2F_Mail]")
+            LogError(ex.Message, "GetSenderName [M2F_Mail]")
             Return ""
         End Try
     End Function
@@ -530,29 +530,29 @@ ReturnError:
         Try
             LogHashCode("GetSenderAddress", True)
             Dim S As String = GetValidAddress(EMail.MySenderAddress(False, False))
-            x0190("EMail.MySenderAddress", S)
+            LogValue("EMail.MySenderAddress", S)
             If S = "" AndAlso isUitMail(EMail, False) Then
                 S = EmailBewerkingen.GetSafeCurrentUser.Address
-                x0190("GetSafeCurrentUser.Address", S)
+                LogValue("GetSafeCurrentUser.Address", S)
                 If S = "" Then
                     ' SentOnBehalfOfName is a name, so it survives only if it passes the e-mail
                     ' format check below.
                     S = EMail.SentOnBehalfOfName
-                    x0190("EMail.SentOnBehalfOfName", S)
+                    LogValue("EMail.SentOnBehalfOfName", S)
                 End If
                 If S = "" AndAlso EMail.oRDOMail IsNot Nothing Then
                     S = EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address
-                    x0190("EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address", S)
+                    LogValue("EMail.oRDOMail.ReplyRecipients.Session.CurrentUser.Address", S)
                 End If
                 If IsValidEmailFormat(S) = False Then S = ""
             End If
             ' Every path, including a non-empty MySenderAddress, must pass the format check, or
             ' the result is "".
             If IsValidEmailFormat(S) = False Then S = ""
-            x0190("Return Value", S)
+            LogValue("Return Value", S)
             Return S
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return ""
         Finally
             LogHashCode("GetSenderAddress", False)

@@ -25,7 +25,7 @@ Partial Module SaveProcedures
             End If
             GetFullBody = bodyText
         Catch ex As Exception
-            x0187(ex.Message, "GetFullBody")
+            LogError(ex.Message, "GetFullBody")
             GetFullBody = ""
         End Try
     End Function
@@ -33,7 +33,7 @@ Partial Module SaveProcedures
     Public Function GetHTMLBody(ByVal EMail As M2F_Mail) As String
         Try
             ' The False call sits in Finally, so it runs on every exit, including errors.
-            x0188("GetHTMLBody", True)
+            LogMethod("GetHTMLBody", True)
             Dim hBody As String = ""
             ' Plain text is returned when there is no HTML body.
             If EMail.HTMLBody = "" Then
@@ -43,10 +43,10 @@ Partial Module SaveProcedures
             End If
             GetHTMLBody = hBody
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             GetHTMLBody = ""
         Finally
-            x0188("GetHTMLBody", False)
+            LogMethod("GetHTMLBody", False)
         End Try
     End Function
 
@@ -71,7 +71,7 @@ Partial Module SaveProcedures
             End If
             EMailDate = mailDate
         Catch ex As Exception
-            x0187(ex.Message, "EMailDate")
+            LogError(ex.Message, "EMailDate")
             EMailDate = mailDate
         End Try
     End Function
@@ -103,7 +103,7 @@ Partial Module SaveProcedures
             ConName.Extension = GetExt(FileType)
             ConstructFileName = ConName
         Catch ex As Exception
-            x0187(ex.Message, "ConstructFileName")
+            LogError(ex.Message, "ConstructFileName")
             ConstructFileName = New M2F_Mail.FileName_Data
         End Try
     End Function
@@ -339,7 +339,7 @@ Partial Module SaveProcedures
                     Next
                     myMail_To = FirstPart.Replace("'", "")
                 Catch ex As Exception
-                    x0187(ex.Message, "trying to remove in between brackets part of recipient names")
+                    LogError(ex.Message, "trying to remove in between brackets part of recipient names")
                 End Try
             End If
             myMail_To = signOpen & myMail_To & signClose
@@ -358,7 +358,7 @@ Partial Module SaveProcedures
             ' below 45 and so gets logged.
             If FileTypeLen + MaxLen > 240 Then MaxLen = 240 - FileTypeLen
             If MaxLen < 45 Then
-                x0189("LenAllowed = " & MaxLen & "!!", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("LenAllowed = " & MaxLen & "!!", CLogger.LogCommandType.StandardLog_Command)
             End If
             If CShort(Len(myMsgSrcFil) + Len(myMsgAttPart) + Len(myMail_To) + Len(mDateTimePart)) > MaxLen Then
                 suffix += "r"
@@ -428,7 +428,7 @@ Partial Module SaveProcedures
             suffix += "w"
             ConstructFileNameParts = MyFileName
         Catch ex As Exception
-            x0187(ex.Message, "ConstructFileNameParts (" & suffix & ")")
+            LogError(ex.Message, "ConstructFileNameParts (" & suffix & ")")
             ConstructFileNameParts = New M2F_Mail.FileName_Data
         End Try
     End Function
@@ -517,7 +517,7 @@ Partial Module SaveProcedures
                 End If
             End With
         Catch ex As Exception
-            x0187(ex.Message, "ConstructAttachmentName")
+            LogError(ex.Message, "ConstructAttachmentName")
             ' On error the unfiltered original name is returned.
             ConstructAttachmentName = ConAtt
         End Try

@@ -47,7 +47,7 @@ Partial Module SaveProcedures
             Next
             AllDateTimeElementsUsed = True
         Catch ex As Exception
-            x0187(ex.Message, "AllDateTimeElementsUsed")
+            LogError(ex.Message, "AllDateTimeElementsUsed")
             AllDateTimeElementsUsed = False
         End Try
     End Function
@@ -106,10 +106,10 @@ Partial Module SaveProcedures
             Dim FullNameCharNumber%
             NewFullName = FullName
 
-            x0188("SafeDeleteFile", True)
+            LogMethod("SafeDeleteFile", True)
             If Not File.Exists(FullName) Then
                 ' If Not file.exists(FullName), so file does NOT exist, so save
-                x0190("If Not file.exists(FullName), so file does NOT exist, so save", "True")
+                LogValue("If Not file.exists(FullName), so file does NOT exist, so save", "True")
                 SafeDeleteFile = True
                 Exit Function
             End If
@@ -128,11 +128,11 @@ Partial Module SaveProcedures
             ' First look for earlier save files with different date/time
             NewFullName = Dir(FilePath & CurrBaseName & "*" & CurrType, FileAttribute.Normal)
             Do While NewFullName <> ""
-                x0190("FName", NewFullName)
+                LogValue("FName", NewFullName)
                 MailID = DSO21Properties.GetCustomPropertyFromFile(FilePath & NewFullName, "MailID")
                 InternalID = DSO21Properties.GetCustomPropertyFromFile(FilePath & NewFullName, "InternalID")
-                x0190("MailID (from msg file)", MailID)
-                x0190("InternalID (from msg file)", InternalID)
+                LogValue("MailID (from msg file)", MailID)
+                LogValue("InternalID (from msg file)", InternalID)
                 ' One mail can have several attachments with equal basename (thus only different by the sign-part)
 
                 ' CurrSelect is the sign as used when a previous file with the existing name is found
@@ -161,7 +161,7 @@ Partial Module SaveProcedures
                         SafeDeleteFile = True
                         Exit Function
                     Catch ex As Exception
-                        x0187(ex.Message, "Trying to delete: " & FullName)
+                        LogError(ex.Message, "Trying to delete: " & FullName)
                     End Try
                 End If
                 NewFullName = Dir()
@@ -180,21 +180,21 @@ Partial Module SaveProcedures
                     Exit Function
                 End If
             Next
-            x0187("Mail2File may possibly overwrite existing file. Last found char = " & CurrSelected(CurrSelected.Count - 1), "")
+            LogError("Mail2File may possibly overwrite existing file. Last found char = " & CurrSelected(CurrSelected.Count - 1), "")
             SafeDeleteFile = True
             Exit Function
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             SafeDeleteFile = False
         Finally
-            x0188("SafeDeleteFile", False)
+            LogMethod("SafeDeleteFile", False)
         End Try
     End Function
 
     Private Function ShrinkIt(Sender As String, Receivers As List(Of String), ByRef Outgoing As Boolean,
                               Optional ByRef MaxLen As Short = 10) As String
         Dim tmpErrorStr As String = "a"
-        x0188("ShrinkIt", True)
+        LogMethod("ShrinkIt", True)
         Try
             Dim SpacePos, ReceiversLength As Short, i As Integer, ShrinkState As EmailBewerkingen.Shrink
             Dim MoreReceivers As Boolean
@@ -259,9 +259,9 @@ Partial Module SaveProcedures
 
             tmpErrorStr = tmpErrorStr & "f"
 
-            x0190("Edit_ReceiversLength", ReceiversLength.ToString)
-            x0190("LBound(Edit_Receivers)", LBound(TmpStr, 1).ToString)
-            x0190("UBound(Edit_Receivers)", UBound(TmpStr, 1).ToString)
+            LogValue("Edit_ReceiversLength", ReceiversLength.ToString)
+            LogValue("LBound(Edit_Receivers)", LBound(TmpStr, 1).ToString)
+            LogValue("UBound(Edit_Receivers)", UBound(TmpStr, 1).ToString)
             For i = LBound(TmpStr, 1) To UBound(TmpStr, 1)
                 If i - LBound(TmpStr, 1) <= UBound(TmpStr, 1) Then
                     TmpStr(i) = Receivers(i - LBound(TmpStr, 1))
@@ -359,7 +359,7 @@ Partial Module SaveProcedures
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message, "(" & tmpErrorStr & ")")
+            LogError(ex.Message, "(" & tmpErrorStr & ")")
             If Receivers Is Nothing Then
                 Return Sender
             End If
@@ -368,7 +368,7 @@ Partial Module SaveProcedures
             End If
             Return Sender
         Finally
-            x0188("ShrinkIt", False)
+            LogMethod("ShrinkIt", False)
         End Try
     End Function
 
@@ -394,7 +394,7 @@ Partial Module SaveProcedures
                 IsZipFile = False
             End If
         Catch ex As Exception
-            x0187(ex.Message, "IsZipFile")
+            LogError(ex.Message, "IsZipFile")
             IsZipFile = False
         End Try
     End Function
@@ -437,7 +437,7 @@ Partial Module SaveProcedures
         End If
         Exit Sub
 errhand:
-        x0187(Err.Description, Err.Number)
+        LogError(Err.Description, Err.Number)
     End Sub
 
 End Module

@@ -11,7 +11,7 @@ Partial Module SaveProcedures
         ' Any error jumps to the handler before REG.RecoveryList is rewritten, so the stored list
         ' stays exactly as it was.
         On Error GoTo ProcessRecoveryList_Error
-        x0188("ProcessRecoveryList", True)
+        LogMethod("ProcessRecoveryList", True)
         Dim RecoveryList As Object
         RecoveryList = Split(REG.RecoveryList, RecSeparator1)
         Dim i As Int16
@@ -28,7 +28,7 @@ Partial Module SaveProcedures
                 RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
             ElseIf Not File.Exists(RecoveryFilenameL) Then
                 ' File bestaat niet, voeg False toe
-                x0189(RecoveryFilenameL & " bestaat niet meer!", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage(RecoveryFilenameL & " bestaat niet meer!", CLogger.LogCommandType.StandardLog_Command)
                 RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
             Else
                 ' The property is read while the file is still at its recovery path, before the
@@ -36,14 +36,14 @@ Partial Module SaveProcedures
                 NewMergedDSOPropS = DSO21Properties.GetCustomPropertyFromFile(RecoveryFilenameL, "Ref")
                 ' recovery bestand is bestaand
                 If ForceDeleteFile(OldFilenameL) Then
-                    x0189("Verwijderen van '" & OldFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Verwijderen van '" & OldFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
                     File.Move(RecoveryFilenameL, OldFilenameL)
-                    x0189("Hernoemen in '" & RecoveryFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Hernoemen in '" & RecoveryFilenameL & "' gelukt!", CLogger.LogCommandType.StandardLog_Command)
                     If Not NewMergedDSOPropS Like "" Then
                         If DatabaseController.UpdateRefRecord(NewMergedDSOPropS, OldFilenameL, #1/1/1900#, "") Then
-                            x0189("Database-update gelukt!", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Database-update gelukt!", CLogger.LogCommandType.StandardLog_Command)
                         Else
-                            x0189("Database-update mislukt!", CLogger.LogCommandType.StandardLog_Command)
+                            LogMessage("Database-update mislukt!", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     End If
                     RecoveryList(i) = RecoveryList(i) & RecSeparator2 & "False"
@@ -73,13 +73,13 @@ Partial Module SaveProcedures
             NewRecoveryListS = Left(NewRecoveryListS, Len(NewRecoveryListS) - Len(RecSeparator1))
         End If
         REG.RecoveryList = NewRecoveryListS
-        x0190("REG.RecoveryList", REG.RecoveryList)
+        LogValue("REG.RecoveryList", REG.RecoveryList)
 
-        x0188("ProcessRecoveryList", False)
+        LogMethod("ProcessRecoveryList", False)
         Exit Sub
 ProcessRecoveryList_Error:
-        x0187(Err.Description, Err.Number)
-        x0188("ProcessRecoveryList", False)
+        LogError(Err.Description, Err.Number)
+        LogMethod("ProcessRecoveryList", False)
     End Sub
 #End Region
 #Region "S"
@@ -94,7 +94,7 @@ ProcessRecoveryList_Error:
             SmL.HasBeenPositiveChecked = False
             x0808.Add(SmL) ' toevoegen aan lijst van msgs (eigenschappen)
         Catch ex As Exception
-            x0187(ex.Message, "AddToSavedMsgList")
+            LogError(ex.Message, "AddToSavedMsgList")
         End Try
     End Sub
 
@@ -112,7 +112,7 @@ ProcessRecoveryList_Error:
             Dim DateTimeValue As Date
             Dim hasbeenchanged As Boolean = False
 
-            x0188("CheckSavedMsgs", True)
+            LogMethod("CheckSavedMsgs", True)
             LogStr &= x0808.Count
             ' The loop runs backwards so that RemoveAt(i) never shifts an entry that has not been
             ' visited yet.
@@ -181,10 +181,10 @@ ProcessRecoveryList_Error:
             LogStr &= ", After: " & x0808.Count
         Catch ex As Exception
             tmpChkStr &= "L"
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
             fi = Nothing
-            x0188("CheckSavedMsgs [" & LogStr & "] (" & tmpChkStr & ")", False)
+            LogMethod("CheckSavedMsgs [" & LogStr & "] (" & tmpChkStr & ")", False)
         End Try
     End Sub
 #End Region
@@ -193,7 +193,7 @@ ProcessRecoveryList_Error:
         ' verwijder uit de lijst alle directories en dubbele items
         If REG.RecoveryList Like "" Then Exit Sub
         On Error GoTo CheckRecoveryList_Error
-        x0188("CheckRecoveryList", True)
+        LogMethod("CheckRecoveryList", True)
         Dim RecoveryList As Object
         RecoveryList = Split(REG.RecoveryList, RecSeparator1)
         Dim i As Int16
@@ -218,7 +218,7 @@ ProcessRecoveryList_Error:
         If IsNothing(CorrectRecoveryList) Then
             ' niets toegevoegd, leegmaken lijst
             REG.RecoveryList = ""
-            x0188("CheckRecoveryList (leeggemaakt)", False)
+            LogMethod("CheckRecoveryList (leeggemaakt)", False)
             Exit Sub
         End If
         ' eerste niveau sorteren op Oldnames, alfabetisch
@@ -269,13 +269,13 @@ ProcessRecoveryList_Error:
         NewRecoveryListS = NewRecoveryListS & RecoveryList(UBound(RecoveryList)) & RecSeparator1
         NewRecoveryListS = Left(NewRecoveryListS, Len(NewRecoveryListS) - Len(RecSeparator1))
         REG.RecoveryList = NewRecoveryListS
-        x0190("REG.RecoveryList", REG.RecoveryList)
+        LogValue("REG.RecoveryList", REG.RecoveryList)
 
-        x0188("CheckRecoveryList", False)
+        LogMethod("CheckRecoveryList", False)
         Exit Sub
 CheckRecoveryList_Error:
-        x0187(Err.Description, Err.Number)
-        x0188("CheckRecoveryList", False)
+        LogError(Err.Description, Err.Number)
+        LogMethod("CheckRecoveryList", False)
     End Sub
 #End Region
 #Region "F"
@@ -303,28 +303,28 @@ Failure:
             If Not Right(FullName, Len("m2f")) = "m2f" Then Return False
 
             Dim NewNameS As String = Left(FullName, Len(FullName) - Len("m2f")) & "msg"
-            x0190("NewName", NewNameS)
+            LogValue("NewName", NewNameS)
             If Not EF.RenameFilenameExtension(FullName, "msg") Then
                 ' failed
                 Rename(FullName, NewNameS)
                 If EF.LastError <> "" Then
-                    x0187("RenameVariableToMsg_2: " & EF.LastError, -432)
+                    LogError("RenameVariableToMsg_2: " & EF.LastError, -432)
                 End If
             End If
             ' success
             FullName = NewNameS
             Try
                 If File.Exists(NewNameS) Then
-                    x0189("Rename to msg succeeded", CLogger.LogCommandType.StandardLog_Command)
+                    LogMessage("Rename to msg succeeded", CLogger.LogCommandType.StandardLog_Command)
                 Else
-                    x0187("Rename to msg failed!")
+                    LogError("Rename to msg failed!")
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "RenameFileToMsg (x)")
+                LogError(ex.Message, "RenameFileToMsg (x)")
             End Try
             Return True
         Catch ex As Exception
-            x0187(ex.Message, "RenameFileToMsg_1")
+            LogError(ex.Message, "RenameFileToMsg_1")
             If Not x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS,
                         "ContinueLegacy", "False")) Then
                 ' CancelLegacy is only written when cancelling is allowed and ContinueLegacy is
@@ -351,18 +351,18 @@ Failure:
         ' rename file from .m2f to .msg for recovery
         Dim fiMsg As FileInfo = Nothing
         Try
-            x0188("RenameFileToMsg2", True)
+            LogMethod("RenameFileToMsg2", True)
             If Not FullName.EndsWith("m2f") Then
-                x0190("FullName", FullName)
+                LogValue("FullName", FullName)
                 Return False
             End If
             Dim NewName As String = Left(FullName, FullName.Length - "msg".Length) & "msg"
-            x0190("NewName", NewName)
+            LogValue("NewName", NewName)
             If RenameOnly Then FullName = NewName : Return True
             ' An existing .msg counts as success without moving anything, and FullName keeps its
             ' .m2f name.
             If File.Exists(NewName) Then
-                x0189("File already exists", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("File already exists", CLogger.LogCommandType.StandardLog_Command)
                 Return True
             End If
             fiMsg = New FileInfo(FullName)
@@ -373,24 +373,24 @@ Failure:
                 FullName = NewName
                 Return True
             End If
-            x0187("Rename not successful!")
+            LogError("Rename not successful!")
             Return False
         Catch ex As Exception
-            x0187(ex.Message, ex.HResult)
+            LogError(ex.Message, ex.HResult)
             Return False
         Finally
             If fiMsg IsNot Nothing Then fiMsg = Nothing
-            x0188("RenameFileToMsg2", False)
+            LogMethod("RenameFileToMsg2", False)
         End Try
     End Function
 
     Public Function RenameVariableToM2F(ByRef FullName As String) As Boolean
         ' rename variable copy from .msg to .m2f internally
         Try
-            x0188("RenameVariableToM2F", True)
+            LogMethod("RenameVariableToM2F", True)
             Dim NewName As String
             Dim Result As Boolean = False
-            x0190("FullName1", FullName)
+            LogValue("FullName1", FullName)
             ' Only the string changes; no file is touched. Names under 8 characters return False
             ' unchanged. Example: "C:\x\A.MSG" becomes "C:\x\A.m2f".
             If Len(FullName) < 8 Then
@@ -398,17 +398,17 @@ Failure:
             End If
             If Right(LCase(FullName), Len("msg")) Like LCase("msg") Then
                 NewName = Left(FullName, Len(FullName) - Len("msg")) & "m2f"
-                x0190("NewName", NewName)
+                LogValue("NewName", NewName)
                 FullName = NewName
                 Result = True
             End If
-            x0190("FullName2", FullName)
+            LogValue("FullName2", FullName)
             Return Result
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
         Finally
-            x0188("RenameVariableToM2F", False)
+            LogMethod("RenameVariableToM2F", False)
         End Try
     End Function
 
@@ -417,10 +417,10 @@ Failure:
         ' no checking of file, so must be OK
         ' rename only
         Try
-            x0188("RenameVariableToMsg", True)
-            x0190("FullName", FullName)
+            LogMethod("RenameVariableToMsg", True)
+            LogValue("FullName", FullName)
             If Len(FullName) < 8 Then
-                x0187("Name too small")
+                LogError("Name too small")
                 Return FullName
             End If
             Dim tmpS As String = ".msg"
@@ -432,13 +432,13 @@ Failure:
             ' A .msg extension in any case was returned as is above; otherwise "C:\x\a.m2f"
             ' becomes "C:\x\a.msg".
             Dim NewName As String = FullName.Substring(0, FullName.LastIndexOf(".") + 1) & "msg"
-            x0190("NewName", NewName)
+            LogValue("NewName", NewName)
             Return NewName
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return FullName
         Finally
-            x0188("RenameVariableToMsg", False)
+            LogMethod("RenameVariableToMsg", False)
         End Try
 
     End Function

@@ -40,15 +40,15 @@ Partial Module SaveProcedures
     ''' <summary>Logs the addresses a mail goes to, under the tag that marks the step of the save.</summary>
     Private Sub LogRecipients(ByVal Mail As M2F_Mail, ByVal Tag As String)
         Try
-            x0190("Recipients" & Tag, Conversions.JoinList(EmailBewerkingen.OntvangersEMailWeergaveList(Mail, EmailBewerkingen.EMailWeergave.Beide), "; "))
+            LogValue("Recipients" & Tag, Conversions.JoinList(EmailBewerkingen.OntvangersEMailWeergaveList(Mail, EmailBewerkingen.EMailWeergave.Beide), "; "))
         Catch ex As Exception
-            x0187(ex.Message, "LogRecipients" & Tag)
+            LogError(ex.Message, "LogRecipients" & Tag)
         End Try
     End Sub
 
     ''' <summary>Logs the list of mails waiting in the temp folder (setting TempMsgFiles).</summary>
     Private Sub LogTempData()
-        x0190("TempMsgFiles", GetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing))
+        LogValue("TempMsgFiles", GetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing))
     End Sub
 
     ''' <summary>
@@ -60,7 +60,7 @@ Partial Module SaveProcedures
             Dim TempFiles As String = GetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", "", Nothing)
             SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "TempMsgFiles", TempFiles & SourcePath & "*" & DestinationPath & "|", Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
-            x0187(ex.Message, "AddTempMsgToReg")
+            LogError(ex.Message, "AddTempMsgToReg")
         End Try
     End Sub
 

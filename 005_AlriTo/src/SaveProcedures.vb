@@ -21,11 +21,11 @@ Partial Module SaveProcedures
         ' ran to the end and the temp folders were registered.
         Dim MerkerHash As String = "a"
         Try
-            x0188("M2FSave", True)
+            LogMethod("M2FSave", True)
             If Mail Is Nothing Then
                 Return False
             End If
-            x0190("x0085.ItemSending", Mail.ItemSending.ToString)
+            LogValue("x0085.ItemSending", Mail.ItemSending.ToString)
             AddInCode.x0303(Mail, "1")
 
             LogRecipients(Mail, " 1")
@@ -58,8 +58,8 @@ Partial Module SaveProcedures
                     Mail.SaveSentMessageFolder = PublicValues.x0747.GetOLMailTempFolder()
                 End If
                 MerkerHash = MerkerHash & "5"
-                x0190("x0085.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)
-                x0190("x0085.SaveSentMessageFolder", Mail.SaveSentMessageFolder.FolderPath)
+                LogValue("x0085.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)
+                LogValue("x0085.SaveSentMessageFolder", Mail.SaveSentMessageFolder.FolderPath)
 
                 'Find the store belonging to the sender
                 Dim MerkerHash2 As String = "a"
@@ -78,14 +78,14 @@ Partial Module SaveProcedures
                                 If Mail.StoreIDOriginal = M2FMain.AllAccounts(i).StoreID Then Exit For
                                 MerkerHash2 = MerkerHash2 & "e"
                                 ' Hash codes are logged instead of the store IDs themselves.
-                                x0189("==> Changing StoreID from " & Mail.StoreIDOriginal.GetHashCode & " to " & M2FMain.AllAccounts(i).StoreID.GetHashCode, CLogger.LogCommandType.StandardLog_Command)
+                                LogMessage("==> Changing StoreID from " & Mail.StoreIDOriginal.GetHashCode & " to " & M2FMain.AllAccounts(i).StoreID.GetHashCode, CLogger.LogCommandType.StandardLog_Command)
                                 Mail.StoreIDOriginal = M2FMain.AllAccounts(i).StoreID
                                 Exit For
                             End If
                         Next
                     End If
                 Catch ex As Exception
-                    x0187(ex.Message, "Trying to find store belonging to sender (" & MerkerHash2 & ")")
+                    LogError(ex.Message, "Trying to find store belonging to sender (" & MerkerHash2 & ")")
                 End Try
                 LogHashCode(Mail.StoreIDOriginal, "x0085.StoreIDOriginal", False)
                 ' This is set after the sender lookup, so it takes the corrected store ID.
@@ -131,10 +131,10 @@ Partial Module SaveProcedures
             End If
             Return Result
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return Result
         Finally
-            x0188("M2FSave (" & MerkerHash & ")", False)
+            LogMethod("M2FSave (" & MerkerHash & ")", False)
         End Try
     End Function
 End Module

@@ -29,7 +29,7 @@ Module SharepointManager
             ' this attempt fails.
             If SiteURL <> "" Then m_SiteURL = SiteURL
             If m_SiteURL = "" Then
-                PublicValues.x0187("Missing SiteURL", "GetClientContext")
+                PublicValues.LogError("Missing SiteURL", "GetClientContext")
                 Return Nothing
             End If
             ' Credentials are read from settings only while TokenHelper holds none. Once set, they
@@ -49,7 +49,7 @@ Module SharepointManager
             Return m_ClContext
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetClientContext")
+            PublicValues.LogError(ex.Message, "GetClientContext")
             ' Only this message text gets a dialog. Every other failure is only logged.
             If ex.Message.Contains("TLS-1.2") Then
                 MsgBox(LanReg.GetLanguageString(RES.SHAREPOINT_NOT_SUPPORTS_TLS1_0), MsgBoxStyle.Exclamation, PublicValues.M2F_MSG_TITLE)
@@ -61,7 +61,7 @@ Module SharepointManager
     Friend Function LoadSPLists(ctx As ClientContext) As List(Of String)
         Try
             If ctx Is Nothing Then
-                PublicValues.x0187("ClientContext Is Nothing", "LoadSPLists")
+                PublicValues.LogError("ClientContext Is Nothing", "LoadSPLists")
                 Return Nothing
             End If
             Dim RS As New List(Of String)
@@ -76,7 +76,7 @@ Module SharepointManager
             Next
             Return RS
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "LoadSPLists")
+            PublicValues.LogError(ex.Message, "LoadSPLists")
             Return Nothing
         End Try
     End Function
@@ -98,7 +98,7 @@ Module SharepointManager
             Next
             Return RS
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "LoadSPListFolders")
+            PublicValues.LogError(ex.Message, "LoadSPListFolders")
             Return Nothing
         End Try
     End Function
@@ -131,7 +131,7 @@ Module SharepointManager
             End Try
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "LoadSPSubfolders")
+            PublicValues.LogError(ex.Message, "LoadSPSubfolders")
             Return Nothing
         End Try
     End Function
@@ -140,15 +140,15 @@ Module SharepointManager
     Friend Function UploadFileToSP(ByRef ctx As ClientContext, FileToUpload As String, SPDocListName As String, SPListFolderName As String) As Boolean
         Try
             If Not IO.File.Exists(FileToUpload) Then
-                PublicValues.x0187("File does not exist: " & FileToUpload, "UploadFileToSP")
+                PublicValues.LogError("File does not exist: " & FileToUpload, "UploadFileToSP")
                 Return False
             End If
             If ctx Is Nothing Then
-                PublicValues.x0187("Context Is Nothing", "UploadFileToSP")
+                PublicValues.LogError("Context Is Nothing", "UploadFileToSP")
                 Return False
             End If
             If SPDocListName = "" Then
-                PublicValues.x0187("DocListName Is Empty", "UploadFileToSP")
+                PublicValues.LogError("DocListName Is Empty", "UploadFileToSP")
                 Return False
             End If
 
@@ -172,11 +172,11 @@ Module SharepointManager
                 ctx.ExecuteQuery()
                 Return True
             Catch ex As Exception
-                PublicValues.x0187(ex.Message, "UploadFileToSP")
+                PublicValues.LogError(ex.Message, "UploadFileToSP")
                 Return False
             End Try
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "UploadFileToSP")
+            PublicValues.LogError(ex.Message, "UploadFileToSP")
             Return False
         End Try
     End Function
@@ -207,7 +207,7 @@ Module SharepointManager
             Return "https://" & Link
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSiteURL")
+            PublicValues.LogError(ex.Message, "GetSiteURL")
             Return ""
         End Try
     End Function
@@ -281,7 +281,7 @@ Module SharepointManager
             step1 &= "o"
             Return RetLink
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "DisassembleSPLink (" & step1 & ")")
+            PublicValues.LogError(ex.Message, "DisassembleSPLink (" & step1 & ")")
             Return ""
         End Try
     End Function
@@ -309,7 +309,7 @@ Module SharepointManager
             End If
             Return subFolder
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSubfolder")
+            PublicValues.LogError(ex.Message, "GetSubfolder")
             Return Nothing
         End Try
     End Function

@@ -379,7 +379,7 @@ Friend Module StringManipulations
             End If
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RemoveFromNew")
+            PublicValues.LogError(ex.Message, "RemoveFromNew")
             RemoveFromNew = Source
         End Try
 
@@ -443,7 +443,7 @@ Friend Module StringManipulations
 
             FilterName = SName
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "FilterName")
+            PublicValues.LogError(ex.Message, "FilterName")
             Return SNameIn
         End Try
     End Function
@@ -470,7 +470,7 @@ Friend Module StringManipulations
 
             MyReplace = Postemp
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "MyReplace")
+            PublicValues.LogError(ex.Message, "MyReplace")
             Return Source
         End Try
     End Function
@@ -519,7 +519,7 @@ Friend Module StringManipulations
             End If
             Return SW.Split({" "c})
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ReplaceInvalidWordASCII")
+            PublicValues.LogError(ex.Message, "ReplaceInvalidWordASCII")
             Return InitialValue.Split({" "c})
         End Try
 
@@ -689,7 +689,7 @@ Friend Module StringManipulations
 
             Return sPath
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetShortenedPath")
+            PublicValues.LogError(ex.Message, "GetShortenedPath")
             Return sPath
         End Try
     End Function

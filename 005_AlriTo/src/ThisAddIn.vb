@@ -30,7 +30,7 @@ Partial Public Class ThisAddIn
     End Sub
 
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Startup
-        PublicValues.x0182()
+        PublicValues.StartLogging()
         AddInCode.x0273()
     End Sub
 

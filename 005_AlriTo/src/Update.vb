@@ -86,29 +86,29 @@ Module Update
 
     Public Function UpdateChecked() As Boolean
         Try
-            x0188("UpdateChecked", True)
+            LogMethod("UpdateChecked", True)
 
             If GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "NoUpdates", "false").ToLower = "true" Then 'Default
                 Return True
             Else
-                x0190("Return value", "Always False")
+                LogValue("Return value", "Always False")
                 Return False
             End If
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return True
         Finally
-            x0188("UpdateChecked", False)
+            LogMethod("UpdateChecked", False)
         End Try
     End Function
 
     Public Function InternetReady() As Boolean
         Try
             hInternetSession = InternetOpen(scUserAgent, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, 0)
-            x0190("InternetReady", (hInternetSession <> 0).ToString)
+            LogValue("InternetReady", (hInternetSession <> 0).ToString)
             Return hInternetSession <> 0
         Catch ex As Exception
-            x0187(ex.Message, "InternetReady")
+            LogError(ex.Message, "InternetReady")
             Return False
         End Try
     End Function
@@ -121,7 +121,7 @@ Module Update
         Dim ProcessStep As String = "a"
         ' The log is muted around the reads below and unmuted only for their result: the caller's
         ' state comes back at the end.
-        Dim LoggingMuted As Boolean = x0669
+        Dim LoggingMuted As Boolean = LogMuted
         Try
             Dim MessageInfo As String = ""
             Dim MessageName As String = ""
@@ -132,8 +132,8 @@ Module Update
             Dim M2FVersion As String = ""
             Dim M2FMessThx As String = LanReg.LAN.ResString(95, ILang.ResStringType.RSMsgBoxes, Nothing)
 
-            x0188("GetUpdateInfo", True)
-            If LimitedLogging Then x0669 = True
+            LogMethod("GetUpdateInfo", True)
+            If LimitedLogging Then LogMuted = True
 
             'De huidige Outlook user ophalen (waar MTF mee draait)
             Dim LoggedInAs As String = FCBewaar.UserName()
@@ -200,15 +200,15 @@ Module Update
             'Misschien eerst maar toch eens kijken of Internet 3.0 werkt.
             'Dus buiten de normale volgorde eerst site nummer 0 uitproberen. Als er iets uitkomt. Goed
             M2FURL = "https://www.updates.example/"
-            x0190("URL", M2FURL)
+            LogValue("URL", M2FURL)
             Dim SiteNr As Integer = 0
             If SiteNr <> 0 Then
                 M2FResult = GetInternetFile(M2FURL & MessageName)
             Else
-                x0189($"ReadURI > 1 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage($"ReadURI > 1 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
                 M2FResult = ReadURI(M2FURL & MessageName & "?CheckLicense", $"1 ({M2FURL})", "")
             End If
-            x0190($"RetInfo from {M2FURL}", M2FResult)
+            LogValue($"RetInfo from {M2FURL}", M2FResult)
 
             M2FMessage = "?CheckUpdate(" & MessageInfo & ")"
 
@@ -216,10 +216,10 @@ Module Update
             If SiteNr <> 0 Then
                 M2FResult = GetInternetFile(M2FURL & MessageName & M2FMessage)
             Else
-                x0189($"ReadURI > 2 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage($"ReadURI > 2 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
                 M2FResult = ReadURI(M2FURL & MessageName & M2FMessage, "", "")
             End If
-            x0190($"RetInfo from {M2FURL}", M2FResult)
+            LogValue($"RetInfo from {M2FURL}", M2FResult)
 
             If M2FResult <> "" Then
                 idx = InStr(M2FResult, vbCrLf)
@@ -237,22 +237,22 @@ Module Update
             If SiteNr <> 0 Then
                 M2FResult = GetInternetFile(M2FURL & MessageName & M2FMessage)
             Else
-                x0189($"ReadURI > 3 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage($"ReadURI > 3 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
                 M2FResult = ReadURI(M2FURL & MessageName & M2FMessage, "", "")
             End If
             ProcessStep &= "j"
-            x0190($"RetInfo from {M2FURL}", M2FResult)
+            LogValue($"RetInfo from {M2FURL}", M2FResult)
 
             M2FURL = "https://www.updates.example/"
-            x0189($"ReadURI > 4 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
+            LogMessage($"ReadURI > 4 ({M2FURL})", CLogger.LogCommandType.StandardLog_Command)
             M2FResult = ReadURI(M2FURL & MessageName, "", "")
-            x0190($"RetInfo from {M2FURL}", M2FResult)
+            LogValue($"RetInfo from {M2FURL}", M2FResult)
 
             If M2FResult = "" Then
                 ProcessStep &= "k"
-                x0669 = False
-                x0189($"No info returned from website! Cannot check version.", CLogger.LogCommandType.StandardLog_Command)
-                x0669 = True
+                LogMuted = False
+                LogMessage($"No info returned from website! Cannot check version.", CLogger.LogCommandType.StandardLog_Command)
+                LogMuted = True
             Else
                 idx = InStr(M2FResult, vbCrLf)
                 If idx > 0 Then
@@ -262,24 +262,24 @@ Module Update
                     M2FVersion = M2FResult
                     M2FMessThx = ""
                 End If
-                x0669 = False
-                x0190("Version", M2FVersion)
-                x0190("Message", M2FMessThx)
-                x0669 = True
+                LogMuted = False
+                LogValue("Version", M2FVersion)
+                LogValue("Message", M2FMessThx)
+                LogMuted = True
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0669 = LoggingMuted
-            x0188($"GetUpdateInfo ({ProcessStep})", False)
+            LogMuted = LoggingMuted
+            LogMethod($"GetUpdateInfo ({ProcessStep})", False)
         End Try
     End Sub
 
     Friend Function NewUpdateCheck(URL As String, FileName As String, Volgnr As String, Optional UserInfo As String = "") As String
         Dim sResult As String = ""
         Try
-            x0188("NewUpdateCheck", True)
+            LogMethod("NewUpdateCheck", True)
 
             Dim sAdd As String = "" 'Info toevoegen bij checks t/m 1.4.0
             If UserInfo <> "" Then
@@ -287,9 +287,9 @@ Module Update
             End If
             URL &= sAdd
             If URL.Length < 100 Then
-                x0190("URL", URL)
+                LogValue("URL", URL)
             Else
-                x0190("URL [left(100)]", URL.Substring(0, 100) & "...")
+                LogValue("URL [left(100)]", URL.Substring(0, 100) & "...")
             End If
 
             Dim ProcessStep As String = "a"
@@ -302,21 +302,21 @@ Module Update
                     ProcessStep &= "d"
                 End Using
             Catch wex As WebException
-                x0669 = False
-                x0187(wex.Message, "NewUpdateCheck > WebException " & Volgnr & " (" & ProcessStep & ")")
-                x0669 = True
+                LogMuted = False
+                LogError(wex.Message, "NewUpdateCheck > WebException " & Volgnr & " (" & ProcessStep & ")")
+                LogMuted = True
             Catch ex As Exception
-                x0669 = False
-                x0187(ex.Message, "NewUpdateCheck >  Exception " & Volgnr & " (" & ProcessStep & ")")
-                x0669 = True
+                LogMuted = False
+                LogError(ex.Message, "NewUpdateCheck >  Exception " & Volgnr & " (" & ProcessStep & ")")
+                LogMuted = True
             End Try
 
             Return sResult
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
             Return ""
         Finally
-            x0188("NewUpdateCheck", False)
+            LogMethod("NewUpdateCheck", False)
         End Try
     End Function
 
@@ -561,7 +561,7 @@ Module Update
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "GetInternetFile (" & ProcessStep & ")")
+            LogError(ex.Message, "GetInternetFile (" & ProcessStep & ")")
             Return ""
         End Try
     End Function
@@ -626,30 +626,30 @@ Module Update
             End Using
             Return NewestVersion
         Catch ex As Exception
-            x0187(ex.Message, "GetVersionFromRegistry: ")
+            LogError(ex.Message, "GetVersionFromRegistry: ")
             Return "Error: " & ex.Message
         End Try
     End Function
 
     Friend Sub REGCheckUpdate()
         Try
-            x0188("REGCheckUpdate", True)
+            LogMethod("REGCheckUpdate", True)
 
             Dim M2FVerCurrent As String = CurrentAppVersion()
             Dim M2FVerRegistry As String = GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CurVer", "")
 
-            x0190("M2FVerCurrent", M2FVerCurrent)
-            x0190("M2FVerRegistry", M2FVerRegistry)
+            LogValue("M2FVerCurrent", M2FVerCurrent)
+            LogValue("M2FVerRegistry", M2FVerRegistry)
 
             If M2FVerCurrent <> M2FVerRegistry Then
-                x0189("REGCheckUpdate: CheckUpdate wordt leeg gemaakt", CLogger.LogCommandType.StandardLog_Command)
+                LogMessage("REGCheckUpdate: CheckUpdate wordt leeg gemaakt", CLogger.LogCommandType.StandardLog_Command)
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckUpdate", "", Microsoft.Win32.RegistryValueKind.String)
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "CurVer", M2FVerCurrent, Microsoft.Win32.RegistryValueKind.String)
             End If
         Catch ex As Exception
-            x0187(ex.Message, "")
+            LogError(ex.Message, "")
         Finally
-            x0188("REGCheckUpdate", False)
+            LogMethod("REGCheckUpdate", False)
         End Try
     End Sub
 
@@ -666,10 +666,10 @@ Module Update
             End Using
             Return M2FResult
         Catch wex As System.Net.WebException
-            x0187(wex.Message, "ReadURI [WebException]")
+            LogError(wex.Message, "ReadURI [WebException]")
             Return ""
         Catch ex As Exception
-            x0187(ex.Message, "ReadURI")
+            LogError(ex.Message, "ReadURI")
             Return ""
         End Try
     End Function

@@ -55,7 +55,7 @@ Module UserPropsModule
     Public Function addID(ByRef m2fMail As M2F_Mail, Optional ByRef SetID As Integer = -1) As Integer
         Dim ResultID As Integer = m2fMail.NoID
         Try
-            Call x0188("addID", True)
+            Call LogMethod("addID", True)
 
             ' Returns 0 without touching the mail, so a caller cannot tell this result apart from
             ' getID's value for a mail with no number.
@@ -65,7 +65,7 @@ Module UserPropsModule
             End If
 
             If m2fMail Is Nothing Then
-                Call x0189("!!> x0085 Is Nothing! Unable to add ID.", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("!!> x0085 Is Nothing! Unable to add ID.", CLogger.LogCommandType.StandardLog_Command)
                 Return ResultID
             End If
 
@@ -77,10 +77,10 @@ Module UserPropsModule
 
             m2fMail.UserProperties.Add(UserProp_ArchNr, Outlook.OlUserPropertyType.olNumber, _
                                         Type.Missing, Type.Missing)
-            Call x0189("BEFORE: x0085.UserProperties.Item(" _
+            Call LogMessage("BEFORE: x0085.UserProperties.Item(" _
                         & UserProp_ArchNr() & ").Value = " & ResultID.ToString, CLogger.LogCommandType.StandardLog_Command)
             m2fMail.UserProperties.Item(UserProp_ArchNr).Value = ResultID
-            Call x0189("ID " & ResultID & " added to Mail/Meeting/Report", CLogger.LogCommandType.StandardLog_Command)
+            Call LogMessage("ID " & ResultID & " added to Mail/Meeting/Report", CLogger.LogCommandType.StandardLog_Command)
 
             ' Save persists the new property on the item; the delete and reference routines in
             ' this module do not save.
@@ -88,20 +88,20 @@ Module UserPropsModule
 
             Return ResultID
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             ResultID = m2fMail.NoID
             Return ResultID
         Finally
             ' Runs on every exit path, including the early returns, so every call is logged with
             ' its outcome.
-            Call x0190("AddID", CStr(ResultID))
-            Call x0188("addID", False)
+            Call LogValue("AddID", CStr(ResultID))
+            Call LogMethod("addID", False)
         End Try
     End Function
     Public Function add_M2FInfo(ByRef m2fMail As M2F_Mail) As Boolean
         Try
             add_M2FInfo = False
-            Call x0188("add_M2FInfo", True)
+            Call LogMethod("add_M2FInfo", True)
 
             ' Blacklisted mails are left unchanged and report False.
             If BlackListed(m2fMail) Then Return False
@@ -116,13 +116,13 @@ Module UserPropsModule
                 m2fMail.UserProperties.Item(UserProp_AlleVik_Info).Value = ">]"
                 m2fMail.Save(False, False)
                 add_M2FInfo = True
-                Call x0189("'>]' added as userproperty '" & UserProp_AlleVik_Info & "'", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("'>]' added as userproperty '" & UserProp_AlleVik_Info & "'", CLogger.LogCommandType.StandardLog_Command)
             End If
         Catch ex As Exception
-            Call x0187(ex.Message, "")
+            Call LogError(ex.Message, "")
             Return False
         Finally
-            Call x0188("add_M2FInfo", False)
+            Call LogMethod("add_M2FInfo", False)
         End Try
     End Function
     Public Function delete_M2FInfo(ByRef m2fMail As M2F_Mail) As Boolean
@@ -142,7 +142,7 @@ Module UserPropsModule
                 Return False
             End If
         Catch ex As Exception
-            Call x0187(ex.Message, "delete_M2FInfo")
+            Call LogError(ex.Message, "delete_M2FInfo")
             Return False
         End Try
     End Function
@@ -166,19 +166,19 @@ Module UserPropsModule
     Public Function existsID(ByRef m2fMail As M2F_Mail) As Boolean
         Try
             If m2fMail Is Nothing Then
-                Call x0189("Function existsID: x0085 Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: x0085 Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
 
             If m2fMail.UserProperties Is Nothing Then
-                Call x0189("Function existsID: x0085.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: x0085.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
 
             Return (Not m2fMail.UserProperties.Find(UserProp_ArchNr, _
                                           Type.Missing) Is Nothing)
         Catch ex As Exception
-            Call x0187(ex.Message, "existsID")
+            Call LogError(ex.Message, "existsID")
             Return False
         End Try
     End Function
@@ -187,16 +187,16 @@ Module UserPropsModule
             If olMItem Is Nothing Then Return False
 
             If olMItem.UserProperties Is Nothing Then
-                Call x0189("Function existsID: olMItem.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: olMItem.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             Else
-                Call x0189("Function existsID: olMItem.Properties IsNot Nothing", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: olMItem.Properties IsNot Nothing", CLogger.LogCommandType.StandardLog_Command)
             End If
 
             Return (Not olMItem.UserProperties.Find(UserProp_ArchNr, _
                                                 Type.Missing) Is Nothing)
         Catch ex As Exception
-            Call x0187(ex.Message, "existsID")
+            Call LogError(ex.Message, "existsID")
             Return False
         End Try
     End Function
@@ -210,7 +210,7 @@ Module UserPropsModule
             Return (Not m2fMail.UserProperties.Find(UserProp_AlleVik_Info, _
                                                   Type.Missing) Is Nothing)
         Catch ex As Exception
-            Call x0187(ex.Message, "existsM2FInfo")
+            Call LogError(ex.Message, "existsM2FInfo")
             Return False
         End Try
     End Function
@@ -259,7 +259,7 @@ Module UserPropsModule
             For idx = olMail.UserProperties.Count To 1 Step -1
                 tmpUserPropName = olMail.UserProperties(idx).Name
                 olMail.UserProperties(idx).Delete()
-                Call x0189("UserProperty " & tmpUserPropName & " deleted", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("UserProperty " & tmpUserPropName & " deleted", CLogger.LogCommandType.StandardLog_Command)
             Next
         Catch
 
@@ -269,7 +269,7 @@ Module UserPropsModule
         Try
             getDate = m2fMail.UserProperties.Item(UserProp_ArchDD).Value
         Catch ex As Exception
-            Call x0187(ex.Message, "getDate")
+            Call LogError(ex.Message, "getDate")
             ' A missing or unreadable date comes back as the OLE Automation zero date, not as an
             ' exception.
             getDate = DateTime.FromOADate(0)
@@ -340,7 +340,7 @@ Module UserPropsModule
             End If
 
         Catch ex As Exception
-            Call x0187(ex.Message, "addReference")
+            Call LogError(ex.Message, "addReference")
             addReference = Nothing
         End Try
     End Function
@@ -352,7 +352,7 @@ Module UserPropsModule
                 .Value = RefStr
             End With
         Catch ex As Exception
-            Call x0187(ex.Message, "getReference")
+            Call LogError(ex.Message, "getReference")
             getReference = Nothing
         End Try
     End Function
@@ -362,7 +362,7 @@ Module UserPropsModule
             ' A missing field throws, and that is reported as an empty reference.
             IsEmptyReference = (m2fMail.UserProperties.Item(UserProp_RefString).Value Like "")
         Catch ex As Exception
-            Call x0187(ex.Message, "IsEmptyReference")
+            Call LogError(ex.Message, "IsEmptyReference")
             IsEmptyReference = True
         End Try
     End Function
@@ -386,7 +386,7 @@ Module UserPropsModule
             Return (Not m2fMail.UserProperties.Find(UserProp_RefString, _
                                                   Type.Missing) Is Nothing)
         Catch ex As Exception
-            Call x0187(ex.Message, "existsReference (" & dwn & ")")
+            Call LogError(ex.Message, "existsReference (" & dwn & ")")
             Return False
         End Try
     End Function

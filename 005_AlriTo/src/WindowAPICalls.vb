@@ -147,19 +147,19 @@ Module WindowAPICalls
 
         Try
 
-            x0188("GetWindowHandle")
-            x0190("FormTitle", FormTitle)
+            LogMethod("GetWindowHandle")
+            LogValue("FormTitle", FormTitle)
 
             ' An empty title returns 0 before anything is searched.
             If FormTitle = "" Then
-                x0189("[Met lege Formtitle]")
+                LogMessage("[Met lege Formtitle]")
                 GetWindowHandle = 0
                 Exit Function
             End If
 
             If Len(FormTitle) > 254 Then
                 FormTitle = Left(FormTitle, 254)
-                x0189("FormTitle gewijzigd in '" & FormTitle & "'")
+                LogMessage("FormTitle gewijzigd in '" & FormTitle & "'")
             End If
 
 
@@ -176,8 +176,8 @@ Module WindowAPICalls
                     CurrentTitle = WindowTitle(hWnd)
                     If Len(CurrentTitle) > 254 Then CurrentTitle = Left(CurrentTitle, 254)
                     If StrComp(CurrentTitle, FormTitle, vbTextCompare) <> 0 Then
-                        x0189("De gevonden window heeft in de OL-Proc niet dezelfde titel als de gezochte")
-                        x0190("FoundTitle", CurrentTitle)
+                        LogMessage("De gevonden window heeft in de OL-Proc niet dezelfde titel als de gezochte")
+                        LogValue("FoundTitle", CurrentTitle)
                         CurrentTitle = ""
                         hWnd = 0
                     End If
@@ -192,7 +192,7 @@ Module WindowAPICalls
             If hWnd = 0 Then
                 Dim CurrentTitle As String
 
-                x0189("Word-proc")
+                LogMessage("Word-proc")
 
                 ' Word pass: same check as the Outlook pass, but this comparison is
                 ' case-sensitive.
@@ -202,12 +202,12 @@ Module WindowAPICalls
                     CurrentTitle = WindowTitle(hWnd)
                     If Len(CurrentTitle) > 254 Then CurrentTitle = Left(CurrentTitle, 254)
                     If CurrentTitle <> FormTitle Then
-                        x0189("De gevonden window heeft in de Word-procedure niet dezelfde titel als de gezochte")
-                        x0190("FoundTitle", CurrentTitle)
+                        LogMessage("De gevonden window heeft in de Word-procedure niet dezelfde titel als de gezochte")
+                        LogValue("FoundTitle", CurrentTitle)
                         CurrentTitle = ""
                         hWnd = 0
                     Else
-                        x0189("Word-proc gelukt, hWnd=" & hWnd)
+                        LogMessage("Word-proc gelukt, hWnd=" & hWnd)
                     End If
                 End If
             End If
@@ -216,7 +216,7 @@ Module WindowAPICalls
                 '-------- Largely bewritten (2016-01-18) ------
                 Dim CurrentTitle As String
 
-                x0189("Foreground proc.")
+                LogMessage("Foreground proc.")
 
                 ' In async situations, this function should not be used.
                 hWnd = APIs.GetForegroundWindow
@@ -225,12 +225,12 @@ Module WindowAPICalls
                     CurrentTitle = WindowTitle(hWnd)
                     If Len(CurrentTitle) > 254 Then CurrentTitle = Left(CurrentTitle, 254)
                     If CurrentTitle <> FormTitle Then
-                        x0189("De gevonden window heeft in de Foreground proc. niet dezelfde titel als de gezochte")
-                        x0190("FoundTitle", CurrentTitle)
+                        LogMessage("De gevonden window heeft in de Foreground proc. niet dezelfde titel als de gezochte")
+                        LogValue("FoundTitle", CurrentTitle)
                         hWnd = 0
                         CurrentTitle = ""
                     Else
-                        x0189("Foreground proc. gelukt, hWnd=" & hWnd)
+                        LogMessage("Foreground proc. gelukt, hWnd=" & hWnd)
                     End If
                 End If
             End If
@@ -239,7 +239,7 @@ Module WindowAPICalls
             'If quick exit now...
             '==================================================================
             If Quick Then
-                x0189("[QUICK]")
+                LogMessage("[QUICK]")
                 GetWindowHandle = hWnd
                 Exit Function
             End If
@@ -249,14 +249,14 @@ Module WindowAPICalls
 
             If hWnd = 0 Then
 
-                x0189("Noodproc")
+                LogMessage("Noodproc")
 
                 CurrentHWnd = GetForegroundWindowHandle()
                 FoundHWnd = 0
 
                 BadProc = True
 
-                x0189("While doorzoeken...")
+                LogMessage("While doorzoeken...")
 
                 ' Walk the Z-order below the foreground window one step at a time. At the last
                 ' window GetWindow returns 0, so CurrentHWnd becomes 0 and the next pass finds 0
@@ -267,7 +267,7 @@ Module WindowAPICalls
                     If FoundTitle = FormTitle Then
                         BadProc = False
                         hWnd = FoundHWnd
-                        x0189("GEVONDEN!")
+                        LogMessage("GEVONDEN!")
                     Else
                         ' Equal handles only happen once the walk has run past the bottom window
                         ' (both 0), so this branch marks the search as exhausted.
@@ -278,18 +278,18 @@ Module WindowAPICalls
                             CurrentHWnd = FoundHWnd
                         End If
                     End If
-                    x0190("While -> FoundTitel", FoundTitle)
+                    LogValue("While -> FoundTitel", FoundTitle)
                 Loop
             End If
             GetWindowHandle = hWnd
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             ' On an exception the handle found so far is returned, which may be 0.
             GetWindowHandle = hWnd
         Finally
-            x0190("GetWindowHandle", hWnd.ToString)
-            x0188("GetWindowHandle", False)
+            LogValue("GetWindowHandle", hWnd.ToString)
+            LogMethod("GetWindowHandle", False)
         End Try
 
     End Function
@@ -317,7 +317,7 @@ Module WindowAPICalls
             If hWnd <> 0 Then
                 For i = 0 To hWindows.Count - 1
                     If hWindows(i).hWnd = hWnd Then
-                        x0190("GetWindowHandle2 Caption", hWindows(i).sCaption)
+                        LogValue("GetWindowHandle2 Caption", hWindows(i).sCaption)
                         Return hWnd
                     End If
                 Next
@@ -325,7 +325,7 @@ Module WindowAPICalls
             Return 0
 
         Catch ex As Exception
-            x0187(ex.Message, "GetWindowHandle2")
+            LogError(ex.Message, "GetWindowHandle2")
             Return 0
         End Try
 
@@ -336,11 +336,11 @@ Module WindowAPICalls
     Public Function GetWindowHandle3(ByVal FormTitle As String) As List(Of OpenWindowList.SingleWindow)
 
         Try
-            x0188("GetWindowHandle3")
+            LogMethod("GetWindowHandle3")
 
             Dim sTitle As String = FormTitle.Trim
             Dim retList As New List(Of OpenWindowList.SingleWindow)
-            x0190("FormTitle", "'" & sTitle & "'")
+            LogValue("FormTitle", "'" & sTitle & "'")
 
             ' Callers must handle three results: Nothing for a blank title or an error, an empty
             ' list when nothing matches, or the matches in list order.
@@ -356,10 +356,10 @@ Module WindowAPICalls
                 iLoc = OLHandles.InHandles(OWindows(i).hWnd)
                 ' Every window is logged; "*" marks a handle for which OLHandles.InHandles returns
                 ' 0 or more.
-                x0190("x0473(" & i.ToString("00") & ")", IIf(iLoc >= 0, "*", " ") & "[" & OWindows(i).hWnd.ToString & "] '" & OWindows(i).sCaption & "'")
+                LogValue("x0473(" & i.ToString("00") & ")", IIf(iLoc >= 0, "*", " ") & "[" & OWindows(i).hWnd.ToString & "] '" & OWindows(i).sCaption & "'")
 
                 If OWindows(i).sCaption.ToLower().Contains(sTitle.ToLower()) Then
-                    x0189("Window " & i.ToString & " added to list")
+                    LogMessage("Window " & i.ToString & " added to list")
                     retList.Add(OWindows(i))
                 End If
             Next
@@ -368,10 +368,10 @@ Module WindowAPICalls
 
 
         Catch ex As Exception
-            x0187(ex.Message, "GetWindowHandle3")
+            LogError(ex.Message, "GetWindowHandle3")
             Return Nothing
         Finally
-            x0188("GetWindowHandle3", False)
+            LogMethod("GetWindowHandle3", False)
         End Try
 
     End Function
@@ -382,19 +382,19 @@ Module WindowAPICalls
 
         Try
 
-            x0188("ListOpenOLWindows")
+            LogMethod("ListOpenOLWindows")
 
             Dim hWindows As List(Of OpenWindowList.SingleWindow) = GetOpenWindows()
             Dim iLoc As Integer
             For i = 0 To hWindows.Count - 1
                 iLoc = OLHandles.InHandles(hWindows(i).hWnd)
-                If iLoc >= 0 Then x0190("x0473(" & i.ToString & ")", "*[" & hWindows(i).hWnd.ToString & "] '" & hWindows(i).sCaption & "'")
+                If iLoc >= 0 Then LogValue("x0473(" & i.ToString & ")", "*[" & hWindows(i).hWnd.ToString & "] '" & hWindows(i).sCaption & "'")
             Next
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("ListOpenOLWindows", False)
+            LogMethod("ListOpenOLWindows", False)
         End Try
 
     End Sub
@@ -411,7 +411,7 @@ Module WindowAPICalls
 
         Dim res As Boolean = CInt(hWnd) = APIs.GetForegroundWindow()
 
-        x0190("IsForegroundWindow", res)
+        LogValue("IsForegroundWindow", res)
         IsForegroundWindow = res
     End Function
     Public Sub ActivateWindow(ByVal hWnd As Integer, Optional ByVal SkipLogging As Boolean = False)
@@ -419,17 +419,17 @@ Module WindowAPICalls
         Try
             ' Handles of 0 or below are ignored without logging.
             If hWnd > 0 Then
-                x0189("=> Now activating window " & LogHandle(hWnd))
+                LogMessage("=> Now activating window " & LogHandle(hWnd))
                 ' The Finally block always resets SkipAsyncLogging to False, even when this call
                 ' did not set it.
-                If SkipLogging Then x0669 = True
+                If SkipLogging Then LogMuted = True
                 APIs.SetActiveWindow(hWnd)
             End If
 
         Catch ex As Exception
-            x0187(ex.Message, "ActivateWindow")
+            LogError(ex.Message, "ActivateWindow")
         Finally
-            x0669 = False
+            LogMuted = False
         End Try
 
     End Sub
@@ -438,7 +438,7 @@ Module WindowAPICalls
     Public Function ConnectToOwner(ByRef Child_hWnd As Integer, ByRef Parent_hWnd As Integer) As Boolean
         On Error GoTo errhandler
 
-        x0189("Calling ConnectToOwner child=" & Child_hWnd.ToString & " parent=" & Parent_hWnd.ToString)
+        LogMessage("Calling ConnectToOwner child=" & Child_hWnd.ToString & " parent=" & Parent_hWnd.ToString)
 
         ' Non-positive handles are refused before SetParent is called; only a non-zero SetParent
         ' result counts as success.
@@ -453,7 +453,7 @@ Module WindowAPICalls
 
 errhandler:
 
-        x0187(Err.Description, Err.Number)
+        LogError(Err.Description, Err.Number)
         Return False
 
     End Function
@@ -467,7 +467,7 @@ errhandler:
 
         Dim res As Integer
 
-        x0189("Calling DoSetParent")
+        LogMessage("Calling DoSetParent")
 
         If UndoHnd > 0 Then
             res = SetWindowLong(hWndChild, GWL_STYLE, UndoHnd)
@@ -504,7 +504,7 @@ errhandler:
         Try
             Dim cHwnd As IntPtr
             cHwnd = APIs.GetForegroundWindow
-            x0189("Huidige ForegroundWindow = " & cHwnd.ToString() & " (" & GetWindowCaption(cHwnd) & ")")
+            LogMessage("Huidige ForegroundWindow = " & cHwnd.ToString() & " (" & GetWindowCaption(cHwnd) & ")")
         Catch ex As Exception
             System.Diagnostics.Debug.Print("LogForegroundwindow " + ex.Message)
         End Try
@@ -533,7 +533,7 @@ errhandler:
             Return "??"
 
         Catch ex As Exception
-            x0187(ex.Message, "GetWindowCaption2")
+            LogError(ex.Message, "GetWindowCaption2")
             Return "??"
         End Try
 
@@ -542,7 +542,7 @@ errhandler:
 
     Public Sub DoSetFocus(ByRef hWnd As Integer)
 
-        x0189("Calling DoSetFocus " & hWnd.ToString)
+        LogMessage("Calling DoSetFocus " & hWnd.ToString)
         SetFocus(hWnd)
 
     End Sub
@@ -550,7 +550,7 @@ errhandler:
 
     Public Sub DoShowWindow(ByRef hWnd As Integer)
 
-        x0189("Calling DoShowWindow " & hWnd.ToString)
+        LogMessage("Calling DoShowWindow " & hWnd.ToString)
         ShowWindow(hWnd, SW_SHOW)
 
     End Sub
@@ -559,7 +559,7 @@ errhandler:
     Public Sub LogParentDescription(ByRef hWndChild As Integer)
 
         ' Nothing is queried when logging is off.
-        If Not x0668 Is Nothing Then
+        If Not Logger Is Nothing Then
             Dim LogText As String = "Parent van MailToFile window = "
 
             Dim hWnd As Integer = GetParent(hWndChild)
@@ -570,7 +570,7 @@ errhandler:
                 LogText = LogText & GetWindowCaption(hWnd)
             End If
 
-            x0189(LogText)
+            LogMessage(LogText)
         End If
 
     End Sub
@@ -601,7 +601,7 @@ errhandler:
 
         Dim hWnd As Integer
 
-        x0189("Calling GetForeGroundOLWindow")
+        LogMessage("Calling GetForeGroundOLWindow")
 
         hWnd = GetForegroundWindowHandle()
 
@@ -628,7 +628,7 @@ errhandler:
 
     Public Function SendFromOLWindow(ByRef hWnd As Integer) As Boolean
 
-        x0189("Calling SendFromOLWindow " & hWnd.ToString)
+        LogMessage("Calling SendFromOLWindow " & hWnd.ToString)
         ' FindWindow without a title returns the highest window of the class in the Z-order, so
         ' this is true only when hWnd is that Outlook window.
         SendFromOLWindow = (APIs.FindWindow("rctrl_renwnd32", vbNullString) = hWnd)
@@ -651,7 +651,7 @@ errhandler:
 
         Dim res As Boolean
 
-        x0189("Calling FindNextWindowInZOrder")
+        LogMessage("Calling FindNextWindowInZOrder")
 
         FoundHwnd = GetWindow(CurrentHwnd, GW_HWNDNEXT)
 
@@ -721,7 +721,7 @@ errhandler:
 
     Public Sub PositionWindows(ByRef OwnerHnd As Integer, ByRef OwnedHandle As Integer)
 
-        x0189("Calling PositionWindows > SetWindowPos")
+        LogMessage("Calling PositionWindows > SetWindowPos")
 
         ' Passing OwnedHandle as the insert-after window puts OwnerHnd directly below it in the
         ' Z-order. Size and position are kept, and without SWP_NOACTIVATE the window is also
@@ -733,7 +733,7 @@ errhandler:
 
     Public Sub SetWindowTopMost(ByRef wHnd As Integer)
 
-        x0189("Calling SetWindowTopMost > SetWindowPos")
+        LogMessage("Calling SetWindowTopMost > SetWindowPos")
 
         ' Makes the window topmost and shows it, keeping its position and size and not activating
         ' it.
@@ -773,7 +773,7 @@ errhandler:
 
             CloseInspectorViaApi = True
 
-            x0189("closing window result: " & SendMessage(hWnd, WM_CLOSE, 0, 0))
+            LogMessage("closing window result: " & SendMessage(hWnd, WM_CLOSE, 0, 0))
 
         Else
 
@@ -849,7 +849,7 @@ errhandler:
         Dim oProc As System.Diagnostics.Process
         Dim processList() As System.Diagnostics.Process
         Dim sTitel As String
-        x0189("Calling SearchForWindow")
+        LogMessage("Calling SearchForWindow")
         processList = System.Diagnostics.Process.GetProcesses
 
         For Each oProc In processList

@@ -59,7 +59,7 @@ Public Class cViewColumns
         Catch ex As Exception
             ' Appended to the previous message, since ErrorMsg is not cleared on entry here.
             m_ErrorMsg &= ". " & ex.HResult.ToString & ": " & ex.Message
-            x0187(ex.Message, "SetOLFolder")
+            LogError(ex.Message, "SetOLFolder")
         End Try
     End Sub
 
@@ -144,7 +144,7 @@ Public Class cViewColumns
             AddM2FColumn = True
         Catch ex As Exception
             m_ErrorMsg = ex.HResult.ToString & ": " & ex.Message
-            x0187(ex.Message, "AddM2FColumn")
+            LogError(ex.Message, "AddM2FColumn")
             AddM2FColumn = False
         Finally
             itmView = Nothing
@@ -194,7 +194,7 @@ Public Class cViewColumns
             RemoveM2FColumn = True
         Catch ex As Exception
             m_ErrorMsg = ex.HResult.ToString & ": " & ex.Message
-            x0187(ex.Message, "RemoveM2FColumn")
+            LogError(ex.Message, "RemoveM2FColumn")
             RemoveM2FColumn = False
         Finally
             itmView = Nothing
@@ -229,7 +229,7 @@ Public Class cViewColumns
             M2FColumnVisible = False
         Catch ex As Exception
             m_ErrorMsg = ex.HResult.ToString & ": " & ex.Message
-            x0187(ex.Message, "M2FColumnVisible")
+            LogError(ex.Message, "M2FColumnVisible")
             M2FColumnVisible = False
         Finally
             itmView = Nothing

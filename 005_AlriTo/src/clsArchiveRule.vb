@@ -120,7 +120,7 @@ Public Class clsArchiveRule
         cboScheduleDays.Text = dayTime(0)
         dtpTime.Text = dayTime(1)
       Catch ex As Exception
-        Call PublicValues.x0187(ex.Message, "ScheduledDayTime [SET]")
+        Call PublicValues.LogError(ex.Message, "ScheduledDayTime [SET]")
       End Try
     End Set
   End Property
@@ -225,7 +225,7 @@ Public Class clsArchiveRule
         Exit Sub
       End If
     Catch ex As Exception
-      Call PublicValues.x0187(ex.Message, "btnSave_Click")
+      Call PublicValues.LogError(ex.Message, "btnSave_Click")
     End Try
     m_Save = True
     Me.Close()
@@ -347,7 +347,7 @@ Public Class clsArchiveRule
       Dim sDocName As String = sFullPathName.Substring(sFullPathName.LastIndexOf("\") + 1)
       AutoArchive.x0536(sDocFolder, sDocName)
     Catch ex As Exception
-      Call PublicValues.x0187(ex.Message, "btnOpen_Click")
+      Call PublicValues.LogError(ex.Message, "btnOpen_Click")
     End Try
   End Sub
 End Class

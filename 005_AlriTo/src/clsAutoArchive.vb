@@ -32,7 +32,7 @@ Public Class clsAutoArchive
                     ' columns 1 to 4. With RuleDocFolder hidden that is four numbers, e.g.
                     ' "31;90;205;92".
                     If ColumnsList.Length <> 4 Then
-                        PublicValues.x0187("Unexpected AA_Columns registry value: " & RuleColumnSettings, CStr(-311))
+                        PublicValues.LogError("Unexpected AA_Columns registry value: " & RuleColumnSettings, CStr(-311))
                     Else
                         With dgvRules
                             .RowHeadersWidth = CInt(ColumnsList(0))
@@ -47,12 +47,12 @@ Public Class clsAutoArchive
                     End If
                 End If
             Catch ex As Exception
-                PublicValues.x0187(ex.Message, "Initialize [Columns]")
+                PublicValues.LogError(ex.Message, "Initialize [Columns]")
             End Try
             If m_WordTemplatesPath.Trim = "" Then
                 m_WordTemplatesPath = M2FLib.GoodPath(System.AppDomain.CurrentDomain.BaseDirectory, True, "\")
             End If
-            PublicValues.x0190("m_WordTemplatesPath", m_WordTemplatesPath)
+            PublicValues.LogValue("m_WordTemplatesPath", m_WordTemplatesPath)
             'go thru the saved rules
             Try
                 m_OK = False
@@ -75,7 +75,7 @@ Public Class clsAutoArchive
                             dgvRules.Rows.Add(Row)
 
                         Catch ex As Exception
-                            PublicValues.x0187("Error in Rule. Elements.Count = " & Elements.Count.ToString, CStr(-553))
+                            PublicValues.LogError("Error in Rule. Elements.Count = " & Elements.Count.ToString, CStr(-553))
                         End Try
                     End If
                 Next
@@ -97,10 +97,10 @@ Public Class clsAutoArchive
                 EnableRuleExecutionButtons()
                 If chkExecAtStartup.Checked Then PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
             Catch ex As Exception
-                PublicValues.x0187(ex.Message, "Initialize [Rows]")
+                PublicValues.LogError(ex.Message, "Initialize [Rows]")
             End Try
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "Initialize")
+            PublicValues.LogError(ex.Message, "Initialize")
         Finally
             ' This is set even after a failure, so a later call never adds the rows again.
             m_Initialized = True
@@ -143,7 +143,7 @@ Public Class clsAutoArchive
             ' Only the first character is replaced; the rest is kept.
             m_Settings = IIf(CBool(chkExecAtStartup.Checked), "1", "0") & m_Settings.Substring(1)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "chkExecAtStartup_CheckedChanged")
+            PublicValues.LogError(ex.Message, "chkExecAtStartup_CheckedChanged")
         End Try
 
     End Sub
@@ -155,7 +155,7 @@ Public Class clsAutoArchive
             m_Settings = m_Settings.Substring(0, 1) & IIf(CBool(chkRunAgain.Checked), "1", "0")
             PublicValues.RunRulesAgain = CBool(chkRunAgain.Checked)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "chkRunAgain_CheckedChanged")
+            PublicValues.LogError(ex.Message, "chkRunAgain_CheckedChanged")
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Public Class clsAutoArchive
             m_OK = True
             Close()
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnArchiveStart_Click")
+            PublicValues.LogError(ex.Message, "btnArchiveStart_Click")
         End Try
     End Sub
 
@@ -187,7 +187,7 @@ Public Class clsAutoArchive
             PublicValues.StartAutoArchive = False
             Close()
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnArchiveStop_Click")
+            PublicValues.LogError(ex.Message, "btnArchiveStop_Click")
         End Try
     End Sub
 
@@ -206,7 +206,7 @@ Public Class clsAutoArchive
                 End If
             End With
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnArchiveSelected_Click")
+            PublicValues.LogError(ex.Message, "btnArchiveSelected_Click")
         End Try
     End Sub
 
@@ -222,7 +222,7 @@ Public Class clsAutoArchive
             If Not InteropFormAvailable(R) Then
                 Return False
             End If
-            PublicValues.x0188("RunArchiveRule", True)
+            PublicValues.LogMethod("RunArchiveRule", True)
             With frmArchiveRule
                 .Initialize(FormHeader, m_WordTemplatesPath, AddRule)
                 Dim ArchiveRule As DataGridViewRow = Nothing
@@ -268,10 +268,10 @@ Public Class clsAutoArchive
             End With
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             Return False
         Finally
-            PublicValues.x0188("RunArchiveRule", False)
+            PublicValues.LogMethod("RunArchiveRule", False)
         End Try
     End Function
 
@@ -282,7 +282,7 @@ Public Class clsAutoArchive
     Private Sub clsAutoArchive_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             If dgvRules.ColumnCount = 0 Then
-                PublicValues.x0187("No columns inside datagridview!", "")
+                PublicValues.LogError("No columns inside datagridview!", "")
             Else
                 Dim s As String = dgvRules.RowHeadersWidth.ToString & ";"
                 ' Column 0 is skipped and only visible columns are written, so the result matches
@@ -300,7 +300,7 @@ Public Class clsAutoArchive
                 INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Interval", NumericUpDown.Value.ToString, Microsoft.Win32.RegistryValueKind.String)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "clsAutoArchive_Closing")
+            PublicValues.LogError(ex.Message, "clsAutoArchive_Closing")
         End Try
     End Sub
 
@@ -376,7 +376,7 @@ Public Class clsAutoArchive
             Next
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnRulesRemove_Click" & "btnRulesRemove_Click")
+            PublicValues.LogError(ex.Message, "btnRulesRemove_Click" & "btnRulesRemove_Click")
         End Try
     End Sub
 
@@ -389,7 +389,7 @@ Public Class clsAutoArchive
             m_ArchiveRules = ""
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Now.Day.ToString("00") & "".PadRight(100, "0"), Microsoft.Win32.RegistryValueKind.String)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnRulesRemove_Click" & "btnRulesRemove_Click")
+            PublicValues.LogError(ex.Message, "btnRulesRemove_Click" & "btnRulesRemove_Click")
         End Try
     End Sub
 
@@ -461,7 +461,7 @@ Public Class clsAutoArchive
             If Changed Then m_ArchiveRules = Corrected
             Return Changed
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "FixArchiveRules")
+            PublicValues.LogError(ex.Message, "FixArchiveRules")
             Return False
         End Try
     End Function

@@ -246,7 +246,7 @@ Public Class clsInfoScreen
         Dim frmLicInfo As New clsLicenseInfo
         ' The path is stored before the existence check, so it is recorded even when the file is
         ' missing.
-        PublicValues.x0190("LicenseFile", m_LicFormFile)
+        PublicValues.LogValue("LicenseFile", m_LicFormFile)
 
         If (Not FileIO.FileSystem.FileExists(m_LicFormFile)) Then
             MsgBox(m_LicenseFileNotFoundErrMsg, MsgBoxStyle.Exclamation, "MailToFile")
@@ -295,7 +295,7 @@ Public Class clsInfoScreen
             FillCaptions()
             Me.ShowDialog()
         Catch ex As Exception
-            PublicValues.x0187("Display: " & ex.Message, ex.HResult)
+            PublicValues.LogError("Display: " & ex.Message, ex.HResult)
         End Try
     End Sub
 
@@ -304,7 +304,7 @@ Public Class clsInfoScreen
         ' the method got, e.g. "FillCaptions (ab)" after a failure in stage c.
         Dim Stap As String = "a"
         Try
-            PublicValues.x0188("FillCaptions", True)
+            PublicValues.LogMethod("FillCaptions", True)
 
             Dim Licensee As String = Trim(LanReg.LAN().ResString(70, ILang.ResStringType.RSCaptions, Nothing)) & " "
             Dim VersionInfo As String
@@ -413,9 +413,9 @@ Public Class clsInfoScreen
             lblLicenseData.Text = m_Onderdestreep
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0188("FillCaptions (" & Stap & ")", False)
+            PublicValues.LogMethod("FillCaptions (" & Stap & ")", False)
         End Try
     End Sub
 

@@ -296,7 +296,7 @@ Public Class clsInteractor
         Me.f = "a"
 
         Try
-            PublicValues.x0188("ResetTheScreen", True)
+            PublicValues.LogMethod("ResetTheScreen", True)
             ClearScreen()
             Me.f &= "b"
             Subdir = M2FLib.GetSlashChar(M2FLib.ResolvePath(m_FolderFldrRoot))
@@ -362,7 +362,7 @@ Public Class clsInteractor
                     m_InitialSelection = 4 'Select directory3
                     m_UpdateInitialSelection = 4
                 End If
-                PublicValues.x0190("InitialSelection", m_InitialSelection.ToString)
+                PublicValues.LogValue("InitialSelection", m_InitialSelection.ToString)
                 Select Case m_InitialSelection
                     Case 1
                         Me.rdbDirectory1.Checked = True
@@ -412,28 +412,28 @@ Public Class clsInteractor
             m_SaveAttPathDef = ""
             m_SaveAttPathParentDef = ""
 
-            PublicValues.x0668.Value("m_OneMail", m_OneMail.ToString)
-            PublicValues.x0668.Value("Me.chkSubject.Checked", Me.chkSubject.Checked.ToString)
-            PublicValues.x0668.Value("m_SaveMail", m_SaveMail.ToString)
+            PublicValues.Logger.Value("m_OneMail", m_OneMail.ToString)
+            PublicValues.Logger.Value("Me.chkSubject.Checked", Me.chkSubject.Checked.ToString)
+            PublicValues.Logger.Value("m_SaveMail", m_SaveMail.ToString)
 
             Me.InteractorTooltips.SetToolTip(Me.btnSaveAttDir, m_AttachmentsWillBeSavedIn & m_SaveAttPath)
             Me.InteractorTooltips.SetToolTip(Me.btnSaveAttDirParent, m_AttachmentsWillBeSavedIn & m_SaveAttPathParent)
 
-            PublicValues.x0190("Initial SavePath", m_SavePath)
-            PublicValues.x0190("Me.cboSaveIn.Text [A]", Me.cboSaveIn.Text)
+            PublicValues.LogValue("Initial SavePath", m_SavePath)
+            PublicValues.LogValue("Me.cboSaveIn.Text [A]", Me.cboSaveIn.Text)
 
             ' m_SetInitialPath makes the Activated handler write m_SavePath into cboSaveIn once
             ' more on the first activation.
             Me.cboSaveIn.Text = m_SavePath
             Me.m_SetInitialPath = True
 
-            PublicValues.x0190("Me.cboSaveIn.Text [B]", Me.cboSaveIn.Text)
+            PublicValues.LogValue("Me.cboSaveIn.Text [B]", Me.cboSaveIn.Text)
             ResetTheScreen = True
         Catch ex As Exception
             m_LastError &= ";ResetTheScreen (" & f & "): " & ex.Message
             ResetTheScreen = False
         Finally
-            PublicValues.x0188("ResetTheScreen (" & f & ")", False)
+            PublicValues.LogMethod("ResetTheScreen (" & f & ")", False)
         End Try
     End Function
 
@@ -493,7 +493,7 @@ Public Class clsInteractor
             Next Word
             Return ""
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSubjectDir")
+            PublicValues.LogError(ex.Message, "GetSubjectDir")
             Return ""
         End Try
 
@@ -1428,7 +1428,7 @@ Public Class clsInteractor
                 Me.btnSaveAttDirParent.Enabled = Me.chkSaveAttParent.Checked
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "SetAttButtons")
+            PublicValues.LogError(ex.Message, "SetAttButtons")
         End Try
     End Sub
 
@@ -1506,7 +1506,7 @@ Public Class clsInteractor
 
         Dim f As String = "a"
         Try
-            PublicValues.x0188("rdbRadioButtons_CheckedChanged", True)
+            PublicValues.LogMethod("rdbRadioButtons_CheckedChanged", True)
 
             Me.cboDir1Folder.Enabled = Me.rdbDirectory1.Checked()
             Me.cboDir1Sub1.Enabled = Me.rdbDirectory1.Checked()
@@ -1528,9 +1528,9 @@ Public Class clsInteractor
             f &= "c"
             FillPath(rdbFavorites.Checked)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0188("rdbRadioButtons_CheckedChanged (" & f & ")", False)
+            PublicValues.LogMethod("rdbRadioButtons_CheckedChanged (" & f & ")", False)
         End Try
     End Sub
 
@@ -1654,7 +1654,7 @@ Public Class clsInteractor
                 End If
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnSave_Click")
+            PublicValues.LogError(ex.Message, "btnSave_Click")
         End Try
 
     End Sub
@@ -1770,7 +1770,7 @@ Public Class clsInteractor
             If m_SaveAsXml Then
                 Dim RootFolderSlashed As String = M2FLib.GoodPath(RootFolderResolved, True, "\")
                 If Not FileSystemManipulation.DriveExists(RootFolderResolved) Then
-                    PublicValues.x0187("Root folder does not exist: " & RootFolderResolved, -726)
+                    PublicValues.LogError("Root folder does not exist: " & RootFolderResolved, -726)
                     Return Folders
                 End If
                 Dim Ds As DataSet = LoadCompressedXml(RootFolderSlashed & XmlDir_Filename)
@@ -2058,7 +2058,7 @@ ByVal XmlFile As String) As DataSet
             'These prevents this procedure from doing two loops:
             Static NoLoop As Boolean = False
 
-            PublicValues.x0188("FillPath", True)
+            PublicValues.LogMethod("FillPath", True)
             If Not NoLoop Then
                 f &= "b"
                 NoLoop = True
@@ -2090,7 +2090,7 @@ ByVal XmlFile As String) As DataSet
             DisplayPath = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderFldrRoot), True, Slash)
             If Me.rdbDirectory3.Checked Then SaveRadio = DisplayPath
 
-            PublicValues.x0190("rdbPrevious.Checked", Me.rdbPrevious.Checked.ToString)
+            PublicValues.LogValue("rdbPrevious.Checked", Me.rdbPrevious.Checked.ToString)
             f &= "g"
             Slash = M2FLib.GetSlashChar(m_FolderPrevious)
             DisplayPath = M2FLib.GoodPath(M2FLib.ResolvePath(m_FolderPrevious), True, Slash)
@@ -2103,16 +2103,16 @@ ByVal XmlFile As String) As DataSet
             End If
             f &= "i"
 
-            PublicValues.x0190("DisplayPath", SaveRadio)
+            PublicValues.LogValue("DisplayPath", SaveRadio)
             ' When no radio is checked, SaveRadio stays "" and cboSaveIn is cleared.
             Me.cboSaveIn.Text = SaveRadio
             FillPath = SaveRadio
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             m_LastError &= ";FillPath: " & ex.Message & "//" & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString, "")
             FillPath = ""
         Finally
-            PublicValues.x0188("FillPath (" & f & ")", False)
+            PublicValues.LogMethod("FillPath (" & f & ")", False)
         End Try
     End Function
 
@@ -2168,7 +2168,7 @@ ByVal XmlFile As String) As DataSet
             InitialPath = ""
             Part2 = ""
             CurrentText = Me.cboSaveIn.Text.Trim
-            PublicValues.x0190("btnSaveInBrowse_Click", True)
+            PublicValues.LogValue("btnSaveInBrowse_Click", True)
 
             If CurrentText = "" Then
                 InitialPath = My.Computer.FileSystem.SpecialDirectories.Desktop
@@ -2197,9 +2197,9 @@ ByVal XmlFile As String) As DataSet
 
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
         Finally
-            PublicValues.x0190("btnSaveInBrowse_Click", False)
+            PublicValues.LogValue("btnSaveInBrowse_Click", False)
         End Try
     End Sub
 
@@ -2743,7 +2743,7 @@ ByVal XmlFile As String) As DataSet
                 End If
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "cboSaveIn_TextChanged")
+            PublicValues.LogError(ex.Message, "cboSaveIn_TextChanged")
         End Try
     End Sub
 
@@ -2782,7 +2782,7 @@ ByVal XmlFile As String) As DataSet
                 cbo.DropDownWidth = UsedWidth
 
             Catch ex As Exception
-                PublicValues.x0187("Error assigning FolderChooser Combo.DropDownWidth: " & ex.Message, "MRUFolderList")
+                PublicValues.LogError("Error assigning FolderChooser Combo.DropDownWidth: " & ex.Message, "MRUFolderList")
             End Try
             cbo = Nothing
         Catch ex As Exception
@@ -2886,17 +2886,17 @@ ByVal XmlFile As String) As DataSet
     Private Sub clsInteractor_Activated(sender As Object, e As EventArgs) Handles Me.Activated
 
         If m_SetInitialPath Then
-            PublicValues.x0189("clsInteractor_Activated (setting initial path)", CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("clsInteractor_Activated (setting initial path)", CLogger.LogCommandType.StandardLog_Command)
             Me.cboSaveIn.Text = m_SavePath
             Me.m_SetInitialPath = False
-            PublicValues.x0190(" Me.cboSaveIn.Text", Me.cboSaveIn.Text)
+            PublicValues.LogValue(" Me.cboSaveIn.Text", Me.cboSaveIn.Text)
         End If
     End Sub
 
     Private Sub clsInteractor_Load(sender As Object, e As EventArgs) Handles Me.Load
 
-        PublicValues.x0189("clsInteractor_Load", CLogger.LogCommandType.StandardLog_Command)
-        PublicValues.x0190(" Me.cboSaveIn.Text", Me.cboSaveIn.Text)
+        PublicValues.LogMessage("clsInteractor_Load", CLogger.LogCommandType.StandardLog_Command)
+        PublicValues.LogValue(" Me.cboSaveIn.Text", Me.cboSaveIn.Text)
 
     End Sub
 
@@ -2981,7 +2981,7 @@ ByVal XmlFile As String) As DataSet
 
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnShortcut_Click")
+            PublicValues.LogError(ex.Message, "btnShortcut_Click")
         End Try
     End Sub
 
@@ -3015,7 +3015,7 @@ ByVal XmlFile As String) As DataSet
                 m_IxtetroRemoved = True
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RemoveIxtetroFromScreen")
+            PublicValues.LogError(ex.Message, "RemoveIxtetroFromScreen")
         End Try
 
     End Sub
@@ -3040,7 +3040,7 @@ ByVal XmlFile As String) As DataSet
             Next
             Return False
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "MyContains")
+            PublicValues.LogError(ex.Message, "MyContains")
             Return False
         End Try
     End Function
@@ -3070,7 +3070,7 @@ ByVal XmlFile As String) As DataSet
             Return sNewSubject
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "RemoveFromSubject")
+            PublicValues.LogError(ex.Message, "RemoveFromSubject")
             Return sSubject
         End Try
     End Function
@@ -3089,7 +3089,7 @@ ByVal XmlFile As String) As DataSet
             Next
             Return -1
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "SuggestedSubdir")
+            PublicValues.LogError(ex.Message, "SuggestedSubdir")
             Return -1
         End Try
     End Function
@@ -3112,7 +3112,7 @@ ByVal XmlFile As String) As DataSet
             If Not PathName.Contains("&") Then Return PathName
             Return PathName.Replace("&", "&&")
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CheckPathName")
+            PublicValues.LogError(ex.Message, "CheckPathName")
             Return PathName
         End Try
 

@@ -509,7 +509,7 @@ Public Class clsManyToFileSP
                 End With
             End If
         Catch ex As Exception
-            x0187(ex.Message, "FavsSub1")
+            LogError(ex.Message, "FavsSub1")
         End Try
     End Sub
 
@@ -535,7 +535,7 @@ Public Class clsManyToFileSP
                 End With
             End If
         Catch ex As Exception
-            x0187(ex.Message, "FavsSub2")
+            LogError(ex.Message, "FavsSub2")
         End Try
     End Sub
 
@@ -543,7 +543,7 @@ Public Class clsManyToFileSP
         Try
             FillTextbox()
         Catch ex As Exception
-            x0187(ex.Message, "favsSub2")
+            LogError(ex.Message, "favsSub2")
         End Try
 
     End Sub
@@ -555,7 +555,7 @@ Public Class clsManyToFileSP
             ' message is shown.
             txtDirectory.Text = favoritePath
         Catch ex As Exception
-            x0187(ex.Message, "FillTextbox")
+            LogError(ex.Message, "FillTextbox")
         End Try
     End Sub
 

@@ -149,7 +149,7 @@ Public Class clsOptions
             Me.btnBrowse3.Enabled = Me.txtSavePath3.Enabled
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "DisablePolicyINIControls")
+            PublicValues.LogError(ex.Message, "DisablePolicyINIControls")
         End Try
 
     End Sub
@@ -672,7 +672,7 @@ Public Class clsOptions
                 tb.Text = SelectedDirectory
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnBrowse_Click")
+            PublicValues.LogError(ex.Message, "btnBrowse_Click")
         End Try
     End Sub
 
@@ -741,7 +741,7 @@ Public Class clsOptions
             Me.lblActionOnSend.Enabled = Me.cboActionOnSend.Enabled
             Me.EnableOK()
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "cboSaveScreen_SelectedIndexChanged")
+            PublicValues.LogError(ex.Message, "cboSaveScreen_SelectedIndexChanged")
         End Try
     End Sub
 
@@ -914,7 +914,7 @@ Public Class clsOptions
             Next
             Return Nothing
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "GetSaveTextbox")
+            PublicValues.LogError(ex.Message, "GetSaveTextbox")
             Return Nothing
         End Try
     End Function
@@ -981,7 +981,7 @@ Public Class clsOptions
 
             Return True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "CheckText")
+            PublicValues.LogError(ex.Message, "CheckText")
             Return False
         End Try
     End Function

@@ -5,7 +5,7 @@ Partial Class clsRegistration
     ''' user: the licence now in force and, if the component gave one, its message.
     ''' </summary>
     Private Function EnterRegistration(ByVal MailToFileVersion As String, ByVal AccountInfo As String, ByVal Name As String, ByVal Key As String) As String
-        x0190("Registration", MailToFileVersion & " / " & AccountInfo)
+        LogValue("Registration", MailToFileVersion & " / " & AccountInfo)
         INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RegINaamW", Name, Microsoft.Win32.RegistryValueKind.String)
         LanReg.REG.Register(Name, Key)
         M2FLib.MailToFileLicense(True)

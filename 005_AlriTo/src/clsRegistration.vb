@@ -151,7 +151,7 @@ Public Class clsRegistration
         Try
             strLicFile = theLicenseFile()
             licInfo = New clsLicenseInfo
-            x0190("theLicenseFile", strLicFile)   'for debugging license, do not remove
+            LogValue("theLicenseFile", strLicFile)   'for debugging license, do not remove
             ' Without the licence file a message is shown and no licence screen opens.
             If Not FileIO.FileSystem.FileExists(strLicFile) Then
                 MsgBox(LanReg.LAN.ResString(48, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
@@ -161,7 +161,7 @@ Public Class clsRegistration
             RunLicenseScreenNET(strLicFile)
 
         Catch ex As Exception
-            x0187(ex.Message, "LnkLicense_LinkClicked")
+            LogError(ex.Message, "LnkLicense_LinkClicked")
         End Try
     End Sub
 End Class

@@ -78,7 +78,7 @@ Public Class clsSharepoint
 
 
         Try
-            x0188("btnBrowse_Click", True)
+            LogMethod("btnBrowse_Click", True)
             ' Paths starting with "https" (case-sensitive) get one trailing slash, so ".../Docs"
             ' becomes ".../Docs/". Other paths pass unchanged.
             If m_InitialPath.StartsWith("https") And Not m_InitialPath.EndsWith("/") Then
@@ -97,9 +97,9 @@ Public Class clsSharepoint
             End If
         Catch ex As Exception
             ' Errors are only logged, so ErrMsg stays empty and IsOK keeps its earlier value.
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("btnBrowse_Click", False)
+            LogMethod("btnBrowse_Click", False)
             ' Closing in Finally means one Browse click always ends the dialog, whether the user
             ' picked, cancelled or an error occurred.
             Me.Close()

@@ -25,7 +25,7 @@ Public Class clsStatusScreen
             ' Reading Handle creates the window if needed; StatusToForeground uses this stored
             ' value.
             m_hWnd = Handle
-            PublicValues.x0190("m_hWnd", m_hWnd.ToString())
+            PublicValues.LogValue("m_hWnd", m_hWnd.ToString())
             Return True
         Catch ex As Exception
             Return False
@@ -74,7 +74,7 @@ Public Class clsStatusScreen
             Application.DoEvents()
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "UpdateStatus")
+            PublicValues.LogError(ex.Message, "UpdateStatus")
         End Try
 
     End Sub
@@ -114,7 +114,7 @@ Public Class clsStatusScreen
             Me.Text = LanReg.LAN().ResString(71, ILang.ResStringType.RSCaptions, Nothing) & IIf(PublicValues.m_scBeingRunByMacro, " [Auto Archive]", "")
             btnCancel.Text = LanReg.LAN().ResString(72, ILang.ResStringType.RSCaptions, Nothing)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "clsStatusScreen_Load")
+            PublicValues.LogError(ex.Message, "clsStatusScreen_Load")
         End Try
 
     End Sub

@@ -76,7 +76,7 @@ Public Class frmDragDrop
             ' Falls back to the coordinates passed to Initialize if the stored ones cannot be
             ' applied.
             Me.Location = New System.Drawing.Point(m_InitialX, m_InitialY)
-            PublicValues.x0187(ex.Message, "frmDragDrop_Load")
+            PublicValues.LogError(ex.Message, "frmDragDrop_Load")
         End Try
 
         LoadCombo(cboSaveIn)
@@ -236,7 +236,7 @@ Public Class frmDragDrop
         Try
             m_Cancel = True
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnCancel_Click")
+            PublicValues.LogError(ex.Message, "btnCancel_Click")
         End Try
     End Sub
 
@@ -319,7 +319,7 @@ Public Class frmDragDrop
             End If
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnSaveInBrowse_Click")
+            PublicValues.LogError(ex.Message, "btnSaveInBrowse_Click")
         End Try
     End Sub
 
@@ -350,7 +350,7 @@ Public Class frmDragDrop
             End If
 
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "cboSaveIn_Validating")
+            PublicValues.LogError(ex.Message, "cboSaveIn_Validating")
         End Try
     End Sub
 
@@ -365,9 +365,9 @@ Public Class frmDragDrop
             End With
             If m_StatusFont IsNot Nothing Then m_StatusFont.Dispose()
             m_StatusFont = fNormal
-            PublicValues.x0189("DragDrop: (Error) " + ErrorMsg, CLogger.LogCommandType.StandardLog_Command)
+            PublicValues.LogMessage("DragDrop: (Error) " + ErrorMsg, CLogger.LogCommandType.StandardLog_Command)
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ShowError")
+            PublicValues.LogError(ex.Message, "ShowError")
         End Try
     End Sub
 
@@ -383,7 +383,7 @@ Public Class frmDragDrop
             If m_StatusFont IsNot Nothing Then m_StatusFont.Dispose()
             m_StatusFont = fNormal
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "ShowText")
+            PublicValues.LogError(ex.Message, "ShowText")
         End Try
     End Sub
 
@@ -421,7 +421,7 @@ Public Class frmDragDrop
         Dim TestEmail As M2F_Mail = Nothing
 
         Try
-            PublicValues.x0188("ProcessRunDragDrop", True)
+            PublicValues.LogMethod("ProcessRunDragDrop", True)
 
             If Not m_Save Then Return False
 
@@ -461,13 +461,13 @@ Public Class frmDragDrop
                     Return False
                 End If
             Catch ex As Exception
-                PublicValues.x0187(ex.Message, "No valid Selection.Item(1)")
+                PublicValues.LogError(ex.Message, "No valid Selection.Item(1)")
                 Return False
             End Try
 
             If oTestVar Is Nothing Then
                 ' No items selected
-                PublicValues.x0189("DragDrop: First object is Nothing. Clear statusscreen...", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("DragDrop: First object is Nothing. Clear statusscreen...", CLogger.LogCommandType.StandardLog_Command)
                 ShowText(m_txtErrorFirstItem)
                 Return False
             End If
@@ -520,7 +520,7 @@ Public Class frmDragDrop
                     doDelete = False
                 End If
             Catch ex As Exception
-                PublicValues.x0187(ex.Message, "DragDrop: (FolderCheck)")
+                PublicValues.LogError(ex.Message, "DragDrop: (FolderCheck)")
                 doDelete = False
             End Try
 
@@ -531,7 +531,7 @@ Public Class frmDragDrop
             ' of skipping to the next item.
             numItems = oSelectedEmails.count
             For intIndex = 1 To numItems
-                PublicValues.x0189("-------------------------------------", CLogger.LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("-------------------------------------", CLogger.LogCommandType.StandardLog_Command)
                 ' The counter goes up once per pass, including passes over items of an invalid
                 ' type, so it matches the loop position.
                 ShowText(m_txtProcessingItem + (intLastDeletedEmailNr + 1).ToString + "/" + numItems.ToString + "...")
@@ -550,11 +550,11 @@ Public Class frmDragDrop
 
                 If oTestVar Is Nothing Then
                     ' Nr of items changed -> exit
-                    PublicValues.x0187("Object is Nothing", "")
+                    PublicValues.LogError("Object is Nothing", "")
                     Exit For
                 End If
 
-                PublicValues.x0190("x0426.Subject", oTestVar.Subject)
+                PublicValues.LogValue("x0426.Subject", oTestVar.Subject)
                 bFirstItem = False
 
                 If IsEmail(oTestVar) Or IsReport(oTestVar) Or IsMeetingItem(oTestVar) Then
@@ -573,13 +573,13 @@ Public Class frmDragDrop
                             phase2Result = FCBewaar.Phase2(TestFiles, Nothing, TestEmail, Nothing, False, True, True)
                             secondError = False
                         Else
-                            PublicValues.x0189("DragDrop: CheckDate(EMail) = False!", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("DragDrop: CheckDate(EMail) = False!", CLogger.LogCommandType.StandardLog_Command)
                             phase2Result = True
                             secondError = True
                         End If
-                        PublicValues.x0190("Phase2Result", phase2Result.ToString)
+                        PublicValues.LogValue("Phase2Result", phase2Result.ToString)
                     Else
-                        PublicValues.x0187("EMail.Make error!!", "")
+                        PublicValues.LogError("EMail.Make error!!", "")
                         phase2Result = True
                         secondError = True
                     End If
@@ -589,21 +589,21 @@ Public Class frmDragDrop
                     strFilename = TestEmail.FilePath + SaveProcedures.GetFileName(TestEmail, "")
                     strFilename = PublicValues.ApplyAllowedChars(strFilename)
 
-                    PublicValues.x0190("FileFound(" + strFilename + ")", EFLibrary.FileFound(strFilename, ""))
+                    PublicValues.LogValue("FileFound(" + strFilename + ")", EFLibrary.FileFound(strFilename, ""))
 
                     ' Both doDelete and a clean save are required. Delete errors are only logged
                     ' and do not stop the loop.
                     If doDelete And Not secondError Then
                         If EFLibrary.FileFound(strFilename, "") Then
                             Try
-                                PublicValues.x0189("DragDrop: try to delete Object", CLogger.LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("DragDrop: try to delete Object", CLogger.LogCommandType.StandardLog_Command)
                                 oTestVar.Delete()
-                                PublicValues.x0189("DragDrop: Object deleted", CLogger.LogCommandType.StandardLog_Command)
+                                PublicValues.LogMessage("DragDrop: Object deleted", CLogger.LogCommandType.StandardLog_Command)
                             Catch ex As Exception
-                                PublicValues.x0187(ex.Message, "DragDrop: MailItem not deleted!")
+                                PublicValues.LogError(ex.Message, "DragDrop: MailItem not deleted!")
                             End Try
                         Else
-                            PublicValues.x0189("DragDrop: File not found. Could not delete", CLogger.LogCommandType.StandardLog_Command)
+                            PublicValues.LogMessage("DragDrop: File not found. Could not delete", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     End If
 
@@ -617,14 +617,14 @@ Public Class frmDragDrop
                     End If
 
                 Else
-                    PublicValues.x0189("Item " + (intLastDeletedEmailNr + 1).ToString + " is not a valid item", CLogger.LogCommandType.StandardLog_Command)
+                    PublicValues.LogMessage("Item " + (intLastDeletedEmailNr + 1).ToString + " is not a valid item", CLogger.LogCommandType.StandardLog_Command)
                 End If
 
                 ' A missing file is only logged; the item has not been deleted in that case
                 ' because of the check above.
                 If Not m_Cancel And strFilename <> "" AndAlso Not secondError Then
                     If Not EFLibrary.FileFound(strFilename, "") Then
-                        PublicValues.x0187("The file '" + strFilename + "' could not be saved.", 0)
+                        PublicValues.LogError("The file '" + strFilename + "' could not be saved.", 0)
                     End If
                 End If
                 intLastDeletedEmailNr = intLastDeletedEmailNr + 1
@@ -639,7 +639,7 @@ Public Class frmDragDrop
 
                 If doDelete Then
                     If bFirstItem Then
-                        PublicValues.x0189("DragDrop: stop because selection does not have next item", CLogger.LogCommandType.StandardLog_Command)
+                        PublicValues.LogMessage("DragDrop: stop because selection does not have next item", CLogger.LogCommandType.StandardLog_Command)
                         Exit For
                     End If
                 End If
@@ -659,14 +659,14 @@ Public Class frmDragDrop
             Return True
         Catch ex As Exception
             ShowText("Error occurred. See logfile for details.")
-            PublicValues.x0187(ex.Message, "")
+            PublicValues.LogError(ex.Message, "")
             Return False
         Finally
             ' Always disables Cancel. An exception in the middle of an item leaves TestEmail set,
             ' and it is released here.
             btnCancel.Enabled = False
             If TestEmail IsNot Nothing Then M2FMain.KillM2F_Mail(TestEmail)
-            PublicValues.x0188("ProcessRunDragDrop", False)
+            PublicValues.LogMethod("ProcessRunDragDrop", False)
         End Try
     End Function
 
@@ -702,11 +702,11 @@ Public Class frmDragDrop
                 Try
                     .DropDownWidth = NewWidth
                 Catch ex As Exception
-                    PublicValues.x0187("Error assigning Drag n Drop Combo.DropDownWidth: " + ex.Message, "MRUFolderList")
+                    PublicValues.LogError("Error assigning Drag n Drop Combo.DropDownWidth: " + ex.Message, "MRUFolderList")
                 End Try
             End With
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "LoadCombo")
+            PublicValues.LogError(ex.Message, "LoadCombo")
         End Try
     End Sub
 
@@ -749,7 +749,7 @@ Public Class frmDragDrop
             ' directory is entered.
             cboSaveIn.Text = ""
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "drpShortcuts_SelectedIndexChanged")
+            PublicValues.LogError(ex.Message, "drpShortcuts_SelectedIndexChanged")
         End Try
     End Sub
 End Class

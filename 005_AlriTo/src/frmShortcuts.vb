@@ -44,7 +44,7 @@ Friend Class frmShortcuts
                 AddedShortcuts.Add(txtName.Text)
             End If
         Catch ex As Exception
-            PublicValues.x0187(ex.Message, "btnAdd_Click")
+            PublicValues.LogError(ex.Message, "btnAdd_Click")
         End Try
     End Sub
 
@@ -84,7 +84,7 @@ Friend Class frmShortcuts
                 LoadDropdown()
                 Changed = True
             Catch ex3 As Exception
-                PublicValues.x0187(ex3.Message, "Trying to delete shortcut (" & cboShortcuts.Items(cboShortcuts.SelectedIndex) & ")")
+                PublicValues.LogError(ex3.Message, "Trying to delete shortcut (" & cboShortcuts.Items(cboShortcuts.SelectedIndex) & ")")
             End Try
         Catch ex2 As Exception
             MsgBox(ex2.Message, MsgBoxStyle.Critical, m_scCaption)

@@ -56,7 +56,7 @@ Public Class x0646
         Exit Sub
 
 L0:
-        PublicValues.x0668.ErrorR("x0646.InitObjects: " & Err.Description, Err.Number)
+        PublicValues.Logger.ErrorR("x0646.InitObjects: " & Err.Description, Err.Number)
         Exit Sub
     End Sub
 #End Region
@@ -76,31 +76,31 @@ L0:
 
         'Veiligheidskoptje voor X0660
         If PublicValues.x0660 Then
-            PublicValues.x0189("OLFolderItems_ItemAdd wordt aangeroepen terwijl x0660 = True !!")
+            PublicValues.LogMessage("OLFolderItems_ItemAdd wordt aangeroepen terwijl x0660 = True !!")
             PublicValues.x0659 = False
         Else
             PublicValues.x0659 = True
-            PublicValues.x0188("OLFolderItems_ItemAdd")
+            PublicValues.LogMethod("OLFolderItems_ItemAdd")
             On Error GoTo L1:
-            PublicValues.x0190("Huidige Folder", Me.m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLFolder.Name)
+            PublicValues.LogValue("Huidige Folder", Me.m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLFolder.Name)
             ProcessOLItem(m_ArchiveCollection.Item(m_OLFolderHandle).AT_SaveDir, m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLSubFolder, Item, ML_M2FMail)
             If PublicValues.x0662 Then
-                PublicValues.x0189("Melding aan gebruiker NA AFLOOP VAN ITEMADD: " & LanReg.LAN.ResString(75, ILang.ResStringType.RSMsgBoxes))
+                PublicValues.LogMessage("Melding aan gebruiker NA AFLOOP VAN ITEMADD: " & LanReg.LAN.ResString(75, ILang.ResStringType.RSMsgBoxes))
                 MsgBox(LanReg.LAN.ResString(75, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Information, "MailToFile")
-                PublicValues.x0190("x0661 (Knop geklikt (auto-arch. was WEL bezig)", PublicValues.x0661)
+                PublicValues.LogValue("x0661 (Knop geklikt (auto-arch. was WEL bezig)", PublicValues.x0661)
             End If
 ' Reached both after normal processing and through Resume L0, so the guard is always cleared and
 ' later items are handled again.
 L0:
             On Error Resume Next
             PublicValues.x0659 = False
-            PublicValues.x0188("OLFolderItems_ItemAdd", False)
+            PublicValues.LogMethod("OLFolderItems_ItemAdd", False)
         End If
 
         ' Keeps the normal path from falling into the error handler.
         Exit Sub
 L1:
-        PublicValues.x0668.ErrorR(Err.Description, Err.Number)
+        PublicValues.Logger.ErrorR(Err.Description, Err.Number)
         Resume L0
     End Sub
 
@@ -112,7 +112,7 @@ L1:
         Optional ByRef OLObject As Object = Nothing, Optional ByRef M2FObject As M2F_Mail = Nothing)
         Dim SL_M2F As M2F_Mail
         Dim SL_FCMetaData As mcInterface.FCMeta
-        PublicValues.x0188("ProcessOLItem")
+        PublicValues.LogMethod("ProcessOLItem")
 
 
         'Controleer of het bestand al is gearchiveerd.
@@ -121,7 +121,7 @@ L1:
         'ook naar een sub-folder verplaatst worden en dan nogmaals gearchiveerd worden
         'vanuit AddInCode.OutlookSubFolderHeader
         If SaveDir Like vbEmptyString Then
-            PublicValues.x0188("ProcessOLItem (SaveDir Like vbEmptyString)", False)
+            PublicValues.LogMethod("ProcessOLItem (SaveDir Like vbEmptyString)", False)
             Exit Sub
         End If
 
@@ -129,14 +129,14 @@ L1:
         ' A passed Outlook item takes priority over a passed M2F_Mail.
         If Not OLObject Is Nothing Then
             On Error Resume Next
-            PublicValues.x0190("OLObject", OLObject)
+            PublicValues.LogValue("OLObject", OLObject)
             On Error GoTo L0:
             SL_M2F = New M2F_Mail
             SL_M2F.Make(OLObject)
         ElseIf Not M2FObject Is Nothing Then
             SL_M2F = M2FObject
         Else
-            PublicValues.x0188("ProcessOLItem (OLObject AND M2FObject NOTHING!)", False)
+            PublicValues.LogMethod("ProcessOLItem (OLObject AND M2FObject NOTHING!)", False)
             Exit Sub
         End If
 
@@ -145,7 +145,7 @@ L1:
             'Al een Archive ID aanwezig?
             'Oke laten we werken
             SL_M2F = Nothing
-            PublicValues.x0188("ProcessOLItem (Heeft al Archive ID!!)", False)
+            PublicValues.LogMethod("ProcessOLItem (Heeft al Archive ID!!)", False)
             Exit Sub
         End If
 
@@ -166,7 +166,7 @@ L1:
             ' The item is moved only when it is not already in the subfolder.
             If Not SL_M2F.oRDOMail.Parent Is SubFolder Then
                 'Is bestand niet in Folder, dan verplaatsen (in dit geval ook anders gemerkte mappen)
-                PublicValues.x0189("EMail.Move(SubFolder)")
+                PublicValues.LogMessage("EMail.Move(SubFolder)")
                 SL_M2F.Move(SubFolder)
             End If
         End If
@@ -176,12 +176,12 @@ L1:
 ' Normal processing also falls through here. Err.Number is zero then, so x0303 runs only once.
 L0:
         If Err.Number Then
-            PublicValues.x0668.ErrorR("ProcessOLItem: " & Err.Description, Err.Number)
+            PublicValues.Logger.ErrorR("ProcessOLItem: " & Err.Description, Err.Number)
             Err.Clear()
             AddInCode.x0303(SL_M2F, "PI2")
             SL_M2F = Nothing
         End If
-        PublicValues.x0188("ProcessOLItem", False)
+        PublicValues.LogMethod("ProcessOLItem", False)
     End Sub
 
 #End Region

@@ -122,12 +122,12 @@ Friend Class x0647
                 ' Zero is only logged and x0762 stays False. TimerStarted later falls back to 1000
                 ' ms.
                 If m_Timer = 0 Then
-                    x0187("Invalid value for AutoArchive timer ('AA_Interval'): " + m_entries)
+                    LogError("Invalid value for AutoArchive timer ('AA_Interval'): " + m_entries)
                 Else
                     x0762 = True
                 End If
             Catch ex As Exception
-                x0187(ex.Message, "Set Timer in x0647.New")
+                LogError(ex.Message, "Set Timer in x0647.New")
             End Try
         End If
 
@@ -167,7 +167,7 @@ Friend Class x0647
                 ArchiveTimer = Nothing
             End If
         Catch ex As Exception
-            x0187(ex.Message, "x0647.Class.Terminate")
+            LogError(ex.Message, "x0647.Class.Terminate")
         End Try
     End Sub 'Class_Terminate_Renamed
 
@@ -208,7 +208,7 @@ Friend Class x0647
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message, "OLMenuRegister_Click")
+            LogError(ex.Message, "OLMenuRegister_Click")
         End Try
     End Sub
 
@@ -271,7 +271,7 @@ Friend Class x0647
             If FOInstances.Count = 0 Then FOInstances.Add(New IFileOpen)
             FOInstances(0).RunFileOpen(ThisExplorer.Left)
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         End Try
     End Sub
 
@@ -320,13 +320,13 @@ Friend Class x0647
             Dim TotalItems As Integer = Items.Count
             Dim iTeller As Integer = 1
             xlRow = 2
-            x0189("exporttoexcel")
+            LogMessage("exporttoexcel")
             ' Items is 1-based. Count is read once, so items added during the export are not
             ' reached.
             Do While iTeller <= TotalItems
                 Dim OneItem As Object = Items(iTeller)
                 Try
-                    x0189("Subject of " & iTeller.ToString() & " is " & OneItem.subject)
+                    LogMessage("Subject of " & iTeller.ToString() & " is " & OneItem.subject)
                 Catch ex As Exception
                 End Try
                 xlCol = 1
@@ -373,7 +373,7 @@ Friend Class x0647
             Loop
 
             xlApp.Visible = True
-            x0189("exporttoexcel>" & "End")
+            LogMessage("exporttoexcel>" & "End")
         Catch ex As Exception
             System.Windows.Forms.Cursor.Current = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Critical, "exporttoexcel")
@@ -394,22 +394,22 @@ Friend Class x0647
             System.Windows.Forms.Application.DoEvents()
             SetXlValue = 1
         Catch xlReadErr As Exception
-            PublicValues.x0668.Value("CellValue", CellValue)
+            PublicValues.Logger.Value("CellValue", CellValue)
             SetXlValue = 0
         End Try
     End Function
 
     Private Sub OLMainScreenSaveAsFile_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMainScreenSaveAsFile.Click
         Try
-            x0188("OLMainScreenSaveAsFile_Click", True)
-            x0189("OLMainScreenSaveAsFile_Click vanuit Explorer " & GetExplorerInfo(m_ExplorerID))
-            x0190("x0747.GetActiveExplorer", x0747.GetActiveExplorer.ToString)
+            LogMethod("OLMainScreenSaveAsFile_Click", True)
+            LogMessage("OLMainScreenSaveAsFile_Click vanuit Explorer " & GetExplorerInfo(m_ExplorerID))
+            LogValue("x0747.GetActiveExplorer", x0747.GetActiveExplorer.ToString)
             If Not EindDatumBereikt() Then AddInCode.x0271()
-            x0189("Foregroundwindow after x0271 = " & GetForegroundWindowHandle().ToString())
+            LogMessage("Foregroundwindow after x0271 = " & GetForegroundWindowHandle().ToString())
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("OLMainScreenSaveAsFile_Click", False)
+            LogMethod("OLMainScreenSaveAsFile_Click", False)
         End Try
 
     End Sub
@@ -423,10 +423,10 @@ Friend Class x0647
             '=============
             '= Outlook_Legacy
             '=============
-            x0188("Outlook_Legacy", True)
+            LogMethod("Outlook_Legacy", True)
 
             If Not x0539() Then Exit Sub 'AutoArchive cancelling answer given ?
-            x0668.TimerReset()
+            Logger.TimerReset()
             ' These license states call Reclame and stop here.
             If MailToFileLicense() = LicenseType.NotRegistered Or MailToFileLicense() = LicenseType.Reminder3x Or MailToFileLicense() = LicenseType.ReminderTrial Or MailToFileLicense() = LicenseType.UnRegistered Then
                 Reclame(False, False, True)
@@ -444,15 +444,15 @@ Friend Class x0647
 
             ' Legacy runs only when IsOffline() returns True.
             If Not IsOffline() Then
-                x0189("Not offline - aborting")
+                LogMessage("Not offline - aborting")
                 MsgBox(LAN().ResString(94, ILang.ResStringType.RSMsgBoxes, "Legacy"), MsgBoxStyle.Exclamation, "MailToFile - Legacy")
             Else
                 RunLegacyNET()
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("Outlook_Legacy", False)
+            LogMethod("Outlook_Legacy", False)
         End Try
     End Sub
 
@@ -461,10 +461,10 @@ Friend Class x0647
             '======================
             '= Outlook_ManyToFile
             '======================
-            x0188("Outlook_ManyToFile", True)
+            LogMethod("Outlook_ManyToFile", True)
 
             If Not x0539() Then Exit Sub
-            x0668.TimerReset()
+            Logger.TimerReset()
 
             If MailToFileLicense() = LicenseType.NotRegistered Or MailToFileLicense() = LicenseType.Reminder3x Or MailToFileLicense() = LicenseType.ReminderTrial Or MailToFileLicense() = LicenseType.UnRegistered Then
                 Reclame(False, False, True)
@@ -484,29 +484,29 @@ Friend Class x0647
                 Folder = x0747.x0388
                 If Folder.Items.Count > 0 Then
                     MsgBox(LAN().ResString(59, ILang.ResStringType.RSMsgBoxes, Folder.Name), MsgBoxStyle.Exclamation, "MailToFile")
-                    x0189("ManyToFile not started because there are mails in m2f Temp!")
+                    LogMessage("ManyToFile not started because there are mails in m2f Temp!")
                     Exit Sub
                 End If
                 Folder = Nothing
             End If
 
             If Not IsOffline() Then
-                x0189("Not offline - aborting")
+                LogMessage("Not offline - aborting")
                 MsgBox(LAN().ResString(94, ILang.ResStringType.RSMsgBoxes, "ManyToFile"), MsgBoxStyle.Exclamation, "MailToFile - ManyToFile")
             Else
                 RunManyToFileNET()
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("Outlook_ManyToFile", False)
+            LogMethod("Outlook_ManyToFile", False)
         End Try
     End Sub
 
     Private Sub OLMenuViewColumn_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuViewColumn.Click
         Try
-            x0188("OLMenuViewColumn_Click", True)
-            x0668.TimerReset()
+            LogMethod("OLMenuViewColumn_Click", True)
+            Logger.TimerReset()
             Dim ActExpl As Microsoft.Office.Interop.Outlook.Explorer = ThisExplorer
             If ColumnVisible(ActExpl) Then
                 If MsgBox(LAN().ResString(170, ILang.ResStringType.RSCaptions, GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AutoColumnLabel", ">]")), MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MailToFile") = MsgBoxResult.No Then Exit Sub
@@ -518,9 +518,9 @@ Friend Class x0647
                 AddColumn(ActExpl)
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("OLMenuViewColumn_Click", False)
+            LogMethod("OLMenuViewColumn_Click", False)
         End Try
     End Sub
 
@@ -529,7 +529,7 @@ Friend Class x0647
             '===================
             '= Outlook_Options
             '===================
-            x0188("Outlook_Options", True)
+            LogMethod("Outlook_Options", True)
 
             'NOODZAKELIJK voor foutloze verwerking
             Call FixSpecificRegValues()
@@ -537,9 +537,9 @@ Friend Class x0647
             RunOptionsScreenNET()
 
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("Outlook_Options", False)
+            LogMethod("Outlook_Options", False)
         End Try
     End Sub
 
@@ -549,7 +549,7 @@ Friend Class x0647
             ' 1000, Top 50, Height 800 gives 200, 210.
             RunDragDropNET(ThisExplorer.Left + CInt(ThisExplorer.Width * 0.1), ThisExplorer.Top + CInt(ThisExplorer.Height * 0.2))
         Catch ex As Exception
-            x0187(ex.Message, "DragDrop")
+            LogError(ex.Message, "DragDrop")
         End Try
     End Sub
 
@@ -567,21 +567,21 @@ Friend Class x0647
                 If m_Hwnd > 0 Then
                     m_GetHandle = False
                 Else
-                    x0190("Try to get handle attempt nr.", m_Try.ToString)
+                    LogValue("Try to get handle attempt nr.", m_Try.ToString)
                     m_Try += 1
                     If m_Try > m_TryMax Then
-                        x0187("Trying to get handle failed")
+                        LogError("Trying to get handle failed")
                         m_GetHandle = False
                     End If
                 End If
             End If
 
             If Not x0801 Then
-                x0189("Trying to enable ribbon controls")
+                LogMessage("Trying to enable ribbon controls")
                 AddInCode.x0299()
             End If
         Catch ex As Exception
-            x0187(ex.Message, "ThisExplorer_Activate")
+            LogError(ex.Message, "ThisExplorer_Activate")
         End Try
     End Sub
 
@@ -595,7 +595,7 @@ Friend Class x0647
             retStr &= " (" & x0747.GetOLActiveIExplorers(False)(ExplNr).hWnd.ToString & ")"
             Return retStr
         Catch ex As Exception
-            x0187(ex.Message, "GetExplorerInfo")
+            LogError(ex.Message, "GetExplorerInfo")
             Return retStr
         End Try
     End Function
@@ -605,7 +605,7 @@ Friend Class x0647
     ''' value a handler writes to it is discarded.
     ''' </summary>
     Friend Sub StartMailToFile()
-        x0189("Starting MailToFile...")
+        LogMessage("Starting MailToFile...")
         OLMainScreenSaveAsFile_Click(Nothing, False)
     End Sub
     Friend Sub StartFileOpen()
@@ -648,16 +648,16 @@ Friend Class x0647
     Private Sub ThisExplorer_Close() Handles ThisExplorer.Close
         Try
             m_Closing = True
-            x0189("ThisExplorer.Close event triggered")
+            LogMessage("ThisExplorer.Close event triggered")
         Catch ex As Exception
 
         End Try
         Try
-            ' x0284 and x0186 run only when x0747.x0419 counts at most one explorer. RemoveThis is
+            ' x0284 and StopLogging run only when x0747.x0419 counts at most one explorer. RemoveThis is
             ' set in Finally, so it becomes True even if that cleanup throws.
             If x0747.x0419.Count <= 1 Then
                 AddInCode.x0284()
-                x0186("ThisExplorer_Close")
+                StopLogging("ThisExplorer_Close")
             End If
         Catch ex As Exception
 
@@ -668,14 +668,14 @@ Friend Class x0647
 
     Private Sub InfoClick()
         Try
-            x0188("Outlook_Info_MailToFile", True)
-            x0668.TimerReset()
+            LogMethod("Outlook_Info_MailToFile", True)
+            Logger.TimerReset()
             SScr().Display(clsInfoScreen.InfoDisplayType.HelpScreen)
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
-            x0188("Outlook_Info_MailToFile", False)
+            LogMethod("Outlook_Info_MailToFile", False)
         End Try
     End Sub
 
@@ -693,12 +693,12 @@ Friend Class x0647
     ''' </summary>
     Private Function ProcessTick() As Boolean
         Try
-            x0188("AutoArchive", True)
+            LogMethod("AutoArchive", True)
 
             If x0655 Then
-                x0189("AutoArchive already executing") : Return False
+                LogMessage("AutoArchive already executing") : Return False
             ElseIf x0654 Or x0653 Or x0666 Then
-                x0189("Legacy or MailToFile or ManyToFile executing") : Return False
+                LogMessage("Legacy or MailToFile or ManyToFile executing") : Return False
             End If
 
             ' x0657 is cleared before the rules run. Once it becomes True, the loop stops after
@@ -706,16 +706,16 @@ Friend Class x0647
             x0657 = False
 
             Dim Rules = x0527(m_ExecSingleRule)
-            If Rules.Count = 0 Then x0189("No x0558 found in " & m_ExecSingleRule) : Return False
+            If Rules.Count = 0 Then LogMessage("No x0558 found in " & m_ExecSingleRule) : Return False
 
             ' Single-rule mode needs both a non-empty ExecSingleRule and ExecRuleNr >= 0. It runs
             ' only Rules(0), under the given number, with True as third argument. Otherwise each
             ' rule runs only if x0528 returns True for it.
             If m_ExecSingleRule <> "" And m_ExecRuleNr >= 0 Then
-                x0189("Running single rule..")
+                LogMessage("Running single rule..")
                 Return x0529(Rules(0), m_ExecRuleNr, True)
             Else
-                x0189("Running " & Rules.Count.ToString & " x0558..")
+                LogMessage("Running " & Rules.Count.ToString & " x0558..")
                 For i = 0 To Rules.Count - 1
                     Dim Rule = Rules(i)
                     If x0528(Rule, i) Then
@@ -726,32 +726,32 @@ Friend Class x0647
             End If
             Return False
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
             Return False
         Finally
             ' ExecSingleRule is cleared on every exit, so the next tick runs all rules. ExecRuleNr
             ' keeps its value.
             m_ExecSingleRule = ""
-            x0188("AutoArchive", False)
+            LogMethod("AutoArchive", False)
         End Try
     End Function
 
     Private Sub OLAllInboxItems_ItemAdd(ByVal Item As Object) Handles OLAllInboxItems.ItemAdd
         If pIxtetro Then
-            x0189("OLAllInboxItems_ItemAdd")
+            LogMessage("OLAllInboxItems_ItemAdd")
         End If
     End Sub
 
     Private Sub OLAllInboxItems_ItemChange(ByVal Item As Object) Handles OLAllInboxItems.ItemChange
         If pIxtetro Then
             Try
-                x0188("OLAllInboxItems_ItemChange", True)
+                LogMethod("OLAllInboxItems_ItemChange", True)
 
                 If GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "SaveUnread", "").ToLower <> "true" Then Exit Sub
                 Dim Cyfer As Integer = GetTimeDifference()
 
                 If VeryQuickly(M2FLib.InspectorStopwatch(), Cyfer) Then
-                    x0189("Leaving OLAllInboxItems_ItemChange: (Inspector opened)") : Exit Sub
+                    LogMessage("Leaving OLAllInboxItems_ItemChange: (Inspector opened)") : Exit Sub
                 End If
                 ' Only e-mails are remembered. LastInboxMail and m_TimeInMs are the pair
                 ' OLUnreadInboxItems_ItemRemove compares against.
@@ -760,20 +760,20 @@ Friend Class x0647
                     m_TimeInMs = Environment.TickCount
                 End If
             Catch ex As Exception
-                x0187(ex.Message)
+                LogError(ex.Message)
             Finally
-                x0188("OLAllInboxItems_ItemChange", False)
+                LogMethod("OLAllInboxItems_ItemChange", False)
             End Try
         End If
     End Sub
 
     Private Sub OLAllInboxItems_ItemRemove() Handles OLAllInboxItems.ItemRemove
-        If pIxtetro Then x0189("OLAllInboxItems_ItemRemove")
+        If pIxtetro Then LogMessage("OLAllInboxItems_ItemRemove")
     End Sub
 
     Private Sub OLUnreadInboxItems_ItemAdd(ByVal Item As Object) Handles OLUnreadInboxItems.ItemAdd
         If pIxtetro Then
-            x0189("OLUnreadInboxItems_ItemAdd")
+            LogMessage("OLUnreadInboxItems_ItemAdd")
         End If
     End Sub
 
@@ -781,30 +781,30 @@ Friend Class x0647
         If pIxtetro Then
             If GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "SaveUnread", "").ToLower <> "true" Then Exit Sub
             Try
-                x0188("OLUnreadInboxItems_ItemRemove", True)
+                LogMethod("OLUnreadInboxItems_ItemRemove", True)
                 ' Milliseconds since OLAllInboxItems_ItemChange last stored an e-mail. Example:
                 ' ItemChange at tick 5,000,000 and this event at 5,000,120 gives 120. Only a value
                 ' below EventTime is taken as LastInboxMail leaving the unread view.
                 Dim Cyfer As Integer = Environment.TickCount - m_TimeInMs
-                x0190("Time difference between InboxItems events", Cyfer.ToString)
+                LogValue("Time difference between InboxItems events", Cyfer.ToString)
                 If Cyfer < EventTime Then
-                    x0189("Identified removed item !!")
+                    LogMessage("Identified removed item !!")
                     If ChangeItem Is Nothing Then ChangeItem = New M2F_Mail
                     If ChangeItem.Make(LastInboxMail, False) Then
-                        x0189("M2F_Item created!!")
+                        LogMessage("M2F_Item created!!")
                         ' Clearing m_EntryID makes the same-entry check in
                         ' ChangeItem_PropertyChange fail, so this mail can be prompted for even if
                         ' it was the last one prompted.
                         m_EntryID = String.Empty
                         ChangeItem_PropertyChange("Unread")
                     Else
-                        x0187("Make error on creating ChangeItem (M2F_Mail)")
+                        LogError("Make error on creating ChangeItem (M2F_Mail)")
                     End If
                 End If
             Catch ex As Exception
-                x0187(ex.Message)
+                LogError(ex.Message)
             Finally
-                x0188("OLUnreadInboxItems_ItemRemove", False)
+                LogMethod("OLUnreadInboxItems_ItemRemove", False)
             End Try
         End If
     End Sub
@@ -816,37 +816,37 @@ Friend Class x0647
             Dim oMailItem As Outlook.MailItem = Nothing
 
             Try
-                x0188("OLUnreadInboxItems_ItemChange", True)
+                LogMethod("OLUnreadInboxItems_ItemChange", True)
                 Dim Cyfer As Integer = GetTimeDifference()
 
                 ' Changes that VeryQuickly matches to a recent inspector open, item send or Phase2
                 ' run are ignored.
-                If VeryQuickly(M2FLib.InspectorStopwatch(), Cyfer) Then x0188("OLUnreadInboxItems_ItemChange (Inspector opened)", False) : Exit Sub
-                If VeryQuickly(M2FLib.ItemSendStopwatch(), Cyfer) Then x0188("OLUnreadInboxItems_ItemChange (ItemSend executed)", False) : Exit Sub
-                If VeryQuickly(M2FLib.Phase2TimeStopwatch(), Cyfer) Then x0188("OLUnreadInboxItems_ItemChange (Phase2 executing)", False) : Exit Sub
-                If Not ControleModule.IsEmail(Item) Then x0188("OLUnreadInboxItems_ItemChange (Item not an email)", False) : Exit Sub
+                If VeryQuickly(M2FLib.InspectorStopwatch(), Cyfer) Then LogMethod("OLUnreadInboxItems_ItemChange (Inspector opened)", False) : Exit Sub
+                If VeryQuickly(M2FLib.ItemSendStopwatch(), Cyfer) Then LogMethod("OLUnreadInboxItems_ItemChange (ItemSend executed)", False) : Exit Sub
+                If VeryQuickly(M2FLib.Phase2TimeStopwatch(), Cyfer) Then LogMethod("OLUnreadInboxItems_ItemChange (Phase2 executing)", False) : Exit Sub
+                If Not ControleModule.IsEmail(Item) Then LogMethod("OLUnreadInboxItems_ItemChange (Item not an email)", False) : Exit Sub
                 oMailItem = DirectCast(Item, Microsoft.Office.Interop.Outlook.MailItem)
 
-                x0190("Subject", oMailItem.Subject)
+                LogValue("Subject", oMailItem.Subject)
                 If oMailItem.UnRead Then
-                    x0189("Unread=True: " & oMailItem.Subject)
+                    LogMessage("Unread=True: " & oMailItem.Subject)
                 Else
-                    x0189("Unread=False > Assign Item to ChangeItem (M2F_Item)")
+                    LogMessage("Unread=False > Assign Item to ChangeItem (M2F_Item)")
                     If ChangeItem Is Nothing Then ChangeItem = New M2F_Mail
                     ' ChangeItem is built from LastInboxMail, the mail last stored by
                     ' OLAllInboxItems_ItemChange, not from Item.
                     If ChangeItem.Make(LastInboxMail, False) Then
-                        x0189("M2F_Mail created!!")
+                        LogMessage("M2F_Mail created!!")
                         ChangeItem_PropertyChange("Unread")
                     Else
-                        x0187("Make error on creating ChangeItem (M2F_Mail)")
+                        LogError("Make error on creating ChangeItem (M2F_Mail)")
                     End If
                 End If
             Catch ex As Exception
-                x0187(ex.Message)
+                LogError(ex.Message)
             Finally
                 oMailItem = Nothing
-                x0188("OLUnreadInboxItems_ItemChange", False)
+                LogMethod("OLUnreadInboxItems_ItemChange", False)
             End Try
         End If
 
@@ -865,18 +865,18 @@ Friend Class x0647
         Dim t As String = "a"
         Dim OwnsBusy As Boolean = False
         Try
-            x0188("ChangeItem_PropertyChange [" & Name & "]", True)
+            LogMethod("ChangeItem_PropertyChange [" & Name & "]", True)
 
             Dim UserPrp_ArchOK As String = UserProp_ArchOK()
 
             m_PropertyChangeError = False
-            x0190("ChangeItem.SenderName", ChangeItem.MySenderName)
-            x0190("ChangeItem.subject", ChangeItem.MySubject)
-            If m_BusyPropertyChange Then t &= "b" : x0189("ALREADY BUSY!") : Exit Sub
+            LogValue("ChangeItem.SenderName", ChangeItem.MySenderName)
+            LogValue("ChangeItem.subject", ChangeItem.MySubject)
+            If m_BusyPropertyChange Then t &= "b" : LogMessage("ALREADY BUSY!") : Exit Sub
             m_BusyPropertyChange = True : OwnsBusy = True
             If m_CI_EntryID <> "" Then
                 t &= "c"
-                If m_CI_EntryID = m_EntryID Then t &= "d" : x0189("(CI_EntryID = m_EntryID = " & m_EntryID & ")") : Exit Sub
+                If m_CI_EntryID = m_EntryID Then t &= "d" : LogMessage("(CI_EntryID = m_EntryID = " & m_EntryID & ")") : Exit Sub
             End If
 
             Dim Cyfer As Long = GetTimeDifference()
@@ -890,7 +890,7 @@ Friend Class x0647
                     If M2FLib.InspectorStopwatch().Elapsed() < Cyfer Then
                         t &= "g"
                         UnreadMailsAdd(ChangeItem.OLMail.EntryID)
-                        x0189("(Inspector opened)")
+                        LogMessage("(Inspector opened)")
                         Exit Sub
                     End If
                 End If
@@ -898,8 +898,8 @@ Friend Class x0647
 
             ' x0789 is raised around the Mail2File call below. A change that arrives while it is
             ' set is dropped, and the flag is cleared so only one such change is dropped.
-            If x0789 Then t &= "h" : x0789 = False : x0189("(x0789)") : Exit Sub
-            If x0653 Then t &= "i" : x0189("(x0653)") : Exit Sub
+            If x0789 Then t &= "h" : x0789 = False : LogMessage("(x0789)") : Exit Sub
+            If x0653 Then t &= "i" : LogMessage("(x0653)") : Exit Sub
 
             Try
                 t = t & ""
@@ -915,20 +915,20 @@ Friend Class x0647
                 End If
             Catch ex As Exception
                 t &= "M"
-                x0187(ex.Message, "Get ActiveExplorer handle and add to handles")
+                LogError(ex.Message, "Get ActiveExplorer handle and add to handles")
             End Try
             t &= "n"
 
             Dim m_Location As String = ChangeItem.OLMail.Parent.FolderPath
             Dim m_DraftsLocation As String = GetMAPIDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDrafts, ChangeItem.StoreIDOriginal, True).FolderPath
-            x0190("Mail folderpath", m_Location)
-            x0190("Drafts folderpath", m_DraftsLocation)
+            LogValue("Mail folderpath", m_Location)
+            LogValue("Drafts folderpath", m_DraftsLocation)
 
             ' Mails in the Drafts folder of the same store never get a prompt. An empty folder
             ' path skips this test.
             If Not m_Location = "" Then
                 t &= "o"
-                If StrComp(m_Location, m_DraftsLocation, CompareMethod.Text) = 0 Then t &= "p" : x0189("(ChangeItem mail object not in Inbox folder)") : Exit Sub
+                If StrComp(m_Location, m_DraftsLocation, CompareMethod.Text) = 0 Then t &= "p" : LogMessage("(ChangeItem mail object not in Inbox folder)") : Exit Sub
             End If
 
             Dim Owner As M2FLib.OwnerScreen
@@ -940,14 +940,14 @@ Friend Class x0647
             ' already carrying UserProp_ArchOK.
             If ChangeItem.OLMail.UnRead Then
                 t &= "q"
-                x0189("Unread dus wegwezen")
+                LogMessage("Unread dus wegwezen")
                 System.Windows.Forms.Application.DoEvents()
-                x0189("(unread=true)") : Exit Sub
+                LogMessage("(unread=true)") : Exit Sub
             ElseIf HasUserProperty(ChangeItem, UserPrp_ArchOK, ">]") Then
                 t &= "r"
-                x0189("(" & UserPrp_ArchOK & " already set)") : Exit Sub
+                LogMessage("(" & UserPrp_ArchOK & " already set)") : Exit Sub
             End If
-            x0189("=> USER MSGBOX <=")
+            LogMessage("=> USER MSGBOX <=")
             Dim iReply As MsgBoxResult = MsgBox(LAN().ResString(96, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.YesNoCancel, ChangeItem.OLMail.Subject)
             ' The entry ID is stored whatever the answer, so a second change for the same mail
             ' ends at the entry-ID check above instead of prompting again.
@@ -957,15 +957,15 @@ Friend Class x0647
             ' The loop below only adds "t" to the trace when the property already exists.
             If iReply = MsgBoxResult.Cancel Then
                 t &= "s"
-                x0189("Cancel so clear possibly present property")
+                LogMessage("Cancel so clear possibly present property")
                 Dim readmore As Integer
                 If Not ChangeItem.UserProperties Is Nothing Then
                     For readmore = 1 To ChangeItem.UserProperties.Count
                         If StrComp(ChangeItem.UserProperties(readmore).Name, UserPrp_ArchOK, CompareMethod.Text) = 0 Then t &= "t" : Exit For
                     Next
                 End If
-                If ChangeItem.AddUserProperty(UserPrp_ArchOK, Outlook.OlUserPropertyType.olText, "") Then t &= "u" : ChangeItem.Save(False) : System.Windows.Forms.Application.DoEvents() Else x0189("Userprop not Changed!")
-                x0189("[Cancel]")
+                If ChangeItem.AddUserProperty(UserPrp_ArchOK, Outlook.OlUserPropertyType.olText, "") Then t &= "u" : ChangeItem.Save(False) : System.Windows.Forms.Application.DoEvents() Else LogMessage("Userprop not Changed!")
+                LogMessage("[Cancel]")
             ElseIf iReply = MsgBoxResult.Yes Then
                 t &= "v"
                 x0789 = True
@@ -975,11 +975,11 @@ Friend Class x0647
                 ' x0789 is also lowered in the Catch block if Mail2File throws.
                 x0789 = False
                 Dim Ret As Boolean = xReturn.FCOutput.Cancel
-                x0189("([Yes]: x0495 = " & Ret.ToString() & ")")
+                LogMessage("([Yes]: x0495 = " & Ret.ToString() & ")")
             ElseIf iReply = MsgBoxResult.No Then
                 t &= "w"
-                If ChangeItem.AddUserProperty(UserPrp_ArchOK, Outlook.OlUserPropertyType.olText, "!") Then t &= "x" : ChangeItem.Save(False) : System.Windows.Forms.Application.DoEvents() Else x0189("Userprop not Changed!")
-                x0189("([No]: save later)")
+                If ChangeItem.AddUserProperty(UserPrp_ArchOK, Outlook.OlUserPropertyType.olText, "!") Then t &= "x" : ChangeItem.Save(False) : System.Windows.Forms.Application.DoEvents() Else LogMessage("Userprop not Changed!")
+                LogMessage("([No]: save later)")
             End If
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
@@ -989,10 +989,10 @@ Friend Class x0647
             System.Windows.Forms.Application.DoEvents()
             Dim ErNr As Integer = ex.HResult()
             MsgBox(ErNr.ToString & ": " & ex.Message, MsgBoxStyle.Critical, "MailToFile")
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
             If OwnsBusy Then m_BusyPropertyChange = False
-            x0188("ChangeItem_PropertyChange [" & Name & "] (f=" & t & ")", False)
+            LogMethod("ChangeItem_PropertyChange [" & Name & "] (f=" & t & ")", False)
         End Try
 
     End Sub
@@ -1004,7 +1004,7 @@ Friend Class x0647
     ''' </summary>
     Private Sub OLMenuRemoveEx_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuRemoveEx.Click
         Try
-            x0188("OLMenuRemoveEx_Click", True)
+            LogMethod("OLMenuRemoveEx_Click", True)
             If x0747.x0058.ActiveExplorer.Selection.Count = 0 Then MsgBox(LAN().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
             Dim Modified As Boolean = False
             If MsgBox(LAN().ResString(247, ILang.ResStringType.RSCaptions) & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "MailToFile") = MsgBoxResult.Ok Then
@@ -1018,7 +1018,7 @@ Friend Class x0647
                             End With
                         End If
                     Catch ex As Exception
-                        x0187(ex.Message, "Item '" & oItem.Subject & "'")
+                        LogError(ex.Message, "Item '" & oItem.Subject & "'")
                     End Try
                 Next
                 If Modified Then
@@ -1029,9 +1029,9 @@ Friend Class x0647
                 End If
             End If
         Catch ex As Exception
-            x0187(ex.Message)
+            LogError(ex.Message)
         Finally
-            x0188("OLMenuRemoveEx_Click", False)
+            LogMethod("OLMenuRemoveEx_Click", False)
         End Try
     End Sub
 

@@ -13,19 +13,19 @@ Public Class AlriToTests
 
     <Fact>
     Public Sub TheLogGetsErrorsTracesMessagesAndValuesInTheLogFolder()
-        PublicValues.x0182()
-        Dim logFile As String = PublicValues.x0668.FileName
+        PublicValues.StartLogging()
+        Dim logFile As String = PublicValues.Logger.FileName
         Assert.StartsWith(MailToFilePad.GetLogDir(), logFile)
 
-        PublicValues.x0188("SaveXml")
-        PublicValues.x0190("Subject", "Offer")
-        PublicValues.x0187("disk full", "SaveXml")
-        PublicValues.x0188("SaveXml", False)
-        PublicValues.x0186("test")
-        Assert.Null(PublicValues.x0668)
+        PublicValues.LogMethod("SaveXml")
+        PublicValues.LogValue("Subject", "Offer")
+        PublicValues.LogError("disk full", "SaveXml")
+        PublicValues.LogMethod("SaveXml", False)
+        PublicValues.StopLogging("test")
+        Assert.Null(PublicValues.Logger)
 
         Dim text As String = File.ReadAllText(logFile)
-        Assert.Contains("x0668 switched on!", text)
+        Assert.Contains("Logger switched on!", text)
         Assert.Matches("START SaveXml\r?\n.*VALUE\s+Subject = 'Offer'\r?\n.*ERROR\s+\[SaveXml\] disk full\r?\n.*END\s+SaveXml", text)
         Assert.Contains("Closing logfile, this time inside test", text)
         File.Delete(logFile)
@@ -33,14 +33,14 @@ Public Class AlriToTests
 
     <Fact>
     Public Sub NothingIsLoggedWhileMutedOrWithoutALogger()
-        PublicValues.x0189("no logger yet")
-        PublicValues.x0182()
-        Dim logFile As String = PublicValues.x0668.FileName
-        PublicValues.x0669 = True
-        PublicValues.x0187("while muted")
-        PublicValues.x0669 = False
-        PublicValues.x0189("after muting")
-        PublicValues.x0186("test")
+        PublicValues.LogMessage("no logger yet")
+        PublicValues.StartLogging()
+        Dim logFile As String = PublicValues.Logger.FileName
+        PublicValues.LogMuted = True
+        PublicValues.LogError("while muted")
+        PublicValues.LogMuted = False
+        PublicValues.LogMessage("after muting")
+        PublicValues.StopLogging("test")
 
         Dim text As String = File.ReadAllText(logFile)
         Assert.DoesNotContain("while muted", text)

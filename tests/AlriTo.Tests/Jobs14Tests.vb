@@ -127,7 +127,7 @@ Public Class Jobs14Tests
         End Function
 
         Public Function Logged() As String
-            Dim name As String = PublicValues.x0668.FileName
+            Dim name As String = PublicValues.Logger.FileName
             Using reader As New StreamReader(New FileStream(name, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                 Return reader.ReadToEnd()
             End Using

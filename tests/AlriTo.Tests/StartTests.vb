@@ -33,7 +33,7 @@ Public Class StartTests
                 Threading.Thread.Sleep(100)
             Loop
             OutlookHost.Program.Start(dir)
-            LogFile = PublicValues.x0668.FileName
+            LogFile = PublicValues.Logger.FileName
             Directory.Delete(dir, True)
         End Sub
 
@@ -90,7 +90,7 @@ Public Class StartTests
 
         Public Function Shutdown() As Boolean
             OutlookHost.Program.Shutdown()
-            Return PublicValues.x0668 Is Nothing
+            Return PublicValues.Logger Is Nothing
         End Function
     End Class
 
