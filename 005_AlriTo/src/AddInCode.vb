@@ -203,13 +203,13 @@ Module AddInCode
             Dim startTimer As Boolean = False
             If Cnt > 0 Then
                 If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AutoArchive", "").ToLower = "true" Then
-                    ' x0534 needs at least two characters. A first character of '1' starts the
-                    ' timer, and the second character sets x0656. A shorter value throws, and the
+                    ' GetAASettings needs at least two characters. A first character of '1' starts the
+                    ' timer, and the second character sets AARunAgain. A shorter value throws, and the
                     ' outer handler skips the rest of x0273.
-                    If AutoArchive.x0534.Substring(0, 1) = "1" Then
+                    If AutoArchive.GetAASettings.Substring(0, 1) = "1" Then
                         startTimer = True
                     End If
-                    x0656 = (AutoArchive.x0534.Substring(1, 1) = "1")
+                    AARunAgain = (AutoArchive.GetAASettings.Substring(1, 1) = "1")
                 End If
             End If
 
@@ -240,7 +240,7 @@ Module AddInCode
                 ' exists.
                 If x0747.GetOLActiveIExplorers(False).Count > 0 Then
                     x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
-                    x0658 = True
+                    AATimerOn = True
                 End If
             End If
             If x0761 Then
@@ -1271,7 +1271,7 @@ ErrorHandler:
             End If
             flow += "k"
             LogValue("x0439", otherWindow.ToString)
-            If AutoArchive.x0539 = False Then Return False
+            If AutoArchive.AATimerOff = False Then Return False
             If True = IsMeetingItem(x0085) Then
                 flow += "l" : Return False
             End If
@@ -1744,7 +1744,7 @@ ErrorHandler:
         Dim mail As New M2F_Mail
         Try
             LogMethod("x0271")
-            If AutoArchive.x0539 = False Then Exit Sub
+            If AutoArchive.AATimerOff = False Then Exit Sub
             If M2FLib.MailToFileLicense = 128 And GetOLVersionShort() > 12 Then
                 LogMessage("[Evsadex met OL>2007!!]")
                 flow += "b" : Exit Sub

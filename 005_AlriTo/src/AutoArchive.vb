@@ -21,28 +21,28 @@ Module AutoArchive
         MarkAsRead
     End Enum
 
-    Friend Const x0540 As String = "MailToFile - Auto Archive"
+    Friend Const AutoArchiveTitle As String = "MailToFile - Auto Archive"
 
     ''' <summary>
-    ''' x0541 is True only when every field parsed. x0547 and x0548 hold the parts before and after
+    ''' Valid is True only when every field parsed. ScheduleDay and ScheduleTime hold the parts before and after
     ''' "@".
     ''' </summary>
     Structure RuleType
-        Dim x0541 As Boolean            'Valid rule
+        Dim Valid As Boolean            'Valid rule
         Dim OutlookFolder As String
         Dim SubFolders As Boolean
-        Dim x0545 As String
-        Dim x0546 As String
-        Dim x0547 As String
-        Dim x0548 As String
+        Dim DocumentFolder As String
+        Dim DocumentName As String
+        Dim ScheduleDay As String
+        Dim ScheduleTime As String
     End Structure
 
     ''' <summary>
     ''' Rules are separated by "|" and fields by "*". When rulesText is empty, the saved AA_Rules
     ''' value is used. Example: "\\Mailbox\Inbox*True*C:\Rules*archive.docx*Monday@08:30" gives
-    ''' x0545 "C:\Rules", x0546 "archive.docx", x0547 "Monday" and x0548 "08:30".
+    ''' DocumentFolder "C:\Rules", DocumentName "archive.docx", ScheduleDay "Monday" and ScheduleTime "08:30".
     ''' </summary>
-    Friend Function x0527(rulesText As String) As List(Of RuleType)
+    Friend Function ParseRules(rulesText As String) As List(Of RuleType)
         Dim result As New List(Of RuleType)
 
         Try
@@ -64,35 +64,35 @@ Module AutoArchive
                 ' rule is logged and skipped.
                 RuleFields = ruleText.Split("*"c)
                 Try
-                    rule.x0541 = False
+                    rule.Valid = False
                     rule.OutlookFolder = RuleFields(RuleField.OutlookFolder)
                     rule.SubFolders = BasicFunctions.x0629(RuleFields(RuleField.SubFolders))
-                    rule.x0545 = RuleFields(RuleField.DocPath)
-                    rule.x0546 = RuleFields(RuleField.DocName)
+                    rule.DocumentFolder = RuleFields(RuleField.DocPath)
+                    rule.DocumentName = RuleFields(RuleField.DocName)
                     ' Day and time share one field as "day@time". A day without "@" throws on
                     ' index 1 and the rule is dropped.
                     CheckDayOfTime = RuleFields(RuleField.Day).Split("@"c)
-                    rule.x0547 = CheckDayOfTime(0)
-                    rule.x0548 = CheckDayOfTime(1)
-                    rule.x0541 = True
+                    rule.ScheduleDay = CheckDayOfTime(0)
+                    rule.ScheduleTime = CheckDayOfTime(1)
+                    rule.Valid = True
                 Catch ex As Exception
                     PublicValues.LogError(ex.Message, $"Rule is not valid: {ruleText}")
-                    rule.x0541 = False
+                    rule.Valid = False
                 End Try
 
                 ' Rejected rules are not added, so positions in the returned list count valid
                 ' rules only.
-                If rule.x0541 Then result.Add(rule)
+                If rule.Valid Then result.Add(rule)
             Next
 
             Return result
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0527")
+            PublicValues.LogError(ex.Message, "ParseRules")
             Return New List(Of RuleType)
         End Try
     End Function
 
-    Friend Function x0528(ByVal rule As RuleType, ByVal ruleIndex As Integer) As Boolean
+    Friend Function RuleIsDue(ByVal rule As RuleType, ByVal ruleIndex As Integer) As Boolean
         Try
             Dim executed As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "")
             ' AA_Executed holds the two-digit day of the month followed by 100 flag characters,
@@ -114,16 +114,16 @@ Module AutoArchive
 
             'Check record of rule execution.
             If executed.Length >= (ruleIndex + 2) Then
-                ' A rule already flagged today is skipped unless PublicValues.x0656 is set.
+                ' A rule already flagged today is skipped unless PublicValues.AARunAgain is set.
                 If executed.Substring(ruleIndex + 2, 1) = "1" Then
-                    If PublicValues.x0656 = False Then
+                    If PublicValues.AARunAgain = False Then
                         Return False
                     End If
                 End If
             End If
 
             Dim RuleValid As Boolean = False
-            Select Case rule.x0547
+            Select Case rule.ScheduleDay
                 Case "Always"
                     RuleValid = True
                 Case "Daily"
@@ -155,32 +155,32 @@ Module AutoArchive
             If RuleValid = False Then Return False
             ' "Always" ignores the time. "Daily" and the single days still have to pass the time
             ' check below.
-            If rule.x0547 = "Always" Then Return True
+            If rule.ScheduleDay = "Always" Then Return True
 
             ' A start time of "00:00" means the rule never starts by schedule.
-            If rule.x0548 = "00:00" Then Return False
+            If rule.ScheduleTime = "00:00" Then Return False
             Dim StartTime As String = Now.TimeOfDay.Hours.ToString("00") & ":" & Now.TimeOfDay.Minutes.ToString("00")
 
-            If rule.x0548 = "00:00" Then
+            If rule.ScheduleTime = "00:00" Then
                 Return False
             Else
                 'Start rule if start time has passed
-                If StartTime >= rule.x0548 Then
+                If StartTime >= rule.ScheduleTime Then
                     Return True
                 Else
                     Return False
                 End If
             End If
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0528")
+            PublicValues.LogError(ex.Message, "RuleIsDue")
             Return False
         End Try
     End Function
 
-    Friend Function x0529(ByRef rule As RuleType, ByVal ruleIndex As Integer, Optional showMessages As Boolean = True) As Boolean
+    Friend Function RunRule(ByRef rule As RuleType, ByVal ruleIndex As Integer, Optional showMessages As Boolean = True) As Boolean
         Try
-            ' x0655 stays True for the whole run and is cleared in Finally on every exit path.
-            PublicValues.x0655 = True
+            ' AARunning stays True for the whole run and is cleared in Finally on every exit path.
+            PublicValues.AARunning = True
 
             'Check record of rule execution.
             Dim executed As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "")
@@ -189,7 +189,7 @@ Module AutoArchive
             If executed.Length = (2 + 100) Then    '2 for day record + 100 for 1 for each possible rule
                 If executed.Substring(ruleIndex + 2, 1) = "1" Then
                     If showMessages = True Then
-                        If MsgBox("This rule has already been executed. Execute again?", vbQuestion + vbYesNo, x0540) = vbNo Then
+                        If MsgBox("This rule has already been executed. Execute again?", vbQuestion + vbYesNo, AutoArchiveTitle) = vbNo Then
                             Return False
                         End If
                     End If
@@ -216,10 +216,10 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0529")
+            PublicValues.LogError(ex.Message, "RunRule")
             Return False
         Finally
-            PublicValues.x0655 = False
+            PublicValues.AARunning = False
         End Try
     End Function
 
@@ -228,7 +228,7 @@ Module AutoArchive
         Dim WordApp As Word.Application = Nothing
 
         Try
-            PublicValues.LogMethod("x0530", True)
+            PublicValues.LogMethod("ExecuteRule", True)
 
             PublicValues.LogValue("x0561.OutlookFolder", rule.OutlookFolder)
 
@@ -237,7 +237,7 @@ Module AutoArchive
             Dim TargetOutlookFolder As Outlook.MAPIFolder = Nothing
             ' The store is matched by the first path segment, compared case-insensitively with the
             ' names in M2FMain.MyStores.
-            Dim StoreName As String = x0537(rule.OutlookFolder)
+            Dim StoreName As String = GetStoreName(rule.OutlookFolder)
             For Each activeStore As M2FMain.ActiveStore In M2FMain.MyStores
                 If StrComp(activeStore.StoreName, StoreName, CompareMethod.Text) = 0 Then
                     TargetOutlookStore = FolderManipulation.getMAPI().GetStoreFromID(activeStore.StoreID)
@@ -246,23 +246,23 @@ Module AutoArchive
             Next
             If TargetOutlookStore Is Nothing Then
                 PublicValues.LogError("Outlook Store not found (" & StoreName & ")", "")
-                If showMessages Then MsgBox("Outlook Store not found" & vbCrLf & vbCrLf & StoreName, vbExclamation + vbOKOnly, x0540)
+                If showMessages Then MsgBox("Outlook Store not found" & vbCrLf & vbCrLf & StoreName, vbExclamation + vbOKOnly, AutoArchiveTitle)
                 Return False
             End If
 
-            PublicValues.LogValue("Rule Document", M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546)
+            PublicValues.LogValue("Rule Document", M2FLib.GoodPath(rule.DocumentFolder, True, "\") & rule.DocumentName)
 
             'Outlook Folder section parameters
             TargetOutlookFolder = GetOutlookFolder(TargetOutlookStore, rule.OutlookFolder)
             If TargetOutlookFolder Is Nothing Then
                 PublicValues.LogError("Outlook Folder not found (" & rule.OutlookFolder & ")", "")
-                If showMessages Then MsgBox("Outlook folder not found" & vbCrLf & vbCrLf & rule.OutlookFolder, vbExclamation + vbOKOnly, x0540)
+                If showMessages Then MsgBox("Outlook folder not found" & vbCrLf & vbCrLf & rule.OutlookFolder, vbExclamation + vbOKOnly, AutoArchiveTitle)
                 Return False
             End If
-            Dim RuleDoc As String = M2FLib.GoodPath(rule.x0545, True, "\") & rule.x0546
+            Dim RuleDoc As String = M2FLib.GoodPath(rule.DocumentFolder, True, "\") & rule.DocumentName
             If Not File.Exists(RuleDoc) Then
                 PublicValues.LogError("Rule document not found (" & RuleDoc & ")", "")
-                If showMessages Then MsgBox("Rule document not found" & vbCrLf & vbCrLf & RuleDoc, vbExclamation + vbOKOnly, x0540)
+                If showMessages Then MsgBox("Rule document not found" & vbCrLf & vbCrLf & RuleDoc, vbExclamation + vbOKOnly, AutoArchiveTitle)
                 Return False
             End If
 
@@ -310,7 +310,7 @@ Module AutoArchive
             Return True
         Catch ex As Exception
             PublicValues.LogError(ex.Message, "")
-            If showMessages Then MsgBox(ex.Message, vbCritical + vbOKOnly, x0540)
+            If showMessages Then MsgBox(ex.Message, vbCritical + vbOKOnly, AutoArchiveTitle)
             Return False
         Finally
             ' The document is closed without saving, also when a row failed.
@@ -319,16 +319,16 @@ Module AutoArchive
             If WordApp IsNot Nothing Then WordApp.Quit(False)
             WordApp = Nothing
 
-            PublicValues.LogMethod("x0530", False)
+            PublicValues.LogMethod("ExecuteRule", False)
         End Try
     End Function
 
-    Friend Function x0531(EMail As M2F_Mail, subjectFilter As String, recipientFilter As String, senderFilter As String, attachmentFilter As String) As Boolean
+    Friend Function MatchesFilters(EMail As M2F_Mail, subjectFilter As String, recipientFilter As String, senderFilter As String, attachmentFilter As String) As Boolean
         Dim Invalid As String = "a"
         Dim result As Boolean = True
 
         Try
-            PublicValues.LogMethod("x0531", True)
+            PublicValues.LogMethod("MatchesFilters", True)
 
             'Only perform the subrutine if any criteria is filled in.
             If subjectFilter = "" And recipientFilter = "" And senderFilter = "" And attachmentFilter = "" Then
@@ -420,7 +420,7 @@ Module AutoArchive
             result = False
             Return False
         Finally
-            PublicValues.LogMethod("x0531 (" & Invalid & "), ReturnValue=" & result, False)
+            PublicValues.LogMethod("MatchesFilters (" & Invalid & "), ReturnValue=" & result, False)
         End Try
     End Function
 
@@ -464,10 +464,10 @@ Module AutoArchive
     End Function
 
     ''' <summary>
-    ''' Builds the five "*"-separated fields that x0527 reads back. The fifth must hold "day@time",
+    ''' Builds the five "*"-separated fields that ParseRules reads back. The fifth must hold "day@time",
     ''' or the rule is rejected on load.
     ''' </summary>
-    Friend Function x0533(ByVal row As DataGridViewRow) As String
+    Friend Function RowToRule(ByVal row As DataGridViewRow) As String
         Try
             Return row.Cells(0).FormattedValue & "*" & row.Cells(1).FormattedValue & "*" & row.Cells(2).FormattedValue & "*" & row.Cells(3).FormattedValue & "*" & row.Cells(4).FormattedValue
         Catch ex As Exception
@@ -476,7 +476,7 @@ Module AutoArchive
         End Try
     End Function
 
-    Friend Function x0533(ByVal Values() As Object) As String
+    Friend Function RowToRule(ByVal Values() As Object) As String
         Try
             Return Values(0).ToString & "*" & BasicFunctions.x0628(Values(1)) & "*" & Values(2).ToString & "*" & Values(3).ToString & "*" & Values(4).ToString
         Catch ex As Exception
@@ -485,7 +485,7 @@ Module AutoArchive
         End Try
     End Function
 
-    Friend Function x0534() As String
+    Friend Function GetAASettings() As String
         Dim result As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Settings", "")
         ' The value always comes back with at least two characters. A blank value is also written
         ' back as "00". A single character is padded in memory only.
@@ -498,7 +498,7 @@ Module AutoArchive
         Return result
     End Function
 
-    Friend Function x0535(ByVal storeIdHash As String) As Boolean
+    Friend Function StoreExists(ByVal storeIdHash As String) As Boolean
         Try
             'Check if StoreidHash Exists
             For i As Integer = 0 To M2FMain.MyStores.Count - 1
@@ -506,12 +506,12 @@ Module AutoArchive
             Next
             Return False
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0535")
+            PublicValues.LogError(ex.Message, "StoreExists")
             Return False
         End Try
     End Function
 
-    Friend Function x0536(ByVal folderPath As String, ByVal FileName As String) As Boolean
+    Friend Function OpenRuleDocument(ByVal folderPath As String, ByVal FileName As String) As Boolean
         Try
             ' folderPath is concatenated as it is, so it must end with a path separator.
             Dim FullFile As String = folderPath & FileName
@@ -552,12 +552,12 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0536")
+            PublicValues.LogError(ex.Message, "OpenRuleDocument")
             Return False
         End Try
     End Function
 
-    Friend Function x0537(ByVal folderPath As String) As String
+    Friend Function GetStoreName(ByVal folderPath As String) As String
         Try
             Dim result As String
             If folderPath.Length < 3 Then Return ""
@@ -569,7 +569,7 @@ Module AutoArchive
 
             Return result
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0537")
+            PublicValues.LogError(ex.Message, "GetStoreName")
             Return ""
         End Try
     End Function
@@ -577,7 +577,7 @@ Module AutoArchive
     ''' <summary>
     ''' failedControl names the control the caller should point the user to. It is "" on success.
     ''' </summary>
-    Friend Function x0538(ByVal OutlookFolder As String, ByVal ruleDocument As String, ByRef failedControl As String, Optional showMessages As Boolean = True) As Boolean
+    Friend Function CheckRule(ByVal OutlookFolder As String, ByVal ruleDocument As String, ByRef failedControl As String, Optional showMessages As Boolean = True) As Boolean
         Try
             failedControl = ""
 
@@ -587,7 +587,7 @@ Module AutoArchive
             End If
 
             Dim _store As RDOStore = Nothing
-            Dim _foldername As String = x0537(OutlookFolder)
+            Dim _foldername As String = GetStoreName(OutlookFolder)
 
             For i As Integer = 0 To M2FMain.MyStores.Count - 1
                 If StrComp(M2FMain.MyStores(i).StoreName, _foldername, CompareMethod.Text) = 0 Then
@@ -623,17 +623,17 @@ Module AutoArchive
 
             Return True
         Catch ex As Exception
-            PublicValues.LogError(ex.Message, "x0538")
+            PublicValues.LogError(ex.Message, "CheckRule")
             Return False
         End Try
     End Function
 
     ''' <summary>
-    ''' Returns True only when x0658 is off. Otherwise the user is told to switch it off first.
+    ''' Returns True only when AATimerOn is off. Otherwise the user is told to switch it off first.
     ''' </summary>
-    Friend Function x0539() As Boolean
-        If PublicValues.x0658 = True Then MsgBox("Switch off automatic execution of Auto Archive first", vbExclamation, "MailToFile")
-        PublicValues.LogValue("x0658", PublicValues.x0658.ToString)
-        Return PublicValues.x0658 = False
+    Friend Function AATimerOff() As Boolean
+        If PublicValues.AATimerOn = True Then MsgBox("Switch off automatic execution of Auto Archive first", vbExclamation, "MailToFile")
+        PublicValues.LogValue("AATimerOn", PublicValues.AATimerOn.ToString)
+        Return PublicValues.AATimerOn = False
     End Function
 End Module

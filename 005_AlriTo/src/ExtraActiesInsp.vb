@@ -260,7 +260,7 @@ Friend Class InspectorWrapper
 			' Each guard exits quietly, but the Finally still logs and resets x0666.
 			If x0653 Then Exit Sub
 			StepTrace &= "c"
-			If Not x0539() Then Exit Sub
+			If Not AATimerOff() Then Exit Sub
 
 			StepTrace &= "d"
 			If EindDatumBereikt() = True Then Exit Sub

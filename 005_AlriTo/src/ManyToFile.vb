@@ -243,8 +243,8 @@ Module ManyToFile
                                 oEmail2F = New M2F_Mail
                                 If oEmail2F.Make(oOLItem, False, False) Then
 
-                                    ' Items rejected by x0531 are skipped without a log entry.
-                                    If Not AutoArchive.x0531(oEmail2F, x0586, x0587, x0588, x0589) Then
+                                    ' Items rejected by MatchesFilters are skipped without a log entry.
+                                    If Not AutoArchive.MatchesFilters(oEmail2F, x0586, x0587, x0588, x0589) Then
                                         Fail = True
                                     Else
                                         MetaVeilig = InitMeta(pSaveAtts, Copy, CurrentDirectory)
@@ -504,7 +504,7 @@ L0:
         Try
             If m_Overslaan Then Return ""
             Dim LogName As String = "MailToFile_ManyToFile"
-            If PublicValues.x0655 Then
+            If PublicValues.AARunning Then
                 LogName = "MailToFile_AutoArchive"
             End If
             If m_ErrorLogManyToF Is Nothing And Melding <> "" Then

@@ -7,10 +7,10 @@ Module PublicValues
     Public pRunCollect As Boolean = True
     Public x0653 As Boolean 'RunWithoutSupportFiles
     Public x0654 As Boolean = False 'M2F.XmlSave
-    Public x0655 As Boolean = False 'EasyArchive
-    Public x0656 As Boolean = False 'EvernoteMail
+    Public AARunning As Boolean = False 'EasyArchive
+    Public AARunAgain As Boolean = False 'EvernoteMail
     Public x0657 As Boolean = False 'RepliesOnOneLine
-    Public x0658 As Boolean = False 'SkipAutoRefresh
+    Public AATimerOn As Boolean = False 'SkipAutoRefresh
     Public x0659 As Boolean 'PSTChanged - for MCI, but can be used by others
     Public x0660 As Boolean 'MappingsChanged - for MCI, but can be used by others
     Public x0661 As Boolean 'SettingsChanged - for MCI, but can be used by others

@@ -216,7 +216,7 @@ Public Class clsArchiveRule
       Dim sFocusTo As String = ""
       ' ValidateRule gets the stored m_OutlookFolder, not the text box. On failure sFocusTo names
       ' the control to focus.
-      If Not AutoArchive.x0538(m_OutlookFolder, txtRuleDoc.Text.Trim, sFocusTo, True) Then
+      If Not AutoArchive.CheckRule(m_OutlookFolder, txtRuleDoc.Text.Trim, sFocusTo, True) Then
         If sFocusTo = "btnOutlookFolder" Then
           btnOutlookFolder.Focus()
         ElseIf sFocusTo = "btnSelectRuleDoc" Then
@@ -294,7 +294,7 @@ Public Class clsArchiveRule
         End If
       End Using
 
-      AutoArchive.x0536(M2FLib.GoodPath(sDocFolder, True, "\"), sDocName)
+      AutoArchive.OpenRuleDocument(M2FLib.GoodPath(sDocFolder, True, "\"), sDocName)
 
     Catch ex As Exception
       MsgBox(ex.Message, MsgBoxStyle.Critical, m_Header)
@@ -345,7 +345,7 @@ Public Class clsArchiveRule
       ' is the whole text.
       Dim sDocFolder As String = sFullPathName.Substring(0, sFullPathName.LastIndexOf("\") + 1)
       Dim sDocName As String = sFullPathName.Substring(sFullPathName.LastIndexOf("\") + 1)
-      AutoArchive.x0536(sDocFolder, sDocName)
+      AutoArchive.OpenRuleDocument(sDocFolder, sDocName)
     Catch ex As Exception
       Call PublicValues.LogError(ex.Message, "btnOpen_Click")
     End Try

@@ -81,7 +81,7 @@ Public Class clsAutoArchive
                 Next
                 ' m_Settings must be loaded before the checkboxes are set, because their
                 ' CheckedChanged handlers rebuild it from its current value.
-                m_Settings = AutoArchive.x0534()
+                m_Settings = AutoArchive.GetAASettings()
                 ' The first character is the startup switch and the second is run-again. A value
                 ' shorter than two characters throws here, and the rest of this block is skipped.
                 chkExecAtStartup.Checked = m_Settings.Substring(0, 1) = "1"
@@ -198,7 +198,7 @@ Public Class clsAutoArchive
             With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
                 ' MultiSelect is off, so at most one row is selected. With none selected this
                 ' throws and is only logged.
-                .ExecSingleRule = AutoArchive.x0533(dgvRules.SelectedRows(0))
+                .ExecSingleRule = AutoArchive.RowToRule(dgvRules.SelectedRows(0))
                 .ExecRuleNr = CType(dgvRules.SelectedRows(0), DataGridViewRow).Index
                 ' The dialog stays open when immediate execution does not start.
                 If .StartExecutionNow() Then
@@ -247,12 +247,12 @@ Public Class clsAutoArchive
                     .ScheduledDayTime = CStr(ArchiveRule.Cells.Item(4).FormattedValue)
                     ' The text is captured before editing so a change can be detected
                     ' afterwards.
-                    CurrentRule = AutoArchive.x0533(ArchiveRule)
+                    CurrentRule = AutoArchive.RowToRule(ArchiveRule)
                 End If
                 .ShowDialog(frmAutoArchive)
                 If .Save Then
                     Dim Row() As Object = New Object() {.OutlookFolder, .IncludeSubfolders, .RuleDocFolder, .RuleDocName, .ScheduledDayTime}
-                    NewRule = AutoArchive.x0533(Row)
+                    NewRule = AutoArchive.RowToRule(Row)
                     If AddRule Then
                         dgvRules.Rows.Add(Row)
                         ' A separator is added only between rules, never in front of the first.
@@ -357,7 +357,7 @@ Public Class clsAutoArchive
                 ArchiveExecuted = ArchiveExecuted.PadRight(102, "0").Substring(0, 102)
             End If
             For Each Rule As DataGridViewRow In dgvRules.SelectedRows
-                DeletedRule = AutoArchive.x0533(Rule)
+                DeletedRule = AutoArchive.RowToRule(Rule)
                 RuleNumber = Rule.Index
                 ' RuleNumber is read before Remove because a row's Index becomes -1 once it leaves
                 ' the grid.
@@ -410,7 +410,7 @@ Public Class clsAutoArchive
     Private Function RulesFromGrid() As String
         Dim Rules As New List(Of String)
         For Each GridRow As DataGridViewRow In dgvRules.Rows
-            If Not GridRow.IsNewRow Then Rules.Add(AutoArchive.x0533(GridRow))
+            If Not GridRow.IsNewRow Then Rules.Add(AutoArchive.RowToRule(GridRow))
         Next
         Return String.Join("|", Rules.ToArray())
     End Function

@@ -425,7 +425,7 @@ Friend Class x0647
             '=============
             LogMethod("Outlook_Legacy", True)
 
-            If Not x0539() Then Exit Sub 'AutoArchive cancelling answer given ?
+            If Not AATimerOff() Then Exit Sub 'AutoArchive cancelling answer given ?
             Logger.TimerReset()
             ' These license states call Reclame and stop here.
             If MailToFileLicense() = LicenseType.NotRegistered Or MailToFileLicense() = LicenseType.Reminder3x Or MailToFileLicense() = LicenseType.ReminderTrial Or MailToFileLicense() = LicenseType.UnRegistered Then
@@ -463,7 +463,7 @@ Friend Class x0647
             '======================
             LogMethod("Outlook_ManyToFile", True)
 
-            If Not x0539() Then Exit Sub
+            If Not AATimerOff() Then Exit Sub
             Logger.TimerReset()
 
             If MailToFileLicense() = LicenseType.NotRegistered Or MailToFileLicense() = LicenseType.Reminder3x Or MailToFileLicense() = LicenseType.ReminderTrial Or MailToFileLicense() = LicenseType.UnRegistered Then
@@ -689,13 +689,13 @@ Friend Class x0647
 
     ''' <summary>
     ''' Returns True only from the single-rule path; running all rules always returns False. Nothing
-    ''' runs while x0655, x0654, x0653 or x0666 is set.
+    ''' runs while AARunning, x0654, x0653 or x0666 is set.
     ''' </summary>
     Private Function ProcessTick() As Boolean
         Try
             LogMethod("AutoArchive", True)
 
-            If x0655 Then
+            If AARunning Then
                 LogMessage("AutoArchive already executing") : Return False
             ElseIf x0654 Or x0653 Or x0666 Then
                 LogMessage("Legacy or MailToFile or ManyToFile executing") : Return False
@@ -705,21 +705,21 @@ Friend Class x0647
             ' the current rule.
             x0657 = False
 
-            Dim Rules = x0527(m_ExecSingleRule)
+            Dim Rules = ParseRules(m_ExecSingleRule)
             If Rules.Count = 0 Then LogMessage("No x0558 found in " & m_ExecSingleRule) : Return False
 
             ' Single-rule mode needs both a non-empty ExecSingleRule and ExecRuleNr >= 0. It runs
             ' only Rules(0), under the given number, with True as third argument. Otherwise each
-            ' rule runs only if x0528 returns True for it.
+            ' rule runs only if RuleIsDue returns True for it.
             If m_ExecSingleRule <> "" And m_ExecRuleNr >= 0 Then
                 LogMessage("Running single rule..")
-                Return x0529(Rules(0), m_ExecRuleNr, True)
+                Return RunRule(Rules(0), m_ExecRuleNr, True)
             Else
                 LogMessage("Running " & Rules.Count.ToString & " x0558..")
                 For i = 0 To Rules.Count - 1
                     Dim Rule = Rules(i)
-                    If x0528(Rule, i) Then
-                        x0529(Rule, i, False)
+                    If RuleIsDue(Rule, i) Then
+                        RunRule(Rule, i, False)
                     End If
                     If x0657 Then Exit For
                 Next

@@ -472,25 +472,25 @@ Public Class Jobs13Tests
     End Sub
     <Fact>
     Public Sub ArchiveRulesAreParsedAndScheduled()
-        Dim rules As List(Of AutoArchive.RuleType) = AutoArchive.x0527("\\store\Inbox\Clients*True*C:\Rules*archive.docx*Monday@08:30|no fields|\\store\Inbox*False*C:\Rules*a.docx*Daily")
+        Dim rules As List(Of AutoArchive.RuleType) = AutoArchive.ParseRules("\\store\Inbox\Clients*True*C:\Rules*archive.docx*Monday@08:30|no fields|\\store\Inbox*False*C:\Rules*a.docx*Daily")
         Assert.Equal(1, rules.Count)
-        Assert.Equal("\\store\Inbox\Clients|True|C:\Rules|archive.docx|Monday|08:30", String.Join("|", rules(0).OutlookFolder, rules(0).SubFolders, rules(0).x0545, rules(0).x0546, rules(0).x0547, rules(0).x0548))
-        Assert.Equal("store", AutoArchive.x0537(rules(0).OutlookFolder))
-        Assert.Equal("", AutoArchive.x0537("Inbox"))
+        Assert.Equal("\\store\Inbox\Clients|True|C:\Rules|archive.docx|Monday|08:30", String.Join("|", rules(0).OutlookFolder, rules(0).SubFolders, rules(0).DocumentFolder, rules(0).DocumentName, rules(0).ScheduleDay, rules(0).ScheduleTime))
+        Assert.Equal("store", AutoArchive.GetStoreName(rules(0).OutlookFolder))
+        Assert.Equal("", AutoArchive.GetStoreName("Inbox"))
 
         Dim before As String = INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Nothing, Nothing)
         Try
-            Dim rule = Function(schedule As String) AutoArchive.x0527("\\s\Inbox*False*d*n.docx*" & schedule)(0)
+            Dim rule = Function(schedule As String) AutoArchive.ParseRules("\\s\Inbox*False*d*n.docx*" & schedule)(0)
             Dim today As String = Now.DayOfWeek.ToString()
             Dim tomorrow As String = Now.AddDays(1).DayOfWeek.ToString()
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "")
-            Assert.Equal("True True False False False", String.Join(" ", AutoArchive.x0528(rule("Always@00:00"), 0), AutoArchive.x0528(rule(today & "@00:01"), 0),
-                AutoArchive.x0528(rule(tomorrow & "@00:01"), 0), AutoArchive.x0528(rule("Daily@00:00"), 0), AutoArchive.x0528(rule("Someday@00:01"), 0)))
+            Assert.Equal("True True False False False", String.Join(" ", AutoArchive.RuleIsDue(rule("Always@00:00"), 0), AutoArchive.RuleIsDue(rule(today & "@00:01"), 0),
+                AutoArchive.RuleIsDue(rule(tomorrow & "@00:01"), 0), AutoArchive.RuleIsDue(rule("Daily@00:00"), 0), AutoArchive.RuleIsDue(rule("Someday@00:01"), 0)))
             ' A rule that ran today waits for tomorrow; the record starts again on another day.
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Now.Day.ToString("00") & "01".PadRight(100, "0"c))
-            Assert.Equal("True False", AutoArchive.x0528(rule("Always@00:00"), 0) & " " & AutoArchive.x0528(rule("Always@00:00"), 1))
+            Assert.Equal("True False", AutoArchive.RuleIsDue(rule("Always@00:00"), 0) & " " & AutoArchive.RuleIsDue(rule("Always@00:00"), 1))
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", Now.AddDays(1).Day.ToString("00") & "1".PadRight(100, "1"c))
-            Assert.True(AutoArchive.x0528(rule("Always@00:00"), 0))
+            Assert.True(AutoArchive.RuleIsDue(rule("Always@00:00"), 0))
             Assert.Equal(Now.Day.ToString("00") & "".PadRight(100, "0"c), INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", ""))
         Finally
             If before Is Nothing Then INIRegistryLib.DeleteM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed") Else INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", before)

@@ -79,7 +79,7 @@ Public Class StartTests
 
         ''' <summary>OpenAndSend while auto-archive runs on its own; the box that asks to switch it off is closed.</summary>
         Public Function SendWhileAutoArchiveRuns() As String()
-            PublicValues.x0658 = True
+            PublicValues.AATimerOn = True
             Dim boxes As New Windows.Forms.Timer() With {.Interval = 200}
             AddHandler boxes.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Where(Function(o) o.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(o) o.Close())
             boxes.Start()
