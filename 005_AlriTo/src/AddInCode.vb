@@ -89,7 +89,7 @@ Module AddInCode
             M2FMain.LogDefaultAccount()
             M2FMain.DefaultAccountInfo()
 
-            LogValue("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
+            LogValue("GetOLExplorers.Count", AddIn.GetOLExplorers(False).Count.ToString)
             x0275()
             If INIRegistryLib.M2FRegHasValues(INIRegistryLib.M2FRegType.MailToFile_EMAIL_INFO) Then
                 LogMessage("There ARE keys in EMAIL_INFO")
@@ -100,9 +100,9 @@ Module AddInCode
             ' Only explorers with CommandBars are counted. Further down, Cnt = 0 means no main
             ' window, which skips the update check, the interactor, auto-archive and explorer
             ' registration in x0275.
-            For i As Integer = 1 To x0747.x0058.Explorers.Count
-                If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
-                    LogMessage("Found explorer no. " & i.ToString & " [" & x0747.x0058.Explorers(i).Caption & "]")
+            For i As Integer = 1 To AddIn.Application.Explorers.Count
+                If AddIn.Application.Explorers(i).CommandBars IsNot Nothing Then
+                    LogMessage("Found explorer no. " & i.ToString & " [" & AddIn.Application.Explorers(i).Caption & "]")
                     Cnt += 1
                 End If
             Next
@@ -154,11 +154,11 @@ Module AddInCode
             End If
 
             Dim inspectorCount As Integer = 0
-            If x0747.GetOLInspectors(False) IsNot Nothing Then inspectorCount = x0747.GetOLInspectors(False).Count
+            If AddIn.GetOLInspectors(False) IsNot Nothing Then inspectorCount = AddIn.GetOLInspectors(False).Count
             x0300()
             Dim captions As String = ""
             For i As Integer = 1 To inspectorCount
-                captions += x0747.GetOLInspectors(False)(i).Caption & ";"
+                captions += AddIn.GetOLInspectors(False)(i).Caption & ";"
             Next
             LogValue("Inspector Captions", captions)
 
@@ -176,10 +176,10 @@ Module AddInCode
                     x0799 = True
                     ' Passing 0 as the third argument makes x0293 set x0462 to True. With
                     ' explorers present, Cnt is passed below and x0462 becomes False.
-                    x0293(x0747.x0058.ActiveInspector, 0, 0, True)
+                    x0293(AddIn.Application.ActiveInspector, 0, 0, True)
                 Else
                     Try
-                        With x0747.GetOLInspectors(False)
+                        With AddIn.GetOLInspectors(False)
                             For i As Integer = 1 To inspectorCount
                                 Try
                                     LogMessage("x0145. " & i.ToString & " caption: " & .Item(i).Caption)
@@ -219,14 +219,14 @@ Module AddInCode
             If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False, OnlyInitialize:=True)
             x0299()
 
-            For i As Integer = 1 To x0747.x0058.Explorers.Count
-                If x0747.x0058.Explorers(i).CommandBars IsNot Nothing Then
+            For i As Integer = 1 To AddIn.Application.Explorers.Count
+                If AddIn.Application.Explorers(i).CommandBars IsNot Nothing Then
                     LogMessage("Adding explorer no. " & i.ToString)
-                    x0287(x0747.x0058.Explorers(i))
+                    x0287(AddIn.Application.Explorers(i))
                 End If
             Next
 
-            Dim olVersion As String = x0747.x0058.Version
+            Dim olVersion As String = AddIn.Application.Version
             ' Keeps the major number: "16.0.1234" stores "16". With no dot, or a dot at the start,
             ' nothing is stored.
             Dim dotPosition As Integer = olVersion.IndexOf(".")
@@ -238,8 +238,8 @@ Module AddInCode
             If startTimer = True Then
                 ' The timer flag is set on the first registered explorer only, and only if one
                 ' exists.
-                If x0747.GetOLActiveIExplorers(False).Count > 0 Then
-                    x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
+                If AddIn.GetOLActiveIExplorers(False).Count > 0 Then
+                    AddIn.GetOLActiveIExplorers(False)(0).TimerStarted = True
                     AATimerOn = True
                 End If
             End If
@@ -270,7 +270,7 @@ Module AddInCode
             ' CInt throws on a non-numeric DaysTillExp. The outer handler then ends x0275 before
             ' any event handlers are registered.
             Dim daysTillExp As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "DaysTillExp", "7"))
-            If x0747.x0058.Class <> OlObjectClass.olApplication Then
+            If AddIn.Application.Class <> OlObjectClass.olApplication Then
                 LogError("x0275: Class is not Outlook", "")
                 MsgBox("Systemerror JU 1784: The add-in was started, but no reference to Outlook was supplied!")
                 Exit Sub
@@ -325,7 +325,7 @@ Module AddInCode
             ' Register_Event_Handlers registers only when the Outbox holds items, and this call
             ' covers the empty-Outbox case. When registration already happened, Register_M2FTemp
             ' returns at once, so a second call does no work.
-            If LanReg.REG.ActionOnSend And x0747.GetOLExplorers(False).Count > 0 Then
+            If LanReg.REG.ActionOnSend And AddIn.GetOLExplorers(False).Count > 0 Then
                 If Register_M2FTemp(False) Then
                     Register_SentItems_Folder()
                     RegisterM2F_SavedItems()
@@ -376,20 +376,20 @@ Module AddInCode
                 End If
             End If
 
-            If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
+            If AddIn.GetOLExplorers(False).Count = 0 Then Exit Sub
             M2FLib.DisableInlineReplies()
             M2FLib.HideTryNewOutlook()
 
             Dim tempFolder As MAPIFolder
             x0765 = M2FMetaCollect.GetTmpSavedir
-            tempFolder = x0747.GetOLMailTempFolder(False, Nothing)
+            tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             ' Items left in the temp folder by an earlier session are processed in a single pass
             ' (x0349 False).
             x0281(tempFolder, False, False)
             ' The user is then told what remains. x0367 stays False, so nothing is deleted at
             ' startup.
-            x0254(x0747.GetOLMailTempFolder(False, Nothing), True)
-            tempFolder = x0747.GetOLMailTempFolder(False, Nothing)
+            x0254(AddIn.GetOLMailTempFolder(False, Nothing), True)
+            tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             CheckReg_EmailInfo(tempFolder)
 
         Catch ex As Exception
@@ -443,7 +443,7 @@ Module AddInCode
 
             If GetMAPIDefaultFolder(OlDefaultFolders.olFolderOutbox).Items.Count > 0 Then
                 LogMessage("Outbox.Items.Count>0")
-                If LanReg.REG.ActionOnSend And x0747.GetOLExplorers(False).Count > 0 Then
+                If LanReg.REG.ActionOnSend And AddIn.GetOLExplorers(False).Count > 0 Then
                     If Register_M2FTemp(False) Then
                         Register_SentItems_Folder()
                         RegisterM2F_SavedItems()
@@ -456,7 +456,7 @@ Module AddInCode
             LogError(ex.Message, "")
         Finally
             ' Runs on every exit path, including the early exit when there is no Outbox.
-            x0747.GetOLInspectors(False, True)
+            AddIn.GetOLInspectors(False, True)
             LogMethod("Register_Event_Handlers", False)
         End Try
     End Sub
@@ -483,7 +483,7 @@ Module AddInCode
             End If
 
             LogValue("x0345", x0345.ToString)
-            If x0747.GetOLExplorers(False).Count = 0 Then Return True
+            If AddIn.GetOLExplorers(False).Count = 0 Then Return True
             flow += "b"
 
             ' The temp folder is MailToFile_temp under the Drafts folder of pM2FDefaultStoreID.
@@ -496,12 +496,12 @@ Module AddInCode
                 Return False
             End If
 
-            x0747.GetOLMailTempFolder(False, tempFolder)
+            AddIn.GetOLMailTempFolder(False, tempFolder)
             flow += "e"
 
             ' The stored folder is read back to confirm it was kept. Only then is its Items
             ' collection attached.
-            pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
+            pM2FTempRegistered = AddIn.GetOLMailTempFolder(False) IsNot Nothing
             LogValue("pM2FTempRegistered", pM2FTempRegistered.ToString)
 
             If pM2FTempRegistered = False Then Return False
@@ -509,15 +509,15 @@ Module AddInCode
             flow += "f"
             ' The Items collection handed over here is the source of the ItemRemove event that
             ' x0291 logs.
-            x0747.GetOLMailToArchiveItems(, x0747.GetOLMailTempFolder.Items)
+            AddIn.GetOLMailToArchiveItems(, AddIn.GetOLMailTempFolder.Items)
             flow += "g"
 
-            LogValue("x0747.GetOLMailTempFolder.FolderPath", x0747.GetOLMailTempFolder.FolderPath)
-            LogValue("x0644.Count", x0747.GetOLMailToArchiveItems.Count)
-            For i As Integer = 1 To x0747.GetOLMailToArchiveItems.Count
+            LogValue("AddIn.GetOLMailTempFolder.FolderPath", AddIn.GetOLMailTempFolder.FolderPath)
+            LogValue("x0644.Count", AddIn.GetOLMailToArchiveItems.Count)
+            For i As Integer = 1 To AddIn.GetOLMailToArchiveItems.Count
                 Try
                     flow += "1"
-                    LogValue("OLMailToArchiveItem(" & i.ToString & ").Subject", x0747.GetOLMailToArchiveItems.Item(i).Subject)
+                    LogValue("OLMailToArchiveItem(" & i.ToString & ").Subject", AddIn.GetOLMailToArchiveItems.Item(i).Subject)
                 Catch ex As Exception
                     flow += "2"
                 End Try
@@ -553,10 +553,10 @@ Module AddInCode
         Try
             'ONSTARTUP
             If pDirectSend = False Then Exit Sub
-            If varStoreID = "" Then varStoreID = x0747.x0058.ActiveExplorer.CurrentFolder.StoreID
+            If varStoreID = "" Then varStoreID = AddIn.Application.ActiveExplorer.CurrentFolder.StoreID
 
             Dim sentFolder As MAPIFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail, varStoreID)
-            x0747.GetOLSentItems(, sentFolder.Items)
+            AddIn.GetOLSentItems(, sentFolder.Items)
             LogValue("Registered SentItems folder", sentFolder.FolderPath)
         Catch ex As Exception
             LogError(ex.Message, "Register_SentItems_Folder")
@@ -795,19 +795,19 @@ Module AddInCode
             Catch ex As Exception
             End Try
             Try
-                x0747.GetOLActiveIInspectors(True)
+                AddIn.GetOLActiveIInspectors(True)
             Catch ex As Exception
             End Try
             DestroyAddInObjects()
             DestroyOVC()
             Try
-                x0747.GetOLExplorers(True)
+                AddIn.GetOLExplorers(True)
             Catch ex As Exception
             End Try
 
             LogMessage("unregister mainaddinn.")
             Try
-                Logged_Unregister_Object(x0747, "Main AddIn")
+                Logged_Unregister_Object(AddIn, "Main AddIn")
                 LogMessage("ready unregistering mainaddinn.")
             Catch ex As Exception
                 LogError("error unregistering mainaddinn", "")
@@ -823,12 +823,12 @@ Module AddInCode
     Private Sub CloseAllInspectors(closeMode As OlInspectorClose)
         Try
             LogMethod("x0285")
-            If x0747 Is Nothing Then Exit Sub
+            If AddIn Is Nothing Then Exit Sub
             'ONQUITTING
-            For i As Int32 = x0747.x0058.Inspectors.Count To 1 Step -1
-                LogMessage("Closing inspector (nr " & i & ") " & x0747.x0058.Inspectors(i).Caption)
+            For i As Int32 = AddIn.Application.Inspectors.Count To 1 Step -1
+                LogMessage("Closing inspector (nr " & i & ") " & AddIn.Application.Inspectors(i).Caption)
                 Try
-                    x0747.x0058.Inspectors(i).Close(closeMode)
+                    AddIn.Application.Inspectors(i).Close(closeMode)
                 Catch
                 End Try
             Next
@@ -965,14 +965,14 @@ Module AddInCode
         Dim flow As String = "a"
         Try
             Try
-                x0747.GetOLInspectors(True)
+                AddIn.GetOLInspectors(True)
             Catch ex As Exception
             End Try
             flow += "b"
 
             pM2FDefaultStoreSavedItemsFolder = Nothing
 
-            x0747.GetOLMailTempFolder(True)
+            AddIn.GetOLMailTempFolder(True)
             flow += "c"
 
             Try
@@ -1010,8 +1010,8 @@ Module AddInCode
 
             flow += "h"
 
-            x0747.GetOLMailToArchiveItems(True)
-            x0747.GetOLSentItems(True)
+            AddIn.GetOLMailToArchiveItems(True)
+            AddIn.GetOLSentItems(True)
         Catch ex As Exception
             LogError(ex.Message, "x0286 (" & flow & ")")
         End Try
@@ -1070,14 +1070,14 @@ ErrorHandler:
 
             ' Searches from the end for a slot marked RemoveThis and reuses the first one found.
             ' Otherwise a new slot is appended.
-            For i As Int32 = x0747.GetOLActiveIExplorers(False).Count - 1 To 0 Step -1
+            For i As Int32 = AddIn.GetOLActiveIExplorers(False).Count - 1 To 0 Step -1
                 flow += "f"
-                If x0747.GetOLActiveIExplorers(False)(i) IsNot Nothing Then
+                If AddIn.GetOLActiveIExplorers(False)(i) IsNot Nothing Then
                     flow += "g"
-                    If x0747.GetOLActiveIExplorers(False)(i).RemoveThis Then
+                    If AddIn.GetOLActiveIExplorers(False)(i).RemoveThis Then
                         flow += "h"
                         LogMessage("Explorer " & i.ToString & " will be replaced with new explorer")
-                        x0747.GetOLActiveIExplorers(False)(i) = Nothing
+                        AddIn.GetOLActiveIExplorers(False)(i) = Nothing
                         freeIndex = i
                         Exit For
                     End If
@@ -1091,15 +1091,15 @@ ErrorHandler:
 
                 If freeIndex >= 0 Then
                     flow += "i"
-                    x0747.GetOLActiveIExplorers(False)(freeIndex) = explorerInfo
+                    AddIn.GetOLActiveIExplorers(False)(freeIndex) = explorerInfo
                     ' ExplorerID always equals the slot index.
-                    x0747.GetOLActiveIExplorers(False)(freeIndex).ExplorerID = freeIndex
-                    x0747.GetOLActiveIExplorers(False)(freeIndex).hWnd = explorerHandle
+                    AddIn.GetOLActiveIExplorers(False)(freeIndex).ExplorerID = freeIndex
+                    AddIn.GetOLActiveIExplorers(False)(freeIndex).hWnd = explorerHandle
                 Else
                     flow += "j"
-                    x0747.GetOLActiveIExplorers(False).Add(explorerInfo)
-                    x0747.GetOLActiveIExplorers(False)(x0747.GetOLActiveIExplorers(False).Count - 1).ExplorerID = x0747.GetOLActiveIExplorers(False).Count - 1
-                    x0747.GetOLActiveIExplorers(False)(x0747.GetOLActiveIExplorers(False).Count - 1).hWnd = explorerHandle
+                    AddIn.GetOLActiveIExplorers(False).Add(explorerInfo)
+                    AddIn.GetOLActiveIExplorers(False)(AddIn.GetOLActiveIExplorers(False).Count - 1).ExplorerID = AddIn.GetOLActiveIExplorers(False).Count - 1
+                    AddIn.GetOLActiveIExplorers(False)(AddIn.GetOLActiveIExplorers(False).Count - 1).hWnd = explorerHandle
                 End If
                 flow += "l"
             End If
@@ -1128,7 +1128,7 @@ ErrorHandler:
                 flow += "d"
                 If EMail.SaveSentMessageFolder IsNot Nothing Then
                     flow += "e"
-                    If MyCompareEntryIDs(EMail.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
+                    If MyCompareEntryIDs(EMail.SaveSentMessageFolder.EntryID, AddIn.GetOLMailTempFolder(False).EntryID) Then
                         flow += "f"
                         LogValue("De nieuwe SaveSentMessageFolder (1)", sentFolderPath)
                         EMail.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
@@ -1140,7 +1140,7 @@ ErrorHandler:
             Else
                 If x0426 IsNot Nothing Then
                     flow += "h"
-                    If MyCompareEntryIDs(x0426.SaveSentMessageFolder.EntryID, x0747.GetOLMailTempFolder(False).EntryID) Then
+                    If MyCompareEntryIDs(x0426.SaveSentMessageFolder.EntryID, AddIn.GetOLMailTempFolder(False).EntryID) Then
                         flow += "i"
                         LogValue("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
                         Try
@@ -1251,7 +1251,7 @@ ErrorHandler:
                 ' message is not filed.
                 If GetReadingPaneCompose() = False Or INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "EnableCrash", "").ToLower = "true" Then
                     flow += "h"
-                    If StrComp(foregroundTitle, x0747.Application.ActiveExplorer.Caption, CompareMethod.Text) = 0 Then
+                    If StrComp(foregroundTitle, AddIn.Application.ActiveExplorer.Caption, CompareMethod.Text) = 0 Then
                         LogMessage("ReadingPaneCompose not enabled and also sending from inline mail > no mailtofile")
                         Return False
                     End If
@@ -1310,10 +1310,10 @@ ErrorHandler:
                 If pM2FTempRegistered = False Then
                     Try
                         flow += "t"
-                        x0747.GetOLMailTempFolder(False, AllocFolder2("MailToFile_temp",
+                        AddIn.GetOLMailTempFolder(False, AllocFolder2("MailToFile_temp",
                                     GetMAPIDefaultFolder(OlDefaultFolders.olFolderDrafts, pM2FDefaultStoreID, False)))
                         flow += "u"
-                        pM2FTempRegistered = x0747.GetOLMailTempFolder(False) IsNot Nothing
+                        pM2FTempRegistered = AddIn.GetOLMailTempFolder(False) IsNot Nothing
                         LogValue("pM2FTempRegistered (after registering)", pM2FTempRegistered.ToString)
                     Catch ex As Exception
                         LogError(ex.Message, "ItemSend > alsnog registreren")
@@ -1335,7 +1335,7 @@ ErrorHandler:
                             flow += "y"
                             ' An inspector with no explorer is treated as a fax. The record is
                             ' marked IsFax and nothing is filed.
-                            If x0747.x0058.Explorers.Count = 0 Then  'Event triggered by e.g. fax
+                            If AddIn.Application.Explorers.Count = 0 Then  'Event triggered by e.g. fax
                                 LogMessage("No Explorer found, is probably a fax")
                                 inspectorInfo.IsFax = True
                                 Return False
@@ -1484,7 +1484,7 @@ ErrorHandler:
     ''' </summary>
     Private Function GetStoreOfAccount(ByVal StoreID As String) As Outlook.Store
         Try
-            For Each account As Outlook.Account In x0747.Application.Session.Accounts
+            For Each account As Outlook.Account In AddIn.Application.Session.Accounts
                 If MyCompareEntryIDs(account.DeliveryStore.StoreID, StoreID) Then Return account.DeliveryStore
             Next
             Return Nothing
@@ -1499,13 +1499,13 @@ ErrorHandler:
         ' Does nothing without an explorer or an item, or while x0653 or x0659 is set.
         Try
             LogMethod("x0290")
-            If x0747.GetOLExplorers(False) Is Nothing Then Exit Sub
-            If x0747.GetOLExplorers(False).Count = 0 Then Exit Sub
+            If AddIn.GetOLExplorers(False) Is Nothing Then Exit Sub
+            If AddIn.GetOLExplorers(False).Count = 0 Then Exit Sub
             If x0085 Is Nothing Then Exit Sub
             If x0653 Or x0659 Then Exit Sub
 
             LogValue("x0085 Is Nothing", x0085 Is Nothing)
-            LogValue("Me.x0388.Items.Count", x0747.GetOLMailTempFolder(False).Items.Count)
+            LogValue("Me.x0388.Items.Count", AddIn.GetOLMailTempFolder(False).Items.Count)
 
             ' Any SlowdownTime other than the "-1" default turns the slowdown on. x0253 then waits
             ' for the SlowdownTime value itself.
@@ -1518,8 +1518,8 @@ ErrorHandler:
             ' passes (x0349 True). Then x0254 deletes every item still in the folder (x0367 True)
             ' and shows no message.
             If x0253(x0085, True, slowDown, removed) = False Then Exit Sub
-            x0281(x0747.GetOLMailTempFolder(False), True, True, slowDown)
-            x0254(x0747.GetOLMailTempFolder(False), , True)
+            x0281(AddIn.GetOLMailTempFolder(False), True, True, slowDown)
+            x0254(AddIn.GetOLMailTempFolder(False), , True)
         Catch ex As Exception
             ' The user sees this message only while logging is on.
             If Logger.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
@@ -1573,9 +1573,9 @@ ErrorHandler:
             LogMethod("x0265")
             ' The search by window handle covers every slot, including 0. A Nothing slot is logged
             ' and skipped.
-            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+            For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
                 flow += "b"
-                found = x0747.GetOLActiveIInspectors(False)(i)
+                found = AddIn.GetOLActiveIInspectors(False)(i)
                 If found IsNot Nothing Then
                     flow += "c"
                     If found.InspectorHandle <> x0470 Then Continue For
@@ -1588,9 +1588,9 @@ ErrorHandler:
             If x0472 Then
                 ' The reuse scan starts at index 1. Slot 0 can only be matched by handle and is
                 ' never handed out as an empty slot.
-                For i As Integer = 1 To x0747.GetOLActiveIInspectors(False).Count - 1
+                For i As Integer = 1 To AddIn.GetOLActiveIInspectors(False).Count - 1
                     flow += "d"
-                    found = x0747.GetOLActiveIInspectors(False)(i)
+                    found = AddIn.GetOLActiveIInspectors(False)(i)
                     If found IsNot Nothing Then
                         flow += "e"
                         If IsNothing(found.CV_Item) And IsNothing(found.InspectorObject) Then
@@ -1604,8 +1604,8 @@ ErrorHandler:
             ' With no match and no reusable slot, a new record is appended and x0471 gets its
             ' index, Count - 1.
             found = New InspectorWrapper
-            x0747.GetOLActiveIInspectors(False).Add(found)
-            x0471 = x0747.GetOLActiveIInspectors(False).Count - 1
+            AddIn.GetOLActiveIInspectors(False).Add(found)
+            x0471 = AddIn.GetOLActiveIInspectors(False).Count - 1
             Return found
         Catch ex As Exception
             LogError(ex.Message, "")
@@ -1649,21 +1649,21 @@ ErrorHandler:
             ' The first search needs the same object reference and the same SavedArchiveID, and
             ' sets x0752. The fallback needs a SavedArchiveID of 0 or more and leaves x0752
             ' unchanged.
-            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
-                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
-                If x0747.GetOLActiveIInspectors(False)(i).CV_Item IsNot x0085 Then Continue For
-                If x0747.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID <> x0085.SavedArchiveID Then Continue For
+            For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
+                If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item IsNot x0085 Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID <> x0085.SavedArchiveID Then Continue For
                 x0752 = True
-                Return x0747.GetOLActiveIInspectors(False)(i).InspectorObject
+                Return AddIn.GetOLActiveIInspectors(False)(i).InspectorObject
             Next
             Dim archiveID As Int32 = x0085.SavedArchiveID
             If archiveID < 0 Then Return Nothing
-            For i As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
-                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
-                If x0747.GetOLActiveIInspectors(False)(i).CV_Item Is Nothing Then Continue For
-                If x0747.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID = archiveID Then
+            For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
+                If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item Is Nothing Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID = archiveID Then
                     LogMessage("Op basis van de ArchivedID kon (met x0268) een inspector gevonden worden bij dit item")
-                    Return x0747.GetOLActiveIInspectors(False)(i).InspectorObject
+                    Return AddIn.GetOLActiveIInspectors(False)(i).InspectorObject
                 End If
             Next
             LogMessage("Could not find inspector with this item (using x0268)")
@@ -1679,7 +1679,7 @@ ErrorHandler:
             Dim language As String = ""
             ' An LCID in the settings overrides Outlook's UI language.
             Dim lcid As String = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "LCID", "")
-            If lcid = "" Then lcid = x0747.x0058.LanguageSettings(MsoAppLanguageID.msoLanguageIDUI)
+            If lcid = "" Then lcid = AddIn.Application.LanguageSettings(MsoAppLanguageID.msoLanguageIDUI)
             LogValue("LCID", lcid)
 
             Select Case lcid
@@ -1720,7 +1720,7 @@ ErrorHandler:
 
     Friend Sub x0296()
         Try
-            Dim addIns As COMAddIns = x0747.x0058.COMAddIns
+            Dim addIns As COMAddIns = AddIn.Application.COMAddIns
             Dim addInLines As New List(Of String)
             LogMessage("addIns:")
             For i As Integer = 1 To addIns.Count
@@ -1759,7 +1759,7 @@ ErrorHandler:
 
             Dim notOutbox As Boolean, selectionCount As Integer
             Dim outboxMessage As String = LanReg.LAN().ResString(8, ILang.ResStringType.RSMsgBoxes)
-            Dim activeExplorer As Explorer = x0747.x0058.ActiveExplorer
+            Dim activeExplorer As Explorer = AddIn.Application.ActiveExplorer
             Dim currentFolder As MAPIFolder = activeExplorer.CurrentFolder
             Dim selection As Object = activeExplorer.Selection
             Dim storeId As String = currentFolder.StoreID
@@ -1928,15 +1928,15 @@ ErrorHandler:
             ' Walks backward because RemoveAt shifts the later slots. It stops at 1, so slot 0 is
             ' never cleaned. A record without CV_Item is released and its slot set to Nothing, and
             ' the next run removes that Nothing slot.
-            For i As Int32 = x0747.GetOLActiveIInspectors(False).Count - 1 To 1 Step -1
-                If x0747.GetOLActiveIInspectors(False)(i) IsNot Nothing Then
-                    If IsNothing(x0747.GetOLActiveIInspectors(False)(i).CV_Item) Then
-                        x0747.GetOLActiveIInspectors(False)(i).KillIInspObjects()
-                        x0747.GetOLActiveIInspectors(False)(i) = Nothing
+            For i As Int32 = AddIn.GetOLActiveIInspectors(False).Count - 1 To 1 Step -1
+                If AddIn.GetOLActiveIInspectors(False)(i) IsNot Nothing Then
+                    If IsNothing(AddIn.GetOLActiveIInspectors(False)(i).CV_Item) Then
+                        AddIn.GetOLActiveIInspectors(False)(i).KillIInspObjects()
+                        AddIn.GetOLActiveIInspectors(False)(i) = Nothing
                         LogMessage("Cleanup, iinp nothing gemaakt, position " & i)
                     End If
                 Else
-                    x0747.GetOLActiveIInspectors(False).RemoveAt(i)
+                    AddIn.GetOLActiveIInspectors(False).RemoveAt(i)
                     LogMessage("Cleanup, iinp deleted, position " & i)
                 End If
             Next
@@ -1952,9 +1952,9 @@ ErrorHandler:
     Friend Sub x0298(x0501 As Int32)
         Try
             Dim foundIndex As Int32 = -1
-            For i As Int32 = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
-                If x0747.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
-                If x0747.GetOLActiveIInspectors(False)(i).InspectorHandle = x0501 Then
+            For i As Int32 = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
+                If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).InspectorHandle = x0501 Then
                     foundIndex = i
                     Exit For
                 End If
@@ -1963,7 +1963,7 @@ ErrorHandler:
                 LogMessage("Removing from list of x0465 at " & foundIndex.ToString)
                 ' RemoveAt moves every later record down by one. Indexes that x0265 handed out
                 ' earlier for those records no longer point at them.
-                x0747.GetOLActiveIInspectors(False).RemoveAt(foundIndex)
+                AddIn.GetOLActiveIInspectors(False).RemoveAt(foundIndex)
             End If
         Catch ex As Exception
             LogError(ex.Message, "x0298")
@@ -1979,14 +1979,14 @@ ErrorHandler:
         If attempts <= 10 Then
             Try
                 LogMethod("x0299")
-                If x0747.x0058.Explorers Is Nothing Then
+                If AddIn.Application.Explorers Is Nothing Then
                     Exit Sub
                 Else
                     flow += "b"
                     attempts += 1
                     LogMessage("Attempt nr. " & attempts.ToString)
 
-                    If x0747.x0058.Explorers.Count > 0 Then
+                    If AddIn.Application.Explorers.Count > 0 Then
                         flow += "c"
                         If pRibbon IsNot Nothing Then
                             flow += "d"
@@ -2023,7 +2023,7 @@ ErrorHandler:
     Friend Sub x0300()
         Try
             Dim inspectorCount As Int32 = 0
-            If x0747.GetOLInspectors(False) Is Nothing Then inspectorCount = 0 Else inspectorCount = x0747.GetOLInspectors(False).Count
+            If AddIn.GetOLInspectors(False) Is Nothing Then inspectorCount = 0 Else inspectorCount = AddIn.GetOLInspectors(False).Count
             LogValue("Number of Inspectors", inspectorCount.ToString)
         Catch ex As Exception
             LogError(ex.Message, "x0300")
@@ -2036,9 +2036,9 @@ ErrorHandler:
             Try
                 ' Creates a mail item with a random subject suffix, adds an inspector for it, and
                 ' keeps the item in x0308.
-                x0308 = x0747.x0058.CreateItem(OlItemType.olMailItem)
+                x0308 = AddIn.Application.CreateItem(OlItemType.olMailItem)
                 x0308.Subject = "system mailtofile invisible mailitem " & x0272()
-                x0747.x0058.Inspectors.Add(x0308)
+                AddIn.Application.Inspectors.Add(x0308)
             Catch ex As Exception
                 LogError(ex.Message, "x0301")
             End Try
@@ -2081,7 +2081,7 @@ ErrorHandler:
                 visibleCaptions.Add(openWindow.sCaption)
             Next
 
-            With x0747
+            With AddIn
                 Dim savedText As String = ""
                 Dim visibleText As String = ""
                 Dim caption As String = ""

@@ -36,7 +36,7 @@ Public Class IFileOpen
 			Dim FileOpenPath As String = GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "FileOpenXL", "")
 
 			If Not System.IO.File.Exists(FileOpenPath) Then
-				FileOpenPath = System.AppDomain.CurrentDomain.BaseDirectory & x0747.FileOpenExe()
+				FileOpenPath = System.AppDomain.CurrentDomain.BaseDirectory & AddIn.FileOpenExe()
 			End If
 
 			' When neither path exists, the message shows the last path tried and nothing is
@@ -135,7 +135,7 @@ Friend Class InspectorWrapper
 		Try
 			LogMethod("ExtraActiesInsp_Add (formerly inspector_activate)", True)
 
-			NoActiveExplorer = (x0747.Application.ActiveExplorer Is Nothing)
+			NoActiveExplorer = (AddIn.Application.ActiveExplorer Is Nothing)
 			StepTrace &= "c"
 			StepTrace &= "d"
 			StepTrace &= "f"
@@ -276,7 +276,7 @@ Friend Class InspectorWrapper
 			LogValue("CV_Item.MySubject", CV_Item.MySubject(False))
 
 			LogValue("CV_Item.Sent", CV_Item.Sent.ToString)
-			LogValue("GetOLExplorers.Count", x0747.GetOLExplorers(False).Count.ToString)
+			LogValue("GetOLExplorers.Count", AddIn.GetOLExplorers(False).Count.ToString)
 
 			Dim Meta = New mcInterface.FCMeta
 

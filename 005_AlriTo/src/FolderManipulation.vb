@@ -160,7 +160,7 @@ Module FolderManipulation
     End Function
     Friend Function getMAPI() As Outlook.NameSpace
         Try
-            Return x0747.Application.GetNamespace("MAPI")
+            Return AddIn.Application.GetNamespace("MAPI")
         Catch ex As Exception
             LogError(ex.Message, "GetMAPI")
             Return Nothing

@@ -158,7 +158,7 @@ Module InspectorControl
             '
             If Not blnParentFound Then
                 strBreak = strBreak & "i"
-                For Each MyExplorer In PublicValues.x0747.GetOLExplorers(False)
+                For Each MyExplorer In PublicValues.AddIn.GetOLExplorers(False)
                     ExplorerHandle = InteropForms.GetSafeExplorerHandle(MyExplorer)
                     ' PreviousActiveOLWindow yields -99 or 0 for an unusable foreground window,
                     ' and the > 0 test keeps those from matching. Only the explorer that was in
@@ -222,8 +222,8 @@ Module InspectorControl
                     strBreak = strBreak & "q"
                     Dim MyActiveInspector As InspectorWrapper
                     Dim InspectorHandle As Integer = 0
-                    For i As Integer = 0 To PublicValues.x0747.GetOLActiveIInspectors(False).Count - 1 Step 1
-                        MyActiveInspector = PublicValues.x0747.GetOLActiveIInspectors(False)(i)
+                    For i As Integer = 0 To PublicValues.AddIn.GetOLActiveIInspectors(False).Count - 1 Step 1
+                        MyActiveInspector = PublicValues.AddIn.GetOLActiveIInspectors(False)(i)
                         If MyActiveInspector Is Nothing OrElse MyActiveInspector.CV_Item Is Nothing Then Continue For
                         InspectorHandle = InteropForms.GetSafeInspectorHandle(MyActiveInspector.InspectorObject, True)
                         If InspectorHandle > 0 And InspectorHandle = PreviousWindowHandle Then
@@ -398,12 +398,12 @@ Module InspectorControl
                 Return PreviousWindow
             Else
                 Try
-                    Explorer_Caption = PublicValues.x0747.Application.ActiveExplorer.Caption
+                    Explorer_Caption = PublicValues.AddIn.Application.ActiveExplorer.Caption
                 Catch ex As Exception
                 End Try
                 Try
-                    If Not PublicValues.x0747.Application.ActiveInspector Is Nothing Then
-                        Inspector_Caption = PublicValues.x0747.Application.ActiveInspector.Caption
+                    If Not PublicValues.AddIn.Application.ActiveInspector Is Nothing Then
+                        Inspector_Caption = PublicValues.AddIn.Application.ActiveInspector.Caption
                     End If
                 Catch ex As Exception
                 End Try

@@ -1682,7 +1682,7 @@ Err_Handler:
       Dim WindowType As Boolean
       Try
          'Voorkeur: dit: 
-         strCaption = PublicValues.x0747.x0058.ActiveExplorer().Caption
+         strCaption = PublicValues.AddIn.Application.ActiveExplorer().Caption
 
          WindowType = False
 

@@ -57,7 +57,7 @@ Module M2FLib
             If ParentObject Is Nothing Then
                 ' Without an owner form, the dialog is parented to Outlook's active explorer
                 ' window.
-                ParentHandle = CType(InteropForms.GetSafeExplorerHandle(PublicValues.x0747.Application.ActiveExplorer()), System.IntPtr)
+                ParentHandle = CType(InteropForms.GetSafeExplorerHandle(PublicValues.AddIn.Application.ActiveExplorer()), System.IntPtr)
             Else
                 ParentHandle = ParentObject.Handle
             End If

@@ -654,11 +654,11 @@ Module M2FMain
             GetTmpSavedir()
             ' RDO store objects
             RStorecount = RDO_S().Stores.Count
-            Outlookstorecount = x0747.Application.Session.Stores.Count
+            Outlookstorecount = AddIn.Application.Session.Stores.Count
 
 
             LogValue("RDO_S.Stores.Count", RStorecount.ToString)
-            LogValue("x0058.Session.Stores.Count", Outlookstorecount.ToString)
+            LogValue("Application.Session.Stores.Count", Outlookstorecount.ToString)
             If RStorecount <> Outlookstorecount Then
                 LogError("StoreCount error!", "")
             End If

@@ -448,7 +448,7 @@ Module PublicValues
             If sD = "" Then
                 sD = GetRegistryValue(RegistryHive.ClassesRoot, "Outlook.Application\CurVer", "", Nothing, RegistryValueKind.Unknown)
                 If sD = "" Then sD = GetRegistryValue(RegistryHive.LocalMachine, "SOFTWARE\Classes\Outlook.Application\CurVer", "", Nothing, RegistryValueKind.Unknown)
-                If sD = "" Then sD = x0747.x0058.Version
+                If sD = "" Then sD = AddIn.Application.Version
                 If sD <> "" Then
                     ' A ProgID such as "Outlook.Application.16" keeps the text after the last dot.
                     ' Any other value keeps the text before the first dot, so a value with no dot
@@ -482,8 +482,8 @@ Module PublicValues
     Private Function GetOLVersionMainAddin() As String
         Try
             Dim sD As String = ""
-            If Not x0747 Is Nothing Then
-                sD = x0747.x0058.Version
+            If Not AddIn Is Nothing Then
+                sD = AddIn.Application.Version
                 ' "16.0.0.1234" becomes "16". A value that starts with a dot or has no dot is
                 ' returned unchanged.
                 Dim iPos As Short = InStr(sD, ".")
@@ -980,7 +980,7 @@ Module PublicValues
 
     Friend Function OutlookLanguageID(Optional Brackets As Boolean = False) As String
         Try
-            Dim iLanguageID As Integer = x0747.x0058.LanguageSettings.LanguageID(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI)
+            Dim iLanguageID As Integer = AddIn.Application.LanguageSettings.LanguageID(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI)
             If Brackets Then
                 Return "[" & iLanguageID.ToString & "]"
             End If

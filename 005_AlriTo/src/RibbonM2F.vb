@@ -93,41 +93,41 @@ Public Class RibbonM2F
 
 
                 Case "M2F_M2F_Exp", "M2F_Context", "M2F_ContextMult"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartMailToFile()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartMailToFile()
                 Case "M2F_M2F_Insp"
                     Dim errSTEP As String = "a"
                     Try
                         LogMessage("R_Action>InspectorButton_Click START", CLogger.LogCommandType.StandardLog_Command)
 
-                        expl = x0747.Application.ActiveInspector()
+                        expl = AddIn.Application.ActiveInspector()
                         ' The window handle is taken once, before the loop, and every wrapper is
                         ' compared against it.
                         Dim h As Integer = InteropForms.GetSafeInspectorHandle(expl, False)
                         errSTEP &= "b"
-                        For x As Integer = 0 To x0747.GetOLActiveIInspectors(False).Count - 1
+                        For x As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
                             errSTEP &= "c"
                             ' The wrapper list can hold Nothing entries, and those are skipped.
-                            If (Not x0747.GetOLActiveIInspectors(False)(x) Is Nothing) Then
+                            If (Not AddIn.GetOLActiveIInspectors(False)(x) Is Nothing) Then
                                 errSTEP &= "d"
                                 ' An inspector wrapper is picked only if its caption matches the
                                 ' open window's caption and its handle equals h. The handle tells
                                 ' apart two windows that show the same caption. The first wrapper
                                 ' that matches gets the click, and the search stops there.
-                                If x0747.GetOLActiveIInspectors(False)(x).InspectorObject.Caption = expl.Caption And x0747.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
+                                If AddIn.GetOLActiveIInspectors(False)(x).InspectorObject.Caption = expl.Caption And AddIn.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
                                     errSTEP &= "e"
-                                    x0747.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
+                                    AddIn.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
                                     errSTEP &= "f"
 
                                     Exit For
-                                ElseIf x0747.GetOLActiveIInspectors(False)(x).InspectorObject.Caption Like expl.Caption And x0747.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
+                                ElseIf AddIn.GetOLActiveIInspectors(False)(x).InspectorObject.Caption Like expl.Caption And AddIn.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
                                     errSTEP &= "g"
-                                    x0747.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
+                                    AddIn.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
                                     errSTEP &= "h"
 
                                     Exit For
-                                ElseIf ("""" & x0747.GetOLActiveIInspectors(False)(x).InspectorObject.Caption & """") Like ("""" & expl.Caption & """") And x0747.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
+                                ElseIf ("""" & AddIn.GetOLActiveIInspectors(False)(x).InspectorObject.Caption & """") Like ("""" & expl.Caption & """") And AddIn.GetOLActiveIInspectors(False)(x).InspectorHandle = h Then
                                     errSTEP &= "i"
-                                    x0747.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
+                                    AddIn.GetOLActiveIInspectors(False)(x).RibbonButton_Click()
                                     errSTEP &= "j"
                                     Exit For
                                 End If
@@ -141,42 +141,42 @@ Public Class RibbonM2F
                         LogMessage("R_Action>InspectorButton_Click END", CLogger.LogCommandType.StandardLog_Command)
                     End Try
                 Case "M2F_Open", "M2F_Open2"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartFileOpen()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartFileOpen()
                 ' Menu and separator IDs reach this callback too and do nothing, so they are
                 ' listed here and cannot fall into another case.
                 Case "M2F_More"
                 Case "M2F_Many"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartManyToFile()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartManyToFile()
                 Case "M2F_Leg"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartLegacy()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartLegacy()
                 Case "M2F_Sep1"
                 Case "M2F_Info"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartInfoMailToFile()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartInfoMailToFile()
                 Case "M2F_Register"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartRegister()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartRegister()
                 Case "M2F_Sep2"
                 Case "M2F_VCs"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartViewColumnAdd()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartViewColumnAdd()
                 Case "M2F_RemoveEx"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartRemoveEx()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartRemoveEx()
                 Case "M2F_Sep3"
                 Case "M2F_Options"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartOptions()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartOptions()
                 Case "M2F_Sep4"
                 Case "M2F_Maint"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartMaintenance()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartMaintenance()
                 Case "M2F_BckRst"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartBackup()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartBackup()
                 Case "M2F_Drop"
                     ' Drag-and-drop needs Outlook 15 or later. Older versions get an information
                     ' message instead, which matches R_Visible hiding the button below 15.
                     If GetOLVersionShort() < 15 Then
                         MsgBox(LanReg.LAN().ResString(49, ILang.ResStringType.RSCommon, Nothing), MsgBoxStyle.Information, "MailToFile")
                     Else
-                        x0747.GetOLActiveIExplorers(False)(activeID).StartDragDrop()
+                        AddIn.GetOLActiveIExplorers(False)(activeID).StartDragDrop()
                     End If
                 Case "M2F_AutoArchive"
-                    x0747.GetOLActiveIExplorers(False)(activeID).StartAutoArchive()
+                    AddIn.GetOLActiveIExplorers(False)(activeID).StartAutoArchive()
             End Select
 
         Catch ex As Exception

@@ -55,7 +55,7 @@ Partial Module SaveProcedures
                 If Not pDirectSend Then
                     ' Unless sending directly, the sent copy goes to the temporary sent-items
                     ' folder for later filing.
-                    Mail.SaveSentMessageFolder = PublicValues.x0747.GetOLMailTempFolder()
+                    Mail.SaveSentMessageFolder = PublicValues.AddIn.GetOLMailTempFolder()
                 End If
                 MerkerHash = MerkerHash & "5"
                 LogValue("x0085.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)

@@ -2,7 +2,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
 ''' The add-in class that Outlook loads, and the add-in object (Globals.ThisAddIn, reached as
-''' PublicValues.x0747): the Outlook Application that the host hands in, the explorer and inspector
+''' PublicValues.AddIn): the Outlook Application that the host hands in, the explorer and inspector
 ''' wrappers, and the Outlook folders and item collections that the add-in keeps. Startup runs
 ''' AddInCode.x0273 and shutdown x0276; Outlook's events are joined here to their handlers.
 ''' </summary>
@@ -67,13 +67,6 @@ Partial Public Class ThisAddIn
     Private Sub m_SentItems_ItemAdd(ByVal Item As Object) Handles m_SentItems.ItemAdd
         AddInCode.x0290(Item)
     End Sub
-
-    ''' <summary>The Outlook application.</summary>
-    Friend ReadOnly Property x0058 As Outlook.Application
-        Get
-            Return Application
-        End Get
-    End Property
 
     ''' <summary>The folder that ManyToFile must find empty before it starts.</summary>
     Friend x0388 As Outlook.MAPIFolder
@@ -154,7 +147,7 @@ End Class
 
 Partial Module PublicValues
     ''' <summary>The add-in object.</summary>
-    Friend ReadOnly Property x0747 As ThisAddIn
+    Friend ReadOnly Property AddIn As ThisAddIn
         Get
             Return Globals.ThisAddIn
         End Get

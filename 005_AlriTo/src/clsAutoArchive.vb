@@ -95,7 +95,7 @@ Public Class clsAutoArchive
                 If CInt(sInterval) < 1 Then sInterval = "60"
                 NumericUpDown.Value = CInt(sInterval)
                 EnableRuleExecutionButtons()
-                If chkExecAtStartup.Checked Then PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = True
+                If chkExecAtStartup.Checked Then PublicValues.AddIn.GetOLActiveIExplorers(False)(0).TimerStarted = True
             Catch ex As Exception
                 PublicValues.LogError(ex.Message, "Initialize [Rows]")
             End Try
@@ -161,7 +161,7 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveStart_Click(sender As Object, e As EventArgs) Handles btnArchiveStart.Click
         Try
-            With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
+            With PublicValues.AddIn.GetOLActiveIExplorers(False)(0)
                 .ExecSingleRule = ""
                 .ExecRuleNr = -1
                 .TimerStarted = True
@@ -181,7 +181,7 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveStop_Click(sender As Object, e As EventArgs) Handles btnArchiveStop.Click
         Try
-            PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
+            PublicValues.AddIn.GetOLActiveIExplorers(False)(0).TimerStarted = False
             btnArchiveStop.Enabled = False
             btnArchiveStart.Enabled = True
             PublicValues.StartAutoArchive = False
@@ -193,9 +193,9 @@ Public Class clsAutoArchive
 
     Private Sub btnArchiveSelected_Click(sender As Object, e As EventArgs) Handles btnArchiveSelected.Click
         Try
-            btnArchiveStop.Enabled = PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted
+            btnArchiveStop.Enabled = PublicValues.AddIn.GetOLActiveIExplorers(False)(0).TimerStarted
             m_OK = True
-            With PublicValues.x0747.GetOLActiveIExplorers(False)(0)
+            With PublicValues.AddIn.GetOLActiveIExplorers(False)(0)
                 ' MultiSelect is off, so at most one row is selected. With none selected this
                 ' throws and is only logged.
                 .ExecSingleRule = AutoArchive.RowToRule(dgvRules.SelectedRows(0))

@@ -425,8 +425,8 @@ Public Class frmDragDrop
 
             If Not m_Save Then Return False
 
-            Dim handle As Integer = PublicValues.x0747.GetActiveExplorer
-            Dim Explo As Microsoft.Office.Interop.Outlook.Explorer = PublicValues.x0747.GetOLActiveIExplorers(False)(handle).ThisExplorer
+            Dim handle As Integer = PublicValues.AddIn.GetActiveExplorer
+            Dim Explo As Microsoft.Office.Interop.Outlook.Explorer = PublicValues.AddIn.GetOLActiveIExplorers(False)(handle).ThisExplorer
 
             Dim oSelectedEmails As Object = Nothing
             Dim numItems As Integer = 1

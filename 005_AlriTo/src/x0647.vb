@@ -284,7 +284,7 @@ Friend Class x0647
             ' Yes sorts by ReceivedTime, No by SentOn, both ascending. Any other answer leaves
             ' without exporting, though Finally still shows "Ready".
             Dim ChooseDate As MsgBoxResult = MsgBox("'Inbox' (Yes) or 'Sent Items' (No)?", MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel, "exporttoexcel")
-            Dim fld As Outlook.MAPIFolder = x0747.x0058.ActiveExplorer().CurrentFolder
+            Dim fld As Outlook.MAPIFolder = AddIn.Application.ActiveExplorer().CurrentFolder
             Dim Items As Outlook.Items = fld.Items
             If ChooseDate = MsgBoxResult.Yes Then
                 Items.Sort("[ReceivedTime]", False)
@@ -403,7 +403,7 @@ Friend Class x0647
         Try
             LogMethod("OLMainScreenSaveAsFile_Click", True)
             LogMessage("OLMainScreenSaveAsFile_Click vanuit Explorer " & GetExplorerInfo(m_ExplorerID))
-            LogValue("x0747.GetActiveExplorer", x0747.GetActiveExplorer.ToString)
+            LogValue("AddIn.GetActiveExplorer", AddIn.GetActiveExplorer.ToString)
             If Not EindDatumBereikt() Then AddInCode.x0271()
             LogMessage("Foregroundwindow after x0271 = " & GetForegroundWindowHandle().ToString())
         Catch ex As Exception
@@ -479,9 +479,9 @@ Friend Class x0647
             End If
 
             Dim Folder As Microsoft.Office.Interop.Outlook.MAPIFolder
-            ' ManyToFile refuses to start while the folder x0747.x0388 still holds items.
-            If Not x0747.x0388 Is Nothing Then
-                Folder = x0747.x0388
+            ' ManyToFile refuses to start while the folder AddIn.x0388 still holds items.
+            If Not AddIn.x0388 Is Nothing Then
+                Folder = AddIn.x0388
                 If Folder.Items.Count > 0 Then
                     MsgBox(LAN().ResString(59, ILang.ResStringType.RSMsgBoxes, Folder.Name), MsgBoxStyle.Exclamation, "MailToFile")
                     LogMessage("ManyToFile not started because there are mails in m2f Temp!")
@@ -592,7 +592,7 @@ Friend Class x0647
         Dim retStr As String = ""
         Try
             retStr = ExplNr.ToString()
-            retStr &= " (" & x0747.GetOLActiveIExplorers(False)(ExplNr).hWnd.ToString & ")"
+            retStr &= " (" & AddIn.GetOLActiveIExplorers(False)(ExplNr).hWnd.ToString & ")"
             Return retStr
         Catch ex As Exception
             LogError(ex.Message, "GetExplorerInfo")
@@ -653,9 +653,9 @@ Friend Class x0647
 
         End Try
         Try
-            ' x0284 and StopLogging run only when x0747.x0419 counts at most one explorer. RemoveThis is
+            ' x0284 and StopLogging run only when AddIn.x0419 counts at most one explorer. RemoveThis is
             ' set in Finally, so it becomes True even if that cleanup throws.
-            If x0747.x0419.Count <= 1 Then
+            If AddIn.x0419.Count <= 1 Then
                 AddInCode.x0284()
                 StopLogging("ThisExplorer_Close")
             End If
@@ -904,7 +904,7 @@ Friend Class x0647
             Try
                 t = t & ""
                 Dim SelEx As Redemption.SafeExplorer = RdmSafeExplorer()
-                SelEx.Item = x0747.x0058.ActiveExplorer()
+                SelEx.Item = AddIn.Application.ActiveExplorer()
                 ' This local hides the class field m_Hwnd only inside this Try block. The Owner
                 ' handle set further down reads the class field, which ThisExplorer_Activate
                 ' fills.
@@ -1005,10 +1005,10 @@ Friend Class x0647
     Private Sub OLMenuRemoveEx_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles OLMenuRemoveEx.Click
         Try
             LogMethod("OLMenuRemoveEx_Click", True)
-            If x0747.x0058.ActiveExplorer.Selection.Count = 0 Then MsgBox(LAN().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
+            If AddIn.Application.ActiveExplorer.Selection.Count = 0 Then MsgBox(LAN().ResString(207, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile") : Exit Sub
             Dim Modified As Boolean = False
             If MsgBox(LAN().ResString(247, ILang.ResStringType.RSCaptions) & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "MailToFile") = MsgBoxResult.Ok Then
-                For Each oItem In x0747.x0058.ActiveExplorer.Selection
+                For Each oItem In AddIn.Application.ActiveExplorer.Selection
                     Try
                         If Not oItem.UserProperties Is Nothing AndAlso oItem.UserProperties.Count > 0 Then
                             With oItem.UserProperties.Item(UserProp_ArchOK)

@@ -62,7 +62,7 @@ Public Class Jobs12Tests
             Dim mail As OL.MailItem = CType(OutlookHost.Program.App.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
             mail.Subject = Subject : mail.To = "anna@example.com" : mail.Body = "Body of " & Subject
             mail.Display()
-            If Unwatched Then PublicValues.x0747.GetOLMailToArchiveItems(True)
+            If Unwatched Then PublicValues.AddIn.GetOLMailToArchiveItems(True)
             Answer(Target)
             mail.Send()
             m_Last = mail

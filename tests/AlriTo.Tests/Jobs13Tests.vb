@@ -201,7 +201,7 @@ Public Class Jobs13Tests
                 Application.DoEvents()
                 Threading.Thread.Sleep(20)
             Loop
-            PublicValues.x0747.GetOLActiveIExplorers(False)(0).TimerStarted = False
+            PublicValues.AddIn.GetOLActiveIExplorers(False)(0).TimerStarted = False
             boxes.Stop()
             Return INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AA_Executed", "").PadRight(4).Substring(2, 2)
         End Function

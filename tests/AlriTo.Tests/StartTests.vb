@@ -41,10 +41,10 @@ Public Class StartTests
         ''' pRibbon is the host's ribbon, and the ids named in both ribbon XMLs.</summary>
         Public Function StartupState() As String()
             Dim app As OL.Application = OutlookHost.Program.App
-            Dim wrappers As List(Of x0647) = PublicValues.x0747.GetOLActiveIExplorers(False)
+            Dim wrappers As List(Of x0647) = PublicValues.AddIn.GetOLActiveIExplorers(False)
             Dim state As New List(Of String) From {
                 "wrappers=" & wrappers.Count & "/" & (wrappers.Count > 0 AndAlso wrappers(0).ThisExplorer Is app.ActiveExplorer()),
-                "active=" & PublicValues.x0747.GetActiveExplorer(),
+                "active=" & PublicValues.AddIn.GetActiveExplorer(),
                 "ribbon=" & (PublicValues.pRibbon Is OutlookHost.Program.RibbonUI)}
             ' The main window's activation has the loaded ribbon refresh the controls that depend on settings.
             CType(app.ActiveExplorer(), OL.ExplorerWindow).RaiseActivate()
@@ -71,7 +71,7 @@ Public Class StartTests
             mail.Subject = "Question"
             mail.To = "anna@example.com"
             mail.Display()
-            Dim wrappers As List(Of InspectorWrapper) = PublicValues.x0747.GetOLActiveIInspectors(False)
+            Dim wrappers As List(Of InspectorWrapper) = PublicValues.AddIn.GetOLActiveIInspectors(False)
             Dim state As String = "wrappers=" & wrappers.Count & "/" & (wrappers.Count > 0 AndAlso wrappers(0).InspectorObject Is app.ActiveInspector() AndAlso wrappers(0).CV_Item.OLMail Is mail)
             mail.Send()
             Return {state, CType(mail.Parent, OL.MAPIFolder).Name}
