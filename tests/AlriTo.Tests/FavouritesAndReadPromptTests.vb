@@ -9,7 +9,7 @@ Imports OL = Microsoft.Office.Interop.Outlook
 ''' example host through the add-in's own path. The licence stays refused.
 ''' </summary>
 <Collection("Registry")>
-Public Class Jobs15Tests
+Public Class FavouritesAndReadPromptTests
 
     ''' <summary>Runs in a domain of its own (the add-in object is set once a domain): the host's Outlook and the add-in.</summary>
     Public Class Session

@@ -10,7 +10,7 @@ Imports OL = Microsoft.Office.Interop.Outlook
 ''' rules they rest on. The licence stays refused; the maintenance password accepts no entry.
 ''' </summary>
 <Collection("Registry")>
-Public Class Jobs14Tests
+Public Class OptionsAndToolsTests
 
     Private Const ProxyPort As Integer = 18714
 

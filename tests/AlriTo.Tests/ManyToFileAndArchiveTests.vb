@@ -10,7 +10,7 @@ Imports OL = Microsoft.Office.Interop.Outlook
 ''' stays refused: its gate shows the reminder, and the tests start behind it.
 ''' </summary>
 <Collection("Registry")>
-Public Class Jobs13Tests
+Public Class ManyToFileAndArchiveTests
 
     ''' <summary>Runs in a domain of its own (the add-in object is set once a domain): the host's Outlook and the add-in.</summary>
     Public Class Session
