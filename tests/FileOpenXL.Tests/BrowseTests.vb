@@ -6,7 +6,7 @@ Imports FileOpenXL.Tests.TestMails
 Imports Microsoft.Win32
 Imports Xunit
 
-''' <summary>Issue 6: the main window starts, browses folders, lists and reads mails.</summary>
+''' <summary>The main window starts, browses folders, lists and reads mails.</summary>
 <Collection("MainScreen")>
 Public Class BrowseTests
     Implements IDisposable

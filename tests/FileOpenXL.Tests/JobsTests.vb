@@ -6,7 +6,7 @@ Imports FileOpenXL.Tests.TestMails
 Imports Microsoft.Win32
 Imports Xunit
 
-''' <summary>Issue 7: the jobs of the main window, each through its menu or event handler.</summary>
+''' <summary>The jobs of the main window, each through its menu or event handler.</summary>
 <Collection("MainScreen")>
 Public Class JobsTests
     Implements IDisposable
