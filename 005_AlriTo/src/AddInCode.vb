@@ -27,7 +27,7 @@ Module AddInCode
     Friend x0307 As Boolean = False
 
     ''' <remarks>Formerly known as RegisterApp</remarks>
-    Friend Sub x0273()
+    Friend Sub OnStartup()
         Try
             Dim Cnt As Int32 = 0
 
@@ -155,7 +155,7 @@ Module AddInCode
 
             Dim inspectorCount As Integer = 0
             If AddIn.GetOLInspectors(False) IsNot Nothing Then inspectorCount = AddIn.GetOLInspectors(False).Count
-            x0300()
+            LogInspectorCount()
             Dim captions As String = ""
             For i As Integer = 1 To inspectorCount
                 captions += AddIn.GetOLInspectors(False)(i).Caption & ";"
@@ -174,16 +174,16 @@ Module AddInCode
                 ' the others.
                 If Cnt = 0 Then
                     x0799 = True
-                    ' Passing 0 as the third argument makes x0293 set x0462 to True. With
+                    ' Passing 0 as the third argument makes AddInspector set x0462 to True. With
                     ' explorers present, Cnt is passed below and x0462 becomes False.
-                    x0293(AddIn.Application.ActiveInspector, 0, 0, True)
+                    AddInspector(AddIn.Application.ActiveInspector, 0, 0, True)
                 Else
                     Try
                         With AddIn.GetOLInspectors(False)
                             For i As Integer = 1 To inspectorCount
                                 Try
                                     LogMessage("x0145. " & i.ToString & " caption: " & .Item(i).Caption)
-                                    x0293(.Item(i), 0, Cnt, True)
+                                    AddInspector(.Item(i), 0, Cnt, True)
                                 Catch ex As Exception
                                     LogError(ex.Message, "Error in inspector " & i.ToString)
                                 End Try
@@ -205,7 +205,7 @@ Module AddInCode
                 If INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "AutoArchive", "").ToLower = "true" Then
                     ' GetAASettings needs at least two characters. A first character of '1' starts the
                     ' timer, and the second character sets AARunAgain. A shorter value throws, and the
-                    ' outer handler skips the rest of x0273.
+                    ' outer handler skips the rest of OnStartup.
                     If AutoArchive.GetAASettings.Substring(0, 1) = "1" Then
                         startTimer = True
                     End If
@@ -222,7 +222,7 @@ Module AddInCode
             For i As Integer = 1 To AddIn.Application.Explorers.Count
                 If AddIn.Application.Explorers(i).CommandBars IsNot Nothing Then
                     LogMessage("Adding explorer no. " & i.ToString)
-                    x0287(AddIn.Application.Explorers(i))
+                    AddExplorer(AddIn.Application.Explorers(i))
                 End If
             Next
 
@@ -258,7 +258,7 @@ Module AddInCode
             SaveProcedures.MoveAllFromTempToDestination()
             LogValue("DirectSend", pDirectSend.ToString)
         Catch ex As Exception
-            LogError(ex.Message, "x0273 (user message)")
+            LogError(ex.Message, "OnStartup (user message)")
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
@@ -333,7 +333,7 @@ Module AddInCode
             End If
 
             LogMessage("MailToFile is geladen")
-            x0296()
+            LogAddIns()
             Try
                 Const settingKey = "x0340"
                 Dim reader As New ReadFolder
@@ -400,14 +400,14 @@ Module AddInCode
     End Sub
 
     ''' <remarks>Close stuff</remarks>
-    Friend Sub x0276()
+    Friend Sub OnShutdown()
         Try
-            If Logger IsNot Nothing Then LogMethod("x0276", True)
+            If Logger IsNot Nothing Then LogMethod("OnShutdown", True)
 
             'ONDISCONNECTION
-            x0284()
+            CloseOutlook()
 
-            StopLogging("x0276")
+            StopLogging("OnShutdown")
         Catch ex As Exception
             'Pas wel op met de aanpassing om bij close te loggen.
             'Als hierna gelogd (en geflusht) moet worden, moeten ook netwerkbestanden nog gesloten
@@ -508,7 +508,7 @@ Module AddInCode
 
             flow += "f"
             ' The Items collection handed over here is the source of the ItemRemove event that
-            ' x0291 logs.
+            ' OnArchiveItemRemove logs.
             AddIn.GetOLMailToArchiveItems(, AddIn.GetOLMailTempFolder.Items)
             flow += "g"
 
@@ -777,7 +777,7 @@ Module AddInCode
     ''' inspector list, destroy add-in objects, release explorers, and unregister the main add-in
     ''' object last. Most steps have their own handler, so one failure does not stop the others.
     ''' </summary>
-    Friend Sub x0284()
+    Friend Sub CloseOutlook()
         'ONDISCONNECTION
         Try
             LogMethod("CloseOutlook")
@@ -1054,13 +1054,13 @@ ErrorHandler:
         End Try
     End Function
 
-    Friend Sub x0287(NewExplorer As Outlook.Explorer)
+    Friend Sub AddExplorer(NewExplorer As Outlook.Explorer)
         Dim flow As String = "a"
         Dim explorerInfo As x0647
         Try
-            LogMethod("x0287")
+            LogMethod("AddExplorer")
             If NewExplorer Is Nothing Then
-                LogError("x0287 > NewExplorer Is Nothing", 345345)
+                LogError("AddExplorer > NewExplorer Is Nothing", 345345)
                 Exit Sub
             End If
 
@@ -1106,7 +1106,7 @@ ErrorHandler:
         Catch ex As Exception
             LogError(ex.Message, "")
         Finally
-            LogMethod("x0287 (" & flow & ")", False)
+            LogMethod("AddExplorer (" & flow & ")", False)
         End Try
     End Sub
 
@@ -1530,11 +1530,11 @@ ErrorHandler:
         End Try
     End Sub
 
-    Friend Sub x0291()
+    Friend Sub OnArchiveItemRemove()
         LogMessage("OLMailToArchiveItems_ItemRemove event triggered from MailToFile_Temp folder")
     End Sub
 
-    Friend Sub x0293(ByVal NewInspector As Outlook.Inspector, x0466 As Int32, x0467 As Int32, Optional x0056 As Boolean = False)
+    Friend Sub AddInspector(ByVal NewInspector As Outlook.Inspector, x0466 As Int32, x0467 As Int32, Optional x0056 As Boolean = False)
         Dim inspectorIndex As Integer
         Try
             Dim itemClass As Integer = NewInspector.CurrentItem.Class
@@ -1561,7 +1561,7 @@ ErrorHandler:
             End If
             inspectorInfo.ExtraActiesInsp_Add()
         Catch ex As Exception
-            LogError(ex.Message, "x0293")
+            LogError(ex.Message, "AddInspector")
         End Try
     End Sub
 
@@ -1718,7 +1718,7 @@ ErrorHandler:
         End Try
     End Sub
 
-    Friend Sub x0296()
+    Friend Sub LogAddIns()
         Try
             Dim addIns As COMAddIns = AddIn.Application.COMAddIns
             Dim addInLines As New List(Of String)
@@ -1734,7 +1734,7 @@ ErrorHandler:
                 LogMessage(" " & (i + 1).ToString("00") & " " & addInLines(i))
             Next
         Catch ex As Exception
-            LogError(ex.Message, "x0296")
+            LogError(ex.Message, "LogAddIns")
         End Try
     End Sub
 
@@ -2020,13 +2020,13 @@ ErrorHandler:
         End If
     End Sub
 
-    Friend Sub x0300()
+    Friend Sub LogInspectorCount()
         Try
             Dim inspectorCount As Int32 = 0
             If AddIn.GetOLInspectors(False) Is Nothing Then inspectorCount = 0 Else inspectorCount = AddIn.GetOLInspectors(False).Count
             LogValue("Number of Inspectors", inspectorCount.ToString)
         Catch ex As Exception
-            LogError(ex.Message, "x0300")
+            LogError(ex.Message, "LogInspectorCount")
         End Try
     End Sub
 

@@ -50,7 +50,7 @@ Module PublicValues
     Public Const x0693 As String = "Brarano Performance bv"
     Public Const x0694 As String = "^" 'Vervangt :
     Public Const x0695 As String = "," 'Vervangt /
-    Public Const x0696 As String = "#$%&" 'ex. x0273 wordt vervangen door dit symbool - conditie: x0273 <> Recipient
+    Public Const x0696 As String = "#$%&" 'ex. OnStartup wordt vervangen door dit symbool - conditie: OnStartup <> Recipient
     Public Const x0697 As String = "DelimiterToken"
     Public Const x0698 As String = "MandatoryTokens"
     Public Const x0699 As String = "InfoTokens"
@@ -313,7 +313,7 @@ Module PublicValues
         End Try
     End Sub
 
-    Public Sub StopLogging(Optional Waar As String = "x0276") 'wordt aangeroepen bij x0276
+    Public Sub StopLogging(Optional Waar As String = "OnShutdown") 'wordt aangeroepen bij OnShutdown
         Try
             ' Logs before closing, because LogMessage does nothing once Logger is Nothing.
             LogMessage("Closing logfile, this time inside " & Waar)

@@ -4,7 +4,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 ''' The add-in class that Outlook loads, and the add-in object (Globals.ThisAddIn, reached as
 ''' PublicValues.AddIn): the Outlook Application that the host hands in, the explorer and inspector
 ''' wrappers, and the Outlook folders and item collections that the add-in keeps. Startup runs
-''' AddInCode.x0273 and shutdown x0276; Outlook's events are joined here to their handlers.
+''' AddInCode.OnStartup and shutdown OnShutdown; Outlook's events are joined here to their handlers.
 ''' </summary>
 Partial Public Class ThisAddIn
     Inherits Microsoft.Office.Tools.Outlook.OutlookAddInBase
@@ -31,11 +31,11 @@ Partial Public Class ThisAddIn
 
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Startup
         PublicValues.StartLogging()
-        AddInCode.x0273()
+        AddInCode.OnStartup()
     End Sub
 
     Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shutdown
-        AddInCode.x0276()
+        AddInCode.OnShutdown()
     End Sub
 
     Protected Overrides Function CreateRibbonExtensibilityObject() As Object
@@ -48,11 +48,11 @@ Partial Public Class ThisAddIn
     End Sub
 
     Private Sub m_Inspectors_NewInspector(ByVal Inspector As Outlook.Inspector) Handles m_Inspectors.NewInspector
-        AddInCode.x0293(Inspector, InspectorControl.PreviousActiveOLWindow(), Application.Explorers.Count)
+        AddInCode.AddInspector(Inspector, InspectorControl.PreviousActiveOLWindow(), Application.Explorers.Count)
     End Sub
 
     Private Sub m_Explorers_NewExplorer(ByVal Explorer As Outlook.Explorer) Handles m_Explorers.NewExplorer
-        AddInCode.x0287(Explorer)
+        AddInCode.AddExplorer(Explorer)
     End Sub
 
     Private Sub m_MailToArchiveItems_ItemAdd(ByVal Item As Object) Handles m_MailToArchiveItems.ItemAdd
@@ -60,7 +60,7 @@ Partial Public Class ThisAddIn
     End Sub
 
     Private Sub m_MailToArchiveItems_ItemRemove() Handles m_MailToArchiveItems.ItemRemove
-        AddInCode.x0291()
+        AddInCode.OnArchiveItemRemove()
     End Sub
 
     ''' <summary>DirectSend: the sent mails land in Sent Items, not in the temp folder.</summary>

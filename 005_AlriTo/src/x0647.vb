@@ -653,10 +653,10 @@ Friend Class x0647
 
         End Try
         Try
-            ' x0284 and StopLogging run only when AddIn.x0419 counts at most one explorer. RemoveThis is
+            ' CloseOutlook and StopLogging run only when AddIn.x0419 counts at most one explorer. RemoveThis is
             ' set in Finally, so it becomes True even if that cleanup throws.
             If AddIn.x0419.Count <= 1 Then
-                AddInCode.x0284()
+                AddInCode.CloseOutlook()
                 StopLogging("ThisExplorer_Close")
             End If
         Catch ex As Exception
