@@ -1056,7 +1056,7 @@ ErrorHandler:
 
     Friend Sub AddExplorer(NewExplorer As Outlook.Explorer)
         Dim flow As String = "a"
-        Dim explorerInfo As x0647
+        Dim explorerInfo As ExplorerWrapper
         Try
             LogMethod("AddExplorer")
             If NewExplorer Is Nothing Then
@@ -1065,7 +1065,7 @@ ErrorHandler:
             End If
 
             Dim freeIndex As Int32 = -1
-            explorerInfo = New x0647
+            explorerInfo = New ExplorerWrapper
             explorerInfo.ThisExplorer = NewExplorer
 
             ' Searches from the end for a slot marked RemoveThis and reuses the first one found.

@@ -10,7 +10,7 @@ Partial Public Class ThisAddIn
     Inherits Microsoft.Office.Tools.Outlook.OutlookAddInBase
 
     Friend WithEvents Application As Outlook.Application
-    Private ReadOnly m_ActiveIExplorers As New List(Of x0647)
+    Private ReadOnly m_ActiveIExplorers As New List(Of ExplorerWrapper)
     Private ReadOnly m_ActiveIInspectors As New List(Of InspectorWrapper)
     Private WithEvents m_Explorers As Outlook.Explorers
     Private WithEvents m_Inspectors As Outlook.Inspectors
@@ -78,7 +78,7 @@ Partial Public Class ThisAddIn
         End Get
     End Property
 
-    Friend Function GetOLActiveIExplorers(ByVal Refresh As Boolean) As List(Of x0647)
+    Friend Function GetOLActiveIExplorers(ByVal Refresh As Boolean) As List(Of ExplorerWrapper)
         Return m_ActiveIExplorers
     End Function
 

@@ -41,7 +41,7 @@ Public Class StartTests
         ''' pRibbon is the host's ribbon, and the ids named in both ribbon XMLs.</summary>
         Public Function StartupState() As String()
             Dim app As OL.Application = OutlookHost.Program.App
-            Dim wrappers As List(Of x0647) = PublicValues.AddIn.GetOLActiveIExplorers(False)
+            Dim wrappers As List(Of ExplorerWrapper) = PublicValues.AddIn.GetOLActiveIExplorers(False)
             Dim state As New List(Of String) From {
                 "wrappers=" & wrappers.Count & "/" & (wrappers.Count > 0 AndAlso wrappers(0).ThisExplorer Is app.ActiveExplorer()),
                 "active=" & PublicValues.AddIn.GetActiveExplorer(),

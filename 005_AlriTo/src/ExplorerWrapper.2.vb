@@ -1,4 +1,4 @@
-Partial Friend Class x0647
+Partial Friend Class ExplorerWrapper
     ''' <summary>Entry IDs of the mails opened in an inspector while unread (no save prompt for them).</summary>
     Private ReadOnly m_UnreadMails As New List(Of String)
 

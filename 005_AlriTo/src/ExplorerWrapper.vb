@@ -10,7 +10,7 @@ Imports Microsoft.Office.Interop
 Imports system.text
 Imports Microsoft.Office.Core
 
-Friend Class x0647
+Friend Class ExplorerWrapper
 
 #Region "Properties"
     Friend WithEvents ThisExplorer As Microsoft.Office.Interop.Outlook.Explorer
@@ -127,7 +127,7 @@ Friend Class x0647
                     x0762 = True
                 End If
             Catch ex As Exception
-                LogError(ex.Message, "Set Timer in x0647.New")
+                LogError(ex.Message, "Set Timer in ExplorerWrapper.New")
             End Try
         End If
 
@@ -167,7 +167,7 @@ Friend Class x0647
                 ArchiveTimer = Nothing
             End If
         Catch ex As Exception
-            LogError(ex.Message, "x0647.Class.Terminate")
+            LogError(ex.Message, "ExplorerWrapper.Class.Terminate")
         End Try
     End Sub 'Class_Terminate_Renamed
 
