@@ -198,7 +198,7 @@ Module AddInCode
             End If
 
             If LanReg.REG.UseDB Then DatabaseController.DBE()
-            INIRegistryLib.SetM2FRegValue(CType(4, INIRegistryLib.M2FRegType), "ColDBRef", LanReg.REG.UseDB.ToString)
+            INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.FileOpen_USER_SETTINGS, "ColDBRef", LanReg.REG.UseDB.ToString)
 
             Dim startTimer As Boolean = False
             If Cnt > 0 Then
