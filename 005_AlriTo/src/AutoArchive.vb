@@ -66,7 +66,7 @@ Module AutoArchive
                 Try
                     rule.Valid = False
                     rule.OutlookFolder = RuleFields(RuleField.OutlookFolder)
-                    rule.SubFolders = BasicFunctions.x0629(RuleFields(RuleField.SubFolders))
+                    rule.SubFolders = BasicFunctions.StringToBoolean(RuleFields(RuleField.SubFolders))
                     rule.DocumentFolder = RuleFields(RuleField.DocPath)
                     rule.DocumentName = RuleFields(RuleField.DocName)
                     ' Day and time share one field as "day@time". A day without "@" throws on
@@ -478,7 +478,7 @@ Module AutoArchive
 
     Friend Function RowToRule(ByVal Values() As Object) As String
         Try
-            Return Values(0).ToString & "*" & BasicFunctions.x0628(Values(1)) & "*" & Values(2).ToString & "*" & Values(3).ToString & "*" & Values(4).ToString
+            Return Values(0).ToString & "*" & BasicFunctions.BooleanToString(Values(1)) & "*" & Values(2).ToString & "*" & Values(3).ToString & "*" & Values(4).ToString
         Catch ex As Exception
             PublicValues.LogError(ex.Message, "RowToRule2")
             Return ""

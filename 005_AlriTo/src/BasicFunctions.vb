@@ -22,20 +22,20 @@ Module BasicFunctions
         Return StrComp(TypeName(a), TypeName(b)) = 0
     End Function
 
-    Public Function x0628(ByRef flag As Boolean) As String
+    Public Function BooleanToString(ByRef flag As Boolean) As String
         On Error GoTo evb15884565418
-        If flag Then x0628 = "True" Else x0628 = "False"
+        If flag Then BooleanToString = "True" Else BooleanToString = "False"
         Exit Function
 evb15884565418:
-        x0628 = ""
+        BooleanToString = ""
     End Function
 
-    Public Function x0629(ByRef text As String) As Boolean
+    Public Function StringToBoolean(ByRef text As String) As Boolean
         On Error GoTo evb15884565419
-        x0629 = CBool(text)
+        StringToBoolean = CBool(text)
         Exit Function
 evb15884565419:
-        x0629 = False
+        StringToBoolean = False
     End Function
 
 End Module

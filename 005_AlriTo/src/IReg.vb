@@ -2778,7 +2778,7 @@ Public Class IReg
             ' request. The Boolean setters below follow the same pattern.
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case HernoemAttachmentsValue1, HernoemAttachmentsValue2
-                    NewValue = x0629(UpdateSetting(Me.HernoemAttachmentsIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.HernoemAttachmentsIDString, _
                         HernoemAttachmentsValueDefault, NewValue.ToString))
                     ClassVarHernoemAttachments = NewValue
             End Select
@@ -2846,9 +2846,9 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
 
             ' There is no validation here; the text stored comes from ConvBoolToStr.
-            NewValue = x0629(UpdateSetting(Me.ConfigKeyChangedIDString, _
+            NewValue = StringToBoolean(UpdateSetting(Me.ConfigKeyChangedIDString, _
                         ConfigKeyChangedValueDefault, _
-                        x0628(NewValue)))
+                        BooleanToString(NewValue)))
 
             ClassVarConfigKeyChanged = NewValue
             ValueIsKnownConfigKeyChanged = True
@@ -2870,9 +2870,9 @@ Public Class IReg
             Return ClassVarCheckZip
         End Get
         Set(ByVal NewValue As Boolean)
-            NewValue = x0629(UpdateSetting(Me.CheckZipIDString, _
+            NewValue = StringToBoolean(UpdateSetting(Me.CheckZipIDString, _
                         CheckZipValueDefault, _
-                        x0628(NewValue)))
+                        BooleanToString(NewValue)))
 
             ClassVarCheckZip = NewValue
             ValueIsKnownCheckZip = True
@@ -3369,7 +3369,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DebugModeValue1, DebugModeValue2
-                    NewValue = x0629(UpdateSetting(Me.DebugModeIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.DebugModeIDString, _
                         DebugModeValueDefault, NewValue.ToString))
                     ClassVarDebugMode = NewValue
                     ValueIsKnownDebugMode = True
@@ -3391,7 +3391,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case AttsInfoValue1, AttsInfoValue2
-                    NewValue = x0629(UpdateSetting(Me.AttsInfoIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.AttsInfoIDString, _
                         AttsInfoValueDefault, NewValue.ToString))
                     ClassVarAttsInfo = NewValue
                     ValueIsKnownAttsInfo = True
@@ -3412,7 +3412,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case QLoggingValue1, QLoggingValue2
-                    NewValue = x0629(UpdateSetting(Me.QLoggingIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.QLoggingIDString, _
                         QLoggingValueDefault, NewValue.ToString))
                     ClassVarQLogging = NewValue
                     ValueIsKnownQLogging = True
@@ -3534,7 +3534,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case StdKnopZichtbaarValue1, StdKnopZichtbaarValue2
-                    NewValue = x0629(UpdateSetting(Me.StdKnopZichtbaarIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.StdKnopZichtbaarIDString, _
                         StdKnopZichtbaarValueDefault, NewValue.ToString))
                     ClassVarStdKnopZichtbaar = NewValue
                     ValueIsKnownStdKnopZichtbaar = True
@@ -3579,7 +3579,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case BrievenboekINIValue1, BrievenboekINIValue2
-                    NewValue = x0629(UpdateSetting(Me.BrievenboekINIIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.BrievenboekINIIDString, _
                         BrievenboekINIValueDefault, NewValue.ToString))
                     ClassVarBrievenboekINI = NewValue
                     ValueIsKnownBrievenboekINI = True
@@ -3601,7 +3601,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case ContinueLegacyValue1, ContinueLegacyValue2
-                    NewValue = x0629(UpdateSetting(Me.ContinueLegacyIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.ContinueLegacyIDString, _
                         ContinueLegacyValueDefault, NewValue.ToString))
                     ClassVarContinueLegacy = NewValue
                     ValueIsKnownContinueLegacy = True
@@ -3623,7 +3623,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case AddProject2SubjectValue1, AddProject2SubjectValue2
-                    NewValue = x0629(UpdateSetting(Me.AddProject2SubjectIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.AddProject2SubjectIDString, _
                         AddProject2SubjectValueDefault, NewValue.ToString))
                     ClassVarAddProject2Subject = NewValue
                     ValueIsKnownAddProject2Subject = True
@@ -4464,7 +4464,7 @@ Public Class IReg
 
             ' The cached Boolean is turned into "True" or "False" text for the license check. On
             ' expiry the default text is converted back with CBool.
-            If EvaluateTimer(ActionOnSendTimer, Me.ActionOnSendIDString, x0628(ClassVarActionOnSend)) Then
+            If EvaluateTimer(ActionOnSendTimer, Me.ActionOnSendIDString, BooleanToString(ClassVarActionOnSend)) Then
                 ClassVarActionOnSend = CBool(ActionOnSendValueDefault)
             End If
 
@@ -4517,7 +4517,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DateInFilenameValue1, DateInFilenameValue2
-                    NewValue = x0629(UpdateSetting(Me.DateInFilenameIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.DateInFilenameIDString, _
                         DateInFilenameValueDefault, NewValue.ToString))
                     ClassVarDateInFilename = NewValue
                     ValueIsKnownDateInFilename = True
@@ -4538,7 +4538,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case TOSeenValue1, TOSeenValue2
-                    NewValue = x0629(UpdateSetting(Me.TOSeenIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.TOSeenIDString, _
                         TOSeenValueDefault, NewValue.ToString))
                     ClassVarTOSeen = NewValue
                     ValueIsKnownTOSeen = True
@@ -4575,7 +4575,7 @@ Public Class IReg
 
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case DateFirstValue1, DateFirstValue2
-                    NewValue = x0629(UpdateSetting(Me.DateFirstIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.DateFirstIDString, _
                         DateFirstValueDefault, NewValue.ToString))
                     ClassVarDateFirst = NewValue
                     ValueIsKnownDateFirst = True
@@ -4597,7 +4597,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case NoDefaultDirValue1, NoDefaultDirValue2
-                    NewValue = x0629(UpdateSetting(Me.NoDefaultDirIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.NoDefaultDirIDString, _
                         NoDefaultDirValueDefault, NewValue.ToString))
                     ClassVarNoDefaultDir = NewValue
                     ValueIsKnownNoDefaultDir = True
@@ -4789,7 +4789,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case SaveAttValue1, SaveAttValue2
-                    NewValue = x0629(UpdateSetting(Me.SaveAttIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.SaveAttIDString, _
                         SaveAttValueDefault, NewValue.ToString))
                     ClassVarSaveAtt = NewValue
                     ValueIsKnownSaveAtt = True
@@ -4859,7 +4859,7 @@ Public Class IReg
         Set(ByVal NewValue As Boolean)
             Select Case Conversions.LongToBool(NewValue).ToString
                 Case UsePrefixValue1, UsePrefixValue2
-                    NewValue = x0629(UpdateSetting(Me.UsePrefixIDString, _
+                    NewValue = StringToBoolean(UpdateSetting(Me.UsePrefixIDString, _
                         UsePrefixValueDefault, NewValue.ToString))
                     ClassVarUsePrefix = NewValue
             End Select

@@ -1131,17 +1131,17 @@ Err_Handler:
             ' These choices are stored as the next defaults only when the mail itself is saved;
             ' the parent setting is stored only when the parent is saved.
             If pIxtetro AndAlso .valSaveMail Then
-               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RemoveAttachments", BasicFunctions.x0628(.valRemoveAtts), Microsoft.Win32.RegistryValueKind.String)
+               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RemoveAttachments", BasicFunctions.BooleanToString(.valRemoveAtts), Microsoft.Win32.RegistryValueKind.String)
             End If
             If pIxtetro AndAlso .RemoveAttsParentVisible AndAlso .valSaveParent Then
-               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RemoveAttachmentsParent", BasicFunctions.x0628(.valRemoveAttsParent), Microsoft.Win32.RegistryValueKind.String)
+               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "RemoveAttachmentsParent", BasicFunctions.BooleanToString(.valRemoveAttsParent), Microsoft.Win32.RegistryValueKind.String)
             End If
 
             Meta.FCCommon.PrintMail = .valPrintMail
             Meta.FCCommon.PrintParent = .valPrintMailParent
             If pIxtetro AndAlso .valSaveMail Then
-               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", BasicFunctions.x0628(.valPrintMail), Microsoft.Win32.RegistryValueKind.String)
-               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ChangeNames", BasicFunctions.x0628(.valNameChange), Microsoft.Win32.RegistryValueKind.String)
+               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", BasicFunctions.BooleanToString(.valPrintMail), Microsoft.Win32.RegistryValueKind.String)
+               INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "ChangeNames", BasicFunctions.BooleanToString(.valNameChange), Microsoft.Win32.RegistryValueKind.String)
             End If
 
             Meta.FCCommon.OndwMail = .valSubjectText

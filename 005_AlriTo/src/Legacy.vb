@@ -182,7 +182,7 @@ Module Legacy
 
             LogMethod("LegacyPerFolder", True)
             LogValue("x0404", FolderPath)
-            LogValue("x0793", x0628(x0793))
+            LogValue("x0793", BooleanToString(x0793))
             If IO.Directory.Exists(FolderPath) = False Then
                 ' De gekozen Folder bestaat niet meer
                 LogError("Serious failure: Folder does not (or no longer) exist")
@@ -268,7 +268,7 @@ Module Legacy
                                 If InStr(1, ThisList, MailInLijst & m_Sep, vbTextCompare) = 0 Then RegenerateGz = True : Exit For
                             Next
                         End If
-                        LogValue("Difference", x0628(RegenerateGz))
+                        LogValue("Difference", BooleanToString(RegenerateGz))
                     End If
                 End If
             End If

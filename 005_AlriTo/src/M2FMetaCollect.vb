@@ -106,10 +106,10 @@ Module M2FMetaCollect
                     .UseFSDlg = LanReg.REG.SSFileOpenDialog
                     If m2f IsNot Nothing Then
                         flow &= "l"
-                        m2f.TitleDeleteSubdir = BasicFunctions.x0629(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
+                        m2f.TitleDeleteSubdir = BasicFunctions.StringToBoolean(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
                         m2f.TitleDeleteText = LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteText", "")
                     End If
-                    .TDelSubdir = BasicFunctions.x0629(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
+                    .TDelSubdir = BasicFunctions.StringToBoolean(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteSubdir", "False"))
                     .TDelText = LanReg.REG.RegINIValue(IReg.RegKey.Settings, "TitleDeleteText", "")
                     .TDelMinLen = PublicValues.pTitleMinLength
                     ' Clamped so the minimum title length is at least 1.
@@ -204,7 +204,7 @@ Module M2FMetaCollect
                 PublicValues.LogValue(".RootCorr (radiobtn2)", .RootCorr)
                 PublicValues.LogValue(".RootFldr (radiobtn4)", .RootFldr)
                 PublicValues.LogValue(".RootPrev", .RootPrev)
-                PublicValues.LogValue("Selectie Is Nothing", BasicFunctions.x0628(Selectie Is Nothing))
+                PublicValues.LogValue("Selectie Is Nothing", BasicFunctions.BooleanToString(Selectie Is Nothing))
 
                 If Selectie Is Nothing Then
                     flow &= "w"
@@ -513,11 +513,11 @@ Module M2FMetaCollect
                 If PublicValues.pMerkel Then
                     ' The two branches read through different calls. PrintParent defaults to True
                     ' here and to False below.
-                    .PrintMail = BasicFunctions.x0629(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False", Nothing))
-                    .PrintParent = BasicFunctions.x0629(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "True", Nothing))
+                    .PrintMail = BasicFunctions.StringToBoolean(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False", Nothing))
+                    .PrintParent = BasicFunctions.StringToBoolean(INIRegistryLib.GetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "True", Nothing))
                 Else
-                    .PrintMail = BasicFunctions.x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False"))
-                    .PrintParent = BasicFunctions.x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "False"))
+                    .PrintMail = BasicFunctions.StringToBoolean(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintMail", "False"))
+                    .PrintParent = BasicFunctions.StringToBoolean(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "PrintParent", "False"))
                 End If
 
                 .IsDemo = (MailToFileLicense(False) = M2FKeyLevels.M2F_Demo_kl)

@@ -634,7 +634,7 @@ L99:
                 flow = flow & "i"
             End If
 
-            LogValue("ObjectInSentItems", x0628(Result))
+            LogValue("ObjectInSentItems", BooleanToString(Result))
             Return Result
         Catch ex As Exception
             LogError(ex.Message, "ObjectInSentItems")

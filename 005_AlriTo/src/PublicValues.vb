@@ -174,13 +174,13 @@ Module PublicValues
     Public x0798 As String = ""          'SaveItem
     Public x0059 As Microsoft.Office.Core.IRibbonUI   'x0641
     Public x0799 As Boolean = False      'x0641
-    Public x0800 As Boolean = BasicFunctions.x0629(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "ContinueManyToFile", "False"))      'x0641 
+    Public x0800 As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "ContinueManyToFile", "False"))      'x0641 
     Public x0801 As Boolean = False       'x0641
     Public x0802 As String = "??"         'x0641
     Public x0803 As String = "??"         'x0641
     Public x0804 As String = ""          'x0641
     Public x0805 As String = "" 'Log currently used in DB-calls
-    Public x0806 As Boolean = BasicFunctions.x0629(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AlwaysSaveMailItem", "True"))
+    Public x0806 As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AlwaysSaveMailItem", "True"))
     Public x0807 As Boolean = False
     Public x0808 As New List(Of SaveProcedures.SavedMsg)
     Public x0809 As Integer = 0
@@ -338,7 +338,7 @@ Module PublicValues
             ' it in any state.
             If REG() Is Nothing Then Exit Sub
             Dim sTimestamp As String
-            If BasicFunctions.x0629(GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckDebugMode", "false")) Then
+            If BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckDebugMode", "false")) Then
                 LogMessage("calling CheckDebugMode...")
                 ' On the first run with CheckDebugMode on, the current DebugMode is only stored.
                 ' On later runs a difference from the stored value shows a message, stores the new
@@ -365,7 +365,7 @@ Module PublicValues
 
     Public Sub SetCheckDebugMode()
         Try
-            If BasicFunctions.x0629(GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckDebugMode", "false")) Then
+            If BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_USER_SETTINGS, "CheckDebugMode", "false")) Then
                 SetM2FRegValue(M2FRegType.MailToFile_USER_SETTINGS, "SaveDebugMode", CStr(REG.DebugMode), RegistryValueKind.String)
             End If
         Catch ex As Exception

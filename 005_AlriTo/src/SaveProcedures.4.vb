@@ -687,7 +687,7 @@ Partial Module SaveProcedures
 
                 LogRecipients(EMail, " b")
 
-                PublicValues.LogValue("EMail.OLItemIsNotNothing 1", BasicFunctions.x0628(.OriginalOLItem Is Nothing))
+                PublicValues.LogValue("EMail.OLItemIsNotNothing 1", BasicFunctions.BooleanToString(.OriginalOLItem Is Nothing))
                 Dim mailMoved As Boolean = False
                 PublicValues.LogValue("EMail.UserProperties.Count 2", EMail.UserProperties.Count.ToString)
                 ' The steps below run only after a successful save to an existing path.
@@ -749,7 +749,7 @@ Partial Module SaveProcedures
 
                         ' A mail still being sent is not moved or printed.
                         If Not .ItemSending Then
-                            PublicValues.LogValue("EMail.OLItemIsNotNothing 2", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
+                            PublicValues.LogValue("EMail.OLItemIsNotNothing 2", BasicFunctions.BooleanToString(.OriginalOLItem IsNot Nothing))
                             savedIn = .FilePath & GetFileName(EMail, "")
                             ' With a tmp folder, the check has to look at the tmp copy, because
                             ' the file is not at FilePath yet.
@@ -758,7 +758,7 @@ Partial Module SaveProcedures
                             End If
                             If System.IO.File.Exists(savedIn) Then
                                 PublicValues.LogValue("file.exists(" & savedIn & ")", "True")
-                                PublicValues.LogValue("EMail.OLItemIsNotNothing 3", BasicFunctions.x0628(.OriginalOLItem IsNot Nothing))
+                                PublicValues.LogValue("EMail.OLItemIsNotNothing 3", BasicFunctions.BooleanToString(.OriginalOLItem IsNot Nothing))
                                 AddInCode.x0303(EMail, "4")
                                 Dim OutMail As Object = Nothing
                                 ' The move is tried twice. The error box appears only when both

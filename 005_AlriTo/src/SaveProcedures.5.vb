@@ -371,7 +371,7 @@ Partial Module SaveProcedures
                 End If
 
                 LogHashCode(StoreId, "Store_ID", False)
-                LogValue(".RemoveFromOL", BasicFunctions.x0628(.RemoveFromOL))
+                LogValue(".RemoveFromOL", BasicFunctions.BooleanToString(.RemoveFromOL))
                 If .RemoveFromOL Then
                     dbgstr &= "r"
                     DestFldr = GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems, StoreId, True)

@@ -325,7 +325,7 @@ Failure:
             Return True
         Catch ex As Exception
             LogError(ex.Message, "RenameFileToMsg_1")
-            If Not x0629(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS,
+            If Not StringToBoolean(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS,
                         "ContinueLegacy", "False")) Then
                 ' CancelLegacy is only written when cancelling is allowed and ContinueLegacy is
                 ' off; otherwise it keeps the caller's value.

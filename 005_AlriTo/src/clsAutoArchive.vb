@@ -68,7 +68,7 @@ Public Class clsAutoArchive
                             ' Entries without exactly five fields are skipped, so they never reach
                             ' the grid.
                             If Elements.Count = 5 Then
-                                Row = New Object() {Elements(0), BasicFunctions.x0629(Elements(1)), Elements(2), Elements(3), Elements(4)}
+                                Row = New Object() {Elements(0), BasicFunctions.StringToBoolean(Elements(1)), Elements(2), Elements(3), Elements(4)}
                             Else
                                 Continue For
                             End If
@@ -241,7 +241,7 @@ Public Class clsAutoArchive
                     ' Cell indexes follow the grid column order, which must match the rule field
                     ' order.
                     .OutlookFolder = CStr(ArchiveRule.Cells.Item(0).FormattedValue)
-                    .IncludeSubfolders = BasicFunctions.x0629(CStr(ArchiveRule.Cells.Item(1).FormattedValue))
+                    .IncludeSubfolders = BasicFunctions.StringToBoolean(CStr(ArchiveRule.Cells.Item(1).FormattedValue))
                     .RuleDocFolder = CStr(ArchiveRule.Cells.Item(2).FormattedValue)
                     .RuleDocName = CStr(ArchiveRule.Cells.Item(3).FormattedValue)
                     .ScheduledDayTime = CStr(ArchiveRule.Cells.Item(4).FormattedValue)

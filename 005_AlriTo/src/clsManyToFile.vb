@@ -261,7 +261,7 @@ Public Class clsManyToFile
             Return chkPeriod.Checked.ToString
         End Get
         Set(sValue As String)
-            chkPeriod.Checked = BasicFunctions.x0629(sValue)
+            chkPeriod.Checked = BasicFunctions.StringToBoolean(sValue)
         End Set
     End Property
 

@@ -247,7 +247,7 @@ Public Class clsManyToFileSP
             Return chkPeriod.Checked.ToString()
         End Get
         Set(value As String)
-            chkPeriod.Checked = x0629(value)
+            chkPeriod.Checked = StringToBoolean(value)
         End Set
     End Property
     ''' <summary>
