@@ -37,18 +37,18 @@ Module AddInCode
             CorrectSaveXmlSetting()
             If LanReg.LAN() IsNot Nothing Then LanReg.LAN().DetermineLanguage()
 
-            x0741 = SignTo()
-            x0742 = SignFrom()
+            pSignTo = SignTo()
+            pSignFrom = SignFrom()
 
-            If x0741 = "?" Then
-                x0741 = "^"     'It could have destroyed Application.info function in Outlook !
+            If pSignTo = "?" Then
+                pSignTo = "^"     'It could have destroyed Application.info function in Outlook !
             End If
-            If x0742 = "?" Then
-                x0742 = "_"
+            If pSignFrom = "?" Then
+                pSignFrom = "_"
             End If
 
             Dim noSaveKey As String = "NoSave"
-            If INIRegistryLib.M2FRegSetting(noSaveKey) = True Then x0743 = True
+            If INIRegistryLib.M2FRegSetting(noSaveKey) = True Then pNoSave = True
 
             INIRegistryLib.SetM2FRegValue(INIRegistryLib.M2FRegType.MailToFile_root, "InstallBitness", x0768)
 
@@ -345,10 +345,10 @@ Module AddInCode
                 LogError(ex.Message, "ReadFolder class error")
             End Try
             Try
-                x0753 = (INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexCentralDB", "").ToLower = "true")
-                LogValue("FlexCentralDB", x0753.ToString)
-                x0754 = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexDBConfigFile", "")
-                LogValue("FlexDBConfigFile", x0754)
+                pFlexCentralDB = (INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexCentralDB", "").ToLower = "true")
+                LogValue("FlexCentralDB", pFlexCentralDB.ToString)
+                pFlexDBConfigFile = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "FlexDBConfigFile", "")
+                LogValue("FlexDBConfigFile", pFlexDBConfigFile)
             Catch ex As Exception
                 LogError(ex.Message, "FlexCentralDB error")
             End Try
@@ -357,12 +357,12 @@ Module AddInCode
             LocalNetwork.CheckDrives(driveList)
 
             If LanReg.REG IsNot Nothing Then
-                x0748 = SaveAsXml()
-                LogMessage("SaveAsXml = " & x0748.ToString)
-                If x0748 AndAlso GetOLVersionShort() <= 9 Then
+                pSaveAsXml = SaveAsXml()
+                LogMessage("SaveAsXml = " & pSaveAsXml.ToString)
+                If pSaveAsXml AndAlso GetOLVersionShort() <= 9 Then
                     MsgBox(LanReg.LAN().ResString(93, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "MailToFile")
-                    x0748 = False
-                    LogMessage("SaveAsXml = " & x0748.ToString & " na usermessage")
+                    pSaveAsXml = False
+                    LogMessage("SaveAsXml = " & pSaveAsXml.ToString & " na usermessage")
                 End If
             Else
                 LogError("REG Is Nothing", "")
@@ -381,7 +381,7 @@ Module AddInCode
             M2FLib.HideTryNewOutlook()
 
             Dim tempFolder As MAPIFolder
-            x0765 = M2FMetaCollect.GetTmpSavedir
+            pTmpSaveDir = M2FMetaCollect.GetTmpSavedir
             tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             ' Items left in the temp folder by an earlier session are processed in a single pass
             ' (x0349 False).
@@ -784,7 +784,7 @@ Module AddInCode
 
             SaveProcedures.CheckSavedMsgs()
             Legacy.SetDirDateTime("2")
-            If x0666 Then
+            If pMailToFileBusy Then
                 LogMessage("MailToFileBusy = True")
                 SetCheckDebugMode()
                 LogMessage("Ready")
@@ -1211,7 +1211,7 @@ ErrorHandler:
         Try
             LogMethod("x0261")
             LogValue("REG.ActionOnSend", LanReg.REG.ActionOnSend.ToString)
-            ' m_ItemSendRunning and x0666 are both cleared in Finally on every exit path.
+            ' m_ItemSendRunning and pMailToFileBusy are both cleared in Finally on every exit path.
             m_ItemSendRunning = True
             Dim subject As String = ""
             If M2FLib.MailToFileLicense = 128 AndAlso GetOLVersionShort() > 12 Then Return False
@@ -1220,9 +1220,9 @@ ErrorHandler:
             flow += "b"
             If x0085 Is Nothing Then Return False
             flow += "c"
-            If x0653 Or x0659 Then Return False
+            If pManyToFileRunning Or pItemAddRunning Then Return False
             Dim otherWindow As Boolean = False
-            x0666 = True
+            pMailToFileBusy = True
 
             flow += "d"
 
@@ -1471,7 +1471,7 @@ ErrorHandler:
         Finally
             m_ItemSendRunning = False
 
-            x0666 = False
+            pMailToFileBusy = False
             LogValue("Cancel", cancel.ToString)
             LogMethod("x0261 (" & flow & ")", False)
         End Try
@@ -1496,13 +1496,13 @@ ErrorHandler:
 
     ''' <remarks>ONMESSAGE</remarks>
     Friend Sub x0290(ByVal x0085 As Object)
-        ' Does nothing without an explorer or an item, or while x0653 or x0659 is set.
+        ' Does nothing without an explorer or an item, or while pManyToFileRunning or pItemAddRunning is set.
         Try
             LogMethod("x0290")
             If AddIn.GetOLExplorers(False) Is Nothing Then Exit Sub
             If AddIn.GetOLExplorers(False).Count = 0 Then Exit Sub
             If x0085 Is Nothing Then Exit Sub
-            If x0653 Or x0659 Then Exit Sub
+            If pManyToFileRunning Or pItemAddRunning Then Exit Sub
 
             LogValue("x0085 Is Nothing", x0085 Is Nothing)
             LogValue("Me.x0388.Items.Count", AddIn.GetOLMailTempFolder(False).Items.Count)
@@ -1750,7 +1750,7 @@ ErrorHandler:
                 flow += "b" : Exit Sub
             End If
 
-            If x0653 Then
+            If pManyToFileRunning Then
                 LogMessage("(ManyToFile running)")
                 flow += "d" : Exit Sub
             End If
@@ -1829,12 +1829,12 @@ ErrorHandler:
                     Next
 
                     If notOutbox = True Then
-                        x0666 = True
+                        pMailToFileBusy = True
                         M2FMain.Mail2File(0, selection, Nothing,
                                           "",
                                           "",
                                           M2FMain.SendStatus.AlreadySent)
-                        x0666 = False
+                        pMailToFileBusy = False
                         SaveProcedures.ProcessRecoveryList()
                         SaveProcedures.CheckSavedMsgs()
                     Else
@@ -1859,13 +1859,13 @@ ErrorHandler:
                             makeFailed = True
                         Else
                             flow += "y"
-                            x0666 = True
+                            pMailToFileBusy = True
                             flow += "m"
                             M2FMain.Mail2File(0, Nothing, mail,
                                               "",
                                               "",
                                               M2FMain.SendStatus.AlreadySent)
-                            x0666 = False
+                            pMailToFileBusy = False
                             LogValue("Na Mail2File()", "True")
                         End If
                     Else
@@ -1912,10 +1912,10 @@ ErrorHandler:
             MsgBox(LanReg.LAN().ResString(7, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Critical, LanReg.REG.StrRegAppName)
             LogError(ex.Message, "")
         Finally
-            ' The status screen is left visible while x0653 is set.
-            If Not x0653 Then StScr.Verberg()
+            ' The status screen is left visible while pManyToFileRunning is set.
+            If Not pManyToFileRunning Then StScr.Verberg()
 
-            x0666 = False
+            pMailToFileBusy = False
             LogMethod("x0271 (" & flow & ")", False)
         End Try
     End Sub

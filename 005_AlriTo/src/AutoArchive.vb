@@ -199,8 +199,8 @@ Module AutoArchive
             'Execute Rule
             If Not ExecuteRule(rule, showMessages) Then Return False
 
-            ' If x0657 is set after the run, the rule is left unflagged, so it stays due.
-            If PublicValues.x0657 Then Return False
+            ' If pArchiveFailed is set after the run, the rule is left unflagged, so it stays due.
+            If PublicValues.pArchiveFailed Then Return False
 
             'Record rule execution
             If executed.Length <> (2 + 100) Then
@@ -302,9 +302,9 @@ Module AutoArchive
                     ManyToFile.SaveMAPIFolder(cellTexts(6), CType(Conversions.BoolToLong(IsNo), PublicValues.x0778), "", "", "", True, cellTexts(2), cellTexts(3), cellTexts(4), cellTexts(5))
                 End If
 
-                ' x0657 is checked after each row, so a row already started is finished before the
+                ' pArchiveFailed is checked after each row, so a row already started is finished before the
                 ' loop ends.
-                If PublicValues.x0657 Then Exit For
+                If PublicValues.pArchiveFailed Then Exit For
             Next
 
             Return True

@@ -149,7 +149,7 @@ Friend Class CDatabase
             If DBPath = "" Then
                 'Een waarde voor [DBPath] moet voordat de database geopend kan worden!
                 dr &= "b"
-                If Not x0654 Then 'Show messages
+                If Not pLegacyRunning Then 'Show messages
                     dr &= "c"
                     MsgTxt = LanReg.LAN().ResString(27, ILang.ResStringType.RSErrors, Nothing)
                     LogMessage("Critical User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
@@ -184,13 +184,13 @@ Friend Class CDatabase
                 dr &= "i"
             End If
         Catch ex As Exception
-            If Not x0654 Then 'Show messages
+            If Not pLegacyRunning Then 'Show messages
                 dr &= "J"
-                If Not x0663 And Not Force Then
+                If Not pDBErrorShown And Not Force Then
                     MsgTxt = LanReg.LAN().ResString(13, ILang.ResStringType.RSErrors, ex.HResult.ToString()) & vbNewLine & ex.Message & vbNewLine & vbNewLine & LanReg.LAN().ResString(186, ILang.ResStringType.RSCaptions, Nothing)
                     LogMessage("Exclamation User message display: " & MsgTxt, CLogger.LogCommandType.StandardLog_Command)
                     MsgBox(MsgTxt, vbOKOnly + vbExclamation, "AlleVik")
-                    x0663 = True
+                    pDBErrorShown = True
                 End If
             End If
             LogError(ex.Message, "OpenDB")

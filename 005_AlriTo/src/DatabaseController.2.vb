@@ -9,7 +9,7 @@ Partial Module DatabaseController
 		Try
 			LogMethod("AddDBRecord", True)
 			If HuidigeStatus() = DBStatus.DBError Then Return Nothing
-			If Not x0753 And LanReg.REG().FlexDB <> "" And EMail.ProjectDir <> "" Then
+			If Not pFlexCentralDB And LanReg.REG().FlexDB <> "" And EMail.ProjectDir <> "" Then
 				HuidigeStatus(M2FOpenDataBase(EMail, EMail.ProjectDir))
 			Else
 				HuidigeStatus(M2FOpenDataBase(EMail, ""))

@@ -38,10 +38,10 @@ Module DatabaseController
 				Exit Function
 			End If
 
-			' The project database is used only when x0753 is False and both FlexDB and ProjectDir
+			' The project database is used only when pFlexCentralDB is False and both FlexDB and ProjectDir
 			' are set. Otherwise the central one is used.
 			If(
-				Not x0753 _
+				Not pFlexCentralDB _
 				And LanReg.REG().FlexDB <> "" _
 				And EMail.ProjectDir <> "" _
 			  ) Then
@@ -196,8 +196,8 @@ Module DatabaseController
 		Catch ex As Exception
 			PublicValues.LogError( ex.Message, "" )
 
-			' x0663 is set once the message has been shown, so later failures are only logged.
-			If (x0654 = False AndAlso x0663 = False) Then
+			' pDBErrorShown is set once the message has been shown, so later failures are only logged.
+			If (pLegacyRunning = False AndAlso pDBErrorShown = False) Then
 				MsgBox(
 					LanReg.LAN.ResString((13), ILang.ResStringType.RSErrors, ex.HResult.ToString) & VBLF &
 					ex.Message & VBLF & VBLF &
@@ -205,7 +205,7 @@ Module DatabaseController
 					MsgBoxStyle.Exclamation, "MailToFile"
 				)
 				LogMessage("User message shown", CLogger.LogCommandType.StandardLog_Command)
-				x0663 = True
+				pDBErrorShown = True
 			End If
 			' The error status is sticky. Later calls return False without opening the database
 			' until ResetDBStatus clears it.
@@ -242,12 +242,12 @@ Module DatabaseController
 			End If
 
 			x += "d"
-			If (x0753 And theStatus = DBStatus.DBUnknown) Then
+			If (pFlexCentralDB And theStatus = DBStatus.DBUnknown) Then
 				Return False
 			End If
 
 			x += "e"
-			' With x0753 True this call passes a Nothing mail and gets DBOK back without any path
+			' With pFlexCentralDB True this call passes a Nothing mail and gets DBOK back without any path
 			' check.
 			theStatus = HuidigeStatus(M2FOpenDataBase( Nothing, ProjectDir.Trim() ))
 			x += "f"
@@ -387,7 +387,7 @@ Module DatabaseController
 
 			Dim DBFile As String = ""
 
-			If (PublicValues.x0753) Then
+			If (PublicValues.pFlexCentralDB) Then
 				Try
 					x += "0"
 					LogMessage("deel 1", CLogger.LogCommandType.StandardLog_Command)
@@ -401,7 +401,7 @@ Module DatabaseController
 					x += "1"
 					DBFile = EMail.CentralDB
 					If(DBFile = "") Then
-						LogMessage("x0753 = True but DBFile is Nothing! Database file not set. No FlexDB reference added", CLogger.LogCommandType.StandardLog_Command)
+						LogMessage("pFlexCentralDB = True but DBFile is Nothing! Database file not set. No FlexDB reference added", CLogger.LogCommandType.StandardLog_Command)
 						' DBUnknown passed to HuidigeStatus leaves the stored status as it was, so
 						' a missing central path does not mark an error.
 						Return DBStatus.DBUnknown
@@ -540,10 +540,10 @@ Module DatabaseController
 						If (CheckDr) Then CheckDr = FileFound(DBFile, "")
 						If (CheckDr = False) Then
 							x += "j"
-							' x0665 limits the "not found" log to the first occurrence.
-							If (x0665 = False) Then
+							' pDBNotFoundLogged limits the "not found" log to the first occurrence.
+							If (pDBNotFoundLogged = False) Then
 								LogError("Database niet gevonden: '" & DBFile & "'", "")
-								x0665 = True
+								pDBNotFoundLogged = True
 							End If
 							Return DBStatus.DBError
 						Else
@@ -581,8 +581,8 @@ Module DatabaseController
 					If (CheckDr) Then CheckDr = FileFound(DBFile, "")
 					If (CheckDr = False) Then
 						x += "o"
-						If (x0665 = False) Then
-							x0665 = True
+						If (pDBNotFoundLogged = False) Then
+							pDBNotFoundLogged = True
 						End If
 
 						Return DBStatus.DBError

@@ -51,11 +51,11 @@ Module EmailBewerkingen
     Friend Function EMailSave(ByRef EMail As M2F_Mail,
                               Optional ByRef MeldingAan As Boolean = True,
                               Optional ByRef SetRead As Boolean = False) As Boolean
-        ' Returns False when x0743 is True or the save throws. With pSkipSave set, for .msg files
+        ' Returns False when pNoSave is True or the save throws. With pSkipSave set, for .msg files
         ' and for unknown item types, it returns True without saving.
         Try
-            If x0743 = True Then
-                LogError("EmailSave not executed because x0743=True!", "EMailSave")
+            If pNoSave = True Then
+                LogError("EmailSave not executed because pNoSave=True!", "EMailSave")
                 Return False
             End If
 
@@ -1215,7 +1215,7 @@ L0:
                 If ProjDir <> "" Then
                     Dim IniFilePad As String = M2FLib.GoodPath(ProjDir, True, "\") & GetFlexDBPath() & "brievenboek.ini"
                     If System.IO.File.Exists(IniFilePad) Then
-                        If x0753 = True Then
+                        If pFlexCentralDB = True Then
                             Voorloop = FileSystemManipulation.FlexVoorloop()
                         Else
                             Voorloop = INIRegistryLib.GetINIFileValue(IniFilePad, "SETTINGS", "RegistratieVoorloop", "")

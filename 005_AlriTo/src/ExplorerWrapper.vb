@@ -433,9 +433,9 @@ Friend Class ExplorerWrapper
                 Exit Sub
             End If
 
-            ' While x0654 or x0653 is set, a click cancels the running save and hides StScr
+            ' While pLegacyRunning or pManyToFileRunning is set, a click cancels the running save and hides StScr
             ' instead of starting another.
-            If x0654 Or x0653 Then
+            If pLegacyRunning Or pManyToFileRunning Then
                 StScr().CancelSaving = True
                 StScr().Verberg()
                 System.Windows.Forms.Application.DoEvents()
@@ -471,7 +471,7 @@ Friend Class ExplorerWrapper
                 Exit Sub
             End If
 
-            If x0654 Or x0653 Then
+            If pLegacyRunning Or pManyToFileRunning Then
                 StScr().CancelSaving = True
                 StScr().Verberg()
                 System.Windows.Forms.Application.DoEvents()
@@ -689,7 +689,7 @@ Friend Class ExplorerWrapper
 
     ''' <summary>
     ''' Returns True only from the single-rule path; running all rules always returns False. Nothing
-    ''' runs while AARunning, x0654, x0653 or x0666 is set.
+    ''' runs while AARunning, pLegacyRunning, pManyToFileRunning or pMailToFileBusy is set.
     ''' </summary>
     Private Function ProcessTick() As Boolean
         Try
@@ -697,13 +697,13 @@ Friend Class ExplorerWrapper
 
             If AARunning Then
                 LogMessage("AutoArchive already executing") : Return False
-            ElseIf x0654 Or x0653 Or x0666 Then
+            ElseIf pLegacyRunning Or pManyToFileRunning Or pMailToFileBusy Then
                 LogMessage("Legacy or MailToFile or ManyToFile executing") : Return False
             End If
 
-            ' x0657 is cleared before the rules run. Once it becomes True, the loop stops after
+            ' pArchiveFailed is cleared before the rules run. Once it becomes True, the loop stops after
             ' the current rule.
-            x0657 = False
+            pArchiveFailed = False
 
             Dim Rules = ParseRules(m_ExecSingleRule)
             If Rules.Count = 0 Then LogMessage("No x0558 found in " & m_ExecSingleRule) : Return False
@@ -721,7 +721,7 @@ Friend Class ExplorerWrapper
                     If RuleIsDue(Rule, i) Then
                         RunRule(Rule, i, False)
                     End If
-                    If x0657 Then Exit For
+                    If pArchiveFailed Then Exit For
                 Next
             End If
             Return False
@@ -899,7 +899,7 @@ Friend Class ExplorerWrapper
             ' x0789 is raised around the Mail2File call below. A change that arrives while it is
             ' set is dropped, and the flag is cleared so only one such change is dropped.
             If x0789 Then t &= "h" : x0789 = False : LogMessage("(x0789)") : Exit Sub
-            If x0653 Then t &= "i" : LogMessage("(x0653)") : Exit Sub
+            If pManyToFileRunning Then t &= "i" : LogMessage("(pManyToFileRunning)") : Exit Sub
 
             Try
                 t = t & ""

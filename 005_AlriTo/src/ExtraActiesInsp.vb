@@ -257,8 +257,8 @@ Friend Class InspectorWrapper
 			LogMethod("Inspector_MailToFile", True)
 			Logger.TimerReset()
 			StepTrace &= "b"
-			' Each guard exits quietly, but the Finally still logs and resets x0666.
-			If x0653 Then Exit Sub
+			' Each guard exits quietly, but the Finally still logs and resets pMailToFileBusy.
+			If pManyToFileRunning Then Exit Sub
 			StepTrace &= "c"
 			If Not AATimerOff() Then Exit Sub
 
@@ -286,11 +286,11 @@ Friend Class InspectorWrapper
 
 				' Raised only around Mail2File, and also cleared in Finally so an exception inside
 				' Mail2File doesn't leave it set.
-				x0666 = True
+				pMailToFileBusy = True
 				StepTrace &= "h"
 				Meta = Mail2File(InspectorHandle, Nothing, CV_Item, ParentEntryID, ParentStoreID, SendStatus.AlreadySent)
 				StepTrace &= "i"
-				x0666 = False
+				pMailToFileBusy = False
 
 				'Test for Category on the Save the Item to correct folder (category on email AND folder only)
 				If ((Not Meta.FCCommon.x0590) And (Not Meta.FCCommon.SaveParent)) Then
@@ -321,7 +321,7 @@ Friend Class InspectorWrapper
 			LogError(ex.Message, "")
 			MsgBox(LanReg.LAN.ResString(8, ILang.ResStringType.RSErrors) & vbCr & "Error: " & ex.HResult, MsgBoxStyle.OkOnly, Nothing)
 		Finally
-			x0666 = False
+			pMailToFileBusy = False
 			LogMethod("Inspector_MailToFile (" & StepTrace & ")", False)
 		End Try
 

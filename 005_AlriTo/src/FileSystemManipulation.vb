@@ -120,8 +120,8 @@ Friend Module FileSystemManipulation
         Dim DriveCol As System.IO.DriveInfo()
         Dim TargetDrive As String = "C:\" 'In the unlikely event that this location is a file, it will hopefully raise through to the Error function
         Try
-            If x0767 <> "" Then
-                FirstFixedDrive = x0767
+            If pFirstFixedDrive <> "" Then
+                FirstFixedDrive = pFirstFixedDrive
             Else
                 DriveCol = System.IO.DriveInfo.GetDrives
 
@@ -133,9 +133,9 @@ Friend Module FileSystemManipulation
                 Next
                 ' The result is cached even when it is the "C:\" fallback. Later calls return it
                 ' without scanning again.
-                x0767 = TargetDrive
-                LogValue("FirstFixedDrive", x0767)
-                FirstFixedDrive = x0767
+                pFirstFixedDrive = TargetDrive
+                LogValue("FirstFixedDrive", pFirstFixedDrive)
+                FirstFixedDrive = pFirstFixedDrive
             End If
         Catch ex As System.Exception
             LogError(ex.Message, "FirstFixedDrive")
@@ -399,10 +399,10 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             LogValue("x0223", tPath)
             LogValue("Len(x0223)", Len(tPath))
             If Len(tPath) > 195 Then ' Path to long
-                ' This condition reduces to x0653 Or Not ContinueLegacy. With ContinueLegacy set
-                ' and x0653 clear, an over-long path is rejected without any message.
-                If x0653 Or (Not x0653 And Not LanReg.REG().ContinueLegacy) Then
-                    If x0653 Then       'Silent save
+                ' This condition reduces to pManyToFileRunning Or Not ContinueLegacy. With ContinueLegacy set
+                ' and pManyToFileRunning clear, an over-long path is rejected without any message.
+                If pManyToFileRunning Or (Not pManyToFileRunning And Not LanReg.REG().ContinueLegacy) Then
+                    If pManyToFileRunning Then       'Silent save
                         LogMessage("MSGBOX (veel2file): 'Naam te lang'", CLogger.LogCommandType.StandardLog_Command)
                         tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & LTrim(tPath), "%&^"))
                         LogError("Folder name too long: " & tPath, -131) 'This name is too long to use as a folder name.
@@ -418,7 +418,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
                         If Proposed Then
                             LogMessage("MSGBOX '" & LanReg.LAN().ResString(86, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
-                            If x0654 Then
+                            If pLegacyRunning Then
                                 If x0756 Then
                                     tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
                                     LogValue("x0345", tMessage)
@@ -440,7 +440,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                             End If
                         Else
                             LogMessage("MSGBOX '" & LanReg.LAN().ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & "'", CLogger.LogCommandType.StandardLog_Command)
-                            If x0654 Then
+                            If pLegacyRunning Then
                                 If x0756 Then
                                     tMessage = LanReg.LAN().ResString(36, ILang.ResStringType.RSMsgBoxes, Split(vbCrLf & "%&^" & vbCrLf & GetShortenedPath(tPath, 4), "%&^")) & vbCrLf & vbCrLf & LanReg.LAN().ResString(50, ILang.ResStringType.RSConstants, Nothing)
                                     LogValue("x0345", tMessage)
@@ -692,8 +692,8 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                 End If
             Else
                 If LanReg.REG().AutoEndSubdirUse Then
-                    ' Outside project mode, the subfolder is never added while x0654 is set.
-                    If Not x0654 Then
+                    ' Outside project mode, the subfolder is never added while pLegacyRunning is set.
+                    If Not pLegacyRunning Then
                         If InMail Then
                             SubFolder = LanReg.REG().SubForPathIn
                         Else
@@ -777,19 +777,19 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
             Dim FLEXvoorloopDir As String = ""
             LogMethod("ExtractProjectDir", True)
 
-            LogValue("x0753", x0753.ToString)
-            LogValue("x0754", x0754)
+            LogValue("pFlexCentralDB", pFlexCentralDB.ToString)
+            LogValue("pFlexDBConfigFile", pFlexDBConfigFile)
 
-            ' There are three modes. If x0753 is set and x0754 names a file, the ini file is
+            ' There are three modes. If pFlexCentralDB is set and pFlexDBConfigFile names a file, the ini file is
             ' searched for. If RefRootDir is empty, the FlexDB file is searched for. Otherwise the
             ' path is matched against the RefRootDir list.
-            If x0753 And x0754 <> "" Then
+            If pFlexCentralDB And pFlexDBConfigFile <> "" Then
                 tStep = tStep & "b"
                 tIniPath = M2FLib.GoodPath(FullPath, True, "\")
-                ' Climbs one folder per pass until a folder containing the x0754 file is found.
+                ' Climbs one folder per pass until a folder containing the pFlexDBConfigFile file is found.
                 ' Running out of separators leaves tIniPath empty, and the function returns an
                 ' empty string.
-                While tIniPath <> "" AndAlso Not System.IO.File.Exists(tIniPath & x0754)
+                While tIniPath <> "" AndAlso Not System.IO.File.Exists(tIniPath & pFlexDBConfigFile)
                     tStep = tStep & "c"
                     tPos = InStrRev(M2FLib.GoodPath(tIniPath, False, "\"), "\")
                     If tPos = 0 Then
@@ -806,7 +806,7 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
 
                 tStep = tStep & "d"
 
-                tIniFile = tIniPath & x0754
+                tIniFile = tIniPath & pFlexDBConfigFile
                 LogValue("INIFile", tIniFile)
 
                 If System.IO.File.Exists(tIniFile) Then
@@ -991,9 +991,9 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
     Friend Function FlexVoorloop() As String
         Try
 
-            ' The Voorloop setting is returned only when x0753 is set; otherwise the result is an
+            ' The Voorloop setting is returned only when pFlexCentralDB is set; otherwise the result is an
             ' empty string.
-            If Not x0753 Then
+            If Not pFlexCentralDB Then
                 FlexVoorloop = ""
                 Exit Function
             End If

@@ -111,7 +111,7 @@ Friend Module InteropForms
 
          ' Strings
          LogMessage("Language")
-         Frm.SimpleFolderBrowser = x0786
+         Frm.SimpleFolderBrowser = pSimpleFolderBrowser
          Frm.FormTitle = LanReg.LAN.ResString(57, ILang.ResStringType.RSCaptions)
          Frm.OutlookFolderButton = LanReg.LAN.ResString(8, ILang.ResStringType.RSCaptions)
          Frm.OKBtn = LanReg.LAN.ResString(58, ILang.ResStringType.RSCaptions)
@@ -208,7 +208,7 @@ Friend Module InteropForms
          LogMethod(ThisFunc)
 
          With frmLegacy
-            .SimpleFolderBrowser = x0786
+            .SimpleFolderBrowser = pSimpleFolderBrowser
             .FormTitle = LanReg.LAN.ResString(67, ILang.ResStringType.RSCaptions)
             .WindowsFolderLabel = LanReg.LAN.ResString(138, ILang.ResStringType.RSCaptions)
             .BrowseFolderCaption = LanReg.LAN.ResString(112, ILang.ResStringType.RSCaptions)
@@ -224,20 +224,20 @@ Friend Module InteropForms
             .ExternalErrorMsg = LanReg.LAN.ResString(7, ILang.ResStringType.RSMsgBoxes)
 
             ' Values
-            PublicValues.x0792 = False
-            ' Attachment saving always starts unchecked because x0792 is reset just before. It is
+            PublicValues.pLegacyAttachmentsSave = False
+            ' Attachment saving always starts unchecked because pLegacyAttachmentsSave is reset just before. It is
             ' reset again after OK, whatever the user chose.
-            .AttachmentsSave = PublicValues.x0792
-            .Fast = PublicValues.x0793
-            .Files = PublicValues.x0794
+            .AttachmentsSave = PublicValues.pLegacyAttachmentsSave
+            .Fast = PublicValues.pLegacyFast
+            .Files = PublicValues.pLegacyFiles
 
             .Initialize()
             .ShowDialog()
 
             If .OK Then
-               PublicValues.x0793 = .Fast
-               PublicValues.x0794 = .Files
-               PublicValues.x0792 = False
+               PublicValues.pLegacyFast = .Fast
+               PublicValues.pLegacyFiles = .Files
+               PublicValues.pLegacyAttachmentsSave = False
 
                ' The registry settings are read before DoLegacy, which decides whether the run for
                ' the chosen folder goes ahead.
@@ -361,7 +361,7 @@ Err_Handler:
          LogMethod(ThisFunc)
 
          With frmAutoArchive
-            .SimpleFolderBrowser = x0786
+            .SimpleFolderBrowser = pSimpleFolderBrowser
             .FormTitle = "Auto Archive"
             .Initialize()
             .ShowDialog()
@@ -393,7 +393,7 @@ Err_Handler:
             If Not SettingsLoadedOnce Then
                ' Teksten
                .FormTitle = LanReg.LAN.ResString(213, ILang.ResStringType.RSCaptions).Replace("&", "")
-               .SimpleFolderBrowser = x0786
+               .SimpleFolderBrowser = pSimpleFolderBrowser
                LogValue("SetValues", "False")
                .gbxOLSettingsCaption = LanReg.LAN.ResString(37, ILang.ResStringType.RSConstants)
                .lblSaveScreenCaption = LanReg.LAN.ResString(95, ILang.ResStringType.RSCaptions)
@@ -944,7 +944,7 @@ Err_Handler:
             If Not m_Initialized Then
                TraceSteps &= "c"
                LogMessage("Begin Initializing")
-               .SimpleFolderBrowser = x0786
+               .SimpleFolderBrowser = pSimpleFolderBrowser
                .lblDir1RadioButton = LanReg.LAN.ResString(189, ILang.ResStringType.RSCaptions)
                .lblDir2RadioButton = LanReg.LAN.ResString(190, ILang.ResStringType.RSCaptions)
                .lblFavsRadioButton = LanReg.LAN.ResString(187, ILang.ResStringType.RSCaptions)
@@ -1011,7 +1011,7 @@ Err_Handler:
             ' Waarden
             .ResetValues()
             LogMessage("(After ResetValues)")
-            .SaveAsXml = x0748
+            .SaveAsXml = pSaveAsXml
             .LoadMRUList("|")
             .Sending = Meta.ItemSending
             .UseFull = Meta.FCInput.UseFull
@@ -1371,17 +1371,17 @@ Err_Handler:
                End If
             Case M2FForm.DragDrop
                LogMessage("10 (Drag n drop)")
-               ' While x0757 is True no new form is built; the existing one is refilled and shown
+               ' While pDragDropOpen is True no new form is built; the existing one is refilled and shown
                ' again. While it is False, any existing instance is dropped, a new one built and
-               ' x0757 set.
-               If Not PublicValues.x0757 Then
+               ' pDragDropOpen set.
+               If Not PublicValues.pDragDropOpen Then
                   If frmDragNDrop Is Nothing Then
                      frmDragNDrop = New frmDragDrop
                   Else
                      frmDragNDrop = Nothing
                      frmDragNDrop = New frmDragDrop
                   End If
-                  PublicValues.x0757 = True
+                  PublicValues.pDragDropOpen = True
                End If
             Case M2FForm.AutoArchive
                LogMessage("11 (AutoArchive)")

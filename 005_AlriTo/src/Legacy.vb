@@ -104,20 +104,20 @@ Module Legacy
         Try
             If LanReg.REG.DebugMode = False Then MailToFilePad.GetUserFolder(True, False, True)
 
-            LogValue("x0748", x0748.ToString)
-            LogValue("x0793", x0793.ToString)
+            LogValue("pSaveAsXml", pSaveAsXml.ToString)
+            LogValue("pLegacyFast", pLegacyFast.ToString)
             If LanReg.REG.UseDB = True Then LogDBError = True
             Mislukt = 0 : AccessErr = 0
-            ' x0654 stays True only while the tree is processed. Many AddToLog calls in this
+            ' pLegacyRunning stays True only while the tree is processed. Many AddToLog calls in this
             ' module are gated on it.
             x0756 = True ' Tijdens een Legacy of 'gewone' Verwerking worden geen meldingen getoond die de gebruiker direct moet weten
             ' maar alles wordt in logfile bijgehouden.
-            x0654 = True
+            pLegacyRunning = True
             ' Reset for each run, so a new log file name is made and logging works again after an
             ' earlier failure.
             m_LogFileName = "" : m_Overslaan = False
             OpenOLMailsFromRoot(Root, Recurse)
-            x0654 = False
+            pLegacyRunning = False
             ' Hier worden eventueel nog de mappen bij behorende gebruikerstijd opnieuw van een Date&Time voorzien.
             SetDirDateTime("1")
             Dim RTFName As String
@@ -168,13 +168,13 @@ Module Legacy
     ''' <summary>
     ''' Handles one folder. True lets the walk go on to the next folder and False makes
     ''' AllItemsRecurse stop the whole walk. Every Return still passes through the Finally block,
-    ''' which restores x0793 and the folder timestamp.
+    ''' which restores pLegacyFast and the folder timestamp.
     ''' </summary>
     Private Function LegacyPerFolder(ByVal FolderPath As String, ByVal SubdirList As List(Of String)) As Boolean
         ' This date means "not read". DateTimeCode skips restoring the timestamp when it sees it,
         ' for example when the folder is missing or the path check fails before the date is read.
         Dim FolderDate As Date = #1/1/0100 12:00:01 AM#, DTString1 As String = "", MailInLijst As String
-        Dim X0793Temp As Boolean = x0793, M As M2F_Mail, Afzender As String = Nothing
+        Dim X0793Temp As Boolean = pLegacyFast, M As M2F_Mail, Afzender As String = Nothing
 
         Dim LegacyRootXmlName As String
         Try
@@ -182,7 +182,7 @@ Module Legacy
 
             LogMethod("LegacyPerFolder", True)
             LogValue("x0404", FolderPath)
-            LogValue("x0793", BooleanToString(x0793))
+            LogValue("pLegacyFast", BooleanToString(pLegacyFast))
             If IO.Directory.Exists(FolderPath) = False Then
                 ' De gekozen Folder bestaat niet meer
                 LogError("Serious failure: Folder does not (or no longer) exist")
@@ -210,8 +210,8 @@ Module Legacy
             FolderDate = GetFolderDate(FolderPath)
             DTString1 = GetFolderDateGeneral(FolderPath)
             LogValue("x0338", DTString1)
-            ' The index checks below run only when x0748 is set.
-            If x0748 Then
+            ' The index checks below run only when pSaveAsXml is set.
+            If pSaveAsXml Then
                 If StScr.OnderbreekViaStatusScherm Then
                     StScr.ResetCancelSaving()
                     ' Answering No stops this folder and the whole walk.
@@ -222,10 +222,10 @@ Module Legacy
                     End If
                 End If
                 ' Without the vital fields the index cannot be trusted, so this folder is handled
-                ' as if x0793 were off.
+                ' as if pLegacyFast were off.
                 If VitalFieldsMissing(FolderPath) Then
                     LogMessage("Vital fields missing in '" & FolderPath & "' gz file")
-                    x0793 = False
+                    pLegacyFast = False
                 End If
                 ' A folder with no message files only has its index files removed. The Finally
                 ' block still restores its timestamp.
@@ -242,7 +242,7 @@ Module Legacy
                     End If
                     Return Not Aborted
                 Else
-                    If x0793 Then
+                    If pLegacyFast Then
                         Dim ThisList As String
                         ThisList = EF.GetFieldValueList(FolderPath, "mi_MsgFile", m_Sep, False)
                         Dim ss() As String = Split(ThisList, m_Sep)
@@ -272,7 +272,7 @@ Module Legacy
                     End If
                 End If
             End If
-            If x0748 Then
+            If pSaveAsXml Then
                 LogMessage("Try to delete legacy.m2ftmp and legacy.m2fxml")
                 LegacyRootXmlName = GoodPath(FolderPath, True, "\") & "legacy.m2ftmp"
                 If IO.File.Exists(LegacyRootXmlName) Then
@@ -293,7 +293,7 @@ Module Legacy
                 End If
                 If DirGzLijst.Count > 0 Then DeleteXmlFiles(FolderPath)
             End If
-            If x0748 Then
+            If pSaveAsXml Then
                 ' Cleared for each folder so UpdateFile's fast skip only uses this folder's index.
                 m_FileList = "" : m_IDList = ""
                 If GZDirFound(FolderPath) Then
@@ -316,10 +316,10 @@ Module Legacy
                     Else : LogValue("EF.MakeSubdirXml", "False !")
                     End If
                 End If
-                ' The index matches the files, so the folder is not reprocessed. With x0794 set,
+                ' The index matches the files, so the folder is not reprocessed. With pLegacyFiles set,
                 ' each file is only opened to check that it can be read.
-                If RegenerateGz = False And x0793 Then
-                    If x0794 Then
+                If RegenerateGz = False And pLegacyFast Then
+                    If pLegacyFiles Then
                         For Each MsgFile In DirGzLijst
                             LC = LC + 1
                             StScr.UpdateStatus(LanReg.LAN.ResString(13, ILang.ResStringType.RSCommon, Split(LC & "%&^" & DirGzLijst.Count & "%&^" & vbNewLine & "%&^" & MsgFile.ToString, "%&^")))
@@ -346,7 +346,7 @@ Module Legacy
                                     AddToLog(MailInLijst)
                                 End If
                             Else
-                                If M.ErrorMsg <> "" And x0654 Then
+                                If M.ErrorMsg <> "" And pLegacyRunning Then
                                     MailInLijst = "(Check msg) Could not make '" & MsgFile & "'. Error: " & M.ErrorMsg
                                     AddToLog(MailInLijst)
                                 End If
@@ -389,7 +389,7 @@ Module Legacy
 
             ' This condition must stay identical to the one in StopLgcy, so that every StartLegacy
             ' is matched by the stop or discard branch there.
-            If x0748 And (x0793 = False Or (x0793 = True And GZFound(FolderPath) = False)) Then
+            If pSaveAsXml And (pLegacyFast = False Or (pLegacyFast = True And GZFound(FolderPath) = False)) Then
                 LogMessage("Vlak voor 'StartLegacy()'")
                 If EF.StartLegacy(FolderPath) = False Then
                     LogError(EF.LastError, -232)
@@ -446,9 +446,9 @@ Module Legacy
             LogError(ex.Message, "LegacyPerFolder")
             Return False
         Finally
-            ' x0793 may be cleared for this folder only (see VitalFieldsMissing). It is put back
+            ' pLegacyFast may be cleared for this folder only (see VitalFieldsMissing). It is put back
             ' here so the next folder starts from the caller's value.
-            If x0793 <> X0793Temp Then x0793 = X0793Temp
+            If pLegacyFast <> X0793Temp Then pLegacyFast = X0793Temp
             ' DateTimeCode is placed in the Finally section in order to assure that the folder DateTime is reset, even though 'return' is issued in the Try
             DateTimeCode(FolderDate, DTString1, FolderPath)
             LogMethod("LegacyPerFolder", False)
@@ -472,7 +472,7 @@ Module Legacy
             ' when the folder had no files, the legacy data is discarded. Otherwise StopLegacy
             ' runs and the temp file is removed afterwards. Outside the condition only
             ' legacy.m2ftmp is deleted.
-            If x0748 And (x0793 = False Or (x0793 = True And GZFound(FolderPath) = False)) Then
+            If pSaveAsXml And (pLegacyFast = False Or (pLegacyFast = True And GZFound(FolderPath) = False)) Then
                 LogValue("Aborted", Aborted)
                 If Aborted Then
                     If EF.KillLegacyData Then
@@ -495,7 +495,7 @@ Module Legacy
                         ' Sometimes the KillLegacy doesn't work. That's why we have implemented this backup solution:
                         LogMessage("Now try to remove legacy file (if exists) '" & LegacyRootXmlName & "'")
                         If EF.KillLegacyData() Then
-                            If x0793 Then LogMessage("Legacy tempfile removed by EF")
+                            If pLegacyFast Then LogMessage("Legacy tempfile removed by EF")
                         ElseIf IO.File.Exists(LegacyRootXmlName) Then
                             LogMessage("proberen '" & LegacyRootXmlName & "' te verwijderen...")
                             TryDeleteFile(LegacyRootXmlName, 5)
@@ -503,7 +503,7 @@ Module Legacy
                         If IO.File.Exists(LegacyRootXmlName) Then LogError("Niet gelukt")
                     End If
                 End If
-            ElseIf x0748 Then
+            ElseIf pSaveAsXml Then
                 TryDeleteFile(LegacyRootXmlName, 5)
             End If
         Catch ex As Exception
@@ -546,15 +546,15 @@ Module Legacy
         End Try
     End Sub
     Private Function MakeSubdirXml(ThisFolderName As String, SubdirList As List(Of String)) As Boolean
-        ' SendIt is Static and is never reset. After one call sees x0748 False, every later call
+        ' SendIt is Static and is never reset. After one call sees pSaveAsXml False, every later call
         ' in the process returns False at once.
         Static SendIt As Boolean
         If SendIt Then Return False
         Try
             LogMethod("MakeSubdirXml", True)
-            If x0748 = False Then
+            If pSaveAsXml = False Then
                 SendIt = True
-                LogMessage("(x0748=False)")
+                LogMessage("(pSaveAsXml=False)")
                 Return False
             End If
             Dim FolderName As String = ThisFolderName
@@ -640,14 +640,14 @@ Module Legacy
 
             If IO.File.Exists(FullName) = False Then
                 zFout = "File has disappeared! '" & FullName & "'"
-                If x0654 Then AddToLog(zFout)
+                If pLegacyRunning Then AddToLog(zFout)
                 LogMessage(zFout)
                 Return False
             End If
 
             Dim GZProps As PropertiesToUpdate = GetAllProps(FullName)
-            If x0793 Then
-                If x0748 And m_FileList <> "" Then
+            If pLegacyFast Then
+                If pSaveAsXml And m_FileList <> "" Then
                     Dim CheckIfExists As String = Mid(FullName, InStrRev(FullName, "\") + 1)
                     ' Fast skip: a file whose name, followed by the separator, appears in this
                     ' folder's index is counted as done. The match ignores case.
@@ -660,10 +660,10 @@ Module Legacy
                 Dim mlv As DSO21Properties.PropLevel = DSOPropLevel(GZProps, ThisMailID)
                 ' When the folder index has an ID list, a file without a MailID fails. A file
                 ' whose MailID is already listed is skipped as done.
-                If x0748 And m_IDList <> "" Then
+                If pSaveAsXml And m_IDList <> "" Then
                     If ThisMailID = "" Then
                         zFout = "No mailID found in '" & FullName & "'"
-                        If x0654 Then AddToLog(zFout)
+                        If pLegacyRunning Then AddToLog(zFout)
                         LogError(zFout, -31515)
                         Return False
                     ElseIf InStr(1, m_IDList, ThisMailID & m_Sep, vbTextCompare) > 0 Then
@@ -673,11 +673,11 @@ Module Legacy
                 End If
                 If mlv = PropLevel.NoProps Then
                     zFout = "No custom properties possible in '" & FullName & "'"
-                    If x0654 Then AddToLog(zFout)
+                    If pLegacyRunning Then AddToLog(zFout)
                     LogError(zFout, -31516)
                     Return False
                 ElseIf mlv = PropLevel.MailToFileProps Then
-                    If x0748 Then
+                    If pSaveAsXml Then
                         EF.pMsgFile = FullName
                         EF.LoadProps(GZProps, "")
                         ' While a legacy session is running, the properties are added to the
@@ -702,7 +702,7 @@ Module Legacy
             ' A zero-length file is reported and left unchanged.
             If BestandsGrootte(FullName) = 0 Then
                 BestandsGrootte(FullName)
-                If x0654 Then AddToLog(FullName & vbNewLine & Space(4) & "-File size = 0")
+                If pLegacyRunning Then AddToLog(FullName & vbNewLine & Space(4) & "-File size = 0")
                 LogMessage("Bestandsgrootte van '" & FullName & "' = 0")
                 Return False
             End If
@@ -712,7 +712,7 @@ Module Legacy
             If pos > 0 Then
                 NewFolderPath = Left(FullName, pos)
                 If Not CheckPathLen(NewFolderPath, False, Abort) Then
-                    If x0654 Then AddToLog(FullName & vbNewLine & Space(4) & "-Path name too long (" & NewFolderPath & ")")
+                    If pLegacyRunning Then AddToLog(FullName & vbNewLine & Space(4) & "-Path name too long (" & NewFolderPath & ")")
                     LogMessage("UpdateFile (Te lange padnaam '" & NewFolderPath & "')")
                     Return False
                 End If
@@ -721,7 +721,7 @@ Module Legacy
             ' Ensure the original file has the 'Archive' flag set.
             If ZetBestandsAttributen(FullName, System.IO.FileAttributes.Archive) = False Then
                 LogError("Archive Attribuut zetten x0524 niet gelukt")
-                If x0654 Then AddToLog(FullName & "Archive Attribuut zetten x0524 niet gelukt")
+                If pLegacyRunning Then AddToLog(FullName & "Archive Attribuut zetten x0524 niet gelukt")
                 Return False
             End If
 
@@ -731,18 +731,18 @@ Module Legacy
             ' A value made only of two Chr(1) characters counts as empty. The same rule is applied
             ' to the subject and the title below.
             If BestandsOnderwerp = "" & Chr(1) & Chr(1) Then BestandsOnderwerp = ""
-            If zFout <> "" And x0654 Then AddToLog("Error for '" & FullName & "': " & zFout)
+            If zFout <> "" And pLegacyRunning Then AddToLog("Error for '" & FullName & "': " & zFout)
 
             LogValue("BestandsOnderwerp", BestandsOnderwerp)
             DBRef = GZProps.CP_DBRef
             If DBRef Is Nothing Then DBRef = ""
             ' A reference of "false", in any letter case, means no reference.
             If DBRef.ToLower = "false" Then DBRef = ""
-            If x0753 Then
+            If pFlexCentralDB Then
                 If LanReg.REG.Voorloop <> "" Then
                     If DBRef <> "" Then
                         If DBRef.Length > LanReg.REG.Voorloop.Length Then
-                            ' With x0753 set, a leading "Voorloop." prefix is removed. For
+                            ' With pFlexCentralDB set, a leading "Voorloop." prefix is removed. For
                             ' example, Voorloop "P" turns "P.123" into "123". The reference must
                             ' be longer than the prefix.
                             If DBRef.StartsWith(LanReg.REG.Voorloop & ".") Then DBRef = DBRef.Substring(LanReg.REG.Voorloop.Length + 1)
@@ -752,7 +752,7 @@ Module Legacy
             End If
             If DBRef <> "" Then
                 If ProjectDir = "" Then ProjectDir = Get_Reference_Token()
-                If x0753 Then
+                If pFlexCentralDB Then
                     ' A subject that is nothing but project token plus reference becomes empty.
                     ' Otherwise that text is cut out of the subject.
                     If StrComp(BestandsOnderwerp.Trim, (ProjectDir & DBRef).Trim, vbTextCompare) = 0 Then
@@ -771,7 +771,7 @@ Module Legacy
             Meta.FCCommon.TitelMail = GZProps.DP_Title
             If Meta.FCCommon.TitelMail = "" & Chr(1) & Chr(1) Then Meta.FCCommon.TitelMail = ""
             Meta.FCCommon.DBRef = GZProps.CP_DBRef
-            If x0753 AndAlso Meta.FCCommon.DBRef IsNot Nothing Then If Meta.FCCommon.DBRef.StartsWith(LanReg.REG.Voorloop & ".") Then Meta.FCCommon.DBRef = Meta.FCCommon.DBRef.Substring((LanReg.REG.Voorloop & ".").Length)
+            If pFlexCentralDB AndAlso Meta.FCCommon.DBRef IsNot Nothing Then If Meta.FCCommon.DBRef.StartsWith(LanReg.REG.Voorloop & ".") Then Meta.FCCommon.DBRef = Meta.FCCommon.DBRef.Substring((LanReg.REG.Voorloop & ".").Length)
             Meta.ItemSending = False
             Meta.FCCommon.SaveInOL = False
             Meta.FCCommon.SaveAtt = GetSaveAttValue()
@@ -793,7 +793,7 @@ Module Legacy
 
             If Not M.Make(FullName) Then
                 LogValue("M.Make", "False")
-                If M.ErrorMsg <> "" And x0654 Then AddToLog("Could not make '" & FullName & "'. Error: " & M.ErrorMsg)
+                If M.ErrorMsg <> "" And pLegacyRunning Then AddToLog("Could not make '" & FullName & "'. Error: " & M.ErrorMsg)
                 M = Nothing
                 Return False
             End If
@@ -843,7 +843,7 @@ Module Legacy
                 Return False
             End If
             If Not Saved Then
-                If x0654 Then AddToLog("Serious error in: " & FullName)
+                If pLegacyRunning Then AddToLog("Serious error in: " & FullName)
                 LogMessage("Serious error in: " & FullName)
                 Return False
             End If
@@ -881,11 +881,11 @@ Module Legacy
                 NewFolderPath = Left(NieuwNaam, InStrRev(NieuwNaam, "\"))
                 If CheckPathLen(NewFolderPath, False, False) = False Then
                     If LanReg.REG.ContinueLegacy Then
-                        If x0654 Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
+                        If pLegacyRunning Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
                         Abort = False
                     Else
                         Abort = MsgBox(LanReg.LAN.ResString(37, ILang.ResStringType.RSMsgBoxes, Nothing), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "MailToFile") = vbNo
-                        If Abort = False AndAlso x0654 Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
+                        If Abort = False AndAlso pLegacyRunning Then AddToLog(LanReg.LAN.ResString(87, ILang.ResStringType.RSMsgBoxes, Nothing) & ": " & NieuwNaam)
                     End If
                     PathTooLong = True
                     Found = False
@@ -936,7 +936,7 @@ Module Legacy
                         ' Update database
                         DatabaseController.UpdateRefRecord(DBRef, NieuwNaam, FileDateTime, ProjectDir)
                         If LogDBError Then
-                            If LanReg.REG.UseDB AndAlso DatabaseController.IsErrorStatus() AndAlso x0654 Then
+                            If LanReg.REG.UseDB AndAlso DatabaseController.IsErrorStatus() AndAlso pLegacyRunning Then
                                 AddToLog("Database error detected: " & NewFullName)
                             End If
                             LogDBError = False

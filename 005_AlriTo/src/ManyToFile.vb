@@ -34,7 +34,7 @@ Module ManyToFile
         Dim sa As String
         Try
             LogMethod("SaveMAPIFolder", True)
-            x0653 = True
+            pManyToFileRunning = True
             sa = "\"
             If TargetDirectory.StartsWith("https") Then sa = "/"
             ' The trailing separator is removed only when the first separator comes before the
@@ -87,7 +87,7 @@ Module ManyToFile
             LogError(ex.Message)
         Finally
             ' Cleared in Finally so the flag is reset even when the run throws.
-            x0653 = False
+            pManyToFileRunning = False
             LogMethod("SaveMAPIFolder", False)
         End Try
     End Sub
@@ -256,7 +256,7 @@ Module ManyToFile
                                         Phase2Succeeded = Phase2(MetaVeilig, Nothing, oEmail2F, Nothing, False, True)
                                         Fail = False
                                         If Not Phase2Succeeded Then
-                                            x0657 = True
+                                            pArchiveFailed = True
                                         End If
                                     End If
                                     LogValue("Phase2Result", Phase2Succeeded.ToString)

@@ -19,13 +19,13 @@ Partial Module PublicValues
     Public m_scBeingRunByMacro As Boolean = False
 
     ' Saving: the folder for attachments saved on their own, and what the last save left.
-    ''' <summary>The temp folder that saves go through: x0765, set at startup from GetTmpSavedir.</summary>
+    ''' <summary>The temp folder that saves go through: pTmpSaveDir, set at startup from GetTmpSavedir.</summary>
     Public Property TmpSaveDir As String
         Get
-            Return x0765
+            Return pTmpSaveDir
         End Get
         Set(ByVal value As String)
-            x0765 = value
+            pTmpSaveDir = value
         End Set
     End Property
     Public SkipAttachments As Boolean = False
@@ -33,10 +33,10 @@ Partial Module PublicValues
     Public LastSaveAsError As String = ""
     Public pm2fShowLog As Boolean = False
     Public pm2fNoFiles As Boolean = False
-    ''' <summary>The .m2fxml index entries are written (the SaveXml setting, x0748), so they go with the saved mail.</summary>
+    ''' <summary>The .m2fxml index entries are written (the SaveXml setting, pSaveAsXml), so they go with the saved mail.</summary>
     Public ReadOnly Property pUseM2FXMLFile As Boolean
         Get
-            Return x0748
+            Return pSaveAsXml
         End Get
     End Property
     Public pSplitDB As Boolean = False

@@ -5,20 +5,20 @@ Imports OutlApp = Microsoft.Office.Interop.Outlook
 Module PublicValues
     Public x0650 As Boolean = False 'PSTCopy
     Public pRunCollect As Boolean = True
-    Public x0653 As Boolean 'RunWithoutSupportFiles
-    Public x0654 As Boolean = False 'M2F.XmlSave
+    Public pManyToFileRunning As Boolean 'RunWithoutSupportFiles
+    Public pLegacyRunning As Boolean = False 'M2F.XmlSave
     Public AARunning As Boolean = False 'EasyArchive
     Public AARunAgain As Boolean = False 'EvernoteMail
-    Public x0657 As Boolean = False 'RepliesOnOneLine
+    Public pArchiveFailed As Boolean = False 'RepliesOnOneLine
     Public AATimerOn As Boolean = False 'SkipAutoRefresh
-    Public x0659 As Boolean 'PSTChanged - for MCI, but can be used by others
+    Public pItemAddRunning As Boolean 'PSTChanged - for MCI, but can be used by others
     Public x0660 As Boolean 'MappingsChanged - for MCI, but can be used by others
     Public x0661 As Boolean 'SettingsChanged - for MCI, but can be used by others
     Public x0662 As Boolean 'AttachChanged - for MCI, but can be used by others
-    Public x0663 As Boolean 'MailChanged - for MCI, but can be used by others
+    Public pDBErrorShown As Boolean 'MailChanged - for MCI, but can be used by others
     Public x0664 As Boolean 'AttachDBClosedError - for MCI, but can be used by others
-    Public x0665 As Boolean 'DebugDDE for DB-problems
-    Public x0666 As Boolean 'RecalcTimes; True to see counters and timers
+    Public pDBNotFoundLogged As Boolean 'DebugDDE for DB-problems
+    Public pMailToFileBusy As Boolean 'RecalcTimes; True to see counters and timers
     Public Const x0667 As Boolean = True
     Public Logger As CLogger
     Friend LogMuted As Boolean = False
@@ -106,22 +106,22 @@ Module PublicValues
     Public Const x0738 As String = "SavedItems" 'StringToCheckForMapName
     Public Const x0739 As Short = 240   'M2F form width 
     Public Const x0740 As Short = 195   'M2Fform height 
-    Public x0741 As String
-    Public x0742 As String 'ExternalFunctions ligt ook een X0742
-    Public x0743 As Boolean
+    Public pSignTo As String
+    Public pSignFrom As String 'ExternalFunctions ligt ook een pSignFrom
+    Public pNoSave As Boolean
     Public x0744 As Boolean = False 'Request Read/Delivery Receipt
     Public x0745(26) As Integer
     Public x0746 As Boolean
-    Public x0748 As Boolean
+    Public pSaveAsXml As Boolean
     Public x0749 As Boolean
     Public x0750 As Boolean = False 'Ribbon.ExtractMSGMenuCall
     Public x0751 As String = "" 'REG_Setting: ProcessRecurringCalendarItems
     Public x0752 As Boolean = False 'REG_Setting: SkipContactAttachments
-    Public x0753 As Boolean 'REG_Setting: PreviewReceive
-    Public x0754 As String 'REG_Setting: CLogger.FlushEventCounter
+    Public pFlexCentralDB As Boolean 'REG_Setting: PreviewReceive
+    Public pFlexDBConfigFile As String 'REG_Setting: CLogger.FlushEventCounter
     Public x0755 As Boolean = True 'REG_Setting: MSGBeforeMove
     Public x0756 As Boolean = True 'REG_Setting: AutoMapSubjects
-    Public x0757 As Boolean = False 'whether this installation is an Outlook Express installation
+    Public pDragDropOpen As Boolean = False 'whether this installation is an Outlook Express installation
     Public pM2FDefaultStoreID As String = ""  'Default store ID for M2F
     Public pM2FDefaultStoreSavedItemsFolder As OutlApp.MAPIFolder = Nothing 'M2F temp store Saved items folder
     Public x0760 As Boolean = True 'Naar False als onderstaande mapname<>'Saved Items' zodat GEEN volledige subject in naam komt
@@ -129,8 +129,8 @@ Module PublicValues
     Public x0762 As Boolean = False 'RegSettings("FDSearchConv")
     Public x0763 As Integer = -1   'RecalcMapping - used for recalculating mappings when X0763>=0
     Public x0764 As String = "Word" 'Waarmee de .msg wordt geopend
-    Public x0765 As String = "" 'moved from mGeneralRibbon
-    Public x0767 As String = ""    'Registry calls: CodeModules.INIRegistryLib.IdentifyM2FStringsADM
+    Public pTmpSaveDir As String = "" 'moved from mGeneralRibbon
+    Public pFirstFixedDrive As String = ""    'Registry calls: CodeModules.INIRegistryLib.IdentifyM2FStringsADM
     Public x0768 As String
     Public x0769 As New List(Of String) 'm2f file names to compare with current recycle bin
     Public x0770 As New List(Of String) 'eml file names to compare with current recycle bin
@@ -160,15 +160,15 @@ Module PublicValues
     Public x0783 As String        'ConvertStringToFileFriendly
     Public x0784 As Boolean = False    'SaveManyHasBeenExecuted
     Public x0785
-    Public x0786 As Boolean   'SaveMoreClass_FormClosed
+    Public pSimpleFolderBrowser As Boolean   'SaveMoreClass_FormClosed
     Public x0787 As String         'SaveMoreClass_FormClosed
     Public x0788 As Boolean     'SaveMoreClass_Fileopen
     Public x0789 As Boolean     'ExportItem
     Public Const x0790 As String = "MailToFile"
     Public x0791 As String            'ExportItem
-    Public x0792 As Boolean    'ExportItem
-    Public x0793 As Boolean    'ExportItem
-    Public x0794 As Boolean = False    'SaveItem
+    Public pLegacyAttachmentsSave As Boolean    'ExportItem
+    Public pLegacyFast As Boolean    'ExportItem
+    Public pLegacyFiles As Boolean = False    'SaveItem
     Public x0795 As String               'SaveItem
     Public pM2FTempRegistered As Boolean 'SaveItem  'Is M2FTemp registered as Non-default store?
     Public x0798 As String = ""          'SaveItem
@@ -182,7 +182,7 @@ Module PublicValues
     Public x0805 As String = "" 'Log currently used in DB-calls
     Public x0806 As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AlwaysSaveMailItem", "True"))
     Public x0807 As Boolean = False
-    Public x0808 As New List(Of SaveProcedures.SavedMsg)
+    Public pSavedMsgs As New List(Of SaveProcedures.SavedMsg)
     Public x0809 As Integer = 0
     Public x0810 As Integer = 0
     Public pINIFile As String = ""       'Het pad/bestand van het INI-file
@@ -275,9 +275,9 @@ Module PublicValues
     End Function
 
     Public Sub ResetDBErrors()
-        x0663 = False
+        pDBErrorShown = False
         x0664 = False
-        x0665 = False
+        pDBNotFoundLogged = False
     End Sub
 
     Public Sub StartLogging()       'Creates Logger-object, enables Logging
@@ -706,7 +706,7 @@ Module PublicValues
                        Optional ByVal PropsAlreadySet As Boolean = False)
 
         ' This check is outside Try, so leaving here writes no SaveXml trace at all.
-        If x0748 = False Then Exit Sub
+        If pSaveAsXml = False Then Exit Sub
 
         Try
             LogMethod("SaveXml", True)
@@ -728,10 +728,10 @@ Module PublicValues
                 FileName = Left(FullName, iiSaveAsXml)
             End If
 
-            ' And binds tighter than Or, so this reads as x0654 And (Not x0793 Or (x0793 And no GZ
+            ' And binds tighter than Or, so this reads as pLegacyRunning And (Not pLegacyFast Or (pLegacyFast And no GZ
             ' file in the folder)). When true, the item is added to the in-memory legacy list.
             ' Otherwise the folder index is written.
-            If x0654 And (Not x0793 Or x0793 And Not Legacy.GZFound(FileName)) Then
+            If pLegacyRunning And (Not pLegacyFast Or pLegacyFast And Not Legacy.GZFound(FileName)) Then
                 If AlreadySaved(FullName) Then 'This msg has already been saved
                     LogMessage("File already saved, not added to Legacy.xml: " & FullName)
                 Else
@@ -891,10 +891,10 @@ Module PublicValues
     'Mapping table: RegSetting(FD9.FolderBrowseInfo) <==> MAIL_ATTACHMENT: FilePath1 (1 reg value for all ATTACHMENT1)
     Public Function FolderBrowseInfo() As String
         ' x0772 holds the Windows major version, so any version below 6 always gives "1". From 6
-        ' up, x0786 chooses between "3" and "2".
+        ' up, pSimpleFolderBrowser chooses between "3" and "2".
         If x0772 < 6 Then
             Return "1"
-        ElseIf x0786 Then
+        ElseIf pSimpleFolderBrowser Then
             Return "3"
         Else
             Return "2"

@@ -26,9 +26,9 @@ Partial Module SaveProcedures
             'NOTE: This routine only runs if all IO from tempfile to file has NOT yet taken place!!!
             PublicValues.LogMethod("MoveFromTempToDestination", True)
             '>>Files to be moved should be registered using Register_Temp_Mail, and it should be checked if they exist before calling this line!!!   (Done in MoveTo_Destination())
-            If PublicValues.x0765 = "" Then
+            If PublicValues.pTmpSaveDir = "" Then
                 err = err & "b"
-                PublicValues.LogMessage("x0765 = <empty>!!", LogCommandType.StandardLog_Command)
+                PublicValues.LogMessage("pTmpSaveDir = <empty>!!", LogCommandType.StandardLog_Command)
                 Exit Sub
             End If
             ' This is the same list the HTML region below edits. If it is Nothing, the attachment

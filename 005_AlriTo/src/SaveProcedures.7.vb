@@ -134,17 +134,17 @@ Partial Module SaveProcedures
                 suffix += "b"
                 ' Like "" matches only an empty string, so the configured sign is used only when
                 ' no override is set.
-                If x0741 Like "" Then
+                If pSignTo Like "" Then
                     myMsgFromPart = EMail.Settings.SignTo
                 Else
-                    myMsgFromPart = x0741
+                    myMsgFromPart = pSignTo
                 End If
             Else
                 suffix += "c"
-                If x0742 Like "" Then
+                If pSignFrom Like "" Then
                     myMsgFromPart = EMail.Settings.SignFrom
                 Else
-                    myMsgFromPart = x0742
+                    myMsgFromPart = pSignFrom
                 End If
             End If
             If EMail.FileTitle Like "" Then

@@ -92,7 +92,7 @@ ProcessRecoveryList_Error:
             ' New entries start unchecked, so CheckSavedMsgs keeps them until a pass finds their
             ' times already correct.
             SmL.HasBeenPositiveChecked = False
-            x0808.Add(SmL) ' toevoegen aan lijst van msgs (eigenschappen)
+            pSavedMsgs.Add(SmL) ' toevoegen aan lijst van msgs (eigenschappen)
         Catch ex As Exception
             LogError(ex.Message, "AddToSavedMsgList")
         End Try
@@ -113,23 +113,23 @@ ProcessRecoveryList_Error:
             Dim hasbeenchanged As Boolean = False
 
             LogMethod("CheckSavedMsgs", True)
-            LogStr &= x0808.Count
+            LogStr &= pSavedMsgs.Count
             ' The loop runs backwards so that RemoveAt(i) never shifts an entry that has not been
             ' visited yet.
-            For i = x0808.Count - 1 To 0 Step -1
+            For i = pSavedMsgs.Count - 1 To 0 Step -1
                 tmpChkStr &= "b"
                 fi = Nothing
-                secondmsgname = x0808(i).FullDestinationName
+                secondmsgname = pSavedMsgs(i).FullDestinationName
                 ' Web addresses are never checked or removed, so they stay in the list across
                 ' calls.
                 If Not secondmsgname.StartsWith("https") Then
-                    HasBeenPositiveChecked = x0808(i).HasBeenPositiveChecked
-                    DateTimeValue = x0808(i).DateTimeValue
+                    HasBeenPositiveChecked = pSavedMsgs(i).HasBeenPositiveChecked
+                    DateTimeValue = pSavedMsgs(i).DateTimeValue
                     fi = New IO.FileInfo(secondmsgname)
                     tmpChkStr &= "c"
                     If Not fi.Exists Then
                         tmpChkStr &= "d"
-                        x0808.RemoveAt(i)
+                        pSavedMsgs.RemoveAt(i)
                     Else
                         hasbeenchanged = False
                         If fi.CreationTime <> DateTimeValue Then
@@ -167,18 +167,18 @@ ProcessRecoveryList_Error:
                             ' remove item from savedmsgs
                             ' this item has been checked before and was unchanged
                             tmpChkStr &= "i"
-                            x0808.RemoveAt(i)
+                            pSavedMsgs.RemoveAt(i)
                         Else
                             If Not hasbeenchanged Then
                                 tmpChkStr &= "j"
-                                x0808(i).HasBeenPositiveChecked = True
+                                pSavedMsgs(i).HasBeenPositiveChecked = True
                             End If
                             tmpChkStr &= "k"
                         End If
                     End If
                 End If
             Next
-            LogStr &= ", After: " & x0808.Count
+            LogStr &= ", After: " & pSavedMsgs.Count
         Catch ex As Exception
             tmpChkStr &= "L"
             LogError(ex.Message)

@@ -1,6 +1,6 @@
 Partial Module SaveProcedures
     ''' <summary>
-    ''' A .msg saved in this session (PublicValues.x0808); CheckSavedMsgs sets its file times
+    ''' A .msg saved in this session (PublicValues.pSavedMsgs); CheckSavedMsgs sets its file times
     ''' right until a pass finds them correct.
     ''' </summary>
     Friend Class SavedMsg

@@ -67,7 +67,7 @@ Public Class frmDragDrop
     Private Sub frmDragDrop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Set True here and reset False in frmDragDrop_Closing, so it tracks whether this window
         ' is open.
-        PublicValues.x0757 = True
+        PublicValues.pDragDropOpen = True
 
         Try
             Dim p As New System.Drawing.Point(PublicValues.x0809, PublicValues.x0810)
@@ -400,7 +400,7 @@ Public Class frmDragDrop
 
             PublicValues.x0809 = Me.Location.X
             PublicValues.x0810 = Me.Location.Y
-            PublicValues.x0757 = False
+            PublicValues.pDragDropOpen = False
         Catch ex As Exception
         End Try
     End Sub

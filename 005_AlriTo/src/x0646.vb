@@ -68,18 +68,18 @@ L0:
             'Moet doen aangeroepen worden (genormaal gedeelte is uitgezet)
             Exit Sub
         End If
-        ' x0659 is True while an ItemAdd is being handled, so an item added during that time is
+        ' pItemAddRunning is True while an ItemAdd is being handled, so an item added during that time is
         ' skipped and not archived.
-        If PublicValues.x0659 Then
+        If PublicValues.pItemAddRunning Then
             Exit Sub
         End If
 
         'Veiligheidskoptje voor X0660
         If PublicValues.x0660 Then
             PublicValues.LogMessage("OLFolderItems_ItemAdd wordt aangeroepen terwijl x0660 = True !!")
-            PublicValues.x0659 = False
+            PublicValues.pItemAddRunning = False
         Else
-            PublicValues.x0659 = True
+            PublicValues.pItemAddRunning = True
             PublicValues.LogMethod("OLFolderItems_ItemAdd")
             On Error GoTo L1:
             PublicValues.LogValue("Huidige Folder", Me.m_ArchiveCollection.Item(m_OLFolderHandle).AT_OLFolder.Name)
@@ -93,7 +93,7 @@ L0:
 ' later items are handled again.
 L0:
             On Error Resume Next
-            PublicValues.x0659 = False
+            PublicValues.pItemAddRunning = False
             PublicValues.LogMethod("OLFolderItems_ItemAdd", False)
         End If
 
