@@ -21,7 +21,7 @@ Module AddInCode
     ''' </summary>
     Public x0308 As Outlook.MailItem
     ''' <summary>
-    ''' True only while x0261 runs.
+    ''' True only while OnItemSend runs.
     ''' </summary>
     Private m_ItemSendRunning As Boolean = False
     Friend x0307 As Boolean = False
@@ -217,7 +217,7 @@ Module AddInCode
             LogMessage("Resiliency Etc set.")
             Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, x0778.x0780)
             If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False, OnlyInitialize:=True)
-            x0299()
+            FixRibbonCaption()
 
             For i As Integer = 1 To AddIn.Application.Explorers.Count
                 If AddIn.Application.Explorers(i).CommandBars IsNot Nothing Then
@@ -385,10 +385,10 @@ Module AddInCode
             tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             ' Items left in the temp folder by an earlier session are processed in a single pass
             ' (x0349 False).
-            x0281(tempFolder, False, False)
+            FileTempFolderItems(tempFolder, False, False)
             ' The user is then told what remains. x0367 stays False, so nothing is deleted at
             ' startup.
-            x0254(AddIn.GetOLMailTempFolder(False, Nothing), True)
+            CheckTempFolder(AddIn.GetOLMailTempFolder(False, Nothing), True)
             tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             CheckReg_EmailInfo(tempFolder)
 
@@ -564,13 +564,13 @@ Module AddInCode
     End Sub
 
     ''' <summary>
-    ''' Hands each item in x0348 to x0253, highest index first, and repeats passes while x0349 is
+    ''' Hands each item in x0348 to FileTempItem, highest index first, and repeats passes while x0349 is
     ''' True.
     ''' </summary>
-    Friend Sub x0281(ByRef x0348 As MAPIFolder, Optional x0349 As Boolean = False, Optional x0350 As Boolean = True, Optional ByVal x0351 As Boolean = False)
+    Friend Sub FileTempFolderItems(ByRef x0348 As MAPIFolder, Optional x0349 As Boolean = False, Optional x0350 As Boolean = True, Optional ByVal x0351 As Boolean = False)
         Dim currentItem As Object = Nothing
         Try
-            LogMethod("x0281")
+            LogMethod("FileTempFolderItems")
 
             If x0348 Is Nothing Then
                 LogMessage("No folder present to process", CLogger.LogCommandType.ValueTrace_Command)
@@ -584,15 +584,15 @@ Module AddInCode
 
             Do
                 itemCount = x0348.Items.Count
-                LogValue("Loop " & loopCount.ToString & " - x0281->x0348.Items.Count", itemCount.ToString)
+                LogValue("Loop " & loopCount.ToString & " - FileTempFolderItems->x0348.Items.Count", itemCount.ToString)
 
-                ' Walks the items from last to first because x0253 may remove an item from the
+                ' Walks the items from last to first because FileTempItem may remove an item from the
                 ' folder, and that would shift the indexes of the items after it.
                 For i As Int32 = itemCount To 1 Step -1
                     currentItem = x0348.Items(i)
                     entryID = TryCast(currentItem, MailItem).EntryID
 
-                    ' processedIDs lasts across all passes, so each EntryID reaches x0253 at most
+                    ' processedIDs lasts across all passes, so each EntryID reaches FileTempItem at most
                     ' once per call. When an item already seen is the only one left in the folder,
                     ' another pass cannot change anything, so processing ends.
                     If processedIDs.Contains(entryID) Then
@@ -603,7 +603,7 @@ Module AddInCode
                         processedIDs.Add(entryID)
                     End If
 
-                    x0253(currentItem, x0350, x0351, ArchiveID:=-1)
+                    FileTempItem(currentItem, x0350, x0351, ArchiveID:=-1)
                 Next
                 If x0349 = False OrElse itemCount <= 0 Then Exit Do
                 loopCount += 1
@@ -613,7 +613,7 @@ Module AddInCode
             LogError(ex.Message, "")
         Finally
             If currentItem IsNot Nothing Then currentItem = Nothing
-            LogMethod("x0281", False)
+            LogMethod("FileTempFolderItems", False)
         End Try
     End Sub
 
@@ -621,13 +621,13 @@ Module AddInCode
     ''' Files one item from the temp folder when its ID is known in the registry. Returns False for
     ''' a non-mail item, an unknown ID, a failed Make or a failed Phase4.
     ''' </summary>
-    Friend Function x0253(ByRef x0357 As Object, Optional x0350 As Boolean = True, Optional x0351 As Boolean = False, Optional ByRef x0358 As Boolean = False, Optional ByVal ArchiveID As Int32 = -1) As Boolean
+    Friend Function FileTempItem(ByRef x0357 As Object, Optional x0350 As Boolean = True, Optional x0351 As Boolean = False, Optional ByRef x0358 As Boolean = False, Optional ByVal ArchiveID As Int32 = -1) As Boolean
         'ONMESSAGE
         Dim result As Boolean
         Dim mail As M2F_Mail
 
         Try
-            LogMethod("x0253")
+            LogMethod("FileTempItem")
 
             result = True
             If IsEmail(x0357) = False Then
@@ -702,18 +702,18 @@ Module AddInCode
             LogError(ex.Message, "")
             Return False
         Finally
-            LogMethod("x0253", False)
+            LogMethod("FileTempItem", False)
         End Try
     End Function
 
     ''' <remarks>Reports items left in the temp folder and deletes them when x0367 is set</remarks>
-    Friend Function x0254(ByVal x0348 As MAPIFolder, Optional Melding As Boolean = False, Optional x0367 As Boolean = False) As Boolean
+    Friend Function CheckTempFolder(ByVal x0348 As MAPIFolder, Optional Melding As Boolean = False, Optional x0367 As Boolean = False) As Boolean
         'ONCLOSE
         'ONQUITTING
         Try
             ' Returns True when the folder is Nothing or empty. Returns False only when an
             ' exception escapes.
-            LogMethod("x0254")
+            LogMethod("CheckTempFolder")
             If x0348 Is Nothing Then Return True
 
             Dim itemCount As Integer = x0348.Items.Count
@@ -745,7 +745,7 @@ Module AddInCode
             LogError(ex.Message, "")
             Return False
         Finally
-            LogMethod("x0254", False)
+            LogMethod("CheckTempFolder", False)
         End Try
     End Function
 
@@ -1111,12 +1111,12 @@ ErrorHandler:
     End Sub
 
     ''' <remarks>Points the sent-message folder back to Sent Items when it is the temp folder</remarks>
-    Public Sub x0288(Optional ByRef EMail As M2F_Mail = Nothing, Optional ByRef x0426 As Object = Nothing)
+    Public Sub RestoreSentFolder(Optional ByRef EMail As M2F_Mail = Nothing, Optional ByRef x0426 As Object = Nothing)
         ' Changes nothing unless SaveSentMessageFolder has the temp folder's EntryID.
         ' sentFolderPath is only used for logging, and failing to read it is tolerated.
         Dim flow As String = "a"
         Try
-            LogMethod("x0288")
+            LogMethod("RestoreSentFolder")
             Dim sentFolderPath As String = ""
             Try
                 sentFolderPath = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail).FolderPath
@@ -1157,7 +1157,7 @@ ErrorHandler:
         Catch ex As Exception
             LogError(ex.Message, "")
         Finally
-            LogMethod("x0288 (" & flow & ")", False)
+            LogMethod("RestoreSentFolder (" & flow & ")", False)
         End Try
     End Sub
 
@@ -1190,7 +1190,7 @@ ErrorHandler:
     ''' Handles a message being sent. The return value is the send's cancel flag: False lets the
     ''' message go, and True holds it back.
     ''' </summary>
-    Friend Function x0261(ByRef x0085 As Object) As Boolean
+    Friend Function OnItemSend(ByRef x0085 As Object) As Boolean
         ' Static: once set, tosAccepted stays True for the rest of the session.
         Static tosAccepted As Boolean
         Dim inspectorIndex As Integer
@@ -1209,7 +1209,7 @@ ErrorHandler:
         End Try
 
         Try
-            LogMethod("x0261")
+            LogMethod("OnItemSend")
             LogValue("REG.ActionOnSend", LanReg.REG.ActionOnSend.ToString)
             ' m_ItemSendRunning and pMailToFileBusy are both cleared in Finally on every exit path.
             m_ItemSendRunning = True
@@ -1276,7 +1276,7 @@ ErrorHandler:
                 flow += "l" : Return False
             End If
             flow += "m"
-            inspectorInfo = x0265(hWnd, x0085, inspectorIndex)
+            inspectorInfo = FindInspector(hWnd, x0085, inspectorIndex)
             LogValue("x0435", inspectorIndex.ToString)
 
             flow += "n"
@@ -1424,7 +1424,7 @@ ErrorHandler:
                                 flow += "h"
                                 ' After a cancelled filing, the sent copy is saved to Sent Items
                                 ' rather than to the temp folder.
-                                x0288(EMail:=inspectorInfo.CV_Item)
+                                RestoreSentFolder(EMail:=inspectorInfo.CV_Item)
                             Else
                                 flow += "i"
                                 If result.FCOutput.Save Then
@@ -1439,7 +1439,7 @@ ErrorHandler:
                                     End If
                                 End If
                             End If
-                            x0303(inspectorInfo.CV_Item, "ISC1")
+                            LogMailSaved(inspectorInfo.CV_Item, "ISC1")
                             Try
                                 If inspectorInfo.CV_Item.OLMail.Saved = False Then
                                     flow += "k"
@@ -1448,7 +1448,7 @@ ErrorHandler:
                             Catch ex As Exception
                                 LogError(ex.Message, "Trying to save child mail object")
                             End Try
-                            x0303(inspectorInfo.CV_Item, "ISC2")
+                            LogMailSaved(inspectorInfo.CV_Item, "ISC2")
 
                             SaveProcedures.ProcessRecoveryList()
                             SaveProcedures.CheckSavedMsgs()
@@ -1460,7 +1460,7 @@ ErrorHandler:
                     Dim noMail As M2F_Mail = Nothing
                     ' Items that are not mail only have their sent folder moved away from the temp
                     ' folder.
-                    x0288(EMail:=noMail, x0426:=x0085)
+                    RestoreSentFolder(EMail:=noMail, x0426:=x0085)
                 End If
             End If
             If pDirectSend Then pSkipSave = True
@@ -1473,7 +1473,7 @@ ErrorHandler:
 
             pMailToFileBusy = False
             LogValue("Cancel", cancel.ToString)
-            LogMethod("x0261 (" & flow & ")", False)
+            LogMethod("OnItemSend (" & flow & ")", False)
         End Try
 
     End Function
@@ -1495,10 +1495,10 @@ ErrorHandler:
     End Function
 
     ''' <remarks>ONMESSAGE</remarks>
-    Friend Sub x0290(ByVal x0085 As Object)
+    Friend Sub OnArchiveItemAdd(ByVal x0085 As Object)
         ' Does nothing without an explorer or an item, or while pManyToFileRunning or pItemAddRunning is set.
         Try
-            LogMethod("x0290")
+            LogMethod("OnArchiveItemAdd")
             If AddIn.GetOLExplorers(False) Is Nothing Then Exit Sub
             If AddIn.GetOLExplorers(False).Count = 0 Then Exit Sub
             If x0085 Is Nothing Then Exit Sub
@@ -1507,26 +1507,26 @@ ErrorHandler:
             LogValue("x0085 Is Nothing", x0085 Is Nothing)
             LogValue("Me.x0388.Items.Count", AddIn.GetOLMailTempFolder(False).Items.Count)
 
-            ' Any SlowdownTime other than the "-1" default turns the slowdown on. x0253 then waits
+            ' Any SlowdownTime other than the "-1" default turns the slowdown on. FileTempItem then waits
             ' for the SlowdownTime value itself.
             Dim slowDown As Boolean = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "SlowdownTime", "-1") <> "-1"
             Logger.TimerReset()
 
             Dim removed As Boolean = False
 
-            ' Once x0253 has handled the new item, the whole temp folder is swept with repeated
-            ' passes (x0349 True). Then x0254 deletes every item still in the folder (x0367 True)
+            ' Once FileTempItem has handled the new item, the whole temp folder is swept with repeated
+            ' passes (x0349 True). Then CheckTempFolder deletes every item still in the folder (x0367 True)
             ' and shows no message.
-            If x0253(x0085, True, slowDown, removed) = False Then Exit Sub
-            x0281(AddIn.GetOLMailTempFolder(False), True, True, slowDown)
-            x0254(AddIn.GetOLMailTempFolder(False), , True)
+            If FileTempItem(x0085, True, slowDown, removed) = False Then Exit Sub
+            FileTempFolderItems(AddIn.GetOLMailTempFolder(False), True, True, slowDown)
+            CheckTempFolder(AddIn.GetOLMailTempFolder(False), , True)
         Catch ex As Exception
             ' The user sees this message only while logging is on.
-            If Logger.LoggerOn Then MsgBox("Error in x0290!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
+            If Logger.LoggerOn Then MsgBox("Error in OnArchiveItemAdd!" & vbCrLf & LanReg.LAN().ResString(53, ILang.ResStringType.RSErrors), MsgBoxStyle.Critical, "MailToFile")
             LogError(ex.Message, "")
         Finally
             StScr.Verberg()
-            LogMethod("x0290", False)
+            LogMethod("OnArchiveItemAdd", False)
         End Try
     End Sub
 
@@ -1546,7 +1546,7 @@ ErrorHandler:
 
             inspectorHandle = InteropForms.GetSafeInspectorHandle(NewInspector, False)
             ' x0472 True lets an empty record be reused instead of appending a new one.
-            Dim inspectorInfo As InspectorWrapper = x0265(inspectorHandle, Nothing, inspectorIndex, True)
+            Dim inspectorInfo As InspectorWrapper = FindInspector(inspectorHandle, Nothing, inspectorIndex, True)
             ' An existing InspectorObject in a found record is kept.
             If IsNothing(inspectorInfo.InspectorObject) Then inspectorInfo.InspectorObject = NewInspector
             inspectorInfo.IIndex = x0466
@@ -1566,11 +1566,11 @@ ErrorHandler:
     End Sub
 
     ''' <remarks>Finds the registered inspector with this handle, reuses an empty one or adds a new one</remarks>
-    Public Function x0265(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As InspectorWrapper
+    Public Function FindInspector(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As InspectorWrapper
         Dim flow As String = "a" : Dim found As InspectorWrapper = Nothing
 
         Try
-            LogMethod("x0265")
+            LogMethod("FindInspector")
             ' The search by window handle covers every slot, including 0. A Nothing slot is logged
             ' and skipped.
             For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
@@ -1611,7 +1611,7 @@ ErrorHandler:
             LogError(ex.Message, "")
             Return found
         Finally
-            LogMethod("x0265 (" & flow & ") with x0471=" & x0471, False)
+            LogMethod("FindInspector (" & flow & ") with x0471=" & x0471, False)
         End Try
     End Function
 
@@ -1644,7 +1644,7 @@ ErrorHandler:
     End Function
 
     ''' <remarks>Gets the open Inspector object matching the m2f_mail</remarks>
-    Friend Function x0268(ByVal x0085 As M2F_Mail) As Outlook.Inspector
+    Friend Function FindMailInspector(ByVal x0085 As M2F_Mail) As Outlook.Inspector
         Try
             ' The first search needs the same object reference and the same SavedArchiveID, and
             ' sets x0752. The fallback needs a SavedArchiveID of 0 or more and leaves x0752
@@ -1662,14 +1662,14 @@ ErrorHandler:
                 If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
                 If AddIn.GetOLActiveIInspectors(False)(i).CV_Item Is Nothing Then Continue For
                 If AddIn.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID = archiveID Then
-                    LogMessage("Op basis van de ArchivedID kon (met x0268) een inspector gevonden worden bij dit item")
+                    LogMessage("Op basis van de ArchivedID kon (met FindMailInspector) een inspector gevonden worden bij dit item")
                     Return AddIn.GetOLActiveIInspectors(False)(i).InspectorObject
                 End If
             Next
-            LogMessage("Could not find inspector with this item (using x0268)")
+            LogMessage("Could not find inspector with this item (using FindMailInspector)")
             Return Nothing
         Catch ex As Exception
-            LogError(ex.Message, "x0268")
+            LogError(ex.Message, "FindMailInspector")
             Return Nothing
         End Try
     End Function
@@ -1777,12 +1777,12 @@ ErrorHandler:
                 flow += "g"
                 Exit Sub
             End If
-            LogMessage("Voor 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            LogMessage("Voor 'x0499 = SelectionCount(OLExplorers(ExplID).ThisExplorer.Selection)'")
             selectionCount = selection.count
-            LogMessage("Na 'x0499 = SelectionCount(x0419(ExplID).ThisExplorer.Selection)'")
+            LogMessage("Na 'x0499 = SelectionCount(OLExplorers(ExplID).ThisExplorer.Selection)'")
             If selectionCount = 0 Then
                 flow += "h"
-                LogMessage("Na 'If x0419(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
+                LogMessage("Na 'If OLExplorers(ExplID).ThisExplorer.Selection Is Nothing Then' (True)")
                 MsgBox(LanReg.LAN().ResString(22, ILang.ResStringType.RSMsgBoxes), MsgBoxStyle.Exclamation, "MailToFile")
             End If
             If selectionCount > 0 Then
@@ -1879,7 +1879,7 @@ ErrorHandler:
                         Exit Sub
                     End If
 
-                    If Not pIxtetro Then x0303(mail, "MC")
+                    If Not pIxtetro Then LogMailSaved(mail, "MC")
 
                 Catch ex As Exception
                     LogError(ex.Message, "x0085.Make(x0494.Item(1))")
@@ -1961,7 +1961,7 @@ ErrorHandler:
             Next
             If foundIndex >= 0 Then
                 LogMessage("Removing from list of x0465 at " & foundIndex.ToString)
-                ' RemoveAt moves every later record down by one. Indexes that x0265 handed out
+                ' RemoveAt moves every later record down by one. Indexes that FindInspector handed out
                 ' earlier for those records no longer point at them.
                 AddIn.GetOLActiveIInspectors(False).RemoveAt(foundIndex)
             End If
@@ -1970,7 +1970,7 @@ ErrorHandler:
         End Try
     End Sub
 
-    Friend Sub x0299()
+    Friend Sub FixRibbonCaption()
         Dim flow As String = "a"
         'ONSTARTUP
         Static attempts As Integer = 0
@@ -1978,7 +1978,7 @@ ErrorHandler:
         ' 10 all pass the test. Only calls where Explorers is not Nothing are counted.
         If attempts <= 10 Then
             Try
-                LogMethod("x0299")
+                LogMethod("FixRibbonCaption")
                 If AddIn.Application.Explorers Is Nothing Then
                     Exit Sub
                 Else
@@ -2015,7 +2015,7 @@ ErrorHandler:
             Catch ex As Exception
                 LogError(ex.Message, "")
             Finally
-                LogMethod("x0299 (" & flow & ")", False)
+                LogMethod("FixRibbonCaption (" & flow & ")", False)
             End Try
         End If
     End Sub
@@ -2159,7 +2159,7 @@ ErrorHandler:
         End Try
     End Sub
 
-    Friend Sub x0303(ByRef x0460 As M2F_Mail, ByVal x0517 As String)
+    Friend Sub LogMailSaved(ByRef x0460 As M2F_Mail, ByVal x0517 As String)
         Try
             If x0460.IsMsgFile = True Then Exit Sub
             Select Case x0460.M2F_ObjectType
@@ -2169,16 +2169,16 @@ ErrorHandler:
                 Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
             End Select
         Catch ex As Exception
-            LogError(ex.Message, "x0303 (" & x0517 & ")")
+            LogError(ex.Message, "LogMailSaved (" & x0517 & ")")
         End Try
     End Sub
 
     ''' <remarks>Adds the handle to OLHandles</remarks>
-    Friend Sub x0304(ByVal hWnd As Int32)
+    Friend Sub AddOLHandle(ByVal hWnd As Int32)
         Try
             OLHandles.AddToHandles(hWnd)
         Catch ex As Exception
-            LogError(ex.Message, "x0304")
+            LogError(ex.Message, "AddOLHandle")
         End Try
     End Sub
 

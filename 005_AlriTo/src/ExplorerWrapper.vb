@@ -578,7 +578,7 @@ Friend Class ExplorerWrapper
 
             If Not x0801 Then
                 LogMessage("Trying to enable ribbon controls")
-                AddInCode.x0299()
+                AddInCode.FixRibbonCaption()
             End If
         Catch ex As Exception
             LogError(ex.Message, "ThisExplorer_Activate")
@@ -653,9 +653,9 @@ Friend Class ExplorerWrapper
 
         End Try
         Try
-            ' CloseOutlook and StopLogging run only when AddIn.x0419 counts at most one explorer. RemoveThis is
+            ' CloseOutlook and StopLogging run only when AddIn.OLExplorers counts at most one explorer. RemoveThis is
             ' set in Finally, so it becomes True even if that cleanup throws.
-            If AddIn.x0419.Count <= 1 Then
+            If AddIn.OLExplorers.Count <= 1 Then
                 AddInCode.CloseOutlook()
                 StopLogging("ThisExplorer_Close")
             End If
@@ -911,7 +911,7 @@ Friend Class ExplorerWrapper
                 Dim m_Hwnd As Integer = SelEx.HWnd
                 t &= "k"
                 If Not SelEx Is Nothing Then
-                    If m_Hwnd > 0 Then t &= "l" : AddInCode.x0304(m_Hwnd)
+                    If m_Hwnd > 0 Then t &= "l" : AddInCode.AddOLHandle(m_Hwnd)
                 End If
             Catch ex As Exception
                 t &= "M"

@@ -1731,12 +1731,12 @@ Err_Handler:
          End If
 
          ' A Nothing from RdmSafeExplorer ends in the Catch and gives 0. Only a positive handle is
-         ' registered with AddInCode.x0304.
+         ' registered with AddInCode.AddOLHandle.
          Dim SafeEx As SafeExplorer = RdmSafeExplorer()
          SafeEx.Item = OLExplorer
          ExHWND = SafeEx.HWnd
          If SafeEx IsNot Nothing AndAlso ExHWND > 0 Then
-            AddInCode.x0304(ExHWND)
+            AddInCode.AddOLHandle(ExHWND)
             Return ExHWND
          End If
          Return 0
@@ -1763,7 +1763,7 @@ Err_Handler:
 
          ' With bAddToHandles False, a positive handle is returned without being registered.
          If (SafeInsp IsNot Nothing AndAlso ThisHWND > 0) And bAddToHandles Then
-            AddInCode.x0304(ThisHWND)
+            AddInCode.AddOLHandle(ThisHWND)
             Return ThisHWND
          End If
          If ThisHWND > 0 Then Return ThisHWND

@@ -163,7 +163,7 @@ Module M2FMetaBewaar
 
                     DeleteAllUserProps(EMail)
                     EMail.Save(False, False)
-                    AddInCode.x0288(EMail, Nothing)
+                    AddInCode.RestoreSentFolder(EMail, Nothing)
 
                 End If
 

@@ -90,7 +90,7 @@ Partial Module SaveProcedures
                 .FileName = ConstructFileName(EMail, SaveAsOption.saoMSG, Meta, fldrNr)
                 startTask &= "d"
 
-                AddInCode.x0303(EMail, "1")
+                AddInCode.LogMailSaved(EMail, "1")
 
                 CheckAttachments(EMail)
                 ' Only real attachments, or ones whose inline state is unknown or failed, are
@@ -127,7 +127,7 @@ Partial Module SaveProcedures
                     End If
                 Next
 
-                AddInCode.x0303(EMail, "2")
+                AddInCode.LogMailSaved(EMail, "2")
 
                 'Doubles verwijderen
                 If Not PublicValues.SkipAttachments Then
@@ -154,7 +154,7 @@ Partial Module SaveProcedures
                     Next
                 End If
 
-                AddInCode.x0303(EMail, "3")
+                AddInCode.LogMailSaved(EMail, "3")
 
                 ' Path length budget. If the longest target folder plus the base name length
                 ' exceeds 240, the name is cut to what remains. Example: a 210-character folder
@@ -180,7 +180,7 @@ Partial Module SaveProcedures
                 End If
                 extN = 1
 
-                AddInCode.x0303(EMail, "4")
+                AddInCode.LogMailSaved(EMail, "4")
 
                 '21-01-2020
                 If Not PublicValues.SkipAttachments Then
@@ -218,7 +218,7 @@ Partial Module SaveProcedures
                     Next
                 End If
 
-                AddInCode.x0303(EMail, "5")
+                AddInCode.LogMailSaved(EMail, "5")
 
                 ' Attachments go to the parent attachment folder first, then the mail attachment
                 ' folder, then the mail's own folder. The trailing backslash is needed because
@@ -411,7 +411,7 @@ Partial Module SaveProcedures
                     End If 'Att is not Nothing
                 Next n
 
-                AddInCode.x0303(EMail, "6")
+                AddInCode.LogMailSaved(EMail, "6")
 
                 ' Embedded-item saves stop here, so the outer mail's save, move and counters run
                 ' only once.
@@ -434,7 +434,7 @@ Partial Module SaveProcedures
                     DbRef = Conversions.TPBIToStr(.Reference(False, ""))
                 End If
 
-                AddInCode.x0303(EMail, "7")
+                AddInCode.LogMailSaved(EMail, "7")
 
                 'Replaced zip attachment
                 For i = nAtts - 1 To 0 Step -1
@@ -454,7 +454,7 @@ Partial Module SaveProcedures
                     End If
                 Next
 
-                AddInCode.x0303(EMail, "8")
+                AddInCode.LogMailSaved(EMail, "8")
 
                 ' A mail whose attachments were replaced is saved again, so the written .msg holds
                 ' the zips.
@@ -759,7 +759,7 @@ Partial Module SaveProcedures
                             If System.IO.File.Exists(savedIn) Then
                                 PublicValues.LogValue("file.exists(" & savedIn & ")", "True")
                                 PublicValues.LogValue("EMail.OLItemIsNotNothing 3", BasicFunctions.BooleanToString(.OriginalOLItem IsNot Nothing))
-                                AddInCode.x0303(EMail, "4")
+                                AddInCode.LogMailSaved(EMail, "4")
                                 Dim OutMail As Object = Nothing
                                 ' The move is tried twice. The error box appears only when both
                                 ' attempts fail and SaveUnread is off.
@@ -786,7 +786,7 @@ Partial Module SaveProcedures
                                         End If
                                     End If
                                 End If
-                                AddInCode.x0303(EMail, "5")
+                                AddInCode.LogMailSaved(EMail, "5")
                             Else
                                 PublicValues.LogValue("file.exists(" & savedIn & ")", "FALSE!")
                             End If

@@ -182,7 +182,7 @@ ReturnError:
         Return GetOLStoreFolder
     End Function
     Private Function GetInspector(ByRef EMail As M2F_Mail) As Outlook.Inspector
-        Return AddInCode.x0268(EMail)
+        Return AddInCode.FindMailInspector(EMail)
     End Function
     Public Function GetExt(ByRef sao As SaveAsOption) As String
         Select Case sao

@@ -26,7 +26,7 @@ Partial Module SaveProcedures
                 Return False
             End If
             LogValue("x0085.ItemSending", Mail.ItemSending.ToString)
-            AddInCode.x0303(Mail, "1")
+            AddInCode.LogMailSaved(Mail, "1")
 
             LogRecipients(Mail, " 1")
 
@@ -100,7 +100,7 @@ Partial Module SaveProcedures
                 Result = True
 
                 LogRecipients(Mail, " 2")
-                AddInCode.x0303(Mail, "2")
+                AddInCode.LogMailSaved(Mail, "2")
             Else
                 'Mail was saved in the mail-store, the normal way
                 ' - copy the modified data from the mail to meta

@@ -42,9 +42,9 @@ Partial Public Class ThisAddIn
         Return New RibbonM2F()
     End Function
 
-    ''' <summary>The result of x0261 is the send's cancel flag.</summary>
+    ''' <summary>The result of OnItemSend is the send's cancel flag.</summary>
     Private Sub Application_ItemSend(ByVal Item As Object, ByRef Cancel As Boolean) Handles Application.ItemSend
-        Cancel = AddInCode.x0261(Item)
+        Cancel = AddInCode.OnItemSend(Item)
     End Sub
 
     Private Sub m_Inspectors_NewInspector(ByVal Inspector As Outlook.Inspector) Handles m_Inspectors.NewInspector
@@ -56,7 +56,7 @@ Partial Public Class ThisAddIn
     End Sub
 
     Private Sub m_MailToArchiveItems_ItemAdd(ByVal Item As Object) Handles m_MailToArchiveItems.ItemAdd
-        AddInCode.x0290(Item)
+        AddInCode.OnArchiveItemAdd(Item)
     End Sub
 
     Private Sub m_MailToArchiveItems_ItemRemove() Handles m_MailToArchiveItems.ItemRemove
@@ -65,14 +65,14 @@ Partial Public Class ThisAddIn
 
     ''' <summary>DirectSend: the sent mails land in Sent Items, not in the temp folder.</summary>
     Private Sub m_SentItems_ItemAdd(ByVal Item As Object) Handles m_SentItems.ItemAdd
-        AddInCode.x0290(Item)
+        AddInCode.OnArchiveItemAdd(Item)
     End Sub
 
     ''' <summary>The folder that ManyToFile must find empty before it starts.</summary>
     Friend x0388 As Outlook.MAPIFolder
 
     ''' <summary>Outlook's open explorers.</summary>
-    Friend ReadOnly Property x0419 As Outlook.Explorers
+    Friend ReadOnly Property OLExplorers As Outlook.Explorers
         Get
             Return GetOLExplorers(False)
         End Get

@@ -607,7 +607,7 @@ Public Class frmDragDrop
                         End If
                     End If
 
-                    AddInCode.x0303(TestEmail, "DD")
+                    AddInCode.LogMailSaved(TestEmail, "DD")
                     TestEmail = Nothing
 
                     ' A failed Phase2 turns into a cancel; the loop stops at the next pass and

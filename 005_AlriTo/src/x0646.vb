@@ -170,15 +170,15 @@ L1:
                 SL_M2F.Move(SubFolder)
             End If
         End If
-        AddInCode.x0303(SL_M2F, "PI1")
+        AddInCode.LogMailSaved(SL_M2F, "PI1")
         SL_M2F = Nothing
 
-' Normal processing also falls through here. Err.Number is zero then, so x0303 runs only once.
+' Normal processing also falls through here. Err.Number is zero then, so LogMailSaved runs only once.
 L0:
         If Err.Number Then
             PublicValues.Logger.ErrorR("ProcessOLItem: " & Err.Description, Err.Number)
             Err.Clear()
-            AddInCode.x0303(SL_M2F, "PI2")
+            AddInCode.LogMailSaved(SL_M2F, "PI2")
             SL_M2F = Nothing
         End If
         PublicValues.LogMethod("ProcessOLItem", False)

@@ -135,7 +135,7 @@ Public Class StartTests
         Dim log As String = File.ReadAllText(session.LogFile)
         Assert.Contains("VALUE x0464 = '43'", log)
         Assert.Contains("START ExtraActiesInsp_Add", log)
-        Assert.Matches("END\s+x0261 \(\w+\)", log)
+        Assert.Matches("END\s+OnItemSend \(\w+\)", log)
         Assert.Contains("VALUE   Cancel = 'False'", log)
         File.Delete(session.LogFile)
     End Sub
