@@ -16,7 +16,7 @@ Module AuxiliaryFunctions
     ' characters.
     Private IV As Byte() = New Byte() {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8}
 
-    Public Function x0614(ByRef fileName As String, Optional ByRef extensions As String = "") As String
+    Public Function RemoveExtensions(ByRef fileName As String, Optional ByRef extensions As String = "") As String
         'Verwijder opgegeven extensie(s) uit gegeven string van bestandsnaam.
         'fileName: Bestandsnaam waaruit de extensie wordt verwijderd.
         'extensions: Te verwijderen extensie; Indien bereikt als extensions="" dan wordt de bedrijfsextensie uit AlleVik gebruikt.
@@ -33,7 +33,7 @@ Module AuxiliaryFunctions
                     End If
                 Next i
                 If r = 0 Then
-                    x0614 = fileName
+                    RemoveExtensions = fileName
                     Exit Function
                 End If
                 Dim sa() As String = New String((r - 1)) {}
@@ -44,19 +44,19 @@ Module AuxiliaryFunctions
                         r += 1
                     End If
                 Next i
-                x0614 = StringManipulations.RemoveMultiple(fileName, sa, CompareMethod.Text)
+                RemoveExtensions = StringManipulations.RemoveMultiple(fileName, sa, CompareMethod.Text)
             Else
-                x0614 = fileName
+                RemoveExtensions = fileName
             End If
         Catch ex As Exception
-            LogError(ex.Message, "x0614")
-            x0614 = fileName
+            LogError(ex.Message, "RemoveExtensions")
+            RemoveExtensions = fileName
         End Try
     End Function
 
-    Public Sub x0616(ByVal FullPath As String) 'Adds or replaces a path to the Mru list
+    Public Sub AddToMruList(ByVal FullPath As String) 'Adds or replaces a path to the Mru list
         Try
-            LogMethod("x0616", True)
+            LogMethod("AddToMruList", True)
             Dim path = M2FLib.GoodPath(FullPath, True, "\")
             LogValue("Path", path)
             Dim MruList As List(Of String) = List.RegToList(INIRegistryLib.M2FRegType.AlleVik_USER_SETTINGS, "MRUFolderList", "|", "")
@@ -84,7 +84,7 @@ Module AuxiliaryFunctions
         Catch ex As Exception
             LogError(ex.Message, "")
         Finally
-            LogMethod("x0616", False)
+            LogMethod("AddToMruList", False)
         End Try
     End Sub
 

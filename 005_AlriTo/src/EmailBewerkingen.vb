@@ -843,7 +843,7 @@ Module EmailBewerkingen
 
             If BedrijfsAdressenInkorten = True Then
                 ZoekStap &= "G"
-                Resultaat = AuxiliaryFunctions.x0614(Resultaat, "")
+                Resultaat = AuxiliaryFunctions.RemoveExtensions(Resultaat, "")
                 ZoekStap &= "H"
             End If
 
@@ -948,7 +948,7 @@ Module EmailBewerkingen
 
             If BedrijfsAdressenInkorten = True Then
                 ZoekStap &= "G"
-                Resultaat = AuxiliaryFunctions.x0614(Resultaat, "")
+                Resultaat = AuxiliaryFunctions.RemoveExtensions(Resultaat, "")
                 ZoekStap &= "H"
             End If
 
@@ -1054,7 +1054,7 @@ Module EmailBewerkingen
 
             If BedrijfsAdressenInkorten = True Then
                 ZoekStap &= "G"
-                Resultaat = AuxiliaryFunctions.x0614(Resultaat, "")
+                Resultaat = AuxiliaryFunctions.RemoveExtensions(Resultaat, "")
                 ZoekStap &= "H"
             End If
 

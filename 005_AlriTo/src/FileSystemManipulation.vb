@@ -160,7 +160,7 @@ Friend Module FileSystemManipulation
     '#####################################################################################
     '##   Clears attribut 'image is read only
     '#####################################################################################
-    Public Function x0154(ByRef FullName As String) As Boolean
+    Public Function ClearReadOnly(ByRef FullName As String) As Boolean
         On Error GoTo ErrorHandler
         ' A missing file leaves the result at its default, False, without going through the error
         ' handler.
@@ -170,10 +170,10 @@ Friend Module FileSystemManipulation
             ' read-only bit.
             SetAttr(FullName, GetAttr(FullName) - FileAttribute.ReadOnly)
         End If
-        x0154 = True
+        ClearReadOnly = True
         Exit Function
 ErrorHandler:                          ' Afhandeling van eventuele fouten. 
-        x0154 = False
+        ClearReadOnly = False
     End Function
 
 

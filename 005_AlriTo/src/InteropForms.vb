@@ -510,7 +510,7 @@ Err_Handler:
                .cboDateFirstIndex = Conversions.BoolToLong(REG.DateFirst)
             End If
             ' Joliet Storage
-            If x0231() <= 64 Then
+            If MaxLenSetting() <= 64 Then
                .cboJolietStorageIndex = 1
             Else
                .cboJolietStorageIndex = 0
@@ -1936,7 +1936,7 @@ Err_Handler:
    ''' becomes 30. A value that does not convert to Short, such as text or anything above 32767,
    ''' ends in the Catch and gives 100. Examples: "-5" gives 64, "10" gives 30, "200" gives 200.
    ''' </summary>
-   Friend Function x0231() As Short
+   Friend Function MaxLenSetting() As Short
       Try
          Dim MaxLen As Short = INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, "MaxLen", "100")
          ' MAPIFile? Minimaal 64 om welke reden dan ook
@@ -1944,10 +1944,10 @@ Err_Handler:
          If MaxLen <= 0 Then MaxLen = 64
          ' Is het ingevulde minimaal 30?
          If MaxLen < 30 Then MaxLen = 30
-         x0231 = MaxLen
+         MaxLenSetting = MaxLen
       Catch ex As Exception
-         LogError(ex.Message, "x0231")
-         x0231 = 100
+         LogError(ex.Message, "MaxLenSetting")
+         MaxLenSetting = 100
       End Try
    End Function
 

@@ -44,7 +44,7 @@ Module M2FMetaBewaar
                 LogValue("isPath", ok.ToString)
 
                 If ok Then
-                    x0616(Meta.FCOutput.Path)
+                    AddToMruList(Meta.FCOutput.Path)
 
                 Else
                     LogMessage("{ERROR: path is not valid: " & Meta.FCOutput.Path & "}", CLogger.LogCommandType.StandardLog_Command)

@@ -3458,9 +3458,9 @@ Public Class M2F_Mail
                         Flow &= "i"
                         Call LogMessage("Not successful using both 'ClearReadOnlyNew' and 'ClearReadOnlyFSO'", CLogger.LogCommandType.StandardLog_Command)
 
-                        If Not FileSystemManipulation.x0154(FullName) Then
+                        If Not FileSystemManipulation.ClearReadOnly(FullName) Then
                             Flow &= "j"
-                            Call LogMessage("Not successful using 'x0154'", CLogger.LogCommandType.StandardLog_Command)
+                            Call LogMessage("Not successful using 'ClearReadOnly'", CLogger.LogCommandType.StandardLog_Command)
                         End If
 
                     End If

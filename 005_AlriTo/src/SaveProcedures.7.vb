@@ -350,11 +350,11 @@ Partial Module SaveProcedures
             End If
             MyFileName.SndRecPart = myMail_To
             Dim MaxLen As Short, MaxSndRcp As Short
-            MaxLen = InteropForms.x0231()
+            MaxLen = InteropForms.MaxLenSetting()
 
             Dim FileTypeLen As Short = Len(EMail.FilePath)
             ' The name parts may use at most 240 characters less the length of FilePath. For
-            ' example, a 200-character path with x0231 returning 100 leaves MaxLen at 40, which is
+            ' example, a 200-character path with MaxLenSetting returning 100 leaves MaxLen at 40, which is
             ' below 45 and so gets logged.
             If FileTypeLen + MaxLen > 240 Then MaxLen = 240 - FileTypeLen
             If MaxLen < 45 Then
@@ -468,7 +468,7 @@ Partial Module SaveProcedures
                     ConstructAttachmentName = AttExt & AttNaam
                     Exit Function
                 Else
-                    mAttLen = InteropForms.x0231()
+                    mAttLen = InteropForms.MaxLenSetting()
                     If .Settings.DateInFileName Then
                         If REG().DateFirst Then
                             x = Conversions.M2FDateFormat(SaveDate, False) & " " & .FileName.SndRecPart

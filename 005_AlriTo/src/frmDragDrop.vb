@@ -645,8 +645,8 @@ Public Class frmDragDrop
                 End If
             Next
 
-            ' cboSaveIn is reloaded from MRUFolderList after x0616 runs with the trimmed path.
-            AuxiliaryFunctions.x0616(cboSaveIn.Text.Trim)
+            ' cboSaveIn is reloaded from MRUFolderList after AddToMruList runs with the trimmed path.
+            AuxiliaryFunctions.AddToMruList(cboSaveIn.Text.Trim)
             LoadCombo(cboSaveIn)
             If m_Cancel Then
                 ShowText(m_txtCancelled)
