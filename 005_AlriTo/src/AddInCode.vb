@@ -215,7 +215,7 @@ Module AddInCode
 
             M2FLib.SetResiliencyEtc()
             LogMessage("Resiliency Etc set.")
-            Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, x0778.x0780)
+            Dim meta As mcInterface.FCMeta = ManyToFile.InitMeta(False, CopyStyle.Copy)
             If Cnt > 0 Then InteropForms.RunInteractorNET(meta, False, OnlyInitialize:=True)
             FixRibbonCaption()
 
@@ -1162,12 +1162,12 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Saves the Outlook item first unless x0429 is set. A failed save is logged and the wrapper is
+    ''' Saves the Outlook item first unless DontSave is set. A failed save is logged and the wrapper is
     ''' still built. Returns Nothing when Make fails.
     ''' </summary>
-    Friend Function Make_M2F_Mail(ByVal x0428 As Object, Optional x0429 As Boolean = False) As M2F_Mail
+    Friend Function Make_M2F_Mail(ByVal x0428 As Object, Optional DontSave As Boolean = False) As M2F_Mail
         Try
-            If x0429 = False Then
+            If DontSave = False Then
                 Try
                     x0428.Save()
                 Catch ex As Exception
@@ -1176,7 +1176,7 @@ ErrorHandler:
             End If
 
             Dim mail As New M2F_Mail
-            If mail.Make(x0428, x0429, False) = True Then
+            If mail.Make(x0428, DontSave, False) = True Then
                 Return mail
             End If
             Return Nothing
@@ -1430,7 +1430,7 @@ ErrorHandler:
                                 If result.FCOutput.Save Then
                                     LogMessage("M2FResult=Save")
                                 Else
-                                    LogMessage("M2FResult=x0429")
+                                    LogMessage("M2FResult=DontSave")
                                     If inspectorInfo.CV_Item.OLMail.Subject <> inspectorInfo.CV_Item.MySubject(True) Then
                                         flow += "j"
                                         ' When the result is not Save, the item's subject is set

@@ -299,7 +299,7 @@ Module AutoArchive
                     ' "no" is matched case-insensitively. Any other text, including an empty cell,
                     ' leaves IsNo False.
                     IsNo = cellTexts(7).ToLower = "no"
-                    ManyToFile.SaveMAPIFolder(cellTexts(6), CType(Conversions.BoolToLong(IsNo), PublicValues.x0778), "", "", "", True, cellTexts(2), cellTexts(3), cellTexts(4), cellTexts(5))
+                    ManyToFile.SaveMAPIFolder(cellTexts(6), CType(Conversions.BoolToLong(IsNo), PublicValues.CopyStyle), "", "", "", True, cellTexts(2), cellTexts(3), cellTexts(4), cellTexts(5))
                 End If
 
                 ' pArchiveFailed is checked after each row, so a row already started is finished before the

@@ -239,7 +239,7 @@ Friend Module Conversions
             Return False
         End Try
     End Function
-    Public Function FileFilterToStr(ByRef Filter_Renamed() As x0777) As String
+    Public Function FileFilterToStr(ByRef Filter_Renamed() As FileFilter) As String
         Dim s As String
         Dim i As Integer
         FileFilterToStr = ""

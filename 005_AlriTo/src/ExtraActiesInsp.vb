@@ -293,7 +293,7 @@ Friend Class InspectorWrapper
 				pMailToFileBusy = False
 
 				'Test for Category on the Save the Item to correct folder (category on email AND folder only)
-				If ((Not Meta.FCCommon.x0590) And (Not Meta.FCCommon.SaveParent)) Then
+				If ((Not Meta.FCCommon.SaveMail) And (Not Meta.FCCommon.SaveParent)) Then
 					'-----Save the object if there are no categories applied
 					CV_Item.Save(False, False)
 				End If

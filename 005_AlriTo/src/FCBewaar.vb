@@ -200,7 +200,7 @@ Module FCBewaar
                 Next
             ElseIf Not m2f Is Nothing Then
                 ' A single mail is only processed when SaveMailItem is set.
-                If Meta.FCCommon.x0590 Then 'True if a mail is saved either an email
+                If Meta.FCCommon.SaveMail Then 'True if a mail is saved either an email
                     'is passed thru to this sub in the list Selectie
                     LogMessage(">Entering Phase2Peritem (3)", CLogger.LogCommandType.StandardLog_Command)
                     Phase2PerItem(Meta, False, m2f, False, Nothing, True, "", False, bWithPropertyUpdates)

@@ -747,9 +747,9 @@ Err_Handler:
 
                   With Meta.FCOutput
                      .Cancel = False
-                     ' A declined or failed save reports x0429 True with Save False. Cancel stays
+                     ' A declined or failed save reports DontSave True with Save False. Cancel stays
                      ' False on both outcomes.
-                     .x0429 = False
+                     .DontSave = False
                      .Save = True
                      .Path = SelectedPath
                   End With
@@ -757,7 +757,7 @@ Err_Handler:
                   Meta.FCCommon.MapFldr = ""
                   With Meta.FCOutput
                      .Cancel = False
-                     .x0429 = True
+                     .DontSave = True
                      .Save = False
                   End With
                End If
@@ -792,7 +792,7 @@ Err_Handler:
                Meta.FCCommon.MapFldr = M2FLib.GoodPath(frmDialogs.BrowseDirSelectedPath, True)
                With Meta.FCOutput
                   .Cancel = False
-                  .x0429 = False
+                  .DontSave = False
                   .Save = True
                   .Path = frmDialogs.BrowseDirSelectedPath
                End With
@@ -800,7 +800,7 @@ Err_Handler:
                Meta.FCCommon.MapFldr = ""
                With Meta.FCOutput
                   .Cancel = False
-                  .x0429 = True
+                  .DontSave = True
                   .Save = False
                End With
             End If
@@ -1055,7 +1055,7 @@ Err_Handler:
             TraceSteps &= "f"
             .FolderPrevRoot = Meta.FCCommon.RootPrev
 
-            .valSaveMail = Meta.FCCommon.x0590
+            .valSaveMail = Meta.FCCommon.SaveMail
             .valSubjectText = Meta.FCCommon.OndwMail
             .valSubjectParentText = Meta.FCCommon.OndwParent
             .valSaveInOL = Meta.FCCommon.SaveInOL
@@ -1081,7 +1081,7 @@ Err_Handler:
             TraceSteps &= "j"
             .valPrintMailParent = Meta.FCCommon.PrintParent
             .valSaveParent = Meta.FCCommon.SaveParent
-            .valSaveMail = Meta.FCCommon.x0590
+            .valSaveMail = Meta.FCCommon.SaveMail
             TraceSteps &= "k"
             .IsFullLicense = MailToFileLicense(False) = 131072
             TraceSteps &= "0"
@@ -1114,7 +1114,7 @@ Err_Handler:
             End If
 
             ' Dit is wel de informatie die er in moet!
-            Meta.FCCommon.x0590 = .valSaveMail
+            Meta.FCCommon.SaveMail = .valSaveMail
             Meta.FCCommon.SaveParent = .valSaveParent
             Meta.FCCommon.SaveInOL = .valSaveInOL
             Meta.FCCommon.SaveInOLParent = .valSaveInOLParent
@@ -1164,7 +1164,7 @@ Err_Handler:
             End If
             Meta.FCOutput.Save = .valSaveMail
             Meta.FCOutput.SaveParent = .valSaveParent
-            Meta.FCOutput.x0429 = .DontSave
+            Meta.FCOutput.DontSave = .DontSave
             Meta.FCOutput.Cancel = .Cancel
 
             LogValue("Meta.FCCommon.AttMailPath", Meta.FCCommon.AttMailPath)
@@ -1182,7 +1182,7 @@ Err_Handler:
             ' Attachments default to the mail's folder when no folder was chosen, and the path is
             ' cleared when attachments are not saved. An unsaved mail never saves attachments. The
             ' parent block below follows the same rule.
-            If Meta.FCCommon.x0590 Then
+            If Meta.FCCommon.SaveMail Then
                If Meta.FCCommon.SaveAtt Then
                   If Meta.FCCommon.AttMailPath = "" Then Meta.FCCommon.AttMailPath = Meta.FCOutput.Path
                Else

@@ -556,7 +556,7 @@ Module M2FMain
         End With
         With Meta.FCOutput
             .Cancel = False
-            .x0429 = False
+            .DontSave = False
             .Save = False
         End With
     End Sub

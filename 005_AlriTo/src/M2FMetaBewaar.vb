@@ -57,12 +57,12 @@ Module M2FMetaBewaar
 
                 'Add Property to archived Item:
                 With Meta.FCCommon
-                    If .x0590 Then
+                    If .SaveMail Then
                         M2FMetaCollect.SetSaveInOLValue(Conversions.BoolToLong(Meta.FCCommon.SaveInOL))
                         M2FMetaCollect.SetSaveAttValue(Meta.FCCommon.SaveAtt)
                     End If
                     If pMerkel Then
-                        If .x0590 Then
+                        If .SaveMail Then
 
                             If EMail IsNot Nothing Then
                                 EMail.RemoveAtts = .RemoveAttachments

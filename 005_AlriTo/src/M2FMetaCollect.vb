@@ -524,7 +524,7 @@ Module M2FMetaCollect
                 .IsEasy = (MailToFileLicense(False) = M2FKeyLevels.M2F_Easy_kl)
 
                 ' The mail itself is saved (SaveMailItem), as m2f.SaveAsMsgMail says; the dialog may turn it off.
-                .x0590 = True
+                .SaveMail = True
                 .SaveAtt = GetSaveAttValue()
                 If (LanReg.REG.SaveParentAtts Like LanReg.REG.SaveParentAttsValueDefault) Then
                     .SaveAttParent = GetSaveAttValue()

@@ -3731,7 +3731,7 @@ Public Class M2F_Mail
 
             Return True
         Catch ex As Exception
-            Call LogError(ex.Message, "x0590 [M2F_Mail]")
+            Call LogError(ex.Message, "SaveMail [M2F_Mail]")
             Return False
         End Try
     End Function

@@ -25,7 +25,7 @@ Module ManyToFile
     ''' The picked folder's own path is passed on as the range root, so RangeFrom and RangeTill are
     ''' compared with the paths of folders below it.
     ''' </summary>
-    Public Sub SaveMAPIFolder(ByVal TargetDirectory As String, ByVal Copy As PublicValues.x0778, _
+    Public Sub SaveMAPIFolder(ByVal TargetDirectory As String, ByVal Copy As PublicValues.CopyStyle, _
                     Optional ByVal RangePath As String = "",
                     Optional ByVal RangeFrom As String = "",
                     Optional ByVal RangeTill As String = "",
@@ -114,7 +114,7 @@ Module ManyToFile
     End Function
 
     Public Function RecursiveSavePSTM2F(ByVal CurrentFolder As Outlook.MAPIFolder, ByVal CurrentDirectory As String,
-                ByVal Copy As PublicValues.x0778,
+                ByVal Copy As PublicValues.CopyStyle,
                 Optional ByVal AlleenPrullenbak As Boolean = False,
                 Optional ByVal RangePath As String = "", Optional ByVal RangeFrom As String = "", Optional ByVal RangeTill As String = "",
                 Optional ByVal InSameDir As Boolean = False, Optional ByVal x0586 As String = "", Optional ByVal x0587 As String = "", Optional ByVal x0588 As String = "", Optional ByVal x0589 As String = "") As Boolean
@@ -249,7 +249,7 @@ Module ManyToFile
                                     Else
                                         MetaVeilig = InitMeta(pSaveAtts, Copy, CurrentDirectory)
                                         MetaVeilig.FCCommon.OndwMail = oEmail2F.MySubject
-                                        MetaVeilig.FCCommon.x0590 = True
+                                        MetaVeilig.FCCommon.SaveMail = True
                                         LogPSTVanMail(oEmail2F)
 
 
@@ -541,7 +541,7 @@ L99:
         Return False
     End Function
 
-    Friend Function InitMeta(ByVal SaveAtts As Boolean, ByVal CStyle As PublicValues.x0778, Optional ByVal CurrDir As String = "") As mcInterface.FCMeta
+    Friend Function InitMeta(ByVal SaveAtts As Boolean, ByVal CStyle As PublicValues.CopyStyle, Optional ByVal CurrDir As String = "") As mcInterface.FCMeta
         Dim Meta As mcInterface.FCMeta = Nothing
 
         Meta.ItemSending = False

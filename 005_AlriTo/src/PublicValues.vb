@@ -1297,26 +1297,26 @@ L0:
         End Try
     End Sub
 
-    Public Structure x0777
+    Public Structure FileFilter
         Dim description As String
         Dim Extension As String
     End Structure
 
-    Public Enum x0778
-        x0779 = 0
-        x0780 = 1
+    Public Enum CopyStyle
+        Move = 0
+        Copy = 1
     End Enum
 
     Friend Class MailIDs
         Private m_MailArchID As String = ""
         Private m_ConvID As String = ""
         Private m_ConvTopic As String = ""
-        Public Sub New(ByVal ConvID As String, ByVal ConvTopic As String, ByVal x0477 As String)
-            m_MailArchID = x0477
+        Public Sub New(ByVal ConvID As String, ByVal ConvTopic As String, ByVal MailArchID As String)
+            m_MailArchID = MailArchID
             m_ConvID = ConvID
             m_ConvTopic = ConvTopic
         End Sub
-        Friend ReadOnly Property x0477() As String
+        Friend ReadOnly Property MailArchID() As String
             Get
                 Return m_MailArchID
             End Get

@@ -439,7 +439,7 @@ Public Class frmDragDrop
             Dim bSaveAtts As Boolean = Me.chkSaveAtts.Checked
             ' Keeping the items in Outlook selects X0780Eml, otherwise X0779Single; chkSaveAtts is
             ' read separately as bSaveAtts.
-            Dim AttSeparate As PublicValues.x0778 = CType(IIf(chkKeepInOL.Checked, PublicValues.x0778.x0780, PublicValues.x0778.x0779), PublicValues.x0778)
+            Dim AttSeparate As PublicValues.CopyStyle = CType(IIf(chkKeepInOL.Checked, PublicValues.CopyStyle.Copy, PublicValues.CopyStyle.Move), PublicValues.CopyStyle)
             ' -1 means no per-drop limit; the in-loop check at the end of each pass only applies
             ' for values above zero.
             Dim strMaxMail As Integer = -1
@@ -568,7 +568,7 @@ Public Class frmDragDrop
                             TestFiles = ManyToFile.InitMeta(bSaveAtts, AttSeparate, Me.cboSaveIn.Text)
                             TestFiles.FCCommon.OndwMail = TestEmail.MySubject(False)
                             TestFiles.FCCommon.SaveInOL = True
-                            TestFiles.FCCommon.x0590 = True
+                            TestFiles.FCCommon.SaveMail = True
 
                             phase2Result = FCBewaar.Phase2(TestFiles, Nothing, TestEmail, Nothing, False, True, True)
                             secondError = False

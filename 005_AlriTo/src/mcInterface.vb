@@ -12,7 +12,7 @@ Public Class mcInterface
         Public UsePrev As Boolean
         Public SaveInOL As Boolean
         Public SaveAtt As Boolean
-        Public x0590 As Boolean
+        Public SaveMail As Boolean
         Public SaveParent As Boolean
         Public SaveInOLParent As Boolean
         Public SaveAttParent As Boolean
@@ -78,7 +78,7 @@ Public Class mcInterface
         Public DestinationPath As String
         Public Save As Boolean
         Public SaveParent As Boolean 'depricated, obsolete
-        Public x0429 As Boolean      'depricated, obsolete
+        Public DontSave As Boolean      'depricated, obsolete
         Public Cancel As Boolean
         Public Logs As String
         Public SaveDateTime As Date
@@ -136,11 +136,11 @@ Public Class mcInterface
             .UseFldr = False
             .UseKlPr = False
         End With
-        ' Only Cancel, x0429 and Save are cleared here, so Path, FileName, Logs and SaveDateTime
+        ' Only Cancel, DontSave and Save are cleared here, so Path, FileName, Logs and SaveDateTime
         ' may still hold the values of an earlier run.
         With Meta.FCOutput
             .Cancel = False
-            .x0429 = False
+            .DontSave = False
             .Save = False
         End With
     End Sub
