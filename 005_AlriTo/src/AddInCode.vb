@@ -339,8 +339,8 @@ Module AddInCode
                 Dim reader As New ReadFolder
                 Dim oneDriveSetting As Integer = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.MailToFile_SETTINGS, settingKey, "3"))
                 LogValue(settingKey, oneDriveSetting.ToString)
-                x0751 = reader.getOneDriveFolderPath(oneDriveSetting)
-                LogValue("OneDriveFolder", x0751)
+                pOneDriveFolder = reader.getOneDriveFolderPath(oneDriveSetting)
+                LogValue("OneDriveFolder", pOneDriveFolder)
             Catch ex As Exception
                 LogError(ex.Message, "ReadFolder class error")
             End Try

@@ -75,9 +75,9 @@ Module AuxiliaryFunctions
                 MruList.Insert(0, path)
             End If
 
-            x0713 = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.AlleVik_SETTINGS, "MRUMax", "30"))
-            If x0713 = 0 Then x0713 = 30
-            For i = MruList.Count - 1 To x0713 Step -1
+            pMRUMax = CInt(INIRegistryLib.GetM2FRegINIValue(INIRegistryLib.M2FRegType.AlleVik_SETTINGS, "MRUMax", "30"))
+            If pMRUMax = 0 Then pMRUMax = 30
+            For i = MruList.Count - 1 To pMRUMax Step -1
                 MruList.RemoveAt(i)
             Next
             List.ListToReg(INIRegistryLib.M2FRegType.AlleVik_USER_SETTINGS, "MRUFolderList", "|", MruList)

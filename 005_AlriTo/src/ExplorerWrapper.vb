@@ -880,10 +880,10 @@ Friend Class ExplorerWrapper
             End If
 
             Dim Cyfer As Long = GetTimeDifference()
-            ' Unless PublicValues.x0784 is set, a change arriving while InspectorStopwatch shows
+            ' Unless PublicValues.pSavingUnread is set, a change arriving while InspectorStopwatch shows
             ' less elapsed time than GetTimeDifference is handled as an opened inspector. The
             ' entry ID goes to UnreadMailsAdd and no prompt is shown.
-            If Not PublicValues.x0784 Then
+            If Not PublicValues.pSavingUnread Then
                 t &= "e"
                 If Not M2FLib.InspectorStopwatch() Is Nothing Then
                     t &= "f"
@@ -896,9 +896,9 @@ Friend Class ExplorerWrapper
                 End If
             End If
 
-            ' x0789 is raised around the Mail2File call below. A change that arrives while it is
+            ' pReadPromptSaving is raised around the Mail2File call below. A change that arrives while it is
             ' set is dropped, and the flag is cleared so only one such change is dropped.
-            If x0789 Then t &= "h" : x0789 = False : LogMessage("(x0789)") : Exit Sub
+            If pReadPromptSaving Then t &= "h" : pReadPromptSaving = False : LogMessage("(pReadPromptSaving)") : Exit Sub
             If pManyToFileRunning Then t &= "i" : LogMessage("(pManyToFileRunning)") : Exit Sub
 
             Try
@@ -968,12 +968,12 @@ Friend Class ExplorerWrapper
                 LogMessage("[Cancel]")
             ElseIf iReply = MsgBoxResult.Yes Then
                 t &= "v"
-                x0789 = True
+                pReadPromptSaving = True
                 Dim IExpCounter As Integer = 0
                 Dim xExplorer As Object = Nothing
                 Dim xReturn As mcInterface.FCMeta = Mail2File(IExpCounter, xExplorer, ChangeItem, String.Empty, String.Empty)
-                ' x0789 is also lowered in the Catch block if Mail2File throws.
-                x0789 = False
+                ' pReadPromptSaving is also lowered in the Catch block if Mail2File throws.
+                pReadPromptSaving = False
                 Dim Ret As Boolean = xReturn.FCOutput.Cancel
                 LogMessage("([Yes]: x0495 = " & Ret.ToString() & ")")
             ElseIf iReply = MsgBoxResult.No Then
@@ -985,7 +985,7 @@ Friend Class ExplorerWrapper
         Catch ex As Exception
             t &= "Y"
             m_PropertyChangeError = True
-            x0789 = False
+            pReadPromptSaving = False
             System.Windows.Forms.Application.DoEvents()
             Dim ErNr As Integer = ex.HResult()
             MsgBox(ErNr.ToString & ": " & ex.Message, MsgBoxStyle.Critical, "MailToFile")

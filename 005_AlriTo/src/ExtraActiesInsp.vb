@@ -362,7 +362,7 @@ Friend Class InspectorWrapper
 			If HasUserProperty(CV_Item, UserProp_ArchOK, ">]") Or HasUserProperty(CV_Item, UserProp_ArchOK, "!") Then
 				LogMessage("SaveUnread: UserProperty Found and has value", CLogger.LogCommandType.StandardLog_Command)
 			Else
-				x0784 = True
+				pSavingUnread = True
 				LogMessage("SaveUnread: Forcing events", CLogger.LogCommandType.StandardLog_Command)
 				LogMessage("SaveUnread: Unread=True", CLogger.LogCommandType.StandardLog_Command)
 				' Each toggle is followed by a save, so the item is never touched without being
@@ -375,7 +375,7 @@ Friend Class InspectorWrapper
 				CV_Item.OLMail.Save()
 				LogMessage("SaveUnread: Saved", CLogger.LogCommandType.StandardLog_Command)
 				System.Windows.Forms.Application.DoEvents()
-				x0784 = False
+				pSavingUnread = False
 			End If
 		Catch ex As Exception
 			LogError(ex.Message, "CV_Item_Close")

@@ -57,16 +57,16 @@ Friend Module FileSystemManipulation
         ' The table is filled from the UNCPathLengths setting on the first call and then reused.
         ' The setting must hold 26 ";"-separated entries, one per drive letter, and each entry
         ' loses its first two characters before it is stored.
-        If x0746 = False Then
+        If pUncPathLengthsRead = False Then
             UncPaths = Split(LanReg.REG().UNCPathLengths, ";", 26)
             For tDrive = 0 To 25
-                x0745(tDrive) = Right(UncPaths(tDrive), Len(UncPaths(tDrive)) - 2)
+                pUncPathLengths(tDrive) = Right(UncPaths(tDrive), Len(UncPaths(tDrive)) - 2)
             Next tDrive
-            x0746 = True
+            pUncPathLengthsRead = True
         End If
         ' Maps the drive letter to a zero-based index through its character code, ignoring case.
         ' "C" is 67 and "c" is 99; both give 3 after Mod 32, so the index is 2.
-        DrvUncLen = x0745((Asc(Left(DriveLetter, 1)) Mod 32) - 1)
+        DrvUncLen = pUncPathLengths((Asc(Left(DriveLetter, 1)) Mod 32) - 1)
     End Function
 
     '#####################################################################################
@@ -408,8 +408,8 @@ ErrorHandler:                          ' Afhandeling van eventuele fouten.
                         LogError("Folder name too long: " & tPath, -131) 'This name is too long to use as a folder name.
                         AddToManyToFileLog("Folder name too long: " & tPath)
                         ' In silent mode the problem is always logged. The dialog is skipped only
-                        ' when x0800 is set.
-                        If Not x0800 Then
+                        ' when pContinueManyToFile is set.
+                        If Not pContinueManyToFile Then
                             MsgBox(tMessage, MsgBoxStyle.Exclamation, "MailToFile")
                             LogMessage("Gebruikersmelding: " & tMessage, CLogger.LogCommandType.StandardLog_Command)
                         End If

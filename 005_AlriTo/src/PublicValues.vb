@@ -71,7 +71,7 @@ Module PublicValues
     Public Const x0710 As String = ";"  'Default StrRegDefOutputDelimiter
     Public Const x0711 As String = ";"  'Default x0711
     Public Const x0712 As String = "|"  'Default char[] x0286
-    Public x0713 As Int32
+    Public pMRUMax As Int32
     '---------Used in AttachmentsAvailable()----------
     Private m_AttachmentsAvailable As String
     Private m_AttachmentsAvailableSet As Boolean
@@ -110,12 +110,12 @@ Module PublicValues
     Public pSignFrom As String 'ExternalFunctions ligt ook een pSignFrom
     Public pNoSave As Boolean
     Public x0744 As Boolean = False 'Request Read/Delivery Receipt
-    Public x0745(26) As Integer
-    Public x0746 As Boolean
+    Public pUncPathLengths(26) As Integer
+    Public pUncPathLengthsRead As Boolean
     Public pSaveAsXml As Boolean
     Public x0749 As Boolean
     Public x0750 As Boolean = False 'Ribbon.ExtractMSGMenuCall
-    Public x0751 As String = "" 'REG_Setting: ProcessRecurringCalendarItems
+    Public pOneDriveFolder As String = "" 'REG_Setting: ProcessRecurringCalendarItems
     Public x0752 As Boolean = False 'REG_Setting: SkipContactAttachments
     Public pFlexCentralDB As Boolean 'REG_Setting: PreviewReceive
     Public pFlexDBConfigFile As String 'REG_Setting: CLogger.FlushEventCounter
@@ -158,12 +158,12 @@ Module PublicValues
     Private m_SavedList As String            'AlreadyAdded
     Public x0782 As String        'IsLocalDBWithPath
     Public x0783 As String        'ConvertStringToFileFriendly
-    Public x0784 As Boolean = False    'SaveManyHasBeenExecuted
+    Public pSavingUnread As Boolean = False    'SaveManyHasBeenExecuted
     Public x0785
     Public pSimpleFolderBrowser As Boolean   'SaveMoreClass_FormClosed
     Public x0787 As String         'SaveMoreClass_FormClosed
     Public x0788 As Boolean     'SaveMoreClass_Fileopen
-    Public x0789 As Boolean     'ExportItem
+    Public pReadPromptSaving As Boolean     'ExportItem
     Public Const x0790 As String = "MailToFile"
     Public x0791 As String            'ExportItem
     Public pLegacyAttachmentsSave As Boolean    'ExportItem
@@ -174,7 +174,7 @@ Module PublicValues
     Public x0798 As String = ""          'SaveItem
     Public x0059 As Microsoft.Office.Core.IRibbonUI   'x0641
     Public x0799 As Boolean = False      'x0641
-    Public x0800 As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "ContinueManyToFile", "False"))      'x0641 
+    Public pContinueManyToFile As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "ContinueManyToFile", "False"))      'x0641 
     Public x0801 As Boolean = False       'x0641
     Public x0802 As String = "??"         'x0641
     Public x0803 As String = "??"         'x0641
@@ -183,8 +183,8 @@ Module PublicValues
     Public x0806 As Boolean = BasicFunctions.StringToBoolean(GetM2FRegINIValue(M2FRegType.MailToFile_SETTINGS, "AlwaysSaveMailItem", "True"))
     Public x0807 As Boolean = False
     Public pSavedMsgs As New List(Of SaveProcedures.SavedMsg)
-    Public x0809 As Integer = 0
-    Public x0810 As Integer = 0
+    Public pDragDropX As Integer = 0
+    Public pDragDropY As Integer = 0
     Public pINIFile As String = ""       'Het pad/bestand van het INI-file
     ''' <summary>
     ''' The text value from the registry is converted to Integer here. The default is 3.
@@ -519,7 +519,7 @@ Module PublicValues
         Dim OVersion As Object
         Dim sReturn As String
         Try
-            OVersion = x0204(Official)
+            OVersion = RegisteredOLVersion(Official)
             ' The official form skips the year mapping and returns, for example, "16.0".
             If Official = True Then
                 Return OVersion.ToString
@@ -564,7 +564,7 @@ Module PublicValues
         End Try
     End Function
 
-    Public Function x0204(Optional Official As Boolean = False) As String
+    Public Function RegisteredOLVersion(Optional Official As Boolean = False) As String
         Try
             ' Static, so the registry is read only until a non-empty value has been found. After
             ' that the cached value is returned on every call.
@@ -594,7 +594,7 @@ Module PublicValues
                 Return COVersion
             End If
         Catch ex As Exception
-            LogError(ex.Message, "x0204")
+            LogError(ex.Message, "RegisteredOLVersion")
             Return ""
         End Try
     End Function
@@ -780,9 +780,9 @@ Module PublicValues
         End Try
     End Sub
 
-    Public Function MailToFileXmlMailFullname(ByVal x0636 As String) As String
+    Public Function MailToFileXmlMailFullname(ByVal FolderPath As String) As String
         Try
-            Dim sPath As String = GoodPath(x0636, True, "\")
+            Dim sPath As String = GoodPath(FolderPath, True, "\")
             ' A missing folder returns "" without logging an error. Callers have to treat "" as
             ' "no index".
             If System.IO.Directory.Exists(sPath) = False Then Return "" 'Function exit, geen error melden
@@ -794,9 +794,9 @@ Module PublicValues
         End Try
     End Function
 
-    Public Function MailToFileXmlDirFullname(ByVal x0636 As String) As String
+    Public Function MailToFileXmlDirFullname(ByVal FolderPath As String) As String
         Try
-            Dim sPath As String = GoodPath(x0636, True, "\")
+            Dim sPath As String = GoodPath(FolderPath, True, "\")
             If System.IO.Directory.Exists(sPath) = False Then Return "" 'Function exit, geen error melden
             sPath &= "mailtofiledir.xml.gz"
             Return sPath
@@ -955,9 +955,9 @@ Module PublicValues
 
     Public Function OutlookLanguage(Optional ByVal bShort As Boolean = False, Optional ByVal Brackets As Boolean = False) As String
         Try
-            Dim OL As String = x0204()
+            Dim OL As String = RegisteredOLVersion()
             If OL Like "" Then Return "0"
-            OL = x0204(True)
+            OL = RegisteredOLVersion(True)
             ' The lookup order is the 32-bit view under Wow6432Node, then the native SKULanguage,
             ' then InstallLanguage, and finally the first installed UI language. The result is "0"
             ' if none gives a positive number.

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' Finds the user's OneDrive folder, which the add-in keeps (PublicValues.x0751) to recognise
+''' Finds the user's OneDrive folder, which the add-in keeps (PublicValues.pOneDriveFolder) to recognise
 ''' filing targets inside it. Setting x0340 chooses which one: 0 none, 1 the personal OneDrive,
 ''' 2 the work or school OneDrive, 3 (default) the work or school one, else the personal one.
 ''' </summary>

@@ -53,9 +53,9 @@ Public Class frmDragDrop
 
         ' Seeds the stored position only when both stored coordinates are zero or less. A stored
         ' position such as (0, 120) is kept, because only one coordinate is zero.
-        If PublicValues.x0809 <= 0 And PublicValues.x0810 <= 0 Then
-            PublicValues.x0809 = InitialX
-            PublicValues.x0810 = InitialY
+        If PublicValues.pDragDropX <= 0 And PublicValues.pDragDropY <= 0 Then
+            PublicValues.pDragDropX = InitialX
+            PublicValues.pDragDropY = InitialY
         End If
 
         cboSaveIn.Focus()
@@ -70,7 +70,7 @@ Public Class frmDragDrop
         PublicValues.pDragDropOpen = True
 
         Try
-            Dim p As New System.Drawing.Point(PublicValues.x0809, PublicValues.x0810)
+            Dim p As New System.Drawing.Point(PublicValues.pDragDropX, PublicValues.pDragDropY)
             Me.Location = p
         Catch ex As Exception
             ' Falls back to the coordinates passed to Initialize if the stored ones cannot be
@@ -398,8 +398,8 @@ Public Class frmDragDrop
                 .Restore = True
             End With
 
-            PublicValues.x0809 = Me.Location.X
-            PublicValues.x0810 = Me.Location.Y
+            PublicValues.pDragDropX = Me.Location.X
+            PublicValues.pDragDropY = Me.Location.Y
             PublicValues.pDragDropOpen = False
         Catch ex As Exception
         End Try
