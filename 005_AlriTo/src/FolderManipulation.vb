@@ -91,8 +91,7 @@ Module FolderManipulation
     End Function
     Friend Function GetMAPIDefaultFolder(fStore As Outlook.Store, ByRef FolderID As Outlook.OlDefaultFolders, Optional ByRef ErrorRaised As Boolean = False) As Outlook.Folder
         Try
-            Dim defaultFolder As Outlook.Folder = fStore.GetDefaultFolder(FolderID)
-            Return defaultFolder
+            Return fStore.GetDefaultFolder(FolderID)
         Catch ex As Exception
             LogMessage("Could not find default folder " & FolderID.ToString)
             Return Nothing

@@ -583,8 +583,7 @@ Module InspectorControl
             strRoute = strRoute & "j"
             Dim strTemp1 As String = CT1.Substring(0, iTestLength)
             Dim strTemp2 As String = CT2.Substring(0, iTestLength)
-            Dim blnTemp As Boolean = (strTemp1 = strTemp2)
-            Return blnTemp
+            Return (strTemp1 = strTemp2)
         Catch ex As Exception
             PublicValues.LogError(ex.Message, "CompareConversationTopics")
             Return False

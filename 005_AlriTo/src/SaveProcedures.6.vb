@@ -458,8 +458,7 @@ ReturnError:
             Dim Name As String = GetSenderName(M2FMail)
             Dim Address As String = GetSenderAddress(M2FMail)
             Dim Joined As String = CombineRecipient(Name, Address)
-            Dim result As String = Trim(Joined)
-            Return result
+            Return Trim(Joined)
         Catch ex As Exception
             LogError(ex.Message, "GetFromFormat")
             Return ""
