@@ -384,9 +384,9 @@ Module AddInCode
             pTmpSaveDir = M2FMetaCollect.GetTmpSavedir
             tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
             ' Items left in the temp folder by an earlier session are processed in a single pass
-            ' (x0349 False).
+            ' (Repeat False).
             FileTempFolderItems(tempFolder, False, False)
-            ' The user is then told what remains. x0367 stays False, so nothing is deleted at
+            ' The user is then told what remains. DeleteItems stays False, so nothing is deleted at
             ' startup.
             CheckTempFolder(AddIn.GetOLMailTempFolder(False, Nothing), True)
             tempFolder = AddIn.GetOLMailTempFolder(False, Nothing)
@@ -564,15 +564,15 @@ Module AddInCode
     End Sub
 
     ''' <summary>
-    ''' Hands each item in x0348 to FileTempItem, highest index first, and repeats passes while x0349 is
+    ''' Hands each item in Folder to FileTempItem, highest index first, and repeats passes while Repeat is
     ''' True.
     ''' </summary>
-    Friend Sub FileTempFolderItems(ByRef x0348 As MAPIFolder, Optional x0349 As Boolean = False, Optional x0350 As Boolean = True, Optional ByVal x0351 As Boolean = False)
+    Friend Sub FileTempFolderItems(ByRef Folder As MAPIFolder, Optional Repeat As Boolean = False, Optional WithPropertyUpdates As Boolean = True, Optional ByVal SlowDown As Boolean = False)
         Dim currentItem As Object = Nothing
         Try
             LogMethod("FileTempFolderItems")
 
-            If x0348 Is Nothing Then
+            If Folder Is Nothing Then
                 LogMessage("No folder present to process", CLogger.LogCommandType.ValueTrace_Command)
                 Exit Sub
             End If
@@ -583,13 +583,13 @@ Module AddInCode
             Dim entryID As String
 
             Do
-                itemCount = x0348.Items.Count
-                LogValue("Loop " & loopCount.ToString & " - FileTempFolderItems->x0348.Items.Count", itemCount.ToString)
+                itemCount = Folder.Items.Count
+                LogValue("Loop " & loopCount.ToString & " - FileTempFolderItems->Folder.Items.Count", itemCount.ToString)
 
                 ' Walks the items from last to first because FileTempItem may remove an item from the
                 ' folder, and that would shift the indexes of the items after it.
                 For i As Int32 = itemCount To 1 Step -1
-                    currentItem = x0348.Items(i)
+                    currentItem = Folder.Items(i)
                     entryID = TryCast(currentItem, MailItem).EntryID
 
                     ' processedIDs lasts across all passes, so each EntryID reaches FileTempItem at most
@@ -597,15 +597,15 @@ Module AddInCode
                     ' another pass cannot change anything, so processing ends.
                     If processedIDs.Contains(entryID) Then
                         If itemCount <> 1 Then Continue For
-                        x0349 = False
+                        Repeat = False
                         Exit For
                     Else
                         processedIDs.Add(entryID)
                     End If
 
-                    FileTempItem(currentItem, x0350, x0351, ArchiveID:=-1)
+                    FileTempItem(currentItem, WithPropertyUpdates, SlowDown, ArchiveID:=-1)
                 Next
-                If x0349 = False OrElse itemCount <= 0 Then Exit Do
+                If Repeat = False OrElse itemCount <= 0 Then Exit Do
                 loopCount += 1
             Loop While loopCount <= CInt(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "MaxProcess", "10"))
 
@@ -621,7 +621,7 @@ Module AddInCode
     ''' Files one item from the temp folder when its ID is known in the registry. Returns False for
     ''' a non-mail item, an unknown ID, a failed Make or a failed Phase4.
     ''' </summary>
-    Friend Function FileTempItem(ByRef x0357 As Object, Optional x0350 As Boolean = True, Optional x0351 As Boolean = False, Optional ByRef x0358 As Boolean = False, Optional ByVal ArchiveID As Int32 = -1) As Boolean
+    Friend Function FileTempItem(ByRef Item As Object, Optional WithPropertyUpdates As Boolean = True, Optional SlowDown As Boolean = False, Optional ByRef RemoveFromOL As Boolean = False, Optional ByVal ArchiveID As Int32 = -1) As Boolean
         'ONMESSAGE
         Dim result As Boolean
         Dim mail As M2F_Mail
@@ -630,68 +630,68 @@ Module AddInCode
             LogMethod("FileTempItem")
 
             result = True
-            If IsEmail(x0357) = False Then
-                LogValue("IsEmail(x0357)", "False")
+            If IsEmail(Item) = False Then
+                LogValue("IsEmail(Item)", "False")
                 Return False
             End If
-            LogValue("IsEmail(x0357)", "True")
+            LogValue("IsEmail(Item)", "True")
 
-            If x0351 Then
+            If SlowDown Then
                 System.Windows.Forms.Application.DoEvents()
                 ' Waits SlowdownTime milliseconds (default 1000) between two DoEvents calls, and
-                ' only when x0351 is set.
+                ' only when SlowDown is set.
                 Threading.Thread.Sleep(CLng(LanReg.REG.RegINIValue(IReg.RegKey.Settings, "SlowdownTime", "1000")))
                 System.Windows.Forms.Application.DoEvents()
-                LogMessage("After x0351")
+                LogMessage("After SlowDown")
             End If
 
             ' The ArchiveID passed in is always replaced by the item's own ID.
-            ArchiveID = OLMail_getID(x0357)
+            ArchiveID = OLMail_getID(Item)
 
             LogValue("ArchiveID", ArchiveID.ToString)
-            LogValue("OLMail_getID(x0357)", ArchiveID.ToString)
+            LogValue("OLMail_getID(Item)", ArchiveID.ToString)
 
             If InReg(ArchiveID) Then
-                LogValue("InReg(OLMail_getID(x0357))", "True")
+                LogValue("InReg(OLMail_getID(Item))", "True")
                 mail = New M2F_Mail
-                If mail.Make(x0357, False, True) = False Then
+                If mail.Make(Item, False, True) = False Then
                     LogMessage("Creating m2f-Item failed!")
                     Return False
                 End If
 
                 ' When the item itself carries no ID, the registry is searched by subject and
                 ' receivers. -1 is stored when nothing matches, and existsID then decides.
-                If OLMail_existsID(x0357) = False Then
-                    LogMessage("OLMail_existsID(x0357) = False --> Search Registry")
+                If OLMail_existsID(Item) = False Then
+                    LogMessage("OLMail_existsID(Item) = False --> Search Registry")
                     ArchiveID = FindArchiveIDInRegistry(mail)
                     LogValue("ArchiveID", ArchiveID.ToString)
                     addID(mail, ArchiveID)
                 End If
 
                 If existsID(mail) Then
-                    LogValue("OLMail_existsID(x0357)", "True")
+                    LogValue("OLMail_existsID(Item)", "True")
                     LogValue("getID(x0362)", getID(mail).ToString)
 
                     Dim itemToEnd As Boolean
                     itemToEnd = False
-                    If FCBewaar.Phase4(mail, x0350, itemToEnd) Then
-                        If itemToEnd Then x0358 = True
+                    If FCBewaar.Phase4(mail, WithPropertyUpdates, itemToEnd) Then
+                        If itemToEnd Then RemoveFromOL = True
                     Else
                         ' Even when Phase4 fails, the item is removed from Outlook before False is
                         ' returned.
-                        x0358 = mail.RemoveFromOL
+                        RemoveFromOL = mail.RemoveFromOL
                         mail = Nothing
                         System.Windows.Forms.Application.DoEvents()
                         Return False
                     End If
-                    x0358 = mail.RemoveFromOL
+                    RemoveFromOL = mail.RemoveFromOL
                     mail = Nothing
                 Else
                     LogMessage("--> (OLMail_)existsID = FALSE!")
                     Return False
                 End If
             Else
-                LogValue("InReg(OLMail_getID(x0357))", "False")
+                LogValue("InReg(OLMail_getID(Item))", "False")
                 LogMessage("[Object not found in Registry. Made by other (Exchange) user using same account?]")
                 result = False
             End If
@@ -706,17 +706,17 @@ Module AddInCode
         End Try
     End Function
 
-    ''' <remarks>Reports items left in the temp folder and deletes them when x0367 is set</remarks>
-    Friend Function CheckTempFolder(ByVal x0348 As MAPIFolder, Optional Melding As Boolean = False, Optional x0367 As Boolean = False) As Boolean
+    ''' <remarks>Reports items left in the temp folder and deletes them when DeleteItems is set</remarks>
+    Friend Function CheckTempFolder(ByVal Folder As MAPIFolder, Optional Melding As Boolean = False, Optional DeleteItems As Boolean = False) As Boolean
         'ONCLOSE
         'ONQUITTING
         Try
             ' Returns True when the folder is Nothing or empty. Returns False only when an
             ' exception escapes.
             LogMethod("CheckTempFolder")
-            If x0348 Is Nothing Then Return True
+            If Folder Is Nothing Then Return True
 
-            Dim itemCount As Integer = x0348.Items.Count
+            Dim itemCount As Integer = Folder.Items.Count
             LogValue("Number of items in M2F_Temp folder", itemCount.ToString)
             If itemCount = 0 Then Return True
 
@@ -724,18 +724,18 @@ Module AddInCode
             ' Uses the singular text for one item. Otherwise the count is passed into the plural
             ' text.
             Dim MessageText As String = IIf(itemCount = 1, LanReg.LAN().ResString(38, ILang.ResStringType.RSMsgBoxes), LanReg.LAN().ResString(39, ILang.ResStringType.RSMsgBoxes, itemCount))
-            MessageText = MessageText & vbCrLf & LanReg.LAN().ResString(71, ILang.ResStringType.RSMsgBoxes, sentFolder.Name & "\" & x0348.Name)
+            MessageText = MessageText & vbCrLf & LanReg.LAN().ResString(71, ILang.ResStringType.RSMsgBoxes, sentFolder.Name & "\" & Folder.Name)
             sentFolder = Nothing
             If Melding Then
                 MsgBox(MessageText, MsgBoxStyle.OkOnly, "MailToFile")
                 LogMessage("The user got a message about items in the temp folder!")
             End If
-            If x0367 Then
+            If DeleteItems Then
                 ' Deletes from last to first so the remaining indexes stay valid. A delete that
                 ' fails is skipped.
                 For i As Int32 = itemCount To 1 Step -1
                     Try
-                        x0348.Items(i).delete()
+                        Folder.Items(i).delete()
                     Catch ex As Exception
                     End Try
                 Next
@@ -1111,7 +1111,7 @@ ErrorHandler:
     End Sub
 
     ''' <remarks>Points the sent-message folder back to Sent Items when it is the temp folder</remarks>
-    Public Sub RestoreSentFolder(Optional ByRef EMail As M2F_Mail = Nothing, Optional ByRef x0426 As Object = Nothing)
+    Public Sub RestoreSentFolder(Optional ByRef EMail As M2F_Mail = Nothing, Optional ByRef Item As Object = Nothing)
         ' Changes nothing unless SaveSentMessageFolder has the temp folder's EntryID.
         ' sentFolderPath is only used for logging, and failing to read it is tolerated.
         Dim flow As String = "a"
@@ -1138,14 +1138,14 @@ ErrorHandler:
                     End If
                 End If
             Else
-                If x0426 IsNot Nothing Then
+                If Item IsNot Nothing Then
                     flow += "h"
-                    If MyCompareEntryIDs(x0426.SaveSentMessageFolder.EntryID, AddIn.GetOLMailTempFolder(False).EntryID) Then
+                    If MyCompareEntryIDs(Item.SaveSentMessageFolder.EntryID, AddIn.GetOLMailTempFolder(False).EntryID) Then
                         flow += "i"
                         LogValue("De nieuwe SaveSentMessageFolder (2)", sentFolderPath)
                         Try
                             flow += "1"
-                            x0426.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
+                            Item.SaveSentMessageFolder = GetMAPIDefaultFolder(OlDefaultFolders.olFolderSentMail)
                         Catch ex As Exception
                             flow += "2"
                         End Try
@@ -1165,18 +1165,18 @@ ErrorHandler:
     ''' Saves the Outlook item first unless DontSave is set. A failed save is logged and the wrapper is
     ''' still built. Returns Nothing when Make fails.
     ''' </summary>
-    Friend Function Make_M2F_Mail(ByVal x0428 As Object, Optional DontSave As Boolean = False) As M2F_Mail
+    Friend Function Make_M2F_Mail(ByVal Item As Object, Optional DontSave As Boolean = False) As M2F_Mail
         Try
             If DontSave = False Then
                 Try
-                    x0428.Save()
+                    Item.Save()
                 Catch ex As Exception
                     LogError(ex.Message, "Save object before 'make new m2f_mail'")
                 End Try
             End If
 
             Dim mail As New M2F_Mail
-            If mail.Make(x0428, DontSave, False) = True Then
+            If mail.Make(Item, DontSave, False) = True Then
                 Return mail
             End If
             Return Nothing
@@ -1460,7 +1460,7 @@ ErrorHandler:
                     Dim noMail As M2F_Mail = Nothing
                     ' Items that are not mail only have their sent folder moved away from the temp
                     ' folder.
-                    RestoreSentFolder(EMail:=noMail, x0426:=x0085)
+                    RestoreSentFolder(EMail:=noMail, Item:=x0085)
                 End If
             End If
             If pDirectSend Then pSkipSave = True
@@ -1515,7 +1515,7 @@ ErrorHandler:
             Dim removed As Boolean = False
 
             ' Once FileTempItem has handled the new item, the whole temp folder is swept with repeated
-            ' passes (x0349 True). Then CheckTempFolder deletes every item still in the folder (x0367 True)
+            ' passes (Repeat True). Then CheckTempFolder deletes every item still in the folder (DeleteItems True)
             ' and shows no message.
             If FileTempItem(x0085, True, slowDown, removed) = False Then Exit Sub
             FileTempFolderItems(AddIn.GetOLMailTempFolder(False), True, True, slowDown)
@@ -1545,7 +1545,7 @@ ErrorHandler:
             Dim inspectorHandle As Int32 = -1
 
             inspectorHandle = InteropForms.GetSafeInspectorHandle(NewInspector, False)
-            ' x0472 True lets an empty record be reused instead of appending a new one.
+            ' ReuseEmpty True lets an empty record be reused instead of appending a new one.
             Dim inspectorInfo As InspectorWrapper = FindInspector(inspectorHandle, Nothing, inspectorIndex, True)
             ' An existing InspectorObject in a found record is kept.
             If IsNothing(inspectorInfo.InspectorObject) Then inspectorInfo.InspectorObject = NewInspector
@@ -1566,7 +1566,7 @@ ErrorHandler:
     End Sub
 
     ''' <remarks>Finds the registered inspector with this handle, reuses an empty one or adds a new one</remarks>
-    Public Function FindInspector(ByVal x0470 As Int32, ByVal x0372 As Object, Optional ByRef x0471 As Int32 = -1, Optional ByVal x0472 As Boolean = False) As InspectorWrapper
+    Public Function FindInspector(ByVal hWnd As Int32, ByVal Item As Object, Optional ByRef Index As Int32 = -1, Optional ByVal ReuseEmpty As Boolean = False) As InspectorWrapper
         Dim flow As String = "a" : Dim found As InspectorWrapper = Nothing
 
         Try
@@ -1578,14 +1578,14 @@ ErrorHandler:
                 found = AddIn.GetOLActiveIInspectors(False)(i)
                 If found IsNot Nothing Then
                     flow += "c"
-                    If found.InspectorHandle <> x0470 Then Continue For
+                    If found.InspectorHandle <> hWnd Then Continue For
                     LogMessage("Found matching, current inspector at place # " & CStr(i))
-                    x0471 = i : Return found
+                    Index = i : Return found
                 Else
                     LogMessage("!! x0641[1](" & i.ToString & ") Is Nothing !!")
                 End If
             Next
-            If x0472 Then
+            If ReuseEmpty Then
                 ' The reuse scan starts at index 1. Slot 0 can only be matched by handle and is
                 ' never handed out as an empty slot.
                 For i As Integer = 1 To AddIn.GetOLActiveIInspectors(False).Count - 1
@@ -1595,23 +1595,23 @@ ErrorHandler:
                         flow += "e"
                         If IsNothing(found.CV_Item) And IsNothing(found.InspectorObject) Then
                             LogMessage("Found empty Inspector, will use this")
-                            x0471 = i : Return found
+                            Index = i : Return found
                         End If
                     End If
                     flow += "f"
                 Next
             End If
-            ' With no match and no reusable slot, a new record is appended and x0471 gets its
+            ' With no match and no reusable slot, a new record is appended and Index gets its
             ' index, Count - 1.
             found = New InspectorWrapper
             AddIn.GetOLActiveIInspectors(False).Add(found)
-            x0471 = AddIn.GetOLActiveIInspectors(False).Count - 1
+            Index = AddIn.GetOLActiveIInspectors(False).Count - 1
             Return found
         Catch ex As Exception
             LogError(ex.Message, "")
             Return found
         Finally
-            LogMethod("FindInspector (" & flow & ") with x0471=" & x0471, False)
+            LogMethod("FindInspector (" & flow & ") with Index=" & Index, False)
         End Try
     End Function
 
@@ -2159,17 +2159,17 @@ ErrorHandler:
         End Try
     End Sub
 
-    Friend Sub LogMailSaved(ByRef x0460 As M2F_Mail, ByVal x0517 As String)
+    Friend Sub LogMailSaved(ByRef EMail As M2F_Mail, ByVal Tag As String)
         Try
-            If x0460.IsMsgFile = True Then Exit Sub
-            Select Case x0460.M2F_ObjectType
+            If EMail.IsMsgFile = True Then Exit Sub
+            Select Case EMail.M2F_ObjectType
                 ' Only these three object types are logged. Anything else logs nothing.
-                Case M2F_Mail.ObjectType.OutlookEmail : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLMail.Saved.ToString & " Subject=" & x0460.MySubject)
-                Case M2F_Mail.ObjectType.OutlookReport : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLReport.Saved.ToString & " Subject=" & x0460.MySubject)
-                Case M2F_Mail.ObjectType.OutlookMeeting : If x0460 IsNot Nothing Then LogMessage("== " & x0517 & " MailItem.Saved=" & x0460.OLMeeting.Saved.ToString & " Subject=" & x0460.MySubject)
+                Case M2F_Mail.ObjectType.OutlookEmail : If EMail IsNot Nothing Then LogMessage("== " & Tag & " MailItem.Saved=" & EMail.OLMail.Saved.ToString & " Subject=" & EMail.MySubject)
+                Case M2F_Mail.ObjectType.OutlookReport : If EMail IsNot Nothing Then LogMessage("== " & Tag & " MailItem.Saved=" & EMail.OLReport.Saved.ToString & " Subject=" & EMail.MySubject)
+                Case M2F_Mail.ObjectType.OutlookMeeting : If EMail IsNot Nothing Then LogMessage("== " & Tag & " MailItem.Saved=" & EMail.OLMeeting.Saved.ToString & " Subject=" & EMail.MySubject)
             End Select
         Catch ex As Exception
-            LogError(ex.Message, "LogMailSaved (" & x0517 & ")")
+            LogError(ex.Message, "LogMailSaved (" & Tag & ")")
         End Try
     End Sub
 

@@ -599,7 +599,7 @@ L99:
         Try
             Dim Result As Boolean = False
 
-            LogValue("ObjectInSentItems > x0426.parent.EntryID", OLItem.parent.EntryID)
+            LogValue("ObjectInSentItems > Item.parent.EntryID", OLItem.parent.EntryID)
             flow = "a"
 
             If OLItem.parent Is GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail) Then

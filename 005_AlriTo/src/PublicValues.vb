@@ -245,8 +245,8 @@ Module PublicValues
         Return m_DefaultParserType
     End Function
 
-    Public Sub Logged_Unregister_Object(ByRef x0357 As Object, ObjName As String)
-        Unregister_Object(x0357)
+    Public Sub Logged_Unregister_Object(ByRef Item As Object, ObjName As String)
+        Unregister_Object(Item)
         ' Logs the literal "Nothing" under the object's name, to record that the object was
         ' released.
         LogValue(ObjName, "Nothing")

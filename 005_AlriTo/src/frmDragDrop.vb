@@ -554,7 +554,7 @@ Public Class frmDragDrop
                     Exit For
                 End If
 
-                PublicValues.LogValue("x0426.Subject", oTestVar.Subject)
+                PublicValues.LogValue("Item.Subject", oTestVar.Subject)
                 bFirstItem = False
 
                 If IsEmail(oTestVar) Or IsReport(oTestVar) Or IsMeetingItem(oTestVar) Then
