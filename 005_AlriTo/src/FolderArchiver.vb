@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop
 
-Public Class x0646
+Public Class FolderArchiver
 
     Public Class ArchiveType
         Friend AT_OLFolder As Outlook.MAPIFolder
@@ -56,7 +56,7 @@ Public Class x0646
         Exit Sub
 
 L0:
-        PublicValues.Logger.ErrorR("x0646.InitObjects: " & Err.Description, Err.Number)
+        PublicValues.Logger.ErrorR("FolderArchiver.InitObjects: " & Err.Description, Err.Number)
         Exit Sub
     End Sub
 #End Region
