@@ -1190,7 +1190,7 @@ ErrorHandler:
     ''' Handles a message being sent. The return value is the send's cancel flag: False lets the
     ''' message go, and True holds it back.
     ''' </summary>
-    Friend Function OnItemSend(ByRef x0085 As Object) As Boolean
+    Friend Function OnItemSend(ByRef Item As Object) As Boolean
         ' Static: once set, tosAccepted stays True for the rest of the session.
         Static tosAccepted As Boolean
         Dim inspectorIndex As Integer
@@ -1201,8 +1201,8 @@ ErrorHandler:
         pSkipSave = False
 
         Try
-            If Not x0085.Saved Then
-                If Not pSkipSave Then x0085.Save()
+            If Not Item.Saved Then
+                If Not pSkipSave Then Item.Save()
             End If
         Catch ex As Exception
             LogError(ex.Message, "itemsend item save")
@@ -1218,7 +1218,7 @@ ErrorHandler:
             flow += "0"
             If LanReg.REG.ConfigKey = LanReg.REG.ConfigKeyValue2 Then Return False
             flow += "b"
-            If x0085 Is Nothing Then Return False
+            If Item Is Nothing Then Return False
             flow += "c"
             If pManyToFileRunning Or pItemAddRunning Then Return False
             Dim otherWindow As Boolean = False
@@ -1235,16 +1235,16 @@ ErrorHandler:
                 LogValue("GetForegroundWindow", LogHandle(hWnd))
             Catch ex As Exception
                 ' Without user32 (Mono) the window of the mail being sent stands for the foreground one.
-                noUser32 = True : hWnd = InteropForms.GetSafeInspectorHandle(x0085.GetInspector, False) : subject = x0085.subject
+                noUser32 = True : hWnd = InteropForms.GetSafeInspectorHandle(Item.GetInspector, False) : subject = Item.subject
             End Try
             flow += "f"
             If hWnd <> 0 And Not noUser32 Then
                 flow += "g"
                 Dim foregroundTitle As String = WindowTitle(hWnd)
-                subject = x0085.subject
+                subject = Item.subject
                 Dim foregroundHandle As Int32 = hWnd
                 LogValue("WindowTitle(hWnd)", foregroundTitle)
-                LogValue("x0085.subject", subject)
+                LogValue("Item.subject", subject)
 
                 ' When reading-pane compose is off, or EnableCrash is "true", a foreground title
                 ' equal to the explorer caption is taken as sending from the reading pane. Such a
@@ -1263,7 +1263,7 @@ ErrorHandler:
                 If InStr(1, foregroundTitle, subject) < 1 Then
                     flow += "i"
                     LogValue("hWnd (voor)", LogHandle(hWnd))
-                    hWnd = GetWindowHandle(x0085.GetInspector.Caption, False)
+                    hWnd = GetWindowHandle(Item.GetInspector.Caption, False)
                     LogValue("hWnd (na)", LogHandle(hWnd))
                 End If
                 flow += "j"
@@ -1272,11 +1272,11 @@ ErrorHandler:
             flow += "k"
             LogValue("x0439", otherWindow.ToString)
             If AutoArchive.AATimerOff = False Then Return False
-            If True = IsMeetingItem(x0085) Then
+            If True = IsMeetingItem(Item) Then
                 flow += "l" : Return False
             End If
             flow += "m"
-            inspectorInfo = FindInspector(hWnd, x0085, inspectorIndex)
+            inspectorInfo = FindInspector(hWnd, Item, inspectorIndex)
             LogValue("x0435", inspectorIndex.ToString)
 
             flow += "n"
@@ -1325,7 +1325,7 @@ ErrorHandler:
                     ' If the temp folder is still not registered, the user chooses. Cancel stops
                     ' the send. OK sends the message without filing.
                     cancel = MsgBox(LanReg.LAN().ResString(36, ILang.ResStringType.RSCommon), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "MailToFile") = MsgBoxResult.Cancel
-                ElseIf IsEmail(x0085) Then
+                ElseIf IsEmail(Item) Then
                     flow += "w"
                     If M2FMain.EindDatumBereikt = False Then
                         flow += "x"
@@ -1460,7 +1460,7 @@ ErrorHandler:
                     Dim noMail As M2F_Mail = Nothing
                     ' Items that are not mail only have their sent folder moved away from the temp
                     ' folder.
-                    RestoreSentFolder(EMail:=noMail, Item:=x0085)
+                    RestoreSentFolder(EMail:=noMail, Item:=Item)
                 End If
             End If
             If pDirectSend Then pSkipSave = True
@@ -1495,16 +1495,16 @@ ErrorHandler:
     End Function
 
     ''' <remarks>ONMESSAGE</remarks>
-    Friend Sub OnArchiveItemAdd(ByVal x0085 As Object)
+    Friend Sub OnArchiveItemAdd(ByVal Item As Object)
         ' Does nothing without an explorer or an item, or while pManyToFileRunning or pItemAddRunning is set.
         Try
             LogMethod("OnArchiveItemAdd")
             If AddIn.GetOLExplorers(False) Is Nothing Then Exit Sub
             If AddIn.GetOLExplorers(False).Count = 0 Then Exit Sub
-            If x0085 Is Nothing Then Exit Sub
+            If Item Is Nothing Then Exit Sub
             If pManyToFileRunning Or pItemAddRunning Then Exit Sub
 
-            LogValue("x0085 Is Nothing", x0085 Is Nothing)
+            LogValue("Item Is Nothing", Item Is Nothing)
             LogValue("Me.x0388.Items.Count", AddIn.GetOLMailTempFolder(False).Items.Count)
 
             ' Any SlowdownTime other than the "-1" default turns the slowdown on. FileTempItem then waits
@@ -1517,7 +1517,7 @@ ErrorHandler:
             ' Once FileTempItem has handled the new item, the whole temp folder is swept with repeated
             ' passes (Repeat True). Then CheckTempFolder deletes every item still in the folder (DeleteItems True)
             ' and shows no message.
-            If FileTempItem(x0085, True, slowDown, removed) = False Then Exit Sub
+            If FileTempItem(Item, True, slowDown, removed) = False Then Exit Sub
             FileTempFolderItems(AddIn.GetOLMailTempFolder(False), True, True, slowDown)
             CheckTempFolder(AddIn.GetOLMailTempFolder(False), , True)
         Catch ex As Exception
@@ -1644,19 +1644,19 @@ ErrorHandler:
     End Function
 
     ''' <remarks>Gets the open Inspector object matching the m2f_mail</remarks>
-    Friend Function FindMailInspector(ByVal x0085 As M2F_Mail) As Outlook.Inspector
+    Friend Function FindMailInspector(ByVal Item As M2F_Mail) As Outlook.Inspector
         Try
             ' The first search needs the same object reference and the same SavedArchiveID, and
             ' sets x0752. The fallback needs a SavedArchiveID of 0 or more and leaves x0752
             ' unchanged.
             For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
                 If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
-                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item IsNot x0085 Then Continue For
-                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID <> x0085.SavedArchiveID Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item IsNot Item Then Continue For
+                If AddIn.GetOLActiveIInspectors(False)(i).CV_Item.SavedArchiveID <> Item.SavedArchiveID Then Continue For
                 x0752 = True
                 Return AddIn.GetOLActiveIInspectors(False)(i).InspectorObject
             Next
-            Dim archiveID As Int32 = x0085.SavedArchiveID
+            Dim archiveID As Int32 = Item.SavedArchiveID
             If archiveID < 0 Then Return Nothing
             For i As Integer = 0 To AddIn.GetOLActiveIInspectors(False).Count - 1
                 If AddIn.GetOLActiveIInspectors(False)(i) Is Nothing Then Continue For
@@ -1882,7 +1882,7 @@ ErrorHandler:
                     If Not pIxtetro Then LogMailSaved(mail, "MC")
 
                 Catch ex As Exception
-                    LogError(ex.Message, "x0085.Make(x0494.Item(1))")
+                    LogError(ex.Message, "Item.Make(x0494.Item(1))")
                 End Try
                 flow += "n"
                 SaveProcedures.ProcessRecoveryList()

@@ -813,7 +813,7 @@ Module FCBewaar
             Dim Sender As String = EMail.MySenderAddress(False, False)
             x &= "b"
 
-            LogValue("x0085.SenderName", Sender)
+            LogValue("Item.SenderName", Sender)
             ' Fallback order: MySenderAddress, display name, sender address, on-behalf name, then
             ' the current user's address. Any exception returns "".
             If Sender Like "" Then

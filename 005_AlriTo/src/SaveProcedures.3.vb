@@ -205,7 +205,7 @@ Partial Module SaveProcedures
             Catch ex As Exception
                 Temp = "<Nothing>"
             End Try
-            LogValue("x0085.SaveSentMessageFolder", Temp)
+            LogValue("Item.SaveSentMessageFolder", Temp)
             Try
                 Temp = EMail.R_FolderPath
             Catch ex As Exception

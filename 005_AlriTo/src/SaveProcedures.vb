@@ -25,7 +25,7 @@ Partial Module SaveProcedures
             If Mail Is Nothing Then
                 Return False
             End If
-            LogValue("x0085.ItemSending", Mail.ItemSending.ToString)
+            LogValue("Item.ItemSending", Mail.ItemSending.ToString)
             AddInCode.LogMailSaved(Mail, "1")
 
             LogRecipients(Mail, " 1")
@@ -58,8 +58,8 @@ Partial Module SaveProcedures
                     Mail.SaveSentMessageFolder = PublicValues.AddIn.GetOLMailTempFolder()
                 End If
                 MerkerHash = MerkerHash & "5"
-                LogValue("x0085.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)
-                LogValue("x0085.SaveSentMessageFolder", Mail.SaveSentMessageFolder.FolderPath)
+                LogValue("Item.ItemDefaultSaveSentMessageFolder", Mail.ItemDefaultSaveSentMessageFolder.FolderPath)
+                LogValue("Item.SaveSentMessageFolder", Mail.SaveSentMessageFolder.FolderPath)
 
                 'Find the store belonging to the sender
                 Dim MerkerHash2 As String = "a"
@@ -87,7 +87,7 @@ Partial Module SaveProcedures
                 Catch ex As Exception
                     LogError(ex.Message, "Trying to find store belonging to sender (" & MerkerHash2 & ")")
                 End Try
-                LogHashCode(Mail.StoreIDOriginal, "x0085.StoreIDOriginal", False)
+                LogHashCode(Mail.StoreIDOriginal, "Item.StoreIDOriginal", False)
                 ' This is set after the sender lookup, so it takes the corrected store ID.
                 Mail.StoreIDViaFolder = Mail.StoreIDOriginal
 

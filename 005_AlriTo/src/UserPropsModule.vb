@@ -65,7 +65,7 @@ Module UserPropsModule
             End If
 
             If m2fMail Is Nothing Then
-                Call LogMessage("!!> x0085 Is Nothing! Unable to add ID.", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("!!> Item Is Nothing! Unable to add ID.", CLogger.LogCommandType.StandardLog_Command)
                 Return ResultID
             End If
 
@@ -77,7 +77,7 @@ Module UserPropsModule
 
             m2fMail.UserProperties.Add(UserProp_ArchNr, Outlook.OlUserPropertyType.olNumber, _
                                         Type.Missing, Type.Missing)
-            Call LogMessage("BEFORE: x0085.UserProperties.Item(" _
+            Call LogMessage("BEFORE: Item.UserProperties.Item(" _
                         & UserProp_ArchNr() & ").Value = " & ResultID.ToString, CLogger.LogCommandType.StandardLog_Command)
             m2fMail.UserProperties.Item(UserProp_ArchNr).Value = ResultID
             Call LogMessage("ID " & ResultID & " added to Mail/Meeting/Report", CLogger.LogCommandType.StandardLog_Command)
@@ -166,12 +166,12 @@ Module UserPropsModule
     Public Function existsID(ByRef m2fMail As M2F_Mail) As Boolean
         Try
             If m2fMail Is Nothing Then
-                Call LogMessage("Function existsID: x0085 Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: Item Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
 
             If m2fMail.UserProperties Is Nothing Then
-                Call LogMessage("Function existsID: x0085.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
+                Call LogMessage("Function existsID: Item.UserProperties Is Nothing!", CLogger.LogCommandType.StandardLog_Command)
                 Return False
             End If
 
