@@ -636,7 +636,7 @@ Module Library
             ' callers must test for that marker.
             If MaxLen = 0 Then Return CustProps.Item(PropName).Value.ToString
             ' A value shorter than MaxLen is returned whole.
-            Return CustProps.Item(PropName).Value.ToString.Substring(0, MinVal(MaxLen, CustProps.Item(PropName).Value.ToString.Length)).Replace(vbLf, "").Replace(vbCr, "").Trim
+            Return Left(CustProps.Item(PropName).Value.ToString, MaxLen).Replace(vbLf, "").Replace(vbCr, "").Trim
         Catch ex As Exception
             Return "<|" & ex.Message & "|>"
         Finally
