@@ -3232,10 +3232,10 @@ Public Class IReg
             Return ClassVarBewaarReFw
         End Get
         Set(ByVal NewValue As Integer)
-            Select Case Conversions.LongToBool(NewValue).ToString
+            Select Case NewValue.ToString
                 Case BewaarReFwValue1, BewaarReFwValue2
                     NewValue = Conversions.BoolToLong(CBool(UpdateSetting(Me.BewaarReFwIDString, _
-                        BewaarReFwValueDefault, Conversions.LongToBool(NewValue).ToString)))
+                        BewaarReFwValueDefault, NewValue.ToString)))
 
                     ClassVarBewaarReFw = NewValue
                     ValueIsKnownBewaarReFw = True
@@ -3279,10 +3279,10 @@ Public Class IReg
             Return ClassVarBewaarParentInOutlook
         End Get
         Set(ByVal NewValue As Integer)
-            Select Case Conversions.LongToBool(NewValue).ToString
+            Select Case NewValue.ToString
                 Case BewaarParentInOutlookValue1, BewaarParentInOutlookValue2
                     NewValue = Conversions.BoolToLong(CBool(UpdateSetting(Me.BewaarParentInOutlookIDString, _
-                             BewaarParentInOutlookValueDefault, Conversions.LongToBool(NewValue).ToString)))
+                             BewaarParentInOutlookValueDefault, NewValue.ToString)))
 
                     ClassVarBewaarParentInOutlook = NewValue
                     ValueIsKnownBewaarParentInOutlook = True
