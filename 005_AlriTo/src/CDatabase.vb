@@ -95,10 +95,10 @@ Friend Class CDatabase
                 rs.Update()
                 deb &= "i"
                 rs.Close()
+                UpdERecord = True
             End If
             deb &= "j"
             rs = Nothing
-            UpdERecord = True
         Catch ex As Exception
             strError = ex.Message
             LogError(strError, "")
