@@ -112,6 +112,7 @@ Friend Class CDatabase
         Try
             If Not DBObj Is Nothing Then
                 DBObj.Close()
+                DBObj = Nothing
             End If
         Catch ex As Exception
             LogError(ex.Message, "CloseDB")
