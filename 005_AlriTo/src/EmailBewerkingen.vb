@@ -214,7 +214,7 @@ Module EmailBewerkingen
                             Adressen &= AD
                         End If
                         XXX &= "g"
-                        Adressen &= Geadresseerde(Selected, Weergave, True, AllesBehalveBCC)
+                        Adressen &= Geadresseerde(Make_M2F_Mail(Selected, True), Weergave, True, AllesBehalveBCC)
                     End If
                 Next
             End If
