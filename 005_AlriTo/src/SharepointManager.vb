@@ -192,7 +192,7 @@ Module SharepointManager
             Dim pos As Integer = Link.IndexOf("/sites/")
 
             If pos > 0 Then
-                Dim NewPos As Integer = Link.Substring(0, pos + "/sites/".Length + 1).IndexOf("/")
+                Dim NewPos As Integer = Link.IndexOf("/", pos + "/sites/".Length)
                 If NewPos > 0 Then
                     Return "https://" & Link.Substring(0, NewPos)
                 Else

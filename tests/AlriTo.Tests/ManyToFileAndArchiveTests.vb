@@ -505,5 +505,6 @@ Public Class ManyToFileAndArchiveTests
         SharepointManager.DisassembleSPLink("https://sp.example/Docs/Mail", site, list, folders)
         Assert.Equal("https://sp.example|Docs|Mail", String.Join("|", site, list, folders))
         Assert.Equal("", SharepointManager.DisassembleSPLink("C:\Mail\Docs", site, list, folders))
+        Assert.Equal("https://sp.example/sites/team", SharepointManager.GetSiteURL("https://sp.example/sites/team/Docs/Mail"))
     End Sub
 End Class
