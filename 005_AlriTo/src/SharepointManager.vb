@@ -39,13 +39,12 @@ Module SharepointManager
 
             Dim Realm = TokenHelper.GetRealmFromTargetUrl(New Uri(m_SiteURL))
             Dim AccessToken = TokenHelper.GetAppOnlyAccessToken(TokenHelper.SharePointPrincipal, New Uri(m_SiteURL).Authority, Realm).AccessToken
-            Using ClientContext = TokenHelper.GetClientContextWithAccessToken(m_SiteURL, AccessToken)
-                ' Loading the title forces a round trip, so a wrong URL or a rejected token fails
-                ' here rather than at first use.
-                ClientContext.Load(ClientContext.Web, Function(w As Microsoft.SharePoint.Client.Web) w.Title)
-                ClientContext.ExecuteQuery()
-                m_ClContext = ClientContext
-            End Using
+            Dim ClientContext = TokenHelper.GetClientContextWithAccessToken(m_SiteURL, AccessToken)
+            ' Loading the title forces a round trip, so a wrong URL or a rejected token fails
+            ' here rather than at first use.
+            ClientContext.Load(ClientContext.Web, Function(w As Microsoft.SharePoint.Client.Web) w.Title)
+            ClientContext.ExecuteQuery()
+            m_ClContext = ClientContext
             Return m_ClContext
 
         Catch ex As Exception

@@ -19,6 +19,7 @@ Namespace Microsoft.SharePoint.Client
         Private ReadOnly m_Web As Web
         Private ReadOnly m_Loaded As New List(Of Object)
         Friend ReadOnly PendingFiles As New List(Of File)
+        Private m_Disposed As Boolean
 
         Public Sub New(ByVal WebFullUrl As String)
             Url = WebFullUrl
@@ -46,6 +47,7 @@ Namespace Microsoft.SharePoint.Client
         Public Sub ExecuteQuery()
             Dim Asked As List(Of Object) = m_Loaded.ToList()
             m_Loaded.Clear()
+            If m_Disposed Then Throw New ObjectDisposedException("ClientContext")
             If Not Directory.Exists(m_Web.LocalPath) Then Throw New Net.WebException("The remote name could not be resolved: site " & Url)
             For Each Item As Object In Asked
                 If TypeOf Item Is Folder AndAlso Not Directory.Exists(CType(Item, Folder).LocalPath) Then Throw New ServerException("File Not Found.")
@@ -58,6 +60,7 @@ Namespace Microsoft.SharePoint.Client
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            m_Disposed = True
         End Sub
     End Class
 
