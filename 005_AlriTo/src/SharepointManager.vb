@@ -49,6 +49,7 @@ Module SharepointManager
 
         Catch ex As Exception
             PublicValues.LogError(ex.Message, "GetClientContext")
+            m_ClContext = Nothing
             ' Only this message text gets a dialog. Every other failure is only logged.
             If ex.Message.Contains("TLS-1.2") Then
                 MsgBox(LanReg.GetLanguageString(RES.SHAREPOINT_NOT_SUPPORTS_TLS1_0), MsgBoxStyle.Exclamation, PublicValues.M2F_MSG_TITLE)

@@ -311,6 +311,25 @@ Public Class ManyToFileAndArchiveTests
     End Sub
 
     <Fact>
+    Public Sub ManyToFileToASiteThatFailedOnceUploadsThereOnceTheSiteIsUp()
+        Dim dir As String = TempDir()
+        Eml(dir, "Offer", "Tue, 3 Mar 2026")
+        Dim sites As String = Path.Combine(dir, "sites")
+        Directory.CreateDirectory(Path.Combine(sites, "sp.example", "sites", "team", "Docs"))
+        Dim before As String = Environment.GetEnvironmentVariable("SHAREPOINT_SITES")
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", sites)
+        Dim s As Session = NewSession(dir, "M2FSP=True")
+        s.MakeFolders("Clients:Offer")
+        s.ManyToFile("Clients", "https://sp.example/sites/team/Docs/Mail", False, "", "")
+        s.ManyToFile("Clients", "https://sp.example/sites/sales/Docs/Mail", False, "", "")
+        Directory.CreateDirectory(Path.Combine(sites, "sp.example", "sites", "sales", "Docs"))
+        s.ManyToFile("Clients", "https://sp.example/sites/sales/Docs/Mail", False, "", "")
+        s.Shutdown()
+        Environment.SetEnvironmentVariable("SHAREPOINT_SITES", before)
+        Assert.Equal("sp.example/sites/sales/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg|sp.example/sites/team/Docs/Mail/Offer [«anna@example.com][2026-03-03 10.20.00].msg", Files(sites))
+    End Sub
+
+    <Fact>
     Public Sub ManyToFileToAMissingLibraryFailsToUpload()
         Dim dir As String = TempDir()
         Eml(dir, "Offer", "Tue, 3 Mar 2026")
