@@ -138,6 +138,7 @@ Module SharepointManager
 
 
     Friend Function UploadFileToSP(ByRef ctx As ClientContext, FileToUpload As String, SPDocListName As String, SPListFolderName As String) As Boolean
+        Dim NewFile As New Microsoft.SharePoint.Client.FileCreationInformation
         Try
             If Not IO.File.Exists(FileToUpload) Then
                 PublicValues.LogError("File does not exist: " & FileToUpload, "UploadFileToSP")
@@ -152,7 +153,6 @@ Module SharepointManager
                 Return False
             End If
 
-            Dim NewFile As New Microsoft.SharePoint.Client.FileCreationInformation
             NewFile.ContentStream = New IO.FileStream(FileToUpload, IO.FileMode.Open, IO.FileAccess.Read)
             ' A file with the same name in the target folder is replaced.
             NewFile.Overwrite = True
@@ -178,6 +178,8 @@ Module SharepointManager
         Catch ex As Exception
             PublicValues.LogError(ex.Message, "UploadFileToSP")
             Return False
+        Finally
+            If NewFile.ContentStream IsNot Nothing Then NewFile.ContentStream.Close()
         End Try
     End Function
 
