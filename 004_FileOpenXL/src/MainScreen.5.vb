@@ -165,8 +165,9 @@ Partial Public Class MainScreen
                             mS2new = New IO.FileInfo(mS2newFullName)
                             ' In .NET Framework, MoveTo fails when the destination exists. A
                             ' same-named file in the target is therefore made writable and deleted
-                            ' first, so a move overwrites just as CopyTo(..., True) does.
-                            If mS2new.Exists Then
+                            ' first, so a move overwrites just as CopyTo(..., True) does. A found
+                            ' row's file can already be in the target: it is the source and stays.
+                            If mS2new.Exists And mS2new.FullName.ToLower <> mS2.FullName.ToLower Then
                                 mS2new.IsReadOnly = False
                                 mS2new.Delete()
                             End If

@@ -306,6 +306,24 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub MovingFoundMailsKeepsAMailThatIsInTheChosenFolderAlready()
+        Directory.CreateDirectory(Folder.Replace("\", "/") & "/Sub")
+        WriteMsg(Folder & "\Sub", "Deep.msg", New Mail With {.Subject = "Deep budget", .From = "eve@example.org", .To = "anna@example.org", .MailID = "2024-06-01 10.00.00 D1"})
+        Search(Sub(f)
+                   f.txtFind.Text = "budget"
+                   f.chkSubdirs.Checked = True
+               End Sub)
+        SelectRow("Report 1")
+        Screen.dgvMsgData.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("mi_Title").Value) = "Deep budget").Selected = True
+        Dim Bytes() As Byte = File.ReadAllBytes(Folder.Replace("\", "/") & "/Report 1 [R1].msg")
+        Using D As New Dialogs(Screen, Dialogs.PickFolder(Folder))
+            Handler("tsmiMove_Click")
+        End Using
+        Assert.Equal(Bytes, File.ReadAllBytes(Folder.Replace("\", "/") & "/Report 1 [R1].msg"))
+        Assert.True(File.Exists(Folder.Replace("\", "/") & "/Deep.msg"))
+    End Sub
+
+    <Fact>
     Public Sub RenameWritesTheNewSubjectIntoTheMailAndARecordForTheIndex()
         Library.pSaveAsXml = True
         Try
