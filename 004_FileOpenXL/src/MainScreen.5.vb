@@ -159,7 +159,10 @@ Partial Public Class MainScreen
                     End Try
                     Try
                         If CopyMsg Then
-                            mS2new = mS2.CopyTo(GetDir(MsgFolder2, True) & mS2.Name, True)
+                            ' A found row's file can already be in the target; copied onto itself
+                            ' it would be emptied, so it stays as it is.
+                            mS2new = New IO.FileInfo(GetDir(MsgFolder2, True) & mS2.Name)
+                            If mS2new.FullName.ToLower <> mS2.FullName.ToLower Then mS2new = mS2.CopyTo(mS2new.FullName, True)
                         Else
                             Dim mS2newFullName As String = GetDir(MsgFolder2, True) & mS2.Name
                             mS2new = New IO.FileInfo(mS2newFullName)
