@@ -2951,7 +2951,7 @@ ByVal XmlFile As String) As DataSet
                     ' deleted, the selection is cleared and cboSaveIn is restored, because
                     ' clearing the selection triggers FillPath.
                     If .DeletedShortcuts.Count > 0 Then
-                        Dim SelectedItem As String = cboFavsFolder.SelectedItem.ToString
+                        Dim SelectedItem As String = CStr(cboFavsFolder.SelectedItem)
                         Dim DeleteItems As List(Of String) = .DeletedShortcuts
                         Dim OldSaveIn As String = cboSaveIn.Text
                         Dim ActiveSelection As String = SelectedItem

@@ -74,8 +74,9 @@ Public Class FavouritesAndReadPromptTests
         ''' Options' OK on the first save-screen entry (the full filing dialog, kept for the demo period), then the filing dialog
         ''' on the mail: its shortcut button adds a shortcut to the target by name in frmShortcuts, the
         ''' favourites list it and picking it fills the folder, then it is deleted again. Returns what was seen.
+        ''' A shortcut folder given as Made is away while the filing dialog opens and back before the shortcut button; the favourite is not picked.
         ''' </summary>
-        Public Function Shortcut(ByVal Subject As String, ByVal Target As String, ByVal Name As String) As String
+        Public Function Shortcut(ByVal Subject As String, ByVal Target As String, ByVal Name As String, Optional ByVal Made As String = Nothing) As String
             Dim seen As New List(Of String)
             Dim lnk As String = M2FLib.GoodPath(M2FMetaCollect.GetShortcutFolder(), True, "/") & Name & ".lnk"
             Dim dialog As clsInteractor = Nothing
@@ -86,10 +87,12 @@ Public Class FavouritesAndReadPromptTests
                                      Click(f, "btnOK")
                                  End Sub)
             Press("M2F_Options")
+            If Made IsNot Nothing Then Directory.Delete(Made)
             [Step]("clsInteractor", Sub(f)
                                         dialog = CType(f, clsInteractor)
                                         seen.Add("button " & dialog.btnShortcut.Visible)
                                         dialog.cboSaveIn.Text = Target
+                                        If Made IsNot Nothing Then Directory.CreateDirectory(Made)
                                         Click(f, "btnShortcut")
                                     End Sub)
             [Step]("frmShortcuts", Sub(f)
@@ -100,8 +103,10 @@ Public Class FavouritesAndReadPromptTests
                                    End Sub)
             [Step]("clsInteractor", Sub(f)
                                         seen.Add("favourite " & dialog.cboFavsFolder.Items.Contains(Name))
-                                        dialog.cboFavsFolder.SelectedItem = Name
-                                        seen.Add("picked " & dialog.rdbFavorites.Text)
+                                        If Made Is Nothing Then
+                                            dialog.cboFavsFolder.SelectedItem = Name
+                                            seen.Add("picked " & dialog.rdbFavorites.Text)
+                                        End If
                                         Click(dialog, "btnShortcut")
                                     End Sub)
             [Step]("frmShortcuts", Sub(f)
@@ -178,6 +183,17 @@ Public Class FavouritesAndReadPromptTests
         Dim seen As String = s.Shortcut("Offer", target, "J15 fav")
         s.Shutdown()
         Assert.Equal("button True, added True, favourite True, picked  " & target & ", deleted True, favourite False", seen)
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutDeletedWhileNoFavouriteIsPickedLeavesTheFavourites()
+        Dim dir As String = TempDir()
+        Dim folder As String = Path.Combine(dir, "Shortcuts")
+        Directory.CreateDirectory(folder)
+        Dim s As Session = NewSession(dir, "ShortcutFolder=" & folder)
+        Dim seen As String = s.Shortcut("Offer", Path.Combine(dir, "Filed"), "J15 fav", folder)
+        s.Shutdown()
+        Assert.Equal("button True, added True, favourite True, deleted True, favourite False", seen)
     End Sub
 
     <Fact>
