@@ -182,8 +182,8 @@ Public Class clsArchiveRule
         Return False
       End If
       ' The tooltip offers "00:00" as the way to skip a time, yet that value keeps Save disabled.
-      ' The check runs for every day choice, "Always" included.
-      If dtpTime.Text = "00:00" Then
+      ' "Always" keeps no time, so the check skips it.
+      If dtpTime.Text = "00:00" AndAlso cboScheduleDays.Text <> "Always" Then
         dtpTime.Focus()
         Return False
       End If

@@ -166,8 +166,8 @@ Public Class ManyToFileAndArchiveTests
         End Function
 
         ''' <summary>Auto-archive's timer, started from the rules window (after a rule added in the rule dialog, when
-        ''' a folder is given: picked in the picker, the rule document browsed to, always): its ticks run for a while, then it stops.</summary>
-        Public Function ArchiveTimer(Optional ByVal Folder As String = Nothing, Optional ByVal Doc As String = Nothing) As String
+        ''' a folder is given: picked in the picker, the rule document browsed to, always, at midnight if asked): its ticks run for a while, then it stops.</summary>
+        Public Function ArchiveTimer(Optional ByVal Folder As String = Nothing, Optional ByVal Doc As String = Nothing, Optional ByVal Midnight As Boolean = False) As String
             ' A message box (a fault) is closed, so the run goes on to its result.
             Dim boxes As New Timer() With {.Interval = 300}
             AddHandler boxes.Tick, Sub() Application.OpenForms.OfType(Of Form)().Where(Function(o) o.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(o) o.Close())
@@ -187,6 +187,7 @@ Public Class ManyToFileAndArchiveTests
                                                                                                 d.AcceptButton.PerformClick()
                                                                                             End Sub, "")
                                                                             r.btnSelectRuleDoc.PerformClick()
+                                                                            If Midnight Then r.dtpTime.Value = Today
                                                                             r.cboScheduleDays.Text = "Always"
                                                                             r.btnSave.PerformClick()
                                                                             If r.Visible Then r.btnCancel.PerformClick()
@@ -435,6 +436,19 @@ Public Class ManyToFileAndArchiveTests
         Assert.Equal(root & "\Inbox\Clients*False*" & dir.Replace("/", "\") & "*rules.docx*Always@", rules)
         Assert.Equal("10", flags)
         Assert.Equal("Offer [«anna@example.com][2026-03-03 10.20.00].msg|Order [«anna@example.com][2026-03-04 10.20.00].msg", Files(all))
+    End Sub
+
+    <Fact>
+    Public Sub AutoArchiveRuleForAlwaysIsSavedAtMidnightTime()
+        Dim dir As String = TempDir()
+        RuleDocument(Path.Combine(dir, "rules.docx"), {"1", "All", "", "", "", "", dir, "no"})
+        Dim s As Session = NewSession(dir, "AA_Executed=", "AA_Rules=")
+        s.MakeFolders("Clients:")
+        s.ArchiveTimer("Clients", Path.Combine(dir, "rules.docx"), True)
+        Dim rules As String = s.Setting("AA_Rules")
+        Dim root As String = s.StoreRoot()
+        s.Shutdown()
+        Assert.Equal(root & "\Inbox\Clients*False*" & dir.Replace("/", "\") & "*rules.docx*Always@", rules)
     End Sub
 
     <Fact>
