@@ -226,6 +226,7 @@ Public Class clsArchiveRule
       End If
     Catch ex As Exception
       Call PublicValues.LogError(ex.Message, "btnSave_Click")
+      Exit Sub
     End Try
     m_Save = True
     Me.Close()
