@@ -448,14 +448,14 @@ Partial Module SaveProcedures
                     Case M2F_Mail.ObjectType.OutlookReport
                         newSubject = .OLReport.Subject
                         If newSubject <> .MySubject(False) Then
-                            .OLReport.Subject = newSubject
-                            LogMessage("Report Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            .OLReport.Subject = .MySubject(False)
+                            LogMessage("Report Subject Changed into '" & .OLReport.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     Case M2F_Mail.ObjectType.OutlookMeeting
                         newSubject = .OLMeeting.Subject
                         If newSubject <> .MySubject(False) Then
-                            .OLMeeting.Subject = newSubject
-                            LogMessage("Meeting Subject Changed into '" & newSubject & "'", CLogger.LogCommandType.StandardLog_Command)
+                            .OLMeeting.Subject = .MySubject(False)
+                            LogMessage("Meeting Subject Changed into '" & .OLMeeting.Subject & "'", CLogger.LogCommandType.StandardLog_Command)
                         End If
                     ' For mail items the Outlook subject is replaced by MySubject(False) whenever
                     ' the two differ.

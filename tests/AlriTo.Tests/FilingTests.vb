@@ -126,6 +126,14 @@ Public Class FilingTests
             Next
         End Sub
 
+        ''' <summary>The Inbox's item with this subject made a delivery report (a copy of that kind; the item itself deleted for good); the folder's items.</summary>
+        Public Function Report(ByVal Subject As String, ByVal Folder As OL.OlDefaultFolders) As String
+            For Each item As Object In OutlookHost.Program.App.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items
+                If CStr(item.Subject) = Subject Then item.MessageClass = "REPORT.IPM.Note.DR" : item.Copy() : item.Delete() : item.Delete() : Exit For
+            Next
+            Return String.Join("|", OutlookHost.Program.App.Session.GetDefaultFolder(Folder).Items.Cast(Of Object)().Select(Function(i) i.MessageClass & ":" & i.Subject))
+        End Function
+
         Public Function FolderCount(ByVal Folder As OL.OlDefaultFolders) As Integer
             Return OutlookHost.Program.App.Session.GetDefaultFolder(Folder).Items.Count
         End Function
@@ -267,6 +275,24 @@ Public Class FilingTests
         Assert.Equal("S", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Offer"}, target, False, Nothing))
         session.Shutdown()
         Assert.Contains("prices [«anna@example.com][2026-03-04 10.20.00].txt", FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub AFiledReportGetsTheFolderInItsSubjectLikeAMail()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Delivered", New Date(2026, 3, 4, 10, 20, 0))
+        ' Both addresses are of the company's domain, so the folder is added to the subject, after a plain space as for a mail.
+        Dim session As HostSession = NewSession(mails, "AddInternalDirToSubject=True", "CompanyDomainNames=@example.com")
+        session.Report("Delivered", OL.OlDefaultFolders.olFolderInbox)
+        Assert.Equal("D", session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Delivered"}, target, False, False))
+        Dim items As String = session.Report("", OL.OlDefaultFolders.olFolderDeletedItems)
+        session.Shutdown()
+        Assert.Equal("REPORT.IPM.Note.DR:Delivered >]" & target & "\", items)
         Directory.Delete(dir, True)
     End Sub
 
