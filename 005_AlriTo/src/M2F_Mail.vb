@@ -291,19 +291,19 @@ Public Class M2F_Mail
                 Return False
             End If
 
-            Dim CreateNew As Boolean = False
+            Dim Retry As Boolean = False
             Try
-                ' Opening is tried first. Only if that throws is the call repeated with its
-                ' CreateNew argument set to True, as the log line states.
+                ' Opening is tried first. Only if that throws is the open tried once more; the
+                ' CreateNew argument stays False, as True would replace the file with an empty message.
                 m_RDOItem = RDO_S.GetMessageFromMsgFile(FullName)
             Catch ex As Exception
-                CreateNew = True
+                Retry = True
             End Try
 
-            If CreateNew Then
+            If Retry Then
                 Try
-                    LogMessage("Make with CreateNew argument set to True", CLogger.LogCommandType.StandardLog_Command)
-                    m_RDOItem = RDO_S.GetMessageFromMsgFile(FullName, True)
+                    LogMessage("Make opens the file a second time", CLogger.LogCommandType.StandardLog_Command)
+                    m_RDOItem = RDO_S.GetMessageFromMsgFile(FullName)
                 Catch ex As Exception
                     m_ErrorMsg = ex.Message
                     LogError(ex.Message, "Make (FullName) [2nd time]")
