@@ -411,7 +411,7 @@ ErrHandler:
     ''' </summary>
     Private Function Update1(ByVal EMailProps As PropertiesToUpdate, ByVal FullName As String) As Boolean
         Dim DocProps, CustProps As Object
-        DocProps = Nothing : CustProps = Nothing : Dim Body As String = "" : Dim NewFullName As String = ""
+        DocProps = Nothing : CustProps = Nothing : Dim Body As String = "" : Dim NewFullName As String = "" : Dim TempFile As String = ""
         Dim metRoutine As String = "a"
         Try
             PublicValues.LogMethod("Update1", True)
@@ -454,7 +454,6 @@ ErrHandler:
                         DocProps = PropReader.SummaryProperties
                         If Not UpdateSummaryProps(DocProps, EMailProps) Then
 
-                            Dim TempFile As String
                             TempFile = Copy1(FullName, NewFullName)
                             If Not TempFile Like "" Then
                                 PropReaderSetNothing()
@@ -467,8 +466,6 @@ ErrHandler:
                                         Update1 = False
                                     Else '6.02.06 
                                         PublicValues.LogMessage("Gelukt! Nu kopieren", CLogger.LogCommandType.StandardLog_Command)
-                                        System.IO.File.Copy(TempFile, FullName, True)
-                                        PublicValues.LogMessage("Gekopieerd naar: " & FullName, CLogger.LogCommandType.StandardLog_Command)
                                     End If
                                 Else
                                     PublicValues.LogError("PropReader Is Nothing", "")
@@ -522,6 +519,12 @@ ErrHandler:
                 metRoutine &= "h"
                 If Not CustomPropertyHasValue(CustProps, "MailID", EMailProps.CP_MailID) Then
                     PublicValues.LogError(FullName & " has not had its properties updated.", 0)
+                End If
+                ' The temporary copy goes over FullName only once all properties are saved in it.
+                If Update1 And TempFile <> "" Then
+                    PropReaderClose(True)
+                    System.IO.File.Copy(TempFile, FullName, True)
+                    PublicValues.LogMessage("Gekopieerd naar: " & FullName, CLogger.LogCommandType.StandardLog_Command)
                 End If
             Else
                 PublicValues.LogError("Document properties not initialized", 0)
