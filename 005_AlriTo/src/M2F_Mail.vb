@@ -639,11 +639,9 @@ Public Class M2F_Mail
             Dim NewSaved As Boolean = True
             Try
                 Flow &= "c"
-                m_RDOItem.CopyTo(PublicValues.pM2FDefaultStoreSavedItemsFolder)
+                ' CopyTo returns the copy it made in the temp folder.
+                m_RDOItem = m_RDOItem.CopyTo(PublicValues.pM2FDefaultStoreSavedItemsFolder)
                 Flow &= "d"
-                ' The copy is picked up as the last entry of the folder's Items collection (index
-                ' Count, one-based). This relies on CopyTo adding the copy at the end.
-                m_RDOItem = RDO_S.GetRDOObjectFromOutlookObject(PublicValues.pM2FDefaultStoreSavedItemsFolder.Items.Item(PublicValues.pM2FDefaultStoreSavedItemsFolder.Items.Count))
                 Flow &= "e"
                 NewSaved = True
             Catch ex As Exception
