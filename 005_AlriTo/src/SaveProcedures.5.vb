@@ -509,6 +509,7 @@ Partial Module SaveProcedures
                         End If
                     Catch ex As Exception
                         LogError(ex.Message, "Move Item to destination")
+                        Return False
                     End Try
                 Catch e As Exception
                     dbgstr &= "N"
