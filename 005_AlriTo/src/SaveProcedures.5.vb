@@ -256,8 +256,8 @@ Partial Module SaveProcedures
     End Function
 
     Private Function InFolder(ByRef FolderObj As Outlook.MAPIFolder, ByRef IDValue As Integer) As Boolean
-        For Each OlIem As Outlook.MailItem In FolderObj.Items
-            If OLMail_getID(OlIem) = IDValue Then
+        For Each OlIem As Object In FolderObj.Items
+            If TypeOf OlIem Is Outlook.MailItem AndAlso OLMail_getID(OlIem) = IDValue Then
                 Return True
             End If
         Next
