@@ -355,7 +355,7 @@ Partial Module SaveProcedures
                 ShrinkIt = ShrinkIt & "etc"
             Else
                 If ShrinkIt.EndsWith(";") Then
-                    ShrinkIt = ShrinkIt.Substring(ShrinkIt.Length - 1)
+                    ShrinkIt = ShrinkIt.Substring(0, ShrinkIt.Length - 1)
                 End If
             End If
         Catch ex As Exception
