@@ -382,9 +382,9 @@ Partial Module SaveProcedures
                         DestFldr = GetMAPIDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail, StoreId, True)
                     Else
                         dbgstr &= "u"
-                        If Not M2FItem.OLMail Is Nothing Then
+                        If Not M2FItem.OriginalOLItem Is Nothing Then
                             'Normal
-                            DestFldr = M2FItem.OLMail.Parent
+                            DestFldr = M2FItem.OriginalOLItem.Parent
                         End If
                     End If
                 End If

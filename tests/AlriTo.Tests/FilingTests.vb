@@ -297,6 +297,25 @@ Public Class FilingTests
     End Sub
 
     <Fact>
+    Public Sub AReportKeptInOutlookIsFiledWithoutAnError()
+        Dim dir As String = TempDir()
+        Dim mails As String = Path.Combine(dir, "mails")
+        Dim target As String = Path.Combine(dir, "Clients")
+        Directory.CreateDirectory(mails)
+        Directory.CreateDirectory(target)
+        WriteEml(mails, "Delivered", New Date(2026, 3, 4, 10, 20, 0))
+        Dim session As HostSession = NewSession(mails)
+        session.Report("Delivered", OL.OlDefaultFolders.olFolderInbox)
+        Dim shown As String = session.Press("M2F_M2F_Exp", OL.OlDefaultFolders.olFolderInbox, {"Delivered"}, target, False, True)
+        Dim items As String = session.Report("", OL.OlDefaultFolders.olFolderInbox)
+        session.Shutdown()
+        Assert.Equal("D", shown)
+        Assert.Equal("REPORT.IPM.Note.DR:Delivered", items)
+        Assert.Equal({"Delivered [«anna@example.com][2026-03-04 10.20.00].msg"}, FileNames(target))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub TheOutboxNothingSelectedAndAnItemThatIsNoMailAreRefused()
         Dim dir As String = TempDir()
         Dim mails As String = Path.Combine(dir, "mails")
