@@ -1904,9 +1904,9 @@ Public Class M2F_Mail
 
                 ' The list is built once and then reused. FillProps fills it first with raw
                 ' recipient addresses, so this RDO loop only runs when FillProps added none.
-                ' OnlyTo filters only while building: a list that is already filled comes back
-                ' unchanged, with To, CC and BCC alike.
-                If m_MyRecipients.Count = 0 Then
+                ' OnlyTo builds a list of its own each time and leaves the cached one as it is.
+                Dim Recips As List(Of String) = If(OnlyTo, New List(Of String), m_MyRecipients)
+                If Recips.Count = 0 Then
                     Flow &= "c"
 
                     If Not m_RDOItem Is Nothing Then
@@ -1929,7 +1929,7 @@ Public Class M2F_Mail
 
                             If Rcp <> "" Then
                                 Flow &= "h"
-                                m_MyRecipients.Add(Rcp)
+                                Recips.Add(Rcp)
                             End If
                         Next
                     End If
@@ -1937,7 +1937,7 @@ Public Class M2F_Mail
                 End If
                 Flow &= "i"
 
-                If m_MyRecipients.Count = 0 Then
+                If Recips.Count = 0 Then
                     Flow &= "j"
                     Select Case m_CurrentObjectType
                         Case ObjectType.OutlookEmail
@@ -1959,7 +1959,7 @@ Public Class M2F_Mail
 
                                     If Rcp <> "" Then
                                         Flow &= "p"
-                                        m_MyRecipients.Add(Rcp)
+                                        Recips.Add(Rcp)
                                     End If
                                 Next
                             End If
@@ -1973,7 +1973,7 @@ Public Class M2F_Mail
                                     Rcp = GetRecipientOL(Recip)
                                     If Rcp <> "" Then
                                         Flow &= "s"
-                                        m_MyRecipients.Add(Rcp)
+                                        Recips.Add(Rcp)
                                     End If
                                 Next
                             End If
@@ -1983,12 +1983,12 @@ Public Class M2F_Mail
 
                 Flow &= "u"
 
-                If m_MyRecipients.Count > 0 Then
-                    LogValue("m_MyRecipients.Item(0)", m_MyRecipients(0))
+                If Recips.Count > 0 Then
+                    LogValue("m_MyRecipients.Item(0)", Recips(0))
 
                 End If
 
-                Return m_MyRecipients
+                Return Recips
             Catch ex As Exception
                 Call LogError(ex.Message, "")
                 ' A failure returns Nothing, not an empty list, so callers have to handle both.
